@@ -1,0 +1,53 @@
+Partial Class frmMultimedia
+    Inherits BaseForm
+
+    Friend WithEvents cbo_RadioCountry As ComboBox
+    Friend WithEvents Label18 As Label
+    Friend WithEvents chk_RadioShowFavorits As CheckBox
+    Friend WithEvents txt_RadioFilter As TextBox
+    Friend WithEvents Label25 As Label
+    Friend WithEvents txt_mmFileName3 As TextBox
+    Friend WithEvents PanelMusicInfo As TableLayoutPanel
+    Friend WithEvents PanelMusicSearch As TableLayoutPanel
+    Friend WithEvents Video_Panel As TableLayoutPanel
+    Friend WithEvents Photo_Panel As TableLayoutPanel
+    Friend WithEvents btn_MusicSearchRun As Button
+    Friend WithEvents PlayerCtrlMusic As csMMPlayCtrl
+    Friend WithEvents PlayerCtrlVideo As csMMPlayCtrl
+    Friend WithEvents PlayerCtrlPhoto As csMMPlayCtrl
+    Friend WithEvents PlayerCtrlRadio As csMMPlayCtrl
+    Friend WithEvents LabRadioCountryCount As Label
+    Friend WithEvents btn_RadioServerRefresh As Button
+    Friend WithEvents LabCurrentRadioServer As LinkLabel
+    Friend WithEvents Img_MainMultimedia As PictureBox
+    Friend WithEvents txt_PhotoInfoCamera As TextBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents txt_PhotoInfoHeight As TextBox
+    Friend WithEvents txt_PhotoInfoWidth As TextBox
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label26 As Label
+    Friend WithEvents PanelMacroPathSelectMode As Panel
+    Friend WithEvents btnMacroPathSelectModeCancel As Button
+    Friend WithEvents Label28 As Label
+    Friend WithEvents btnMacroPathSelectModeOk As Button
+    Friend WithEvents txt_PhotoInfoCity As TextBox
+    Friend WithEvents Label13 As Label
+    Friend WithEvents chk_MusikSearchFlatStyle As CheckBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents cboAudioDevice1 As ComboBox
+    Friend WithEvents VolumeTrackBar As csSlider
+    Friend WithEvents btnRefreshAudioDevice2 As Button
+    Friend WithEvents cboAudioDevice2 As ComboBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents btnRefreshAudioDevice1 As Button
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label16 As Label
+    Friend WithEvents rbSubMusicID3Tag As csRadioButton
+    Friend WithEvents MusicID3TagEditor As csID3TagEditor
+    Friend WithEvents PanelMusicID3Editor As Panel
+    Friend WithEvents Img_CoverPhoto As PictureBox
+    Friend WithEvents btn_PhotoFileExplore As Button
+    Friend WithEvents btn_VideoFileExplore As Button
+    Friend WithEvents EqualizerCtrlMusic As csEqualizer
+    Friend WithEvents rbMediaVideo As csRadioButton
+End Class

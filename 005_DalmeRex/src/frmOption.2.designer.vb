@@ -1,0 +1,54 @@
+Partial Class frmOption
+    Inherits BaseForm
+
+    Friend WithEvents rbOptionUser As CommonTools.csRadioButton
+    Friend WithEvents rbOptionSystem As CommonTools.csRadioButton
+    Friend WithEvents OptionPanelSystem As System.Windows.Forms.Panel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents ctrlDalmeRex As DalmeRex.csDalmeRex
+    Friend WithEvents rbOther As System.Windows.Forms.RadioButton
+    Friend WithEvents rbLocation As System.Windows.Forms.RadioButton
+    Friend WithEvents rbKennlinien As System.Windows.Forms.RadioButton
+    Friend WithEvents rbController As System.Windows.Forms.RadioButton
+    Friend WithEvents csOnOff_GlobalSetupMode As csOnOff_Button
+    Friend WithEvents Lab_Version As System.Windows.Forms.Label
+    Friend WithEvents Lab_Firma As System.Windows.Forms.Label
+    Friend WithEvents Lab_Sprache As System.Windows.Forms.Label
+    Friend WithEvents Lab_Kommentar As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents lab_FerienInfo As System.Windows.Forms.Label
+    Friend WithEvents csOnOff_ScreenWasher As csOnOff_Button
+    Friend WithEvents csOnOff_Feiertag As csOnOff_Button
+    Friend WithEvents Lab_ScreenTransparencyTime As System.Windows.Forms.Label
+    Friend WithEvents csUpDown_MonitorPower As csSlider
+    Friend WithEvents Lab_ScreenSaverTime As System.Windows.Forms.Label
+    Friend WithEvents csUpDown_ScreenSaver As csSlider
+    Friend WithEvents lst_ColorSchemaColor As System.Windows.Forms.ListBox
+    Friend WithEvents lst_ColorSchema As System.Windows.Forms.ListBox
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents opt_DefCol_Blue As System.Windows.Forms.RadioButton
+    Friend WithEvents opt_DefCol_Green As System.Windows.Forms.RadioButton
+    Friend WithEvents opt_DefCol_Red As System.Windows.Forms.RadioButton
+    Friend WithEvents opt_DefCol_Standard As System.Windows.Forms.RadioButton
+    Friend WithEvents opt_DefCol_DarkGray As System.Windows.Forms.RadioButton
+    Friend WithEvents opt_DefCol_Gray As System.Windows.Forms.RadioButton
+    Friend WithEvents opt_DefCol_LightGray As System.Windows.Forms.RadioButton
+    Friend WithEvents btn_ColorSchemaSet As System.Windows.Forms.Button
+    Friend WithEvents btn_ColorSchemaDel As System.Windows.Forms.Button
+    Friend WithEvents btn_ColorSchemaSave As System.Windows.Forms.Button
+    Friend WithEvents txt_ColorSchema As System.Windows.Forms.TextBox
+    Friend WithEvents PanelColBg As System.Windows.Forms.Panel
+    Friend WithEvents PanelColPanel As System.Windows.Forms.Panel
+    Friend WithEvents PanelColItem2 As System.Windows.Forms.Panel
+    Friend WithEvents PanelColItem1 As System.Windows.Forms.Panel
+    Friend WithEvents LabCol As System.Windows.Forms.Label
+    Friend WithEvents Lab_MonitorPowerTime As System.Windows.Forms.Label
+    Friend WithEvents csUpDown_ScreenTransparency As csSlider
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,379 @@
+Imports Newtonsoft.Json
+
+
+Imports System.IO.Ports
+
+
+Imports Accord.Video.FFMPEG
+
+Imports System.Web
+Imports System.Reflection
+Imports System.Security.Cryptography
+
+Imports System.Globalization.CultureInfo
+
+Partial Public Module modTools
+
+    Public Function getMatchedSensors(ByVal filter As String) As List(Of clDalmeRex_Sensor)
+        Dim lst As New List(Of clDalmeRex_Sensor)
+        ' Wrapping the filter in wildcards makes Like match any substring, e.g. "temp" matches
+        ' "Temp_Wohnzimmer". Lower-casing both sides makes the match case-insensitive. Like
+        ' pattern characters such as ?, # or [ inside filter keep their pattern meaning.
+        filter = $"*{filter.ToLower}*"
+        Try
+            For Each ctrl As clSMController In SMController
+                For Each Sensor As clDalmeRex_Sensor In ctrl.Sensor
+                    If Sensor.Name.ToLower Like filter Then
+                        lst.Add(Sensor)
+                    End If
+                Next
+            Next
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+        getMatchedSensors = lst
+    End Function
+
+    Public Function getSensorList() As List(Of String)
+        Dim SensorList As New List(Of String)
+        Try
+            For Each ctrl As clSMController In SMController
+                For Each Sensor As clDalmeRex_Sensor In ctrl.Sensor
+                    ' Sensors with Funktion 0 are left out of this list.
+                    If Sensor.Funktion <> 0 Then
+                        SensorList.Add(Sensor.Name)
+                    End If
+                Next
+            Next
+            If Not SensorList.Contains("Sonne_Nord") Then SensorList.Add("Sonne_Nord")
+
+            SensorList.Sort()
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+
+        getSensorList = SensorList
+    End Function
+
+    Public Function getSensorList(ByVal filters() As eSensorFunktion) As List(Of String)
+        Dim lst As New List(Of String)
+        Try
+            For Each ctrl As clSMController In SMController
+
+                For Each Sensor As clDalmeRex_Sensor In ctrl.Sensor
+                    ' An empty filters array means no filtering, so every sensor is listed.
+                    If filters.Count = 0 OrElse filters.Contains(Sensor.Funktion) Then
+                        lst.Add(Sensor.Name)
+                    End If
+                Next
+            Next
+            lst.Sort()
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+        getSensorList = lst
+    End Function
+
+    Function getKontaktList() As List(Of String)
+        Dim KontaktList As New List(Of String)
+        Try
+            For Each ctrl As clSMController In SMController
+                For Each Sensor As clDalmeRex_Sensor In ctrl.Sensor
+                    If DigitalSensors.Contains(Sensor.Funktion) Then
+                        KontaktList.Add(Sensor.Name)
+                    End If
+                Next
+            Next
+            KontaktList.Sort()
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+
+        getKontaktList = KontaktList
+    End Function
+
+    Sub refreshSensorDataSource()
+        Dim lstSensorAll As List(Of String), lstSensorDigital As List(Of String)
+        Try
+            ' Reset on every call, so the flag reflects only the sensors currently present.
+            SunSensorNordIsPresent = False
+            lstSensorAll = New List(Of String)
+            lstSensorDigital = New List(Of String)
+            ' "---" is the first entry of both lists. getUnUsedPowerSensors treats "---" as no
+            ' sensor assigned.
+            lstSensorAll.Add("---")
+            lstSensorDigital.Add("---")
+            For Each ctrl As clSMController In SMController
+                For Each Sensor As clDalmeRex_Sensor In ctrl.Sensor
+                    lstSensorAll.Add(Sensor.Name)
+                    Select Case Sensor.Funktion
+                        Case eSensorFunktion.Digital : lstSensorDigital.Add(Sensor.Name)
+                        Case eSensorFunktion.Rain : lstSensorDigital.Add(Sensor.Name)
+                        Case eSensorFunktion.IRcmd : lstSensorDigital.Add(Sensor.Name)
+                    End Select
+                    If Sensor.Funktion = eSensorFunktion.SonneNord Then SunSensorNordIsPresent = True
+                Next
+            Next
+            If Not SunSensorNordIsPresent Then lstSensorAll.Add("SonneNord")
+            dataSourceSensorDigital.DataSource = lstSensorDigital
+            dataSourceSensorAll.DataSource = lstSensorAll
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+    End Sub
+
+    Public Function editSensorName(ByVal oldName As String, ByVal newName As String) As Boolean
+
+        Dim dialogHandler As DialogResult = System.Windows.Forms.DialogResult.None, changeProtocoll As Boolean = False
+
+        Try
+            ' Same name means nothing to rename, so it counts as success without asking the user.
+            If oldName = newName Then
+                Return True
+            End If
+            ' ToArray fixes the set of matches before any of them is renamed, so the lazy Where is
+            ' not re-run against entries this loop has already changed.
+            For Each par As clRaumParameter In RaumPar.Where(Function(p) p.TempSensor = oldName).ToArray
+                queryChangeDialog(dialogHandler, "Raum-Temperatur: " & par.Name)
+                ' Cancel stops the whole rename and returns False, but renames already accepted
+                ' above stay applied. The answer is read from dialogHandler after each query.
+                If dialogHandler = System.Windows.Forms.DialogResult.Cancel Then
+                    Return False
+                ElseIf dialogHandler = DialogResult.Yes Then
+                    par.TempSensor = newName
+                    changeProtocoll = True
+                End If
+            Next
+            For Each par As clRaumParameter In RaumPar.Where(Function(p) p.Power IsNot Nothing AndAlso p.Power.Sensor = oldName).ToArray
+                queryChangeDialog(dialogHandler, "Raum-Leistung: " & par.Name)
+                If dialogHandler = DialogResult.Cancel Then
+                    Return False
+                ElseIf dialogHandler = DialogResult.Yes Then
+                    par.Power.Sensor = newName
+                    changeProtocoll = True
+                End If
+            Next
+            For Each par As clFensterParameter In FensterPar.Where(Function(p) p.Sensor = oldName).ToArray
+                queryChangeDialog(dialogHandler, "Fenster-Kontakt: " & par.Raum)
+                If dialogHandler = DialogResult.Cancel Then
+                    Return False
+                ElseIf dialogHandler = DialogResult.Yes Then
+                    par.Sensor = newName
+                    changeProtocoll = True
+                End If
+            Next
+            For Each par As clLichtParameter In LichtPar.Where(Function(p) p.fx.CopySensor = oldName).ToArray
+                queryChangeDialog(dialogHandler, "Licht-Automatik: " & par.Name)
+                If dialogHandler = DialogResult.Cancel Then
+                    Return False
+                ElseIf dialogHandler = DialogResult.Yes Then
+                    par.fx.CopySensor = newName
+                    changeProtocoll = True
+                End If
+            Next
+
+            For Each par As clLichtParameter In LichtPar.Where(Function(p) p.Power IsNot Nothing AndAlso p.Power.Sensor = oldName).ToArray
+                queryChangeDialog(dialogHandler, "Aktor-Leistung: " & par.Name)
+                If dialogHandler = DialogResult.Cancel Then
+                    Return False
+                ElseIf dialogHandler = DialogResult.Yes Then
+                    par.Power.Sensor = newName
+                    changeProtocoll = True
+                End If
+            Next
+
+            ' Only room, window and light changes trigger the simulator refresh. The call goes
+            ' through Invoke so it runs on the thread that owns public_frmHaus.
+            If changeProtocoll Then Call public_frmHaus.Invoke(Sub() public_frmHaus.csHausSimulator.refreshSimulationDevices())
+
+            ' Every macro is queried, whether or not it uses the sensor. Only the macSensor
+            ' entries that match oldName are renamed.
+            For Each mac As clMacro In Macro.Where(Function(m) 1 = 1)
+                queryChangeDialog(dialogHandler, "Macro: " & mac.Name)
+                If dialogHandler = DialogResult.Cancel Then
+                    Return False
+                ElseIf dialogHandler = DialogResult.Yes Then
+                    For Each ms As clMacro.clMacSensor In mac.macSensor.Where(Function(s) s.Sensor = oldName)
+                        ms.Sensor = newName
+                    Next
+                    public_frmMultimedia.macTreeViewInit()
+                End If
+            Next
+            ' The circuit editor is checked last. Item1 tells whether oldName is used there, and
+            ' Item2 is shown in the query text.
+            Dim UsedSensor = public_frmSchaltplan.csSchaltplanEditor.isUsedSensor(oldName)
+            If UsedSensor.Item1 Then
+                queryChangeDialog(dialogHandler, "Schaltplan:" & UsedSensor.Item2)
+                If dialogHandler = DialogResult.Cancel Then
+                    Return False
+                ElseIf dialogHandler = DialogResult.Yes Then
+                    public_frmSchaltplan.csSchaltplanEditor.renameSensor(oldName, newName)
+                End If
+            End If
+
+        Catch ex As Exception
+            ' An exception still ends in True, so the caller cannot tell a failure from a finished
+            ' rename.
+            storeException(ex)
+        End Try
+
+        Return True
+    End Function
+
+    Public Sub updateRaumLichtPower(ByVal Name As String, ByVal Value As Single)
+        updateRaumPower(Name, Value)
+        updateLichtPower(Name, Value)
+    End Sub
+
+
+    Sub updTempSensors()
+        Try
+            ' Each updSensor call catches its own exceptions, so one failing sensor does not stop
+            ' the ones after it.
+            updSensor(eSensorFunktion.TempInside)
+            updSensor(eSensorFunktion.TempOutside)
+            updSensor(eSensorFunktion.TempVorlauf)
+            updSensor(eSensorFunktion.TempRücklauf)
+            updSensor(eSensorFunktion.TempBrauchwasser)
+            updSensor(eSensorFunktion.Counter)
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+    End Sub
+
+    Public Sub updSensor(ByVal Funktion As eSensorFunktion)
+        Try
+            Dim sensor As clDalmeRex_Sensor
+            sensor = getSensor(Funktion)
+            ' No sensor with this function means nothing is refreshed.
+            If sensor IsNot Nothing Then sensor.getFeedBack()
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+
+    End Sub
+
+    Public Function getSensorFunktion(ByVal str As String) As eSensorFunktion
+        Try
+            If IsNumeric(str) Then
+                ' A numeric string is cast straight to the enum without checking that the value is
+                ' defined. A non-integer string is rounded by the conversion, e.g. "2.5" gives 2.
+                Return CType(str, Integer)
+            ElseIf [Enum].IsDefined(GetType(eSensorFunktion), str) Then
+                Return CType([Enum].Parse(GetType(eSensorFunktion), str), eSensorFunktion)
+            End If
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+        ' Unknown text or a failed conversion gives 0.
+        Return 0
+    End Function
+
+    Function getSensorPower(ByVal Name As String) As (Single, Boolean)
+        Dim ret As Single = 0.0F
+        Dim found As Boolean = False
+        Try
+            Dim sensors = SMController _
+        .Where(Function(ctrl) ctrl.isPower) _
+        .SelectMany(Function(ctrl) ctrl.Sensor) _
+        .Where(Function(s) s.Name = Name) _
+        .ToList()
+
+            found = sensors.Any()
+            ' All sensors with this name on power controllers are added together, e.g. 100 and 50
+            ' give 150. With no match the result is (0, False).
+            ret = If(found, sensors.Sum(Function(s) s.Value), 0.0F)
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+        Return (ret, found)
+    End Function
+
+
+    Public Function getUnUsedPowerSensors() As List(Of clDalmeRex_Sensor)
+        Try
+            Dim names = SMController _
+            .Where(Function(ctrl) ctrl.isPower) _
+            .SelectMany(Function(ctrl) ctrl.Sensor) _
+            .ToList()
+
+            ' The query is lazy, so it is re-evaluated for each sensor tested below. Union drops
+            ' duplicate names. Blank and "---" entries are excluded because they mean unassigned.
+            Dim usedNames = RaumPar _
+                .Where(Function(p) p.Power IsNot Nothing) _
+                .Select(Function(p) p.Power.Sensor) _
+                .Union(LichtPar.
+                 Where(Function(p) p.Power IsNot Nothing).
+                 Select(Function(p) p.Power.Sensor)).
+            Where(Function(sensor) Not String.IsNullOrWhiteSpace(sensor) AndAlso sensor <> "---")
+
+            Return names.
+                Where(Function(c) Not usedNames.Contains(c.Name)).
+                ToList()
+
+        Catch ex As Exception
+            storeException(ex)
+
+        End Try
+        ' Reached only after an exception. Callers get Nothing here, not an empty list.
+        Return Nothing
+    End Function
+
+
+    Function getPowerDayConsum(ByVal Name As String) As (Single, Boolean)
+        Dim ret As Single = 0.0F
+        Dim found As Boolean = False
+        Try
+            Dim sensors = SMController _
+        .Where(Function(ctrl) ctrl.isPower) _
+        .SelectMany(Function(ctrl) ctrl.Sensor) _
+        .Where(Function(s) s.Name = Name + "_TotalEnergy") _
+        .ToList()
+
+            found = sensors.Any()
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+        Return (ret, found)
+    End Function
+
+    Friend Function getRaumParLikeName(ByVal Name As String) As List(Of String)
+        Dim query As List(Of String)
+        Try
+            ' Case-insensitive substring match on the room name. Returns Nothing on an exception.
+            query = (From par In RaumPar.FindAll(Function(p) p.Name.ToLower Like "*" & Name.ToLower & "*") Select parName = par.Name).ToList
+            Return query
+        Catch ex As Exception
+            storeException(ex)
+            Return Nothing
+        End Try
+    End Function
+
+    Friend Function getRaumPar4Name(ByVal Name As String) As clRaumParameter
+        Dim query As clRaumParameter
+        Try
+            ' Exact, case-sensitive match. The first room with that name is returned.
+            query = RaumPar.Find(Function(p) p.Name = Name)
+            If query IsNot Nothing Then
+                Return query
+            End If
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+        Return Nothing
+    End Function
+
+    Friend Function getRaumID4Name(ByVal Name As String) As Integer
+        Try
+            ' Returns the list index of the first room with this exact name, or -1 if there is
+            ' none.
+            For i As Integer = 0 To RaumPar.Count - 1
+                If RaumPar(i).Name = Name Then Return i
+            Next
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+        Return -1
+    End Function
+
+End Module
