@@ -3,7 +3,7 @@ Imports DalmeRex.modPublic
 Imports DalmeRex.modTools
 Imports DalmeRex.modRegistry
 Imports DalmeRex.modSecurity
-Imports CommonVar.modGlobal
+Imports CommonTools.modGlobal
 
 Friend Class DebugForm
 	Private License As tLicense

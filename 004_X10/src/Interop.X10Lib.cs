@@ -254,6 +254,21 @@ namespace X10
         X10KEY_REPEAT = 3
     }
 
+    [Guid("001000AF-4DEF-0002-10B6-DC5BA692C858")]
+    public enum EX10Comm
+    {
+        X10COMM_ON = 64,
+        X10COMM_OFF = 65,
+        X10COMM_BRIGHT = 66,
+        X10COMM_DIM = 67,
+        X10COMM_ALL_LIGHTS_ON = 68,
+        X10COMM_ALL_LIGHTS_OFF = 69,
+        X10COMM_ALL_OFF = 70,
+        X10COMM_EXTENDED = 71,
+        X10COMM_EVENT = 72,
+        X10COMM_DIRECT = 73
+    }
+
     /// <summary>
     /// This signature must match the COM event exactly, in parameter order, types and marshalling,
     /// or the event sink will fail to bind or will read arguments wrongly.

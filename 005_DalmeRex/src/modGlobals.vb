@@ -13,7 +13,7 @@ Public Module modGlobals
     Public Const ExceptionListMax As Integer = 100
 
     Public Const ICOTransparenz As Integer = 50
-    Public Const RegPath As String = "Software\DalmeRex"
+
 
     Public TempSensors() As eSensorFunktion = {eSensorFunktion.TempBrauchwasser, eSensorFunktion.TempInside, eSensorFunktion.TempOutside, eSensorFunktion.TempSoleVorlauf, eSensorFunktion.TempSoleRücklauf, eSensorFunktion.TempVorlauf, eSensorFunktion.TempRücklauf}
     Public LuftSensors() As eSensorFunktion = {eSensorFunktion.TempLuftIn, eSensorFunktion.TempLuftOut}
