@@ -94,6 +94,11 @@ Public Enum eESPType As Integer
     Shelly_Plus2PM = 21
     Shelly_PlusI4 = 22
     Shelly_Pro3EM = 23
+    SMBravario = 17
+    SMNorvinix = 18
+    Shelly_1 = 24
+    Shelly_1L = 25
+    Shelly_1PMini = 26
 End Enum
 
 Public Enum eEtage As Integer
@@ -259,6 +264,7 @@ Public Enum eSensorFunktion As Integer
     TempSoleRücklauf = 25
     IRcmd = 26
     External = 27
+    BewegungRezeption = 28
 End Enum
 
 Public Enum eShowCaptionType As Integer
@@ -342,4 +348,38 @@ Public Enum eVoice_State As Integer
     StreamUp = 16
     StreamDown = 32
     Transcription = 64
+End Enum
+
+''' <summary>
+''' How a controller or the server is addressed: by IP address or by host name.
+''' </summary>
+Public Enum eCtrlComMode As Integer
+    IP = 0
+    Name = 1
+End Enum
+
+''' <summary>
+''' How the device server reads a request body from the stream.
+''' </summary>
+Public Enum eWifiStreamReadMode As Integer
+    FixedSize = 0
+End Enum
+
+''' <summary>
+''' Which entry of the chat history to recall.
+''' </summary>
+Public Enum eRecallHistoryDirection As Integer
+    first = 0
+    last = 1
+    previous = 2
+    [next] = 3
+End Enum
+
+''' <summary>
+''' State of an icon in the house editor.
+''' </summary>
+Public Enum eIconState As Integer
+    isOn = 0
+    isOff = 1
+    disabled = 2
 End Enum

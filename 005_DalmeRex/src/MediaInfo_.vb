@@ -5,6 +5,9 @@ Public Class MediaInfo_
     ''' <returns>The title.</returns>
     Public Property Title As String = ""
     Public Property Interpret As String = ""
+    Public Property Titles As String = ""
+    Public Property Artists As String = ""
+    Public Property Logourl As String = ""
 
     Public Property Genre As String = ""
 
@@ -23,4 +26,5 @@ Public Class MediaInfo_
     ''' </summary>
     ''' <returns>The duration.</returns>
     Public Property Duration As Double
+    Public Property Position As Double
 End Class

@@ -1,5 +1,6 @@
 Public Class Stream_
     Public Property Url As String = ""
+    Public Property LabelName As String = ""
     Public Property State As eStreamState
     'Player
     Public Property Playing As Boolean = False

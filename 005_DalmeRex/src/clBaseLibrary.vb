@@ -1,3 +1,4 @@
+Imports MetadataExtractor.DirectoryExtensions
 Imports Newtonsoft.Json
 Imports System.IO
 ''' <summary>
@@ -371,7 +372,7 @@ Public Class clPhotoLibrary
                     Dim gpsDir = directories.OfType(Of MetadataExtractor.Formats.Exif.GpsDirectory)().FirstOrDefault()
                     If gpsDir IsNot Nothing Then
                         Dim geo As MetadataExtractor.GeoLocation
-                        gpsDir.TryGetGeoLocation(geo)
+                        geo = gpsDir.GetGeoLocation()
                         info.Latitude = geo.Latitude
                         info.Longitude = geo.Longitude
                     End If

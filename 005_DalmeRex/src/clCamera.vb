@@ -68,7 +68,7 @@ Public Class clCamera
     Friend Property CompareInfo As Label
     Friend Property HistoryCount As Integer
     Friend Property HistoryPath As String
-    Friend Property TimeProgs As List(Of tTimeProgItemTimes)
+    Friend Property TimeProgs As List(Of clTimeProgItemTimes)
     Friend Property CompareOnOff As Boolean
     Friend Property CompareLevel As Single = 10
     Friend Property TimeOut As Integer = 5000

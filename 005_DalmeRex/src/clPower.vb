@@ -10,7 +10,7 @@ End Class
 ''' Integrates power readings into kWh and cost totals per day, week, month and year, splitting
 ''' elapsed time between HT and NT.
 ''' </summary>
-Public Class clPower
+Partial Public Class clPower
 
     Private Property m_LastReadTime As Date
     Private Property m_Wert As Single
@@ -129,30 +129,30 @@ Public Class clPower
     End Sub
 
     ''' <summary>
-    ''' Day totals always reset. Week, month and year totals reset based on the date of the last
-    ''' reading, not the clock. Before any reading that date is 1 January of year 1, a Monday, so
-    ''' every total resets.
+    ''' Called just after midnight. Day totals always reset; week, month and year totals reset when
+    ''' the new day is a Monday, the 1st of a month or 1 January.
     ''' </summary>
     Public Sub DayChanged()
         Try
+            Dim Heute As Date = Now
             ' a new day started, reset the day counter
             CounterDay = 0
             CostDay = 0
 
             ' a new week started, reset the week counter
-            If m_nowReadTime.DayOfWeek = DayOfWeek.Monday Then
+            If Heute.DayOfWeek = DayOfWeek.Monday Then
                 CounterWeek = 0
                 CostWeek = 0
             End If
 
             ' a new month started, reset the month counter
-            If m_nowReadTime.Day = 1 Then
+            If Heute.Day = 1 Then
                 CounterMonth = 0
                 CostMonth = 0
             End If
 
             ' a new year started, reset the year counter
-            If m_nowReadTime.DayOfYear = 1 Then
+            If Heute.DayOfYear = 1 Then
                 CounterYear = 0
                 CostYear = 0
             End If

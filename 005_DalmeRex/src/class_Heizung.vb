@@ -1126,4 +1126,185 @@ Public Class class_Heizung
         End Try
     End Function
 
+    Public Property isTempControllerRead As Boolean
+
+    ''' <summary>
+    ''' Heating (WP1) and hot water (WP2) state as the web pages read it.
+    ''' </summary>
+    Public ReadOnly Property IsOn(Web As Boolean) As Boolean
+        Get
+            Return m_HeizungIsOn
+        End Get
+    End Property
+
+    Public ReadOnly Property BrauchWasserIsOn(Web As Boolean) As Boolean
+        Get
+            Return m_BrauchWasserIsOn
+        End Get
+    End Property
+
+    Friend Function getGhostTimeProgsAsString() As String
+        If m_GhostTimeProgs Is Nothing Then Return ""
+        Return TimeProgsListToString(m_GhostTimeProgs)
+    End Function
+
+    ''' <summary>
+    ''' Readers of the web pages pass True; they get the same values as the plain properties.
+    ''' </summary>
+    Public ReadOnly Property TempIstAussen(Web As Boolean) As Single
+        Get
+            Return TempIstAussen
+        End Get
+    End Property
+
+    Public ReadOnly Property TempIstInnen(Web As Boolean) As Single
+        Get
+            Return TempIstInnen
+        End Get
+    End Property
+
+    Public ReadOnly Property TempIstHeizVorlauf(Web As Boolean) As Single
+        Get
+            Return TempIstHeizVorlauf
+        End Get
+    End Property
+
+    Public ReadOnly Property TempIstHeizRuecklauf(Web As Boolean) As Single
+        Get
+            Return TempIstHeizRuecklauf
+        End Get
+    End Property
+
+    Public ReadOnly Property TempIstBrauchWasser(Web As Boolean) As Single
+        Get
+            Return TempIstBrauchWasser
+        End Get
+    End Property
+
+    Public ReadOnly Property TempSollTag(Web As Boolean) As Single
+        Get
+            Return TempSollTag
+        End Get
+    End Property
+
+    Public ReadOnly Property TempSollNacht(Web As Boolean) As Single
+        Get
+            Return TempSollNacht
+        End Get
+    End Property
+
+    Public ReadOnly Property TempMaxHeizVorlauf(Web As Boolean) As Single
+        Get
+            Return TempMaxHeizVorlauf
+        End Get
+    End Property
+
+    Public ReadOnly Property TempGrenzAussen(Web As Boolean) As Single
+        Get
+            Return TempGrenzAussen
+        End Get
+    End Property
+
+    Public ReadOnly Property TempSollBrauchWasserTag(Web As Boolean) As Single
+        Get
+            Return TempSollBrauchWasserTag
+        End Get
+    End Property
+
+    Public ReadOnly Property TempSollBrauchWasserNacht(Web As Boolean) As Single
+        Get
+            Return TempSollBrauchWasserNacht
+        End Get
+    End Property
+
+    Public ReadOnly Property HeizTakt(Web As Boolean) As Integer
+        Get
+            Return HeizTakt
+        End Get
+    End Property
+
+    Public ReadOnly Property TempAIFaktor(Web As Boolean) As Integer
+        Get
+            Return TempAIFaktor
+        End Get
+    End Property
+
+    Public ReadOnly Property SonneAIFaktor(Web As Boolean) As Integer
+        Get
+            Return SonneAIFaktor
+        End Get
+    End Property
+
+    Public ReadOnly Property VorhersageAIFaktor(Web As Boolean) As Integer
+        Get
+            Return VorhersageAIFaktor
+        End Get
+    End Property
+
+    Public ReadOnly Property HeizStabGrenzTemp(Web As Boolean) As Integer
+        Get
+            Return HeizStabGrenzTemp
+        End Get
+    End Property
+
+    Public ReadOnly Property HeizStabTakt(Web As Boolean) As Integer
+        Get
+            Return HeizStabTakt
+        End Get
+    End Property
+
+    Public ReadOnly Property WasserDelta(Web As Boolean) As Integer
+        Get
+            Return WasserDelta
+        End Get
+    End Property
+
+    Public ReadOnly Property HeizungOnOff(Web As Boolean) As Boolean
+        Get
+            Return HeizungOnOff
+        End Get
+    End Property
+
+    Public ReadOnly Property BrauchWasserOnOff(Web As Boolean) As Boolean
+        Get
+            Return BrauchWasserOnOff
+        End Get
+    End Property
+
+    Public ReadOnly Property ZirkOnOff(Web As Boolean) As Boolean
+        Get
+            Return ZirkOnOff
+        End Get
+    End Property
+
+    Public ReadOnly Property TimeProgHeiz(Web As Boolean) As Integer
+        Get
+            Return TimeProgHeiz
+        End Get
+    End Property
+
+    Public ReadOnly Property SolePumpe(Web As Boolean) As Boolean
+        Get
+            Return SolePumpe
+        End Get
+    End Property
+
+    Public ReadOnly Property HeizPumpe(Web As Boolean) As Boolean
+        Get
+            Return HeizPumpe
+        End Get
+    End Property
+
+    Public ReadOnly Property LadePumpe(Web As Boolean) As Boolean
+        Get
+            Return LadePumpe
+        End Get
+    End Property
+
+    Public ReadOnly Property ZirkPumpe(Web As Boolean) As Boolean
+        Get
+            Return ZirkPumpe
+        End Get
+    End Property
+
 End Class

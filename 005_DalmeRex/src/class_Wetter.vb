@@ -14,6 +14,8 @@ Public Class class_Wetter
 
     Public Property WindMaxWert As Integer
 
+    Public Property isSunControllerRead As Boolean
+
     Private Property m_TimerMaxWind As Windows.Forms.Timer
 
     Public Property SunHeight As Single

@@ -674,7 +674,7 @@ Public Module clsAudioTools
                             state = If(sensor.State = True, " geschlossen ", " offen ")
                         Else
                             Select Case sensor.Funktion
-                                Case eSensorFunktion.AnalogIn, eSensorFunktion.Temperature
+                                Case eSensorFunktion.Analog, eSensorFunktion.TempInside, eSensorFunktion.TempOutside
                                     ' The raw value is inserted in the current culture's format.
                                     ' PrepareTTSText later turns its decimal separator into
                                     ' "komma".

@@ -288,7 +288,7 @@ Public Module clsShelly
     ''' <summary>
     ''' Name has no declared type, so it is Object and takes whatever JSON value the device sends.
     ''' </summary>
-    Private Class clShellySwitch
+    Public Class clShellySwitch
         Public Property ID As Integer
         Public Property Name
         <JsonProperty(PropertyName:="output")> Public Property State As Boolean
@@ -492,13 +492,21 @@ Public Module clsShelly
     End Function
 
     ''' <summary>
+    ''' Address of a Shelly's RPC server: the host itself (port 80), unless the registry
+    ''' (System\ShellyHost, value named after the host) points it elsewhere, e.g. "127.0.0.5:8080".
+    ''' </summary>
+    Private Function ShellyHost(ByVal host As String) As String
+        Return modRegistry.readRegistryValue(Of String)("System\ShellyHost", host, host)
+    End Function
+
+    ''' <summary>
     ''' Returns Nothing on any failure, including a non-success HTTP status, because GetStringAsync
     ''' throws in that case. Callers test for Nothing instead of catching.
     ''' </summary>
     Private Async Function ShellyGetAsync(ByVal IP As String, ByVal method As String) As Task(Of String)
         Try
             Using client As New HttpClient
-                Return Await client.GetStringAsync($"http://{IP}/rpc/{method}")
+                Return Await client.GetStringAsync($"http://{ShellyHost(IP)}/rpc/{method}")
             End Using
 
         Catch ex As Exception
@@ -513,14 +521,14 @@ Public Module clsShelly
     ''' The parameters object is serialized to JSON and posted as the request body with UTF-8
     ''' encoding.
     ''' </summary>
-    Private Async Function ShellyPutAsync(IP As String, method As String, parameters) As Task(Of String)
+    Private Async Function ShellyPutAsync(IP As String, method As String, parameters As Object) As Task(Of String)
 
         Dim returnJson As String
         Try
             Using client As New HttpClient
 
                 Dim httpContent As New System.Net.Http.StringContent(JsonConvert.SerializeObject(parameters), System.Text.Encoding.UTF8, "application/json")
-                Dim URL As String = $"http://{IP}/rpc/{method}"
+                Dim URL As String = $"http://{ShellyHost(IP)}/rpc/{method}"
 
                 Dim httpResponseMessage As HttpResponseMessage = Await client.PostAsync(URL, httpContent)
 

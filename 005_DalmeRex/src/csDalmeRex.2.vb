@@ -43,7 +43,6 @@ Partial Public Class csDalmeRex
 
 
 
-	Private Const PortOffset As Integer = 35
 	Private ReadOnly Property m_MaxInPort As Integer = 13
 	Private ReadOnly Property m_MaxOutPort As Integer = 13
 	Private ReadOnly Property m_MaxPowerPort As Integer = 6

@@ -55,7 +55,7 @@ Partial Public Class csDalmeRex
         End Try
     End Sub
 
-    Private Sub DrawText(ByVal g As Graphics, ByVal Text As String, ByVal rect As RectangleF, ByVal f As Font, ByVal Color As Color, ByVal YOffset As Integer, Optional ByVal XOffset As Integer = 0)
+    Private Sub DrawText(ByVal g As Graphics, ByVal Text As String, ByVal rect As RectangleF, ByVal f As Font, ByVal Color As Color, Optional ByVal YOffset As Integer = 0, Optional ByVal XOffset As Integer = 0)
         Try
             Dim iTextSize As SizeF = g.MeasureString(Text, f)
             ' The text is centred in rect; a positive YOffset moves it up and a positive XOffset
@@ -161,7 +161,7 @@ Partial Public Class csDalmeRex
 
             ' The counter entry gets True only when this port is in counter mode and is also the
             ' controller's CounterPort; every other port gets False.
-            cbo_InPortMode(eInPortMode.Zähler) = (SMController.InPort(Port).Mode = eInPortMode.Zähler And Port = SMController.CounterPort)
+            cbo_InPortMode.ItemEnabled(eInPortMode.Zähler) = (SMController.InPort(Port).Mode = eInPortMode.Zähler And Port = SMController.CounterPort)
             cbo_InPortMode.Text = SMController.InPort(Port).Mode.ToString
 
             ' In-ports have no analog settings, so all three fields are disabled and delay and

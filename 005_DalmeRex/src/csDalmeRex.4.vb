@@ -536,7 +536,7 @@ Partial Public Class csDalmeRex
 
             Call modWifiServer.RetryAsync(
                 Async Function()
-                    Return True
+                    Return Await modWifiServer.readSMControllerAsync(smCtrl, setServerPort)
                 End Function)
         Catch ex As Exception
             storeException(ex)

@@ -1,14 +1,11 @@
 Partial Public Class csDalmeRex
     Inherits System.Windows.Forms.UserControl
 
-Dim m_ShowMapping As Boolean
-Dim m_NeoPixel As Boolean
-Dim m_IOports As Boolean
     ''' <summary>
     ''' Stores the controller type, then derives which controls are shown. Exceptions are only
     ''' logged, so a failure can leave the visibility half applied.
     ''' </summary>
-    Private Sub setHardware(smType As modPublic.eESPType)
+    Private Sub setHardware(smType As eESPType)
         Try
             If SMController Is Nothing Then Exit Sub
             SMController.SMType = smType

@@ -12,34 +12,8 @@ Partial Public Class csDalmeRex
 
     Private Const PortOffset As Integer = 26
     Private Const ClampDiameter As Integer = 20
-    ''' <summary>
-    ''' These read-only auto-properties can only be set in a constructor or initializer, so the
-    ''' fonts cannot be replaced once the control is built.
-    ''' </summary>
-    Private ReadOnly Property Font7 As Font
-    Private ReadOnly Property Font8 As Font
-    Private ReadOnly Property Font10 As Font
-    Private Property m_GraphikInPort As List(Of clInPortGraphics)
-    Private Property m_GraphikOutPort As List(Of clOutPortGraphics)
-    Private Property m_GraphikADCPort As List(Of clADCPortGraphics)
-    Private Property m_GraphikPowerPort As List(Of clPowerPortGraphics)
     Private m_Graphik5V As List(Of clClampGraphics)
     Private m_GraphikCom As List(Of clClampGraphics)
-    Private Property m_MaxInPort As Integer
-    Private Property m_MaxOutPort As Integer
-    Private Property m_MaxPowerPort As Integer
-    Private Property m_MaxADCPort As Integer
-    Private Property m_MaxTempPort As Integer
-    Private Property m_CurOutPort As Integer
-    Private Property m_CurInPort As Integer
-    Private Property m_CurADCPort As Integer
-    Private Property m_CurPowerPort As Integer
-    Private Property m_TempInterval As Integer
-    Private Property m_PortModeTypes As List(Of clPortModeTyp)
-    Private Property m_ShowMapping As Boolean
-    Private Property m_DrawBusy As Boolean
-    Private Property m_NeoPixel As Boolean
-    Private Property m_IOports As Boolean
 
     ''' <summary>
     ''' Raising any of these events with no handler attached does nothing, so a host that ignores

@@ -278,7 +278,7 @@ Partial Public Class csGrafikEditor
         End Set
     End Property
 
-    Public WriteOnly Property setObjectStatus(ByVal ObjectName As String, Optional Refresh As Boolean = True) As Integer
+    Default Public WriteOnly Property setObjectStatus(ByVal ObjectName As String, Optional Refresh As Boolean = True) As Integer
         Set(ByVal value As Integer)
             Try
                 For Each _GrafikObj As List(Of tGrafikObject) In GrafikObjects

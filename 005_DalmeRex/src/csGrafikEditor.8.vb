@@ -7,12 +7,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class csGrafikEditor
     Inherits UserControl
 
-    Private GrafikObjects As List(Of List(Of tGrafikObject))
-    Private m_showRaumError As Boolean
-    Private m_RaumErrorObjects As List(Of tRaumErrorObject)
-    Private m_RaumErrorLines As List(Of List(Of tLine))
-    Private TimerObjBlink As Timer
-    Private m_BlinkIndex As Integer
 
     Public Sub showRaumError()
         Try

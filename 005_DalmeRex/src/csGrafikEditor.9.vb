@@ -449,7 +449,7 @@ Partial Public Class csGrafikEditor
   End Structure
 
   Private Structure sHooverObject
-    Public go As tGrafikObject
+    Public Obj As tGrafikObject
     Public Line As GraphicsPath
   End Structure
 
@@ -505,13 +505,13 @@ Partial Public Class csGrafikEditor
     Public Property Etage As New List(Of List(Of tGrafikObject))
   End Class
 
-  Friend Delegate Sub SelectedObjectChangedEventHandler(ObjectTyp As eHausObjType, ParameterID As Integer)
-  Friend Delegate Sub SelectedObjectDblClickEventHandler(ObjectTyp As eHausObjType, ParameterID As Integer)
-  Friend Delegate Sub SimulateObjectEventEventHandler(ObjectTyp As eHausObjType, ParameterID As Integer)
+  Public Delegate Sub SelectedObjectChangedEventHandler(ObjectTyp As eHausObjType, ParameterID As Integer)
+  Public Delegate Sub SelectedObjectDblClickEventHandler(ObjectTyp As eHausObjType, ParameterID As Integer)
+  Public Delegate Sub SimulateObjectEventEventHandler(ObjectTyp As eHausObjType, ParameterID As Integer)
   Public Delegate Sub ParametersChangedEventHandler()
-  Friend Delegate Sub RotationChangedEventHandler(Angle As Single)
-  Friend Delegate Sub SunPositionChangedEventHandler(Height As Single, Azimut As Single)
-  Friend Delegate Sub getGraphDataEventHandler(GraphName As String, ByRef GraphData As List(Of clGraphData), ByRef minVal As Integer, ByRef maxVal As Integer, ByRef col As Color)
+  Public Delegate Sub RotationChangedEventHandler(Angle As Single)
+  Public Delegate Sub SunPositionChangedEventHandler(Height As Single, Azimut As Single)
+  Public Delegate Sub getGraphDataEventHandler(GraphName As String, ByRef GraphData As List(Of clGraphData), ByRef minVal As Integer, ByRef maxVal As Integer, ByRef col As Color)
   Public Delegate Sub setMotorTimeEventHandler(smCtrl As modPublic.clSMController, Motor As Integer, DriveTime As Integer, AngleTime As Single)
   Public Delegate Sub setPortModeEventHandler(smCtrl As modPublic.clSMController, rw As Boolean, Port As Integer, Mode As eOutPortMode, Motor As Integer, UpDown As eMotorDir)
 

@@ -47,12 +47,10 @@ Partial Public Class csGrafikEditor
    Private Const m_MaxZoom As Integer = 10
 
    '======== Properties ===============================================================================
-   Public Property StringFormatCenter As System.Drawing.StringFormat
    ''' <summary>
    ''' Private auto-properties start with the type default: False for Boolean, 0 for numbers,
    ''' Nothing for lists, timers and paths. Any list must be created before items are added.
    ''' </summary>
-   Private Property m_showInfoBox As Boolean
    Private Property m_TimerObjBlinkPause As Boolean
    Private Property m_TimerObjBlinkPauseCnt As Integer
    ''' <summary>
@@ -64,11 +62,11 @@ Partial Public Class csGrafikEditor
    Private Property TimerUpdateSunPosition As Timer
    Private Property TimerSaveSettings As Timer
    Private Property TimerAutoMover As Timer
-   Private Property Undo As clUndo
+   Private Property Undo As New clUndo
    ''' <summary>
-   ''' Holds tGrafikObject references in a List; it is Nothing until first assigned.
+   ''' Holds tGrafikObject references in a List.
    ''' </summary>
-   Private Property ClipBoardObject As List(Of tGrafikObject)
+   Private Property ClipBoardObject As New List(Of tGrafikObject)
    Private Property m_lst_GrafikObjectDblClickActiv As Boolean
    Private Property m_PicBoxDrawBusy As Boolean
    Private Property m_PasteOffset As Integer
@@ -92,38 +90,19 @@ Partial Public Class csGrafikEditor
    ''' Integer, default 0 until assigned.
    ''' </summary>
    Private Property m_SnapPointToggler As Integer
-   ''' <summary>
-   ''' Starts as Nothing, not as an empty list.
-   ''' </summary>
-   Private Property m_SnapPoints As List(Of PointF)
+   Private Property m_SnapPoints As New List(Of PointF)
    ''' <summary>
    ''' A Single, so rotation increments smaller than one degree are possible.
    ''' </summary>
    Private Property m_RotationStep As Single
-   Private Property m_BackColor As Color
    Private Property m_EditMode As Boolean
    Private Property m_BlinkIndex As Integer
    Private Property m_BlinkSteps As Integer
    Private Property m_BlinkSpeed As Integer
-   ''' <summary>
-   ''' A Single that defaults to 0 until assigned.
-   ''' </summary>
-   Private Property m_RoomDarkness As Single
    Private Property m_WorkingMode As eWorkingMode
-   ''' <summary>
-   ''' Integer, default 0 until assigned.
-   ''' </summary>
-   Private Property m_Etage As Integer
    Private Property m_CopyEtage As Integer
    Private Property m_moveObjectZDir As eMoveZDir
-   ''' <summary>
-   ''' Integer, default 0 until assigned, so it points at index 0 rather than at no object.
-   ''' </summary>
-   Private Property m_ActivObjectIndex As Integer
-   Private Property m_ActivObjectTyp As eHausObjType
-   Private Property m_ActivParameterID As Integer
    Private Property m_PicBoxFocus As Boolean
-   Private Property m_SingleProgrammMode As Boolean
    ''' <summary>
    ''' Together with m_CtrlInitialized, this starts False, so both flags read False until code sets
    ''' them.
@@ -143,8 +122,6 @@ Partial Public Class csGrafikEditor
    Private Property m_TextRotateMode As Boolean
    Private Property m_ObjectValueEditActiv As Boolean
    Private Property m_ShowBorderLine As Boolean
-   Private Property m_ShowSonnenEinfallsWinkel As Boolean
-   Private Property m_ShowControllerError As Boolean
    Private Property m_isHelpVisible As Boolean
    Private Property m_InfoBoxRect As Rectangle
    ''' <summary>
@@ -162,48 +139,39 @@ Partial Public Class csGrafikEditor
    ''' </summary>
    Private Property m_ObjectListFromPoint As List(Of tGrafikObject)
    Private Property m_maxObjectOutSideSpace As Integer
-   ''' <summary>
-   ''' Starts as Nothing, like every other list-typed auto-property here.
-   ''' </summary>
-   Private Property m_RaumErrorObjects As List(Of tRaumErrorObject)
+   Private Property m_RaumErrorObjects As New List(Of tRaumErrorObject)
    Private Property m_showRaumError As Boolean
-   ''' <summary>
-   ''' Starts as Nothing until a list of tLightEffect is assigned.
-   ''' </summary>
-   Private Property m_LightEffect As List(Of tLightEffect)
+   Private Property m_LightEffect As New List(Of tLightEffect)
    ''' <summary>
    ''' RectangleF, matching the floating-point coordinates used for drawing.
    ''' </summary>
    Private Property m_LightEffectRect As RectangleF
-   Private Property m_SunAzimut As Single
-   Private Property m_SunHeight As Single
-   Private Property m_SunLightness As Single
    ''' <summary>
    ''' GraphicsPath implements IDisposable and holds a native GDI+ object. The same applies to the
    ''' scroll bar and zoom bar paths below.
    ''' </summary>
-   Private Property m_SunLightArrow As GraphicsPath
-   Private Property m_WindRose As tGrafikObject
+   Private Property m_SunLightArrow As New GraphicsPath
+   Private Property m_WindRose As New tGrafikObject
    Private Property m_WindRoseRect As RectangleF
    Private Property m_WindRoseCenter As PointF
    Private Property m_WindRoseRotation As Single
    Private Property m_WindRoseRotationOld As Single
-   Private Property m_ScrollBarX As GraphicsPath
-   Private Property m_ScrollBarY As GraphicsPath
-   Private Property m_ZoomBar As GraphicsPath
+   Private Property m_ScrollBarX As New GraphicsPath
+   Private Property m_ScrollBarY As New GraphicsPath
+   Private Property m_ZoomBar As New GraphicsPath
    Private Property m_ZoomBarText As GraphicsPath
    Private Property m_Cursor As Cursor
    Private Property m_ContextMenu As ContextMenuStrip
 
    ''' <summary>
    ''' This is a nested list with one inner list of tGrafikObject per outer entry. As a public
-   ''' auto-property it stays Nothing until assigned, and callers can replace either the outer list
+   ''' auto-property callers can replace either the outer list
    ''' or any inner list.
    ''' </summary>
-   Public Property GrafikObjects As List(Of List(Of tGrafikObject))
+   Public Property GrafikObjects As New List(Of List(Of tGrafikObject))
 
    '--------- background images ---------
-   Private Property m_BackgroundImage As List(Of clBackgroundImage)
+   Private Property m_BackgroundImage As New List(Of clBackgroundImage)
 
    Private Property m_MeasureLineStart As PointF               'Messstrecke Start
    Private Property m_MeasureLineEnd As PointF                 'Messstrecke Ende
@@ -211,7 +179,7 @@ Partial Public Class csGrafikEditor
    ''' <summary>
    ''' This is a nested list, and each inner list must exist before lines are added to it.
    ''' </summary>
-   Private Property m_RaumErrorLines As List(Of List(Of tLine))
+   Private Property m_RaumErrorLines As New List(Of List(Of tLine))
 
    '================ private Variabeln ============================================================
 
@@ -233,7 +201,7 @@ Partial Public Class csGrafikEditor
    ''' This array stays Nothing until it is dimensioned, so reading its Length or indexing it before
    ''' then throws.
    ''' </summary>
-   Private PicContextItems() As sPicContextItem
+   Private PicContextItems() As sPicContextItem = createPicContextItems()
 
    '================ Events ====================================================================
    ' Definiert Event welches etwas ans Parent weitergibt

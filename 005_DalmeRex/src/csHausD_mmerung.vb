@@ -10,6 +10,13 @@ Public Class csHausDämmerung
     ''' exception is stored and not rethrown, so a failure partway through leaves the earlier
     ''' controls filled and the later ones unchanged.
     ''' </summary>
+    ''' <summary>
+    ''' No object selected: the panel is shown without a parameter.
+    ''' </summary>
+    Public Sub setParameter()
+        setParameter(Nothing, -1)
+    End Sub
+
     Public Sub setParameter(ByVal fp As clFensterParameter, ByVal id As Integer)
         Try
 

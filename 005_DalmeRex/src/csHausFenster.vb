@@ -5,6 +5,13 @@ Public Class csHausFenster
     Private Property m_isFenster As Boolean
     Private Property m_isMotor As Boolean
 
+    ''' <summary>
+    ''' No object selected: the panel is shown without a parameter.
+    ''' </summary>
+    Public Sub setParameter()
+        setParameter(Nothing, -1)
+    End Sub
+
     Public Sub setParameter(ByVal fp As clFensterParameter, ByVal id As Integer)
         Try
             m_FensterPar = fp

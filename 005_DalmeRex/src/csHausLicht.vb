@@ -10,6 +10,13 @@ Public Class csHausLicht
     ''' Loads one light's settings into the controls. id is the index into LichtPar that
     ''' updateParameter writes back to.
     ''' </summary>
+    ''' <summary>
+    ''' No object selected: the panel is shown without a parameter.
+    ''' </summary>
+    Public Sub setParameter()
+        setParameter(Nothing, -1)
+    End Sub
+
     Public Sub setParameter(ByVal lp As modPublic.clLichtParameter, ByVal id As Integer)
         Try
             m_LichtPar = lp

@@ -387,7 +387,7 @@ Partial Class csHausSimulator
         Me.csOnOff_SimUrlaub.TextFont = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.csOnOff_SimUrlaub.TextLabel = "Urlaub"
         Me.csOnOff_SimUrlaub.TriStateMode = False
-        Me.csOnOff_SimUrlaub.TriVal = DalmeRex.csOnOff_TriVal.none
+        Me.csOnOff_SimUrlaub.TriVal = DalmeRex.csOnOff_Button.triState.Zero
         Me.csOnOff_SimUrlaub.Value = False
         '
         'csRB_Options
@@ -464,7 +464,7 @@ Partial Class csHausSimulator
         Me.csOnOff_Simulator.TextFont = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
         Me.csOnOff_Simulator.TextLabel = "Anwesenheits Simulator"
         Me.csOnOff_Simulator.TriStateMode = False
-        Me.csOnOff_Simulator.TriVal = DalmeRex.csOnOff_TriVal.none
+        Me.csOnOff_Simulator.TriVal = DalmeRex.csOnOff_Button.triState.Zero
         Me.csOnOff_Simulator.Value = False
         '
         'csHausSimulator

@@ -466,7 +466,7 @@ Public Class csHausSimulator
 
             ' Liste Sensoren ---------------------------------------------------------------------------------------
             '-------------------------------------------------------------------------------------------------------
-            Dim tmpSensorList As List(Of String) = getSensorList(eSensorFunktion.Kontakt)
+            Dim tmpSensorList As List(Of String) = getSensorList({eSensorFunktion.Digital})
 
             For Each tmpKont As String In tmpSensorList.OrderBy(Function(s) s, StringComparer.CurrentCultureIgnoreCase)
                 Dim tmpItem = New ListViewItem With {

@@ -14,6 +14,13 @@ Public Class csHausSonne
     ''' Loads the window's sun settings into the controls. When fp is Nothing, both toggles are
     ''' disabled and the sliders keep their previous values.
     ''' </summary>
+    ''' <summary>
+    ''' No object selected: the panel is shown without a parameter.
+    ''' </summary>
+    Public Sub setParameter()
+        setParameter(Nothing, -1)
+    End Sub
+
     Public Sub setParameter(ByVal fp As clFensterParameter, ByVal id As Integer)
         Try
             m_FensterPar = fp

@@ -102,7 +102,7 @@ Partial Class csHausWindEis
         Me.csOnOff_RollWind.TextFont = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
         Me.csOnOff_RollWind.TextLabel = "Wind"
         Me.csOnOff_RollWind.TriStateMode = False
-        Me.csOnOff_RollWind.TriVal = DalmeRex.enumTristate.undefined
+        Me.csOnOff_RollWind.TriVal = DalmeRex.csOnOff_Button.triState.Zero
         Me.csOnOff_RollWind.Value = False
         '
         'csUpDown_RollEisGrenzEin
@@ -169,7 +169,7 @@ Partial Class csHausWindEis
         Me.csOnOff_RollEis.TextFont = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
         Me.csOnOff_RollEis.TextLabel = "Eis"
         Me.csOnOff_RollEis.TriStateMode = False
-        Me.csOnOff_RollEis.TriVal = DalmeRex.enumTristate.undefined
+        Me.csOnOff_RollEis.TriVal = DalmeRex.csOnOff_Button.triState.Zero
         Me.csOnOff_RollEis.Value = False
         '
         'csUpDown_RollWindZoegerTief

@@ -14,6 +14,13 @@ Public Class csHausWindEis
     ''' <summary>
     ''' id selects the entry in FensterPar that updateParameter writes back to.
     ''' </summary>
+    ''' <summary>
+    ''' No object selected: the panel is shown without a parameter.
+    ''' </summary>
+    Public Sub setParameter()
+        setParameter(Nothing, -1)
+    End Sub
+
     Public Sub setParameter(fp As clFensterParameter, id As Integer)
         Try
             m_FensterPar = fp

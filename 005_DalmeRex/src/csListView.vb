@@ -650,4 +650,13 @@ Public Class csListView
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' user32 GetScrollPos for the scroll handling in WndProc (nBar: 0 = SB_HORZ, 1 = SB_VERT).
+    ''' </summary>
+    Private NotInheritable Class NativeMethods
+        <DllImport("user32.dll")>
+        Friend Shared Function GetScrollPos(hWnd As IntPtr, nBar As Integer) As Integer
+        End Function
+    End Class
 End Class

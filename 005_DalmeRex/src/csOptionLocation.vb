@@ -166,7 +166,7 @@ Public Class csOptionLocation
     Private Async Function ReverseGeocode(lat As Double, lon As Double) As Task(Of clAddress)
         Try
             ' lat and lon are written with invariant culture so the query parses.
-            Dim url = $"https://nominatim.openstreetmap.org/reverse?lat={lat.ToString(cult)}&lon={lon.ToString(cult)}&format=json&zoom=12"
+            Dim url = $"{GeoCodingHost}/reverse?lat={lat.ToString(cult)}&lon={lon.ToString(cult)}&format=json&zoom=12"
             Dim response As String = Nothing
             Using client As New HttpClient()
                 client.DefaultRequestHeaders.Add("User-Agent", "DalmeRex/1.0 (https://www.vendor.example)")
@@ -187,6 +187,15 @@ Public Class csOptionLocation
     Private Property m_Standort As clStandort
     Private Sub btn_NewCityApply_Click(sender As Object, e As EventArgs) Handles btn_NewCityApply.Click
         Try
+            ' A place picked on the map (the "new" labels) becomes the location.
+            If Lab_NewCity.Text <> "" Then
+                m_Standort.Country = Lab_NewCountry.Text
+                m_Standort.CityName = Lab_NewCity.Text
+                m_Standort.PostCode = CInt(Val(Lab_NewPostCode.Text))
+                m_Standort.Province = Lab_NewProvince.Text
+                m_Standort.GeoLat = Double.Parse(Lab_NewGeoLat.Text)
+                m_Standort.GeoLon = Double.Parse(Lab_NewGeoLon.Text)
+            End If
             Lab_CurrentCountry.Text = m_Standort.Country
             Lab_CurrentCity.Text = m_Standort.CityName
             Lab_CurrentPostCode.Text = m_Standort.PostCode.ToString()

@@ -149,7 +149,7 @@ Public Class csOptionNetwork
             ' Unchecking leaves the last values in place for editing. Nothing is saved until
             ' btn_SetScreenSize is clicked.
             If bCh Then
-                Dim newAppFormSize As tAppFormSize = calc_DefaultAppFormSize()
+                Dim newAppFormSize As clAppFormSize = calc_DefaultAppFormSize()
                 txt_ScreenSizeTop.Text = newAppFormSize.TopHeight.ToString
                 txt_ScreenSizeMiddle.Text = newAppFormSize.MiddleHeight.ToString
                 txt_ScreenSizeBottom.Text = newAppFormSize.BottomHeight.ToString
@@ -169,7 +169,7 @@ Public Class csOptionNetwork
             writeRegistryValue("System", "ScreenSizeMiddle", txt_ScreenSizeMiddle.Text, False)
             writeRegistryValue("System", "ScreenSizeBottom", txt_ScreenSizeBottom.Text, False)
             writeRegistryValue("System", "ScreenSizeWidth", txt_ScreenSizeWidth.Text, False)
-            AppFormSize = New tAppFormSize With {
+            AppFormSize = New clAppFormSize With {
                 .BottomHeight = CInt(txt_ScreenSizeBottom.Text),
                 .MiddleHeight = CInt(txt_ScreenSizeMiddle.Text),
                 .TopHeight = CInt(txt_ScreenSizeTop.Text),

@@ -292,4 +292,30 @@ Public Class csOptionPostcode
         End Try
     End Sub
     '
+    ''' <summary>
+    ''' Full name of a German federal state from the short code of the postcode file (e.g. "BY" ->
+    ''' "Bayern"); any other text is returned as it is.
+    ''' </summary>
+    Private Function getFullProvinceName(Province As String) As String
+        Select Case Trim$(Province).ToUpper
+            Case "BW" : Return "Baden-Württemberg"
+            Case "BY" : Return "Bayern"
+            Case "BE" : Return "Berlin"
+            Case "BB" : Return "Brandenburg"
+            Case "HB" : Return "Bremen"
+            Case "HH" : Return "Hamburg"
+            Case "HE" : Return "Hessen"
+            Case "MV" : Return "Mecklenburg-Vorpommern"
+            Case "NI" : Return "Niedersachsen"
+            Case "NW" : Return "Nordrhein-Westfalen"
+            Case "RP" : Return "Rheinland-Pfalz"
+            Case "SL" : Return "Saarland"
+            Case "SN" : Return "Sachsen"
+            Case "ST" : Return "Sachsen-Anhalt"
+            Case "SH" : Return "Schleswig-Holstein"
+            Case "TH" : Return "Thüringen"
+        End Select
+        Return Province
+    End Function
+    '
 End Class

@@ -4,7 +4,6 @@ Imports DalmeRex.modPicture
 Imports System.Drawing.Drawing2D
 Partial Public Class csSchaltplanEditor
     Inherits System.Windows.Forms.UserControl
-    Private Const m_MaxZoom As Single = 10.0F ' Maximalzoom
 
 #Region " Zeichen- und Hilfsfunktionen "
     Private Sub DrawSheet(ByRef g As Graphics, SheetNumber As Integer, Origin As PointF, Zoom As Single, DrawPaper As Boolean)
@@ -392,9 +391,9 @@ Partial Public Class csSchaltplanEditor
             ' A node whose component ID is not found is ignored without error.
             Dim Component As clComponentObject = getCompObj4ID(Node.ComponentID)
             If IsNothing(Component) Then Exit Sub
-            Dim Pin As clComponentPin = Component.Pin(Node.Pin)
+            Dim Pin As clComponentPin = Component.Pins(Node.Pin)
             Pin.NetID = NetID
-            Component.Pin(Node.Pin) = Pin
+            Component.Pins(Node.Pin) = Pin
         Catch ex As Exception
             storeException(ex)
         End Try

@@ -158,7 +158,7 @@ Partial Public Class csSchaltplanEditor
             'Find all nets connected to the component
             nets = New List(Of Integer)
             For i = 0 To comp.PinCount - 1
-                cp = comp.Item(i)
+                cp = comp.Pins(i)
                 ' NetID 0 means an unconnected pin. Duplicate IDs in nets are harmless because
                 ' only Contains is used.
                 If cp.NetID > 0 Then
@@ -232,13 +232,13 @@ Partial Public Class csSchaltplanEditor
                             ' Only ends attached to this component are pinned. Other wires in the
                             ' same nets are still normalised and redrawn. P(1) takes the pin's Y
                             ' so the first segment stays horizontal.
-                            P(0) = comp.Item(n1.Pin).Location 'move start pos to component
+                            P(0) = comp.Pins(n1.Pin).Location 'move start pos to component
                             P(1) = New PointF(P(1).X, P(0).Y) 'maintain right angle, move next point if neccessary
                         End If
                         Dim Entries As Integer
                         Entries = P.Count - 1
                         If n2.ComponentID = comp.ID Then
-                            P(Entries) = comp.Item(n2.Pin).Location ' move end pos to component
+                            P(Entries) = comp.Pins(n2.Pin).Location ' move end pos to component
                             P(Entries - 1) = New PointF(P(Entries - 1).X, P(Entries).Y) 'maintain right angle
                         End If
                         'redraw the line
@@ -264,17 +264,17 @@ Partial Public Class csSchaltplanEditor
                         ' Checked once per pin before scanning. A pin touching pins of two other
                         ' components therefore gets a wire to each.
                         If Not isCompPinConnected(i1, i2) Then
-                            If Sheets(curSheet).Component(i1).Item(i2).Connectable Then
+                            If Sheets(curSheet).Component(i1).Pins(i2).Connectable Then
                                 'test if wire endpoint touches a component pin
                                 For i3 = 0 To Sheets(curSheet).Component.Count - 1
                                     If i3 <> i1 Then
-                                        p1 = getCompPin4Location(Sheets(curSheet).Component(i1).Item(i2).Location, i3)
+                                        p1 = getCompPin4Location(Sheets(curSheet).Component(i1).Pins(i2).Location, i3)
                                         If p1.ComponentID > 0 Then
                                             'Found component pin, check if unconnected and if it is connectable
                                             If Not isCompPinConnected(i3, p1.Pin) Then
-                                                If Sheets(curSheet).Component(i3).Item(p1.Pin).Connectable Then
+                                                If Sheets(curSheet).Component(i3).Pins(p1.Pin).Connectable Then
                                                     'connection is possible 
-                                                    W = New clWireObject(Sheets(curSheet).Component(i1).Item(i2).Location, Sheets(curSheet).Component(i1).Item(i2).Location)
+                                                    W = New clWireObject(Sheets(curSheet).Component(i1).Pins(i2).Location, Sheets(curSheet).Component(i1).Pins(i2).Location)
                                                     p2 = New tNode(Sheets(curSheet).Component(i1).ID, i2)
                                                     W.Nodes.Add(p1)
                                                     W.Nodes.Add(p2)

@@ -299,9 +299,9 @@ Partial Public Class csSchaltplanEditor
             For i = 0 To Comp.PinCount - 1 Step 1
                 If i < newComp.PinCount Then
                     ' new component has the pin 
-                    If Comp.Pin(i).NetID > 0 And newComp.Pin(i).Connectable = False Then
+                    If Comp.Pins(i).NetID > 0 And newComp.Pins(i).Connectable = False Then
                         ' pin still has old connection, but new pin can no longer be connected, remove it
-                        Dim netIndex As Integer = getNet4ID(Comp.Pin(i).NetID)
+                        Dim netIndex As Integer = getNet4ID(Comp.Pins(i).NetID)
                         If netIndex >= 0 Then
                             Sheets(curSheet).Wire.RemoveAt(netIndex)
                         End If
@@ -685,10 +685,10 @@ Partial Public Class csSchaltplanEditor
                 dumComponent.ID = getFreeCompID()
                 ' reset net id on all connected pins
                 For i As Integer = 0 To dumComponent.PinCount - 1
-                    Dim pin As clComponentPin = dumComponent.Pin(i)
+                    Dim pin As clComponentPin = dumComponent.Pins(i)
                     pin.NetID = 0
                     pin.Value = 0
-                    dumComponent.Pin(i) = pin
+                    dumComponent.Pins(i) = pin
                 Next
                 ' Each pasted clone gets the editor's handlers attached here, like any other
                 ' component on the sheet.
@@ -721,8 +721,8 @@ Partial Public Class csSchaltplanEditor
                 For Each iNode As tNode In NodeList
                     Dim cmpObj As clComponentObject = getCompObj4ID(iNode.ComponentID)
                     If IsNothing(cmpObj) = False Then
-                        If cmpObj.Pin(iNode.Pin).NetID > 0 Then
-                            dumWire.NetID = cmpObj.Pin(iNode.Pin).NetID
+                        If cmpObj.Pins(iNode.Pin).NetID > 0 Then
+                            dumWire.NetID = cmpObj.Pins(iNode.Pin).NetID
                         End If
                     End If
                 Next

@@ -9,11 +9,6 @@ Partial Public Class csSchaltplanEditor
     Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
-    ''' Besides its name, this value serves as a distance of 10 drawing units: the pin hit offset,
-    ''' the grid divisor and the snap tolerance.
-    ''' </summary>
-    Private Const m_MaxZoom As Single = 10.0
-    ''' <summary>
     ''' Current recursion depth of PushComponents.
     ''' </summary>
     Private acl As Integer

@@ -82,15 +82,15 @@ Partial Public Class csSchaltplanEditor
                     If Comp.CompType = eCompType.Wert Then writeRegistryValue(regCompKey, "Wert", Comp.Outport.Value.ToString, False)
 
                     For p As Integer = 0 To Comp.PinCount - 1
-                        writeRegistryValue(regCompKey & "\Pins\" & p.ToString, "NetID", Comp.Pin(p).NetID.ToString, False)
-                        writeRegistryValue(regCompKey & "\Pins\" & p.ToString, "IO", CInt(Comp.Pin(p).IO).ToString, False)
+                        writeRegistryValue(regCompKey & "\Pins\" & p.ToString, "NetID", Comp.Pins(p).NetID.ToString, False)
+                        writeRegistryValue(regCompKey & "\Pins\" & p.ToString, "IO", CInt(Comp.Pins(p).IO).ToString, False)
                     Next
                     ' The count is written after the pins so it states how many numbered subkeys
                     ' exist.
                     writeRegistryValue(regCompKey & "\Pins", "Count", Comp.PinCount.ToString, False)
 
                     If Comp.CompType = eCompType.Zeit Then
-                        Dim tmp As String = TimeProgItems2String(Comp.TimeProgs)
+                        Dim tmp As String = TimeProgsListToString(Comp.TimeProgs)
                         writeRegistryValue(regCompKey, "TimeProg", tmp, False)
                     End If
                 Next
@@ -202,7 +202,7 @@ Partial Public Class csSchaltplanEditor
             Dim ComponentType As eCompType = [Enum].Parse(GetType(eCompType), getImportPar(Parameters, "typ", ""))
             Dim CompX As Integer = getImportPar(Parameters, "x", 0)
             Dim CompY As Integer = getImportPar(Parameters, "y", 0)
-            tmpComp = New clComponentObject(ComponentType, New PointF(CompX, CompY), PreCalc:=False) With {
+            tmpComp = New clComponentObject(ComponentType, New PointF(CompX, CompY), isLibComp:=False) With {
                 .ID = getImportPar(Parameters, "id", getFreeCompID),
                 .AktorName = getImportPar(Parameters, "aktor", ""),
                 .SensorName = getImportPar(Parameters, "sensor", ""),

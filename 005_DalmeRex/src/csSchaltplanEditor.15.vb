@@ -37,6 +37,12 @@ Partial Public Class csSchaltplanEditor
 
     End Class
 
+    ''' <summary>
+    ''' Entry of the library component type list (LibCompTypes).
+    ''' </summary>
+    Private Class sCompTypes
+    End Class
+
 #End Region
 
 #Region "public Properties"
@@ -231,10 +237,10 @@ Partial Public Class csSchaltplanEditor
                         ' The actor state always goes to the last inport (index PinCount - 1). A
                         ' component with PinCount 0 gives index -1, and the exception ends the
                         ' whole scan, so later sheets get no update.
-                        Dim pin = comp.Inports(comp.PinCount - 1)
+                        Dim pin = comp.Inport(comp.PinCount - 1)
                         pin.Value = Math.Abs(Val(OnOff))
                         pin.SignalType = eSignalType.Digital
-                        comp.Inports(comp.PinCount - 1) = pin
+                        comp.Inport(comp.PinCount - 1) = pin
                         Sheets(ipage).Component(icomp) = comp
 
                         If curSheet = ipage Then

@@ -52,5 +52,11 @@ Partial Public Class csSchaltplanEditor
         Touching
         Overlap
     End Enum
+    ''' <summary>
+    ''' Edit mode of the sheet strip; no mode other than None is set.
+    ''' </summary>
+    Private Enum eSheetEditMode
+        None
+    End Enum
 #End Region
 End Class

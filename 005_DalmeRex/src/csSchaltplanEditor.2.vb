@@ -45,11 +45,6 @@ Partial Public Class csSchaltplanEditor
     Private m_ActiveTextBoxSegment As Integer = -1
     Private m_SelectingBox As New Rectangle(-2, -2, 1, 1)
     Private m_SelectingBoxMode As eSelectingBoxMode = eSelectingBoxMode.Touching
-    Public Enum eSelectingBoxMode
-        None
-        Touching
-        Inside
-    End Enum
     Private m_SelectedCompType As eCompType = eCompType._None
     Private m_SelectedObjects As New clSelectedObjects
     Private WithEvents m_TimerSaveSettings As New Timer
@@ -68,17 +63,16 @@ Partial Public Class csSchaltplanEditor
     Private LibCompTypes As List(Of sCompTypes)
     Private m_LibY As Integer = 0
     Private m_LibYOld As Integer = 0
-    Private m_LibDragDropInfo = ""
+    Private m_LibDragDropInfo As String = ""
     Private m_LibObjectBounds As New RectangleF(0, 0, 1, 1)
     Private m_LibScrollBar As New GraphicsPath
     Private m_LibScrollBarSlider As New GraphicsPath
     Private m_LibInfo As String = ""
     Private m_HooverBrush As SolidBrush = New SolidBrush(Color.FromArgb(194, 224, 255))   'hellblau
     Private m_HooverPen As Pen = New Pen(Color.FromArgb(51, 153, 255))
-    Private m_LibTipTimer As New Timer
+    Private WithEvents m_LibTipTimer As New Timer
 
     Private m_ToolsObjects As New List(Of sToolsObject)
-    Private PrintDoc As New PrintDocument
     Private SheetStripRectPath As New List(Of GraphicsPath)
     Private SheetStripTextPath As New List(Of GraphicsPath)
 
@@ -254,14 +248,19 @@ Partial Public Class csSchaltplanEditor
 
             ToolsInit()
             LibInit()
-            Dim neusheet As New clSheet("Blatt 1")
-            ' The handler is attached before the sheet is added, so changes to the sheet's list
-            ' are seen from the start.
-            AddHandler neusheet.ListChanged, AddressOf Sheet_ListChanged
-            ' The sheet must exist before setZoomFrame, since the zoom and origin properties
-            ' ignore writes while Sheets is empty.
-            Sheets.Add(neusheet)
-            setZoomFrame(SheetRect, 1)
+            ' Sheets loaded by loadObjectsFromReg before the control was shown are kept.
+            If Sheets.Count = 0 Then
+                Dim neusheet As New clSheet("Blatt 1")
+                ' The handler is attached before the sheet is added, so changes to the sheet's list
+                ' are seen from the start.
+                AddHandler neusheet.ListChanged, AddressOf Sheet_ListChanged
+                ' The sheet must exist before setZoomFrame, since the zoom and origin properties
+                ' ignore writes while Sheets is empty.
+                Sheets.Add(neusheet)
+                setZoomFrame(SheetRect, 1)
+            Else
+                Sheet_ListChanged(Sheets, Nothing)
+            End If
             SheetStripUpdate()
             m_TimerSaveSettings.Interval = 60000
             m_TimerSaveSettings.Stop()

@@ -8,12 +8,6 @@ Imports DalmeRex.modPublic
 Partial Public Class csSchaltplanEditor
     Inherits System.Windows.Forms.UserControl
 
-    ''' <summary>
-    ''' Zoom is clamped to 0.1 to 10. m_MaxZoom is also reused as a 10-unit hit tolerance, drag
-    ''' threshold and pin radius.
-    ''' </summary>
-    Const m_MinZoom = 0.1F
-    Const m_MaxZoom = 10.0F
 
     ''' <summary>
     ''' Pans or zooms with the right button, drives the current working mode, and in idle mode

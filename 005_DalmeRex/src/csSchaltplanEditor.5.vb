@@ -10,24 +10,6 @@ Partial Public Class csSchaltplanEditor
 
 #Region "public properties"
     '=======================
-    Private WithEvents m_Cursor As Cursor
-    Private WithEvents m_LibTipTimer As Timer
-
-    Private Property m_LibY As Integer
-    Private Property m_LibYOld As Integer
-    Private Property m_LibHooverRec As RectangleF
-    Private Property m_LibMouseDownPos As PointF
-    Private Property m_LibMouseMovePos As PointF
-    Private Property m_LibMouseDownPosNoZoom As PointF
-    Private Property m_LibDragDropInfo As String
-    Private Property m_LibObjectBounds As RectangleF
-    Private Property m_LibScrollBarLength As Integer
-    Private Property m_LibScrollBar As System.Drawing.Drawing2D.GraphicsPath
-    Private Property m_LibScrollBarSlider As System.Drawing.Drawing2D.GraphicsPath
-    Private Property m_LibInfo As String
-    Private Property m_LibTipShow As Boolean
-    Private Property m_HooverBrush As SolidBrush
-    Private Property m_HooverPen As Pen
 
 
     Private Sub txtDummy_KeyDown(sender As Object, e As KeyEventArgs) Handles txtDummy.KeyDown

@@ -295,7 +295,7 @@ Partial Public Class csSchaltplanEditor
                     ' before starting a new one.
                     Sheets(curSheet).Component.RemoveAt(Sheets(curSheet).Component.Count - 1)
 
-                Case eWorkingMode.InsertWireEnd, eWorkingMode.ReplaceInport
+                Case eWorkingMode.DrawWire
                     newWireObject.Clear()
                     m_Cursor = Cursors.Default
 
@@ -476,7 +476,7 @@ Partial Public Class csSchaltplanEditor
                 ",off:" & tmp.ImpulsOff.ToString &
                 ",edgeUp:" & tmp.EdgeUp.ToString.ToLower &
                 ",edgeDown:" & tmp.EdgeDown.ToString.ToLower &
-                ",Tcl:'" & TimeProgItems2String(tmp.TimeProgs) &
+                ",Tcl:'" & TimeProgsListToString(tmp.TimeProgs) &
                 "'}"
 
             ' The clone is disposed only after its values are copied into the text and the image.

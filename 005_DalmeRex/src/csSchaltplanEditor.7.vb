@@ -154,7 +154,7 @@ Partial Public Class csSchaltplanEditor
     ''' <remarks></remarks>
     Private Sub ShowLibComponentUsage(ByVal CompType As eCompType)
         Try
-            Dim CompList As List(Of clReferenzObject) = Sheets.SelectMany(Function(tmpSheet As clSheet) tmpSheet.Component).Where(Function(rObject) rObject.CompType = CompType).ToList
+            Dim CompList As List(Of clReferenzObject) = Sheets.SelectMany(Function(tmpSheet As clSheet) tmpSheet.Component.Where(Function(rObject) rObject.CompType = CompType).Select(Function(rObject) New clReferenzObject(rObject, tmpSheet))).ToList
 
             ' The dialog is only shown when at least one sheet uses this component type.
             If CompList.Count = 0 Then Exit Sub 'nothing to show here
@@ -182,7 +182,7 @@ Partial Public Class csSchaltplanEditor
     ''' declares the printer object withevents
     ''' </summary>
     ''' <remarks></remarks>
-    Private WithEvents PrintDoc As System.Drawing.Printing.PrintDocument
+    Private WithEvents PrintDoc As New System.Drawing.Printing.PrintDocument
 
 
     Private Sub PrintDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDoc.PrintPage

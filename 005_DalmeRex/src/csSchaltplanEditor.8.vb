@@ -8,11 +8,6 @@ Imports System.IO.Compression
 Partial Public Class csSchaltplanEditor
     Inherits System.Windows.Forms.UserControl
 
-    ''' <summary>
-    ''' Zoom is kept between 0.1 and 10 by zoomScreen.
-    ''' </summary>
-    Private Const m_MinZoom As Single = 0.1F
-    Private Const m_MaxZoom As Single = 10.0F
 
 
 #Region "blatt management"

@@ -5,7 +5,6 @@ Partial Public Class csSchaltplanEditor
     Inherits System.Windows.Forms.UserControl
 
 #Region "private variables for editor "
-    Const m_MaxZoom As Single = 10.0F
 
 #End Region
 

@@ -277,7 +277,6 @@ Partial Public Class csSchaltplanEditor
     Private m_BackColor As Color '// Farbe für das Mainformular
     Private m_ForeColor As Color '// Farbe für das Mainformular
     Private m_SaveRequired As Boolean '// Situation, daher in die Statusliene einen Hinweis schreiben! Nun: Speichern!
-    Private Property SingleProgrammMode As Boolean
 
     '#####################
 
@@ -311,21 +310,12 @@ Partial Public Class csSchaltplanEditor
     ''' area while still being part of Controls. txtDummy is set up the same way.
     ''' </summary>
     Friend WithEvents txtDummyLib As System.Windows.Forms.TextBox
-    Private Property m_LibY As Integer
-    Private Property m_LibYOld As Integer
     Private Property m_LibHooverRec As RectangleF
     Private Property m_LibMouseDownPos As PointF
     Private Property m_LibMouseMovePos As PointF
     Private Property m_LibMouseDownPosNoZoom As PointF
-    Private Property m_LibDragDropInfo As String
-    Private Property m_LibObjectBounds As RectangleF '// Das ist die Bounderry aller Objekte in diesem Bereich
     Private Property m_LibScrollBarLength As Integer
-    Private Property m_LibScrollBar As GraphicsPath '// ScrollBar des Objektraums
-    Private Property m_LibScrollBarSlider As GraphicsPath '// ScrollBar Slider des Objektraums
-    Private Property m_LibInfo As String
     Private Property m_LibTipShow As Boolean
-    Private Property m_HooverBrush As SolidBrush
-    Private Property m_HooverPen As Pen
     '###########
 
     '##################################################################################################################################################

@@ -118,7 +118,7 @@ Public Class csSliderButton
             ' A local copy is limited, so m_SliderWidth keeps the requested width for when the
             ' control grows again.
             Dim sliderWidth As Integer = m_SliderWidth
-            setLimit(sliderWidth, 10, m_SliderArea.Width * 0.75)
+            setLimit(sliderWidth, 10, CInt(m_SliderArea.Width * 0.75))
             m_SliderSize = New Size(sliderWidth, PicBox.Height - 2 * m_SliderMargin)
             ' Recomputes the thumb position for the new geometry. The extra updateSlider below
             ' still builds the paths when setValue bails out, for example when Min equals Max.

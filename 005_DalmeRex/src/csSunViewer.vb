@@ -179,7 +179,7 @@ Friend Class csSunViewer
 
 #Region "Properties"
 
-    Friend WriteOnly Property Value(ByVal Himmelsrichtung As eHimmelsrichtung) As Integer
+    Friend Default WriteOnly Property Value(ByVal Himmelsrichtung As eHimmelsrichtung) As Integer
 
         Set(ByVal value As Integer)
 
@@ -187,7 +187,7 @@ Friend Class csSunViewer
             Try
                 ' Himmelsrichtung is 1-based: 1..4 maps to m_SonneWert 0..3 and to m_SunValue
                 ' 1..4. Any other value is ignored.
-                If Not isinLimit(Himmelsrichtung, 1, m_SonneWert.Count) Then Exit Property
+                If Not isinLimit(CInt(Himmelsrichtung), 1, m_SonneWert.Count) Then Exit Property
 
                 Dim ValueID As Integer = Himmelsrichtung - 1
                 Dim ValueID_West As Integer = 0

@@ -27,6 +27,12 @@ Friend Class csUpDown_Button
     Private m_ValueString As String
     Private m_ValueInLimit As Integer = 0
     Private m_TextBoxBackColor As SolidBrush = Brushes.White
+    ''' <summary>
+    ''' Designer value of ValueInLimit: even (0) draws the range bar white.
+    ''' </summary>
+    Public Enum ValInLimit As Short
+        even = 0
+    End Enum
     Friend Event Change(sender As Object)
     Friend Event Click(sender As Object, e As MouseEventArgs)
     Friend Event MouseUp(sender As Object, e As MouseEventArgs)

@@ -95,7 +95,7 @@ Public Class csWebCam
     Public RaumName As String
     Public HistoryCount As Integer
     Public HistoryPath As String
-    Public TimeProgs As List(Of tTimeProgItemTimes)
+    Public TimeProgs As List(Of clTimeProgItemTimes)
     Public CompareOnOff As Boolean
     Public CompareLevel As Single = 10
     ''' <summary>
@@ -634,7 +634,7 @@ Public Class csWebCam
             ' keeps a lamp double-click from also toggling the stream.
             For Each o In Licht
                 If o.Focused Then
-                    Dim lp As clLightParameter = getLichtPar4Name(o.Name)
+                    Dim lp As clLichtParameter = getLichtPar4Name(o.Name)
                     If Not IsNothing(lp) Then
                         RaiseEvent setLichtOnOff(o.Name, Not lp.OnOff)
                     End If

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Text
 Imports Newtonsoft.Json
-Imports CommonVar
+Imports CommonTools
 Imports DalmeRex.modPublic
 
 Public Class csWifiControl
@@ -23,13 +23,13 @@ Public Class csWifiControl
     Friend Event DalmeRexAudioGetStatus(ByVal smCtrl As clSMController, ByVal Data As clSMControllerDevice)
 
 
-    Friend Event ShellySwitchStatus(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clsShellySwitchStatus)
-    Friend Event ShellySwitchSet(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clsShellySwitchStatus)
-    Friend Event ShellyDeviceInfo(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clsShellyDeviceInfo)
-    Friend Event ShellyStatus(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clsShellyStatus)
+    Friend Event ShellySwitchStatus(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clShellySwitch)
+    Friend Event ShellySwitchSet(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clShellySwitch)
+    Friend Event ShellyDeviceInfo(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clShellyDeviceInfo)
+    Friend Event ShellyStatus(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clShellyStatus)
     Friend Event ShellyRequest(ByVal smCtrl As clSMController, ByVal Data As String)
-    Friend Event ShellyMotorConfig(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clsShellyMotorConfig)
-    Friend Event ShellyMotorStatus(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clsShellyMotorStatus)
+    Friend Event ShellyMotorConfig(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clShellyMotorConfig)
+    Friend Event ShellyMotorStatus(ByVal smCtrl As clSMController, ByVal Data As clsShelly.clShellyMotorStatus)
 
     Friend Event AliveChanged(ByVal smCtrl As clSMController)
     Friend Event onWifiServerStart(ByVal result As String)
@@ -169,7 +169,7 @@ Public Class csWifiControl
                                     Dim srv As String = JsonConvert.SerializeObject(modMultimedia.RadioFavorits)
                                     buffer = System.Text.Encoding.UTF8.GetBytes(srv)
                                 Case "toggleRadioFavorit"
-                                    clsSMAudio.RadioToggleFavorit(cData.Radio.Uuid)
+                                    modMultimedia.RadioFavoritToggle(cData.Radio.Uuid, "")
                                     Dim srv As String = JsonConvert.SerializeObject(modMultimedia.RadioFavorits)
                                     buffer = System.Text.Encoding.UTF8.GetBytes(srv)
                             End Select
@@ -179,9 +179,9 @@ Public Class csWifiControl
                                 aCtrl.RingTone = "Alarm09"
                                 aCtrl.AudioDevice = cData.ESP.Name
                                 aCtrl.Message = "Hallo. Mein Name ist " & cData.ESP.Name & ". Ich bin verbunden mit " & cData.Wifi.SSID & " auf Kanal " & cData.Wifi.Channel & " . Die Signalstärke beträgt " & cData.ESP.RSSI & "dbm."
-                                aCtrl.Speaker = clsSMAudio.getSpeakerObj4Name("default")
+                                aCtrl.Speaker = clsAudioTools.getSpeakerObj4Name("default")
                                 aCtrl.Volume = 10
-                                clsSMAudio.ExecuteAudioMessage(aCtrl)
+                                clsAudioTools.ExecuteAudioMessage("csWifiControl", aCtrl)
                             End If
                         End If
                 End Select
@@ -283,21 +283,21 @@ Public Class csWifiControl
                 Select Case smCtrl.Device.ToLower
                     Case "shelly"
                         response = Await client.GetStringAsync(modGlobal.WifiProtocol & "://" & smCtrl.Host & "/rpc/Shelly.GetStatus")
-                        Dim cStatus = JsonConvert.DeserializeObject(Of clsShelly.clsShellyStatus)(response)
+                        Dim cStatus = JsonConvert.DeserializeObject(Of clsShelly.clShellyStatus)(response)
                         Invoke(Sub() RaiseEvent ShellyStatus(smCtrl, cStatus))
 
                         response = Await client.GetStringAsync(modGlobal.WifiProtocol & "://" & smCtrl.Host & "/rpc/Shelly.GetDeviceInfo")
-                        Dim cInfo = JsonConvert.DeserializeObject(Of clsShelly.clsShellyDeviceInfo)(response)
+                        Dim cInfo = JsonConvert.DeserializeObject(Of clsShelly.clShellyDeviceInfo)(response)
                         Invoke(Sub() RaiseEvent ShellyDeviceInfo(smCtrl, cInfo))
 
                         If smCtrl.SMType = eESPType.Shelly_Plus2PM Then
                             Dim id As Integer = 0
                             response = Await client.GetStringAsync(modGlobal.WifiProtocol & "://" & smCtrl.Host & "/rpc/Cover.GetStatus?id=" & id.ToString)
-                            Dim cmStatus = JsonConvert.DeserializeObject(Of clsShelly.clsShellyMotorStatus)(response)
+                            Dim cmStatus = JsonConvert.DeserializeObject(Of clsShelly.clShellyMotorStatus)(response)
                             Invoke(Sub() RaiseEvent ShellyMotorStatus(smCtrl, cmStatus))
 
                             response = Await client.GetStringAsync(modGlobal.WifiProtocol & "://" & smCtrl.Host & "/rpc/Cover.GetConfig?id=" & id.ToString)
-                            Dim cmConfig = JsonConvert.DeserializeObject(Of clsShelly.clsShellyMotorConfig)(response)
+                            Dim cmConfig = JsonConvert.DeserializeObject(Of clsShelly.clShellyMotorConfig)(response)
                             Invoke(Sub() RaiseEvent ShellyMotorConfig(smCtrl, cmConfig))
 
                         End If
@@ -470,17 +470,17 @@ Public Class csWifiControl
                             If Cmd2 = "1" Then
                             Else
                                 response = Await client.GetStringAsync(modGlobal.WifiProtocol & "://" & smCtrl.Host & "/rpc/Cover.GetStatus?id=" & id.ToString)
-                                Dim cmStatus = JsonConvert.DeserializeObject(Of clsShelly.clsShellyMotorStatus)(response)
+                                Dim cmStatus = JsonConvert.DeserializeObject(Of clsShelly.clShellyMotorStatus)(response)
                                 RaiseEvent ShellyMotorStatus(smCtrl, cmStatus)
                             End If
                         Case "F"
                         Case "^"
                             response = Await client.GetStringAsync(modGlobal.WifiProtocol & "://" & smCtrl.Host & "/rpc/Switch.GetStatus?id=" & Cmd2)
-                            Dim cswStatus = JsonConvert.DeserializeObject(Of clsShelly.clsShellySwitchStatus)(response)
+                            Dim cswStatus = JsonConvert.DeserializeObject(Of clsShelly.clShellySwitch)(response)
                             RaiseEvent ShellySwitchStatus(smCtrl, cswStatus)
                         Case "Z"
                             response = Await client.GetStringAsync(modGlobal.WifiProtocol & "://" & smCtrl.Host & "/rpc/Shelly.GetDeviceInfo")
-                            Dim cdeviceinfo = JsonConvert.DeserializeObject(Of clsShelly.clsShellyDeviceInfo)(response)
+                            Dim cdeviceinfo = JsonConvert.DeserializeObject(Of clsShelly.clShellyDeviceInfo)(response)
                             RaiseEvent ShellyDeviceInfo(smCtrl, cdeviceinfo)
                     End Select
 
@@ -529,7 +529,7 @@ Public Class csWifiControl
             Dim response As HttpListenerResponse = context.Response
             Dim remoteEndpoint As System.Net.IPEndPoint = context.Request.RemoteEndPoint
             Try
-                Dim txtClient As String = modInternet.GetClientHostname(remoteEndpoint.Address)
+                Dim txtClient As String = remoteEndpoint.Address.ToString
                 Dim smCtrl As clSMController = modTools.getSMController(txtClient)
 
                 ' Hier wird die Anfrage bearbeitet

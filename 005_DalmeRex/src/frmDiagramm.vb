@@ -313,6 +313,9 @@ Friend Class frmDiagramm
     Private Sub csDiagramm_SaveSingleGraphData(Graph As csDiagramm.clGraph) Handles csDiagramm.SaveSingleGraphData
         Try
             Dim regkey As String = "Diagramm\" & Graph.Name
+            ' The name is kept as a value too, because some registries return key names in lower
+            ' case.
+            writeRegistryValue(regkey, "Name", Graph.Name, False)
             ' Each point becomes one value under "Diagramm\<name>\Data", named by its TC and
             ' holding its Value. Both use current-culture ToString, and readRegDiagramData parses
             ' them back with the current culture.
@@ -352,7 +355,7 @@ Friend Class frmDiagramm
                     ' component lies in 0 to 254, for example Rnd 0.5 gives 127.
                     colorstr = Int(Rnd() * 255) & ";" & Int(Rnd() * 255) & ";" & Int(Rnd() * 255)
                     Dim Graph As New csDiagramm.clGraph() With {
-                        .Name = regSubKey,
+                        .Name = readRegistryValue(Of String)(regkey, "Name", regSubKey),
                         .Source = readRegistryValue(Of String)(regkey, "ParName", "Parameter" & regSubKey),
                         .Color = str2Color(readRegistryValue(Of String)(regkey, "Color", colorstr)),
                         .Visible = readRegistryValue(Of Boolean)(regkey, "OnOff", True),

@@ -32,7 +32,7 @@ Partial Public Class frmEditSchProperties
     End Sub
 
 #Region "TabPage Audio"
-    Private Async Sub btnPlayVoiceMedia_Click(sender As Object, e As EventArgs)
+    Private Async Sub btnPlayVoiceMedia_Click(sender As Object, e As EventArgs) Handles btnPlayVoiceMedia.Click
         Try
             ' The button text carries the play state. If it reads "Stop" but no player exists, a
             ' new playback starts instead.
@@ -81,7 +81,7 @@ Partial Public Class frmEditSchProperties
         End Try
     End Sub
 
-    Private Async Sub btnPlayMessageTest_Click(sender As Object, e As EventArgs)
+    Private Async Sub btnPlayMessageTest_Click(sender As Object, e As EventArgs) Handles btnPlayMessageTest.Click
         Try
             ' An empty message returns here, before the Stop check.
             If Me.txtMessage.Text = "" Then Exit Sub
@@ -111,7 +111,7 @@ Partial Public Class frmEditSchProperties
     End Sub
 #End Region
 
-    Private Async Sub chkMessagePreview_CheckedChanged(sender As Object, e As EventArgs)
+    Private Async Sub chkMessagePreview_CheckedChanged(sender As Object, e As EventArgs) Handles chkMessagePreview.CheckedChanged
         Try
             Dim Check As Boolean = Me.chkMessagePreview.Checked
             ' Unchecking only hides the preview and leaves its last text in place.

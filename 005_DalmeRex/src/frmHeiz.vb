@@ -149,7 +149,7 @@ Partial Friend Class frmHeiz
 
             ' jetzt die Settings lesen
             cHeizung.setHeizungOnOff(readRegistryValue(Of Boolean)("Heizung", "HeizungOnOff", True))
-            cHeizung.setBrauchWasserOnOff(readRegistryValue(Of Boolean)("Heizung", "BrauchWasserOnOff", True))
+            cHeizung.setBrauchWasserOnOff(readRegistryValue(Of Boolean)("Heizung", "BrauchwasserOnOff", True))
             cHeizung.setTempGrenzAussen(readRegistryValue(Of Integer)("Heizung", "TempGrenzAussen", 15))
             cHeizung.setTempMaxHeizVorlauf(readRegistryValue(Of Integer)("Heizung", "HeizVorlauf", 40))
             cHeizung.setTempSollNacht(readRegistryValue(Of Integer)("Heizung", "TempSollNacht", 18))
@@ -226,7 +226,7 @@ Partial Friend Class frmHeiz
                 ' PanelHeizSettings.Count - 1.
                 PanelHeizSettings(i).Visible = (i = index)
             Next
-            writeRegistryValue("Heizung\Heizung", "TimeProgHeiz", index.ToString(), False)
+            writeRegistryValue("Heizung\Heizung", "HeizSettings", index.ToString(), False)
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
@@ -384,8 +384,7 @@ Partial Friend Class frmHeiz
             csUpDown_TempSollBrauchWasserTag.Enabled = cHeizung.BrauchWasserOnOff
 
             calc_BrauchWasserOnOff()
-            ' Registry value names are case-insensitive, so this key matches "BrauchWasserOnOff"
-            ' read at load.
+            ' The same value name as read at load and written by writeRegHeizung.
             writeRegistryValue("Heizung", "BrauchwasserOnOff", cHeizung.BrauchWasserOnOff, False)
         Catch ex As Exception
             storeException(ex, Nothing)

@@ -10,7 +10,10 @@ Friend Class frmNetScanner
     ''' </summary>
     Friend Property Host As String
     Friend Property IP As String
-    Friend Property Port As Integer = 80
+    ''' <summary>
+    ''' HTTP port the devices are probed on: 80 unless the registry (System, ControllerPort) sets another.
+    ''' </summary>
+    Friend Property Port As Integer = modRegistry.readRegistryValue(Of Integer)("System", "ControllerPort", 80)
     Friend Property Device As String
     Friend Property SMType As eESPType
     Friend Property ChromecastReceiver As Sharpcaster.Models.ChromecastReceiver
@@ -401,7 +404,7 @@ Friend Class frmNetScanner
                         Return True
                     End If
 
-                    strName = Await client.GetStringAsync(String.Format("http://{0}{1}", IP, Query))
+                    strName = Await client.GetStringAsync(String.Format("http://{0}:{1}{2}", IP, Port, Query))
                 Catch ex As System.Exception
                     Dim strError As String = ex.Message
                 End Try

@@ -1,8 +1,8 @@
 Partial Class frmOption
     Inherits BaseForm
 
-    Friend WithEvents rbOptionUser As CommonTools.csRadioButton
-    Friend WithEvents rbOptionSystem As CommonTools.csRadioButton
+    Friend WithEvents rbOptionUser As DalmeRex.csRadioButton
+    Friend WithEvents rbOptionSystem As DalmeRex.csRadioButton
     Friend WithEvents OptionPanelSystem As System.Windows.Forms.Panel
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents ctrlDalmeRex As DalmeRex.csDalmeRex

@@ -16,10 +16,9 @@ Partial Friend Class frmOption : Inherits BaseForm
     ''' </summary>
     Private rbDefColor() As RadioButton
     ''' <summary>
-    ''' These are Private rather than Friend, so other classes in the assembly cannot reach these
-    ''' controls, unlike the fields above. Their Handles clauses are only wired up once an instance
-    ''' is assigned to the field.
+    ''' The controller page; modRegistry refreshes its lists, so it is Friend. Its Handles clauses
+    ''' are wired up by the instance assigned here.
     ''' </summary>
-    Private WithEvents ctrOptionController As csOptionController
+    Friend WithEvents ctrOptionController As New csOptionController()
 
 End Class

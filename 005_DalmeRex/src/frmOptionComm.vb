@@ -35,8 +35,8 @@ Public Class frmOptionComm
         Try
             Dim sServerName = Net.Dns.GetHostName()
             ' Appends the DNS suffix only when the host name lacks it, so it is never doubled.
-            If Not sServerName.EndsWith(modInit.DnsSuffix, StringComparison.OrdinalIgnoreCase) Then
-                sServerName &= modInit.DnsSuffix
+            If Not sServerName.EndsWith(modGlobals.DnsSuffix, StringComparison.OrdinalIgnoreCase) Then
+                sServerName &= modGlobals.DnsSuffix
             End If
             If rb_ServerComHostName.Checked Then
                 txt_CtrlComServer.Text = sServerName
@@ -139,14 +139,14 @@ Public Class frmOptionComm
                             Case "dalmerex", "smcontroller", "smaudio", "smmicrophone"
                                 sReturn = Await setSMServerAndPort(oCtr, sSMServer)
                             Case "shelly", "plus1pm", "plus2pm", "plusi4"
-                                sReturn = Await ShellyUploadScript(oCtr.Host, sSMServer)
+                                sReturn = Await ShellyUploadScript(oCtr, sSMServer)
                         End Select
 
                         ' CtrlComMode was set above from this dialog's choice. In Name mode the
                         ' returned name gets the DNS suffix appended.
                         If CtrlComMode = eCtrlComMode.Name Then
                             If sReturn <> "" Then
-                                oCtr.Name = sReturn & modInit.DnsSuffix
+                                oCtr.Name = sReturn & modGlobals.DnsSuffix
                             End If
                         Else
                             If sReturn <> "" Then

@@ -4,7 +4,7 @@ Imports System.Threading
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 Imports System.IO
-Imports DalmeRex.CommonTools
+Imports CommonTools
 
 Public Class frmOptionESPupdate
   Private Property m_Controller As clSMController = Nothing
@@ -386,8 +386,8 @@ Public Class frmOptionESPupdate
 
         ' Define the path to the ESPupdate folder and the executable
         Dim binFile As FileInfo = CType(Me.LV_BinaryFiles.SelectedItems(0).Tag, FileInfo)
-        ' The path is quoted so a folder with spaces still starts the tool.
-        Dim command As String = """" & Path.Combine(ESPUpdatePath, "espota.exe") & """"
+        ' FileName takes the bare path; Process quotes it itself where the command line needs it.
+        Dim command As String = Path.Combine(ESPUpdatePath, "espota.exe")
 
         ' Set up the ProcessStartInfo
         Dim processInfo As New ProcessStartInfo With {

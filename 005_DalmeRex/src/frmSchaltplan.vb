@@ -1,4 +1,4 @@
-Friend Class frmSchaltplan
+Partial Friend Class frmSchaltplan
 
     Private Sub frmSchaltplan_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try

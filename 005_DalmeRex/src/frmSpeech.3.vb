@@ -210,8 +210,6 @@ Partial Friend Class frmSpeech
         End Try
     End Sub
 
-    Private Property currentRule As String
-
     Private Sub btnEditRule_Click(sender As Object, e As EventArgs) Handles btnEditRule.Click
         Try
             If String.IsNullOrEmpty(currentRule) Then Exit Sub

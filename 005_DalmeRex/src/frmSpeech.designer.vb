@@ -7,9 +7,9 @@ Partial Class frmSpeech
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim clVoiceSettings1 As My.Classes.clsAudioTools.clVoiceSettings = New My.Classes.clsAudioTools.clVoiceSettings()
+        Dim clVoiceSettings1 As DalmeRex.clsAudioTools.clVoiceSettings = New DalmeRex.clsAudioTools.clVoiceSettings()
         Me.SpeechPanelMain = New System.Windows.Forms.Panel()
-        Me.PanelSpeechMaster = New My.Classes.csSplitTableLayout()
+        Me.PanelSpeechMaster = New DalmeRex.csSplitTableLayout()
         Me.LabCurrentAssistant = New System.Windows.Forms.Label()
         Me.LabSpeechInput = New System.Windows.Forms.Label()
         Me.TV_Rules = New System.Windows.Forms.TreeView()
@@ -17,8 +17,8 @@ Partial Class frmSpeech
         Me.btnDeleteRule = New System.Windows.Forms.Button()
         Me.btnCopyRule = New System.Windows.Forms.Button()
         Me.Label55 = New System.Windows.Forms.Label()
-        Me.chatPanelControl = New My.Classes.csChatPanelControl()
-        Me.csOnOff_UserRules = New My.Classes.csOnOff_Button()
+        Me.chatPanelControl = New DalmeRex.csChatPanelControl()
+        Me.csOnOff_UserRules = New DalmeRex.csOnOff_Button()
         Me.btnAddRule = New System.Windows.Forms.Button()
         Me.btnEditRule = New System.Windows.Forms.Button()
         Me.Label4 = New System.Windows.Forms.Label()
@@ -26,7 +26,7 @@ Partial Class frmSpeech
         Me.LabKeyboardInput = New System.Windows.Forms.Label()
         Me.btn_SendAssistantQuery = New System.Windows.Forms.Button()
         Me.btn_ClearAssistantQuery = New System.Windows.Forms.Button()
-        Me.csOnOff_SpeechRecognition = New My.Classes.csOnOff_Button()
+        Me.csOnOff_SpeechRecognition = New DalmeRex.csOnOff_Button()
         Me.Label8 = New System.Windows.Forms.Label()
         Me.cbo_Assistant = New System.Windows.Forms.ComboBox()
         Me.Label2 = New System.Windows.Forms.Label()
@@ -69,7 +69,7 @@ Partial Class frmSpeech
         Me.chkDebugLogging = New System.Windows.Forms.CheckBox()
         Me.Label11 = New System.Windows.Forms.Label()
         Me.btn_DeleteChatHistory = New System.Windows.Forms.Button()
-        Me.AssistantVoiceSettings = New My.Classes.csVoiceSettings()
+        Me.AssistantVoiceSettings = New DalmeRex.csVoiceSettings()
         Me.PanelIinstuktions = New System.Windows.Forms.Panel()
         Me.btn_DefaultInstructions = New System.Windows.Forms.Button()
         Me.btn_SaveInstructions = New System.Windows.Forms.Button()
@@ -78,21 +78,21 @@ Partial Class frmSpeech
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Lab_AssistantHeader = New System.Windows.Forms.Label()
         Me.RuleTVImageList = New System.Windows.Forms.ImageList(Me.components)
-        Me.rbSpeechSettings = New My.Classes.csRadioButton()
-        Me.rbSpeechMain = New My.Classes.csRadioButton()
-        Me.rbSpeechGoogle = New My.Classes.csRadioButton()
+        Me.rbSpeechSettings = New DalmeRex.csRadioButton()
+        Me.rbSpeechMain = New DalmeRex.csRadioButton()
+        Me.rbSpeechGoogle = New DalmeRex.csRadioButton()
         Me.SpeechPanelGoogle = New System.Windows.Forms.Panel()
-        Me.PanelGoogleHome = New My.Classes.csSplitTableLayout()
+        Me.PanelGoogleHome = New DalmeRex.csSplitTableLayout()
         Me.btnGoogleHomeSync = New System.Windows.Forms.Button()
         Me.btnGoogleHomeOut_Clear = New System.Windows.Forms.Button()
         Me.Label23 = New System.Windows.Forms.Label()
-        Me.lst_GoogleHomeOut = New My.Classes.csListBox()
+        Me.lst_GoogleHomeOut = New DalmeRex.csListBox()
         Me.btnGoogleHomeIn_Clear = New System.Windows.Forms.Button()
         Me.Label21 = New System.Windows.Forms.Label()
-        Me.lst_GoogleHomeIn = New My.Classes.csListBox()
+        Me.lst_GoogleHomeIn = New DalmeRex.csListBox()
         Me.Lab_SyncCount = New System.Windows.Forms.Label()
         Me.Label22 = New System.Windows.Forms.Label()
-        Me.LV_GoogleDevices = New My.Classes.csListView()
+        Me.LV_GoogleDevices = New DalmeRex.csListView()
         Me.Label20 = New System.Windows.Forms.Label()
         Me.GoogleDeviceImageList = New System.Windows.Forms.ImageList(Me.components)
         Me.SpeechPanelMain.SuspendLayout()
@@ -285,7 +285,7 @@ Partial Class frmSpeech
         Me.csOnOff_UserRules.TextFont = New System.Drawing.Font("Arial", 11.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.csOnOff_UserRules.TextLabel = "Benutzer definierte Regeln"
         Me.csOnOff_UserRules.TriStateMode = False
-        Me.csOnOff_UserRules.TriVal = My.Classes.csOnOff_Button.TriValEnum.Null
+        Me.csOnOff_UserRules.TriVal = DalmeRex.csOnOff_Button.triState.Zero
         Me.csOnOff_UserRules.Value = False
         '
         'btnAddRule
@@ -374,7 +374,7 @@ Partial Class frmSpeech
         Me.csOnOff_SpeechRecognition.TextFont = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
         Me.csOnOff_SpeechRecognition.TextLabel = "Spracherkennung"
         Me.csOnOff_SpeechRecognition.TriStateMode = False
-        Me.csOnOff_SpeechRecognition.TriVal = My.Classes.csOnOff_Button.TriValEnum.Null
+        Me.csOnOff_SpeechRecognition.TriVal = DalmeRex.csOnOff_Button.triState.Zero
         Me.csOnOff_SpeechRecognition.Value = False
         '
         'Label8

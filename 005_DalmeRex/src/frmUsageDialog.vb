@@ -1,7 +1,7 @@
 Imports System.Threading.Tasks
 Imports Newtonsoft.Json
 
-Public Class frmUsageDialog
+Partial Public Class frmUsageDialog
 
     Private Property m_ObjectList As List(Of clReferenzObject)
     Private Property LV_Sorter As New ListViewColumnSorter

@@ -73,7 +73,7 @@ Module modCmdLine
 
             Select Case C1.ToLower
                 Case "aktor" 'Aktor soll geschaltet werden
-                    Dim LightPar As clLightParameter = getLichtPar4Aktor(C2)
+                    Dim LightPar As clLichtParameter = getLichtPar4Aktor(C2)
                     If IsNothing(LightPar) Then Exit Select
                     ' Any number except 0 switches on, so "2" means on.
                     If IsNumeric(C3) Then 'eine numerische Schaltangabe
@@ -96,7 +96,7 @@ Module modCmdLine
                     End If
 
                 Case "motor" 'Fenster/Jalousie soll geschaltet werden
-                    Dim FensterPar As clWindowParameter = getFensterPar4Aktor(C2)
+                    Dim FensterPar As clFensterParameter = getFensterPar4Aktor(C2)
                     If IsNothing(FensterPar) Then Exit Select
                     If IsNumeric(C3) Then 'eine numerische Schaltangabe
                         ' An ice or wind lock only blocks moving. Status queries are still
@@ -104,7 +104,7 @@ Module modCmdLine
                         If FensterPar.Ice.Locked Or FensterPar.Wind.Locked = True Then Exit Select
                         ' The current angle is passed on, so only the position changes. For
                         ' example, "75.6" becomes 76.
-                        FensterPar.setMotorPos(CInt(Val(C3)), FensterPar.CurAngle, eTriggerWindow.Hand, eFensterCmd.HandActiv)
+                        FensterPar.setMotorPos(CInt(Val(C3)), FensterPar.CurAngle, eTriggerFenster.Hand, eFensterCmd.HandActiv)
                     Else
                         Dim Cmd1 As String = FensterPar.Name & "=" & FensterPar.CurPos.ToString & "%"
                         ' The angle is reported only when the system has an angle time, e.g.

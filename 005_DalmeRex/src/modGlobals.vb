@@ -61,11 +61,49 @@ Public Module modGlobals
     Public Property public_AktorProp As frmOptionEditAktor = Nothing
     Public Property public_SensorProp As frmOptionEditSensor = Nothing
 
-    Public Property DnsSuffix As String
+    Public Property DnsSuffix As String = ""
     Public Property bWriteException2File As Boolean
     Public Property bShowExceptionLong As Boolean
     Friend Property mm_MacroList As New List(Of String)
     Public Property ExceptionFile As String
+    ''' <summary>
+    ''' Exceptions stored while the system boots (at most ExceptionListMax); MainInit moves them to
+    ''' the IO report.
+    ''' </summary>
+    Public Property ExceptionList As New List(Of String)
+
+    Public Property ActivMainForm As Form
+    Public Property PrevMainForm As Form
+    Public Property AppFormSize As New clAppFormSize
+    Public Property sysColor As New clColor
+    Public Property ScreenSaver As New clScreenSaver
+    Friend Property UsagedDialog As frmUsageDialog
+
+    Public Property IconPath As String = ""
+    Public Property ESPUpdatePath As String = ""
+    Public Property HttpFilePath As String = ""
+
+    Public Property Standort As New clStandort
+    ''' <summary>
+    ''' Floor names, indexed like eEtage.
+    ''' </summary>
+    Public Property EtageName As String() = {"OG", "EG", "UG"}
+    Public Property ActivEtage As Boolean() = {True, True, True}
+
+    ''' <summary>
+    ''' Price per kWh of Tarif1 and Tarif2 (index = ePowerTarif).
+    ''' </summary>
+    Public Property KiloWattStundenPreis As Single() = {0.3F, 0.15F}
+    ''' <summary>
+    ''' The HT and NT price of a tarif. The options hold one price per tarif, which applies to HT
+    ''' and NT alike. A sensor without tarif (none) has no price.
+    ''' </summary>
+    Public ReadOnly Property KiloWattHourPrice(Tarif As ePowerTarif) As clPowerTarif
+        Get
+            If Tarif < 0 OrElse Tarif >= KiloWattStundenPreis.Length Then Return New clPowerTarif
+            Return New clPowerTarif With {.HT = KiloWattStundenPreis(Tarif), .NT = KiloWattStundenPreis(Tarif)}
+        End Get
+    End Property
 
 #Region "Automatik"
     Public Property cMasterAutomatik As class_MasterAutomatik = New class_MasterAutomatik
@@ -126,6 +164,10 @@ Public Module modGlobals
 #End Region
 
 #Region "Calendar"
+    ''' <summary>
+    ''' Weekday (Montag = 0) whose time programs apply on a holiday; default Samstag.
+    ''' </summary>
+    Friend Property TimeProgHoliday As Integer = 5
     Friend Property Ferien As Boolean
     Friend Property FerienOnOff As Boolean
 

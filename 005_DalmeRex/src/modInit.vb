@@ -32,7 +32,7 @@ Module modInit
 
     Private Sub TimerBoot1_Tick()
         Try
-            If License.Mode <> eLicenseMode.NonRegistered Then
+            If License.Mode <> eLicenseMode.Demo Then
                 For Each ctr As clSMController In SMController
                     ctr.getFeedback()
                     If ctr.Device.ToLower = "shelly" Then

@@ -524,6 +524,21 @@ Public Module modInternet
     ''' </summary>
     Private Property Country = "DE"
 
+    ''' <summary>
+    ''' Base addresses of the holiday and the reverse-geocoding service; registry System\HolidayHost
+    ''' and System\GeoCodingHost.
+    ''' </summary>
+    Friend ReadOnly Property HolidayHost As String
+        Get
+            Return readRegistryValue("System", "HolidayHost", "https://openholidaysapi.org").TrimEnd("/"c)
+        End Get
+    End Property
+    Friend ReadOnly Property GeoCodingHost As String
+        Get
+            Return readRegistryValue("System", "GeoCodingHost", "https://nominatim.openstreetmap.org").TrimEnd("/"c)
+        End Get
+    End Property
+
     Private Function getDateFromString(strDate As String) As Double
         Try
             ' Definieren Sie das Format für "yyyy-MM-dd"
@@ -589,7 +604,7 @@ Public Module modInternet
             Using client As New HttpClient()
 
                 ' Die URL, von der Sie die Daten abrufen möchten
-                Dim url As String = "https://openholidaysapi.org/Subdivisions/" +
+                Dim url As String = $"{HolidayHost}/Subdivisions/" +
                                         $"?countryIsoCode={Country}" +
                                         $"&languageIsoCode={Country}"
                 ' Senden Sie einen GET-Request und erhalten Sie die Antwort
@@ -634,7 +649,7 @@ Public Module modInternet
             Using client As New HttpClient()
 
                 ' Die URL, von der Sie die Daten abrufen möchten
-                Dim url As String = $"https://openholidaysapi.org/{HolidayType}/" +
+                Dim url As String = $"{HolidayHost}/{HolidayType}/" +
                                         $"?countryIsoCode={Country}" +
                                         $"&languageIsoCode={Country}" +
                                         $"&subdivisionCode={ProvinceCode}" +
@@ -732,7 +747,7 @@ Public Module modInternet
             ' Invariant culture keeps the decimal point, for example 48.137 rather than 48,137
             ' under German settings, which the query string needs. Zoom 18 asks for the most
             ' detailed address level.
-            Dim url As String = String.Format(CultureInfo.InvariantCulture, "https://nominatim.openstreetmap.org/reverse?format=jsonv2&lat={0}&lon={1}&zoom={2}", lat, lon, zoomLevel)
+            Dim url As String = String.Format(CultureInfo.InvariantCulture, "{3}/reverse?format=jsonv2&lat={0}&lon={1}&zoom={2}", lat, lon, zoomLevel, GeoCodingHost)
 
             Using client As New HttpClient()
                 ' The Nominatim service requires an identifying User-Agent header and rejects

@@ -1,4 +1,4 @@
-Imports CommonVar
+Imports CommonTools
 
 Partial Module modJavaScripte
     ''' <summary>

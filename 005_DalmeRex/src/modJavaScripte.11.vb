@@ -69,20 +69,20 @@ Partial Module modJavaScripte
             strData &= "{" & vbCrLf
             For typ As Integer = 0 To 2
                 strData &= "mmData[" & typ.ToString & "] = new Array;" & vbCrLf
-                For f As Integer = 0 To modMultimedia.mmFileWebList(typ).Count - 1
+                For f As Integer = 0 To mmFileWebList(typ).Count - 1
                     ' Only levels 0 and 1 go into the page. Deeper folders arrive later through
                     ' getMmData_<typ>_<ref>, where ref is the index f into mmFileWebList. The
                     ' first entry starts open and is marked '.' as already loaded.
-                    If modMultimedia.mmFileWebList(typ).Item(f).Level <= 1 Then
+                    If mmFileWebList(typ).Item(f).Level <= 1 Then
                         ' The name sits inside a single-quoted JS literal, so it has to pass
                         ' through jsStringContent. Val turns a non-numeric Typ into 0.
                         ' Boolean.ToString gives True or False, and lowercasing turns that into a
                         ' JS literal.
                         strData &= "mmData[" & typ.ToString & "][mmData[" & typ.ToString &
-                                   "].length]={name:'" & jsStringContent(modMultimedia.mmFileWebList(typ).Item(f).Name) &
-                                   "',typ:" & Val(modMultimedia.mmFileWebList(typ).Item(f).Typ).ToString &
+                                   "].length]={name:'" & jsStringContent(mmFileWebList(typ).Item(f).Name) &
+                                   "',typ:" & Val(mmFileWebList(typ).Item(f).Typ).ToString &
                                    ",open:" & (f = 0).ToString.ToLower &
-                                   ",level:" & modMultimedia.mmFileWebList(typ).Item(f).Level.ToString &
+                                   ",level:" & mmFileWebList(typ).Item(f).Level.ToString &
                                    ",ref:" & f.ToString &
                                    ",thumb:'" & If(f = 0, ".", "") & "'};" & vbCrLf
                     End If

@@ -189,7 +189,7 @@ Partial Module modJavaScripte
                                                     ",AutoFenster:" & cMasterAutomatik.Fenster.ToString.ToLower &
                                                     ",WindEis:" & cMasterAutomatik.EisWind.ToString.ToLower &
                                                     "}" & vbCrLf &
-                      "GhostTcl='" & modInit.cHeizung.getHeizTimeProgsAsString(-1) & "';" & vbCrLf &
+                      "GhostTcl='" & modGlobals.cHeizung.getHeizTimeProgsAsString(-1) & "';" & vbCrLf &
                       "var SliderAttrib = new Array();" & vbCrLf &
                       "SliderAttrib[0] = {Name:'SoTiLux',Ext:'kLx',Min:10,Max:100,Dif:1,Val:0}" & vbCrLf &
                       "SliderAttrib[1] = {Name:'SoHoLux',Ext:'kLx',Min:10,Max:100,Dif:1,Val:0}" & vbCrLf &
@@ -233,14 +233,14 @@ Partial Module modJavaScripte
             ' body of an object literal, and the braces are added here.
             For ne As Integer = 0 To 2
                 Dim s As List(Of String) = Nothing
-                s = modInit.public_frmHaus.csHausEditor.getObjectHTMLstring(ne)
+                s = modGlobals.public_frmHaus.csHausEditor.getObjectHTMLstring(ne)
                 htmlString &= "GraphicObj[" & ne.ToString & "] = new Array();" & vbCrLf
                 For e As Integer = 0 To s.Count - 1
                     htmlString &= "GraphicObj[" & ne.ToString & "][" & e.ToString & "] = {" & s(e) & "};" & vbCrLf
                 Next
             Next
 
-            Dim Diagr As csDiagramm = modInit.public_frmDiagramm.csDiagramm
+            Dim Diagr As csDiagramm = modGlobals.public_frmDiagramm.csDiagramm
             Dim timeNow As Double = Diagr.getLastRecordTime
             ' The graph window ends at the last recorded time and reaches back 1.0 in the
             ' diagram's time values.
@@ -304,8 +304,8 @@ Partial Module modJavaScripte
                     ' The newest event log entry feeds Alz. An empty log throws here. The Catch
                     ' then returns only the script built so far, without this and all later
                     ' windows and without the whole LichtPar list.
-                    Dim lr As tEventLog = .EventLog(.EventLog.Count - 1)
-                    Dim lZeit As Date = lr.Zeit
+                    Dim lr As clFensterEventLog = .EventLog(.EventLog.Count - 1)
+                    Dim lZeit As Date = lr.Time
                     Dim sAngle As Single = public_frmHaus.csHausEditor.SonnenWinkelHaus
                     Dim lString As String
                     ' Entries from today show 'Heute' with the time. Older ones show the weekday

@@ -23,15 +23,18 @@ Partial Module modJavaScripte
                       "var Graph=new Array();" & vbCrLf
 
                 clist = New List(Of clJSGraph)
+                ' Inside the object initializer a leading dot names the new clJSGraph, so the
+                ' diagram is reached through its own variable.
+                Dim Diagr As csDiagramm = public_frmDiagramm.csDiagramm
                 For i = 0 To .GraphCount - 1
-                    clist.Add(New clJSGraph With {.Name = .GraphName(i),
-                                                  .Ymax = .Ymax(i),
-                                                  .Ymin = .Ymin(i),
-                                                  .Ycnt = .Ycnt(i),
-                                                  .Visible = .GraphVisible(i),
-                                                  .SensorTyp = .SensorTyp(i),
-                                                  .Tarif = .Tarif(i),
-                                                  .color = Color2HashColor(.GraphColor(i))})
+                    clist.Add(New clJSGraph With {.Name = Diagr.GraphName(i),
+                                                  .Ymax = Diagr.Ymax(i),
+                                                  .Ymin = Diagr.Ymin(i),
+                                                  .Ycnt = Diagr.Ycnt(i),
+                                                  .Visible = Diagr.GraphVisible(i),
+                                                  .SensorTyp = Diagr.SensorTyp(i),
+                                                  .Tarif = Diagr.Tarif(i),
+                                                  .color = Color2HashColor(Diagr.GraphColor(i))})
                 Next
                 Newtonsoft.Json.JsonConvert.SerializeObject(clist)
 

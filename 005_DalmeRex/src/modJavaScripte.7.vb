@@ -23,8 +23,8 @@ Partial Module modJavaScripte
       Dim Schaltplan As csSchaltplanEditor = public_frmSchaltplan.csSchaltplanEditor
       ' The JS Sheet index equals the editor's sheet index, and each sheet's parts are indexed
       ' from 0 within that sheet.
-      For sheet As Integer = 0 To Schaltplan.SheetCount - 1
-        writeScriptSchaltplanParameter &= "Sheet[" & sheet & "]={name:'" & Schaltplan.SheetName(sheet) & "',x:" & Schaltplan.Sheet_Origin(sheet).X.ToString & ",y:" & Schaltplan.Sheet_Origin(sheet).Y.ToString & ",z:" & Single2String(Schaltplan.Zoom(sheet)) & ",Component:new Array(),Wire:new Array(),TextString:new Array(),TextBox:new Array()};" & vbCrLf
+      For sheet As Integer = 0 To Schaltplan.Sheets.Count - 1
+        writeScriptSchaltplanParameter &= "Sheet[" & sheet & "]={name:'" & Schaltplan.Sheets(sheet).Name & "',x:" & Schaltplan.Sheets(sheet).Origin.X.ToString & ",y:" & Schaltplan.Sheets(sheet).Origin.Y.ToString & ",z:" & Single2String(Schaltplan.Sheets(sheet).Zoom) & ",Component:new Array(),Wire:new Array(),TextString:new Array(),TextBox:new Array()};" & vbCrLf
         Dim components As List(Of String) = Schaltplan.getCompHTMLstring(sheet)
         For i As Integer = 0 To components.Count - 1
           writeScriptSchaltplanParameter &= "Sheet[" & sheet & "].Component[" & i.ToString & "]=" & components(i) & vbCrLf
@@ -67,14 +67,14 @@ Partial Module modJavaScripte
 
       writeScriptSchaltplanParameter &= vbCrLf
       For i As Integer = 0 To FensterPar.Count - 1
-        Dim p As clWindowParameter = FensterPar.Item(i)
+        Dim p As clFensterParameter = FensterPar.Item(i)
         ' Booleans are lower-cased because VB writes "True"/"False" and JS needs true/false.
         ' isWinkel is true only when AngleTime is above zero.
         writeScriptSchaltplanParameter &= "FensterPar[" & i.ToString & "] = {Name:'" & p.Name & "',Sensor:'" & p.Sensor & "',CurPo:" & p.CurPos & ",CurWi:" & p.CurAngle & ",isKontakt:" & p.isSensor.ToString.ToLower & ",isMotor:" & p.isMotor.ToString.ToLower & ",isWinkel:" & (p.Sys.AngleTime > 0.0F).ToString.ToLower & ",Closed:" & p.Closed.ToString.ToLower & "}" & vbCrLf
       Next
       writeScriptSchaltplanParameter &= vbCrLf
       For i As Integer = 0 To LichtPar.Count - 1
-        Dim p As clLightParameter = LichtPar.Item(i)
+        Dim p As clLichtParameter = LichtPar.Item(i)
         ' isL is false only when the power sensor is "---". Lw is a quoted string, e.g. 12.5 gives
         ' '12.5W', so a culture-dependent decimal separator does not affect JS parsing.
         writeScriptSchaltplanParameter &= "LichtPar[" & i.ToString & "] = {Name:'" & p.Name & "',Aktor:'" & p.Aktor & "',LiOn:" & p.OnOff.ToString.ToLower & ",Typ:'" & p.LightTyp.ToString & "',isL:" & (p.Power.Sensor <> "---").ToString.ToLower & ",Lw:'" & Format(p.Power.Wert, "0.0W") & "'}" & vbCrLf

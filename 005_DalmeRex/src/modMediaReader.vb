@@ -299,7 +299,7 @@ Module modMediaReader
                            MusicLibrary.Items,
                            Function(s) s.Title,    ' NodeTextSelector
                            Function(s) s.FilePath, ' NodePathSelector
-                           SongImg, False)
+                           mmIcon.Musik, False)
 
             End With
 
@@ -373,7 +373,7 @@ Module modMediaReader
                            VideoLibrary.Items,
                            Function(s) s.FileName,    ' NodeTextSelector
                            Function(s) s.FilePath, ' NodePathSelector
-                           VideoImg, False)
+                           mmIcon.Video, False)
 
             End With
 
@@ -443,7 +443,7 @@ Module modMediaReader
                            PhotoLibrary.Items,
                            Function(s) s.FileName,    ' NodeTextSelector
                            Function(s) s.FilePath, ' NodePathSelector
-                           PhotoImg, False)
+                           mmIcon.Photo, False)
 
             End With
 

@@ -1,4 +1,43 @@
 Partial Public Module modPublic
+
+    ''' <summary>
+    ''' True from the start until MainInit has finished; settings are not written meanwhile.
+    ''' </summary>
+    Public SystemBoot As Boolean = True
+    ''' <summary>
+    ''' Set by the second boot stage; from then on the schematic and the controls raise events.
+    ''' </summary>
+    Public SystemReady As Boolean
+    Public DebugMode As Boolean
+    Public SaveSettingsEnabled As Boolean
+    ''' <summary>
+    ''' Only a productive system switches the heating actuators (see readRegSystem).
+    ''' </summary>
+    Public isProductivSystem As Boolean
+
+    ''' <summary>
+    ''' This machine's address and the gateway's (whose first three bytes give the scanner's
+    ''' subnet); MainInit takes them from the network, without a gateway they stay on loopback.
+    ''' </summary>
+    Public LocalIPv4 As String = "127.0.0.1"
+    Public LocalBaseIP As Byte() = {127, 0, 0, 1}
+    Public CtrlComMode As eCtrlComMode
+    Public ServerComMode As eCtrlComMode
+    Public WifiStreamReadMode As eWifiStreamReadMode
+    Public ChromeCastReceivers As New List(Of Sharpcaster.Models.ChromecastReceiver)
+
+    Public RaumPar As New List(Of clRaumParameter)
+    Public FensterPar As New List(Of clFensterParameter)
+    Public LichtPar As New List(Of clLichtParameter)
+    Public GrafikPar As New List(Of clGrafikParameter)
+    Public KennLinien As New List(Of String)
+
+    Public WebCam As New List(Of clsCamera)
+    Public WebCamShowName As Boolean
+    Public WebUser As New List(Of tWebUser)
+
+    Friend mmPathInterface As mmType = mmType.Musik
+
     Partial Public Class clFensterParameter
 
         Partial Public Class clRainPar

@@ -528,11 +528,11 @@ Public Module modRegistry
             ' mmPathInterface ends as the last type set, which is Photo when all succeed.
             setStartUpList("Initialisiere Musik...", 1)
             Dim def As String = My.Computer.FileSystem.SpecialDirectories.MyMusic
-            mmInitPath(enmmType.Musik).mmType = mmType.Musik
+            mmInitPath(mmType.Musik).mmType = mmType.Musik
             ' Missing paths default to the user's special folders: music for music, documents for
             ' video, pictures for photos.
-            mmInitPath(enmmType.Musik).Path = readRegistryValue(Of String)("Multimedia", "MusikPath", def)
-            mmInitPath(enmmType.Musik).Filter = readRegistryValue(Of String)("Multimedia", "MusikFilter", "*.mp3")
+            mmInitPath(mmType.Musik).Path = readRegistryValue(Of String)("Multimedia", "MusikPath", def)
+            mmInitPath(mmType.Musik).Filter = readRegistryValue(Of String)("Multimedia", "MusikFilter", "*.mp3")
             mmPathInterface = mmType.Musik
         Catch ex As Exception
             storeException(ex)
@@ -540,9 +540,9 @@ Public Module modRegistry
         Try
             setStartUpList("Initialisiere Video...", 1)
             Dim def As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments
-            mmInitPath(enmmType.Video).mmType = mmType.Video
-            mmInitPath(enmmType.Video).Path = readRegistryValue(Of String)("Multimedia", "VideoPath", def)
-            mmInitPath(enmmType.Video).Filter = readRegistryValue(Of String)("Multimedia", "VideoFilter", "*.mpg;*.mpeg;*.avi")
+            mmInitPath(mmType.Video).mmType = mmType.Video
+            mmInitPath(mmType.Video).Path = readRegistryValue(Of String)("Multimedia", "VideoPath", def)
+            mmInitPath(mmType.Video).Filter = readRegistryValue(Of String)("Multimedia", "VideoFilter", "*.mpg;*.mpeg;*.avi")
             mmPathInterface = mmType.Video
         Catch ex As Exception
             storeException(ex)
@@ -550,9 +550,9 @@ Public Module modRegistry
         Try
             setStartUpList("Initialisiere Bilder...", 1)
             Dim def As String = My.Computer.FileSystem.SpecialDirectories.MyPictures
-            mmInitPath(enmmType.Photo).mmType = mmType.Photo
-            mmInitPath(enmmType.Photo).Path = readRegistryValue(Of String)("Multimedia", "PhotoPath", def)
-            mmInitPath(enmmType.Photo).Filter = readRegistryValue(Of String)("Multimedia", "PhotoFilter", "*.jpg;*.gif;*.tif;*.bmp")
+            mmInitPath(mmType.Photo).mmType = mmType.Photo
+            mmInitPath(mmType.Photo).Path = readRegistryValue(Of String)("Multimedia", "PhotoPath", def)
+            mmInitPath(mmType.Photo).Filter = readRegistryValue(Of String)("Multimedia", "PhotoFilter", "*.jpg;*.gif;*.tif;*.bmp")
             mmPathInterface = mmType.Photo
         Catch ex As Exception
             storeException(ex)
@@ -1010,19 +1010,19 @@ Public Module modRegistry
             deleteRegistryKey("RaumParameter")
             For Each RP In RaumPar
                 If ShowIt Then setStartUpList(String.Format("Sichere Raumparameter {0}", RP.Name), 0.2)
-                If public_frmHaus.csHausEditor.get_ParameterExists(RP.Name) Then writeRegRaumPar(RP, True)
+                If public_frmHaus.csHausEditor.ParameterExists(RP.Name) Then writeRegRaumPar(RP, True)
             Next
 
             deleteRegistryKey("FensterParameter")
             For Each FP In FensterPar
                 If ShowIt Then setStartUpList(String.Format("Sichere Fensterparameter {0}", FP.Name), 0.2)
-                If public_frmHaus.csHausEditor.get_ParameterExists(FP.Name) Then writeRegFensterPar(FP, True)
+                If public_frmHaus.csHausEditor.ParameterExists(FP.Name) Then writeRegFensterPar(FP, True)
             Next
 
             deleteRegistryKey("LichtParameter")
             For Each LP In LichtPar
                 If ShowIt Then setStartUpList(String.Format("Sichere Lichtparameter {0}", LP.Name), 0.2)
-                If public_frmHaus.csHausEditor.get_ParameterExists(LP.Name) Then writeRegLichtPar(LP, True)
+                If public_frmHaus.csHausEditor.ParameterExists(LP.Name) Then writeRegLichtPar(LP, True)
             Next
 
         Catch ex As Exception
@@ -1536,12 +1536,12 @@ Public Module modRegistry
         Try
             If ShowIt Then setStartUpList("Sichere Multimedia-Einstellungen...", 1)
             writeRegistryValue("Multimedia", "ShowIconTray", public_frmMultimedia.ctlMediaSettings.onoff_ShowIconTrayButtons.Value.ToString)
-            writeRegistryValue("Multimedia", "MusikPath", mmInitPath(enmmType.Musik).Path)
-            writeRegistryValue("Multimedia", "MusikFilter", mmInitPath(enmmType.Musik).Filter)
-            writeRegistryValue("Multimedia", "VideoPath", mmInitPath(enmmType.Video).Path)
-            writeRegistryValue("Multimedia", "VideoFilter", mmInitPath(enmmType.Video).Filter)
-            writeRegistryValue("Multimedia", "PhotoPath", mmInitPath(enmmType.Photo).Path)
-            writeRegistryValue("Multimedia", "PhotoFilter", mmInitPath(enmmType.Photo).Filter)
+            writeRegistryValue("Multimedia", "MusikPath", mmInitPath(mmType.Musik).Path)
+            writeRegistryValue("Multimedia", "MusikFilter", mmInitPath(mmType.Musik).Filter)
+            writeRegistryValue("Multimedia", "VideoPath", mmInitPath(mmType.Video).Path)
+            writeRegistryValue("Multimedia", "VideoFilter", mmInitPath(mmType.Video).Filter)
+            writeRegistryValue("Multimedia", "PhotoPath", mmInitPath(mmType.Photo).Path)
+            writeRegistryValue("Multimedia", "PhotoFilter", mmInitPath(mmType.Photo).Filter)
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -1673,5 +1673,125 @@ Public Module modRegistry
             storeException(ex)
         End Try
     End Sub
+
+#Region "Export / Import"
+    ''' <summary>
+    ''' Writes HKEY_CURRENT_USER\Software\DalmeRex with all subkeys to a .reg file in the format
+    ''' of the Windows registry editor (UTF-16). Strings and DWORDs keep their type, any other
+    ''' value is written as a string.
+    ''' </summary>
+    Public Sub RegEditExport(ByVal FileName As String)
+        Try
+            Dim sb As New System.Text.StringBuilder
+            sb.AppendLine("Windows Registry Editor Version 5.00")
+            Using RegSubKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\DalmeRex")
+                If Not IsNothing(RegSubKey) Then RegEditExportKey(RegSubKey, "HKEY_CURRENT_USER\Software\DalmeRex", sb)
+            End Using
+            IO.File.WriteAllText(FileName, sb.ToString, System.Text.Encoding.Unicode)
+        Catch ex As Exception
+            storeException(ex, FileName)
+        End Try
+    End Sub
+
+    Private Sub RegEditExportKey(ByVal Key As RegistryKey, ByVal KeyPath As String, ByVal sb As System.Text.StringBuilder)
+        sb.AppendLine()
+        sb.AppendLine($"[{KeyPath}]")
+        For Each ValueName As String In Key.GetValueNames
+            Dim Name As String = If(ValueName = "", "@", $"""{RegEditEscape(ValueName)}""")
+            Dim Value As Object = Key.GetValue(ValueName)
+            If Key.GetValueKind(ValueName) = RegistryValueKind.DWord Then
+                sb.AppendLine($"{Name}=dword:{CInt(Value):x8}")
+            Else
+                sb.AppendLine($"{Name}=""{RegEditEscape(CStr(Value))}""")
+            End If
+        Next
+        For Each SubKeyName As String In Key.GetSubKeyNames
+            Using SubKey As RegistryKey = Key.OpenSubKey(SubKeyName)
+                If Not IsNothing(SubKey) Then RegEditExportKey(SubKey, $"{KeyPath}\{SubKeyName}", sb)
+            End Using
+        Next
+    End Sub
+
+    Private Function RegEditEscape(ByVal s As String) As String
+        Return s.Replace("\", "\\").Replace("""", "\""")
+    End Function
+
+    ''' <summary>
+    ''' Reads a .reg file (as written by RegEditExport or the Windows registry editor) into
+    ''' HKEY_CURRENT_USER. Keys of other hives are skipped; "[-key]" deletes a key, "name"=- a
+    ''' value. Like the registry editor it writes whatever SystemBoot and SaveSettingsEnabled say.
+    ''' </summary>
+    Public Sub RegEditImport(ByVal FileName As String)
+        Const Hive As String = "HKEY_CURRENT_USER\"
+        Dim Key As RegistryKey = Nothing
+        Try
+            For Each Line As String In IO.File.ReadAllLines(FileName)
+                Line = Line.Trim
+                If Line = "" OrElse Line.StartsWith(";") Then Continue For
+                If Line.StartsWith("[") AndAlso Line.EndsWith("]") Then
+                    If Not IsNothing(Key) Then Key.Close()
+                    Key = Nothing
+                    Dim KeyPath As String = Line.Substring(1, Line.Length - 2)
+                    Dim Delete As Boolean = KeyPath.StartsWith("-")
+                    If Delete Then KeyPath = KeyPath.Substring(1)
+                    If Not KeyPath.StartsWith(Hive, StringComparison.OrdinalIgnoreCase) Then Continue For
+                    KeyPath = KeyPath.Substring(Hive.Length)
+                    If Delete Then
+                        My.Computer.Registry.CurrentUser.DeleteSubKeyTree(KeyPath, False)
+                    Else
+                        Key = My.Computer.Registry.CurrentUser.CreateSubKey(KeyPath)
+                    End If
+                    Continue For
+                End If
+                If IsNothing(Key) Then Continue For
+
+                ' name: @ (default value) or a quoted string with \\ and \" escapes
+                Dim Name As String, Rest As String
+                If Line.StartsWith("@=") Then
+                    Name = ""
+                    Rest = Line.Substring(2)
+                ElseIf Line.StartsWith("""") Then
+                    Dim p As Integer = 1
+                    Name = RegEditUnescape(Line, p)
+                    If p >= Line.Length OrElse Line(p) <> "="c Then Continue For
+                    Rest = Line.Substring(p + 1)
+                Else
+                    Continue For
+                End If
+
+                If Rest = "-" Then
+                    Key.DeleteValue(Name, False)
+                ElseIf Rest.StartsWith("""") Then
+                    Key.SetValue(Name, RegEditUnescape(Rest, 1))
+                ElseIf Rest.StartsWith("dword:", StringComparison.OrdinalIgnoreCase) Then
+                    Key.SetValue(Name, Convert.ToInt32(Rest.Substring(6), 16), RegistryValueKind.DWord)
+                End If
+            Next
+        Catch ex As Exception
+            storeException(ex, FileName)
+        Finally
+            If Not IsNothing(Key) Then Key.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reads a quoted string starting after the opening quote at Pos; Pos ends after the closing
+    ''' quote.
+    ''' </summary>
+    Private Function RegEditUnescape(ByVal s As String, ByRef Pos As Integer) As String
+        Dim sb As New System.Text.StringBuilder
+        Do While Pos < s.Length
+            Dim c As Char = s(Pos)
+            Pos += 1
+            If c = """"c Then Exit Do
+            If c = "\"c AndAlso Pos < s.Length Then
+                c = s(Pos)
+                Pos += 1
+            End If
+            sb.Append(c)
+        Loop
+        Return sb.ToString
+    End Function
+#End Region
 
 End Module

@@ -246,8 +246,6 @@ Public Module modSchaltplan
                     ' BindingList reports Reset with index -1, so only added and deleted items
                     ' pass this guard.
                     If e.NewIndex >= 0 Then
-                        Dim CompType As eCompType
-                        CompType = Component(e.NewIndex).CompType
                         RaiseEvent ListChanged(sender, e)
                     End If
             End Select
@@ -2254,6 +2252,11 @@ Public Module modSchaltplan
         Macro
         Meldung
         Signal_Out
+        Potentiometer
+        CompGate
+        CompGate_D
+        Regler
+        GardenaSmartSystem
         _None   'Muss immer das Letzte sein
     End Enum
 

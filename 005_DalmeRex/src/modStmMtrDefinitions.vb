@@ -56,6 +56,28 @@ Public Class clReferenzObject
     Public Property Usage As String
     Public Sub New()
     End Sub
+    ''' <summary>
+    ''' Reference to a schematic component: Source is its sheet, Usage names the sheet.
+    ''' </summary>
+    Public Sub New(Component As clComponentObject, Sheet As clSheet)
+        Me.Component = Component
+        Me.Source = Sheet
+        Me.ObjTyp = eReferenzObjTyp.Schaltplan
+        Me.Sensor = Component.SensorName
+        Me.Aktor = Component.AktorName
+        Select Case Component.CompType
+            Case eCompType.Sensor, eCompType.Kontakt, eCompType.Signal_In
+                Me.Name = Component.SensorName
+            Case eCompType.Aktor, eCompType.Motor, eCompType.Taster, eCompType.Signal_Out
+                Me.Name = Component.AktorName
+            Case eCompType.Macro
+                Me.Name = Component.MacroName
+            Case Else
+                Me.Name = ""
+        End Select
+        If Me.Name = "" Then Me.Name = Component.CompType.ToString & " " & Component.ID.ToString
+        Me.Usage = "Schaltplan." & Sheet.Name
+    End Sub
 End Class
 
 Public Class AVR_

@@ -376,4 +376,96 @@ Partial Public Module modTools
         Return -1
     End Function
 
+#Region "Zustandsänderungen"
+    ''' <summary>
+    ''' A sensor reported a new value (set by setFeedBack before the call). Heating, ventilation
+    ''' and weather take the sensors of their functions, power sensors update the rooms and lights
+    ''' that use them, then schematic and diagram follow. Calls from the device server's threads
+    ''' are passed to the UI thread.
+    ''' </summary>
+    Friend Sub SensorChanged(ByVal Sensor As clDalmeRex_Sensor)
+        Try
+            If Sensor Is Nothing Then Exit Sub
+            If public_frmMain IsNot Nothing AndAlso public_frmMain.InvokeRequired Then
+                public_frmMain.BeginInvoke(Sub() SensorChanged(Sensor))
+                Exit Sub
+            End If
+            cHeizung.setSensorFeedBack(Sensor)
+            cLüftung.setSensorFeedBack(Sensor)
+            cWetter.setSensorFeedBack(Sensor)
+            If PowerSensors.Contains(Sensor.Funktion) Then updateRaumLichtPower(Sensor.Name, Sensor.Value)
+            If public_frmSchaltplan IsNot Nothing Then public_frmSchaltplan.csSchaltplanEditor.SensorChanged(Sensor.Name, Sensor.Value)
+            If public_frmDiagramm IsNot Nothing Then public_frmDiagramm.csDiagramm.GraphDataAddNow(Sensor)
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A digital input changed (State set before the call). A window contact reads True as closed,
+    ''' a rain sensor sets the weather's rain; light automatics, schematic and diagram follow.
+    ''' </summary>
+    Friend Sub KontaktChanged(ByVal Sensor As clDalmeRex_Sensor)
+        Try
+            If Sensor Is Nothing Then Exit Sub
+            If public_frmMain IsNot Nothing AndAlso public_frmMain.InvokeRequired Then
+                public_frmMain.BeginInvoke(Sub() KontaktChanged(Sensor))
+                Exit Sub
+            End If
+            For Each fp As clFensterParameter In FensterPar
+                If fp.hasSensor AndAlso String.Equals(fp.Sensor, Sensor.Name, StringComparison.OrdinalIgnoreCase) Then fp.Closed = Sensor.State
+            Next
+            If Sensor.Funktion = eSensorFunktion.Rain Then cWetter.Rain = Sensor.State
+            LichtAutomatic(Sensor.Name, ePortTyp.PortIn, Sensor.State)
+            If public_frmSchaltplan IsNot Nothing Then public_frmSchaltplan.csSchaltplanEditor.SensorChanged(Sensor.Name, Sensor.State)
+            If public_frmDiagramm IsNot Nothing Then public_frmDiagramm.csDiagramm.GraphDataAddNow(Sensor)
+            If public_frmHaus IsNot Nothing Then public_frmHaus.csHausEditor.Refresh()
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An actor changed its state. Heating actors go through class_Heizung's state setters (which
+    ''' update their displays, diagram and schematic); for the others schematic and diagram are
+    ''' updated here. Lights switched by the actor take the state and log it; light automatics
+    ''' follow.
+    ''' </summary>
+    Friend Sub AktorChanged(ByVal Aktor As clDalmeRex_Aktor, ByVal State As Boolean)
+        Try
+            If Aktor Is Nothing Then Exit Sub
+            If public_frmMain IsNot Nothing AndAlso public_frmMain.InvokeRequired Then
+                public_frmMain.BeginInvoke(Sub() AktorChanged(Aktor, State))
+                Exit Sub
+            End If
+            Aktor.setFeedBack(State)
+            Select Case Aktor.Funktion
+                Case eAktorFunktion.WP1 : cHeizung.setHeizungState(State)
+                Case eAktorFunktion.WP2 : cHeizung.setBrauchWasserState(State)
+                Case eAktorFunktion.E_Heating : cHeizung.setHeizStabState(State)
+                Case eAktorFunktion.HeatingPump : cHeizung.setHeizPumpe(State)
+                Case eAktorFunktion.SolePump : cHeizung.setSolePumpe(State)
+                Case eAktorFunktion.LoadPump : cHeizung.setLadePumpe(State)
+                Case eAktorFunktion.CirculationPump : cHeizung.setZirkPumpe(State)
+                Case Else
+                    If public_frmSchaltplan IsNot Nothing Then
+                        public_frmSchaltplan.csSchaltplanEditor.AktorChanged(Aktor.Name, State)
+                        public_frmSchaltplan.csSchaltplanEditor.SensorChanged(Aktor.Name, State)
+                    End If
+                    If public_frmDiagramm IsNot Nothing Then public_frmDiagramm.csDiagramm.GraphDataAddNow(Aktor)
+            End Select
+            For Each lp As clLichtParameter In LichtPar
+                If String.Equals(lp.Aktor, Aktor.Name, StringComparison.OrdinalIgnoreCase) AndAlso lp.OnOff <> State Then
+                    lp.OnOff = State
+                    lp.EventLog.Add(New clLichtEventLog With {.Time = Now, .State = State, .Trigger = lp.Trigger})
+                End If
+            Next
+            LichtAutomatic(Aktor.Name, ePortTyp.PortOut, State)
+            If public_frmHaus IsNot Nothing Then public_frmHaus.csHausEditor.Refresh()
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+#End Region
+
 End Module

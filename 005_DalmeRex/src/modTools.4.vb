@@ -38,7 +38,7 @@ Partial Public Module modTools
             storeException(ex, Nothing)
         End Try
 
-        Return New clRaumParameter
+        Return New clRaumParameter("")
     End Function
 
     ''' <summary>
@@ -54,7 +54,7 @@ Partial Public Module modTools
             storeException(ex, Nothing)
         End Try
 
-        Return New clRaumParameter
+        Return New clRaumParameter("")
     End Function
 
     Friend Sub updateRaumTemp(ByVal Name As String, ByVal Value As Single)

@@ -697,4 +697,99 @@ Partial Public Module modTools
 
 #End Region
 
+#Region "FormSize"
+    ''' <summary>
+    ''' The window layout: computed from the screen while AutoScreenSize is on (default), else the
+    ''' sizes saved on the options page.
+    ''' </summary>
+    Friend Function getAppFormSize() As clAppFormSize
+        Try
+            If readRegistryValue(Of Boolean)("System", "AutoScreenSize", True) Then Return calc_DefaultAppFormSize()
+            Dim def As New clAppFormSize
+            Return New clAppFormSize With {
+                .TopHeight = readRegistryValue(Of Integer)("System", "ScreenSizeTop", def.TopHeight),
+                .MiddleHeight = readRegistryValue(Of Integer)("System", "ScreenSizeMiddle", def.MiddleHeight),
+                .BottomHeight = readRegistryValue(Of Integer)("System", "ScreenSizeBottom", def.BottomHeight),
+                .Width = readRegistryValue(Of Integer)("System", "ScreenSizeWidth", def.Width)}
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+        Return New clAppFormSize
+    End Function
+
+    ''' <summary>
+    ''' Top strip and info bar keep their default heights, the module forms take the rest of the
+    ''' working area.
+    ''' </summary>
+    Friend Function calc_DefaultAppFormSize() As clAppFormSize
+        Dim ret As New clAppFormSize
+        Try
+            Dim wa As Rectangle = Screen.PrimaryScreen.WorkingArea
+            ret.Width = wa.Width
+            ret.MiddleHeight = wa.Height - ret.TopHeight - ret.BottomHeight
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+        Return ret
+    End Function
+
+    ''' <summary>
+    ''' Applies AppFormSize to all forms.
+    ''' </summary>
+    Friend Sub setAppFormSize()
+        setFormSize()
+    End Sub
+#End Region
+
+#Region "Calendar"
+    ''' <summary>
+    ''' Takes the weekday chosen for holidays and shows on the options page which of holiday,
+    ''' school holidays and vacation apply today.
+    ''' </summary>
+    Friend Sub setOptionFormFerienText()
+        Try
+            If public_frmOption Is Nothing Then Exit Sub
+            With public_frmOption
+                ' DayNames starts with Sunday; TimeProgHoliday counts from Montag = 0.
+                Dim d As Integer = Array.IndexOf(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.DayNames, .cbo_TimeProgHolliday.Text)
+                If d >= 0 Then TimeProgHoliday = (d + 6) Mod 7
+
+                Dim lst As New List(Of String)
+                If Feiertag And FeiertagOnOff Then lst.Add("Feiertag")
+                If Ferien And FerienOnOff Then lst.Add("Schulferien")
+                If Urlaub And UrlaubOnOff Then lst.Add("Urlaub")
+                .lab_FerienInfo.Text = If(lst.Count = 0, "", $"Heute: {String.Join(", ", lst)} (Zeitprogramm wie {.cbo_TimeProgHolliday.Text})")
+            End With
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Shows the display mode through frmDummy over the whole screen: half transparent or full
+    ''' screen saver, black for monitor off; the normal view hides it again.
+    ''' </summary>
+    Friend Sub setDisplayMode(Mode As eDisplayMode)
+        Try
+            ScreenSaver.Mode = Mode
+            Dim frm As frmDummy = If(public_frmDummy, My.Forms.frmDummy)
+            Select Case Mode
+                Case eDisplayMode.NormalView
+                    frm.Opacity = 0
+                    frm.Hide()
+                Case eDisplayMode.ScreenSaverTransparent
+                    frm.Opacity = 0.5
+                    frm.Show()
+                    frm.BringToFront()
+                Case eDisplayMode.ScreenSaverFull, eDisplayMode.MonitorOff
+                    frm.Opacity = 1
+                    frm.Show()
+                    frm.BringToFront()
+            End Select
+        Catch ex As Exception
+            storeException(ex)
+        End Try
+    End Sub
+
 End Module

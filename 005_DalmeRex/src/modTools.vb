@@ -440,6 +440,42 @@ Partial Public Module modTools
         End Try
     End Function
 
+    ''' <summary>
+    ''' Colours of the current scheme as CSS colours ("#RRGGBB") for the web pages.
+    ''' </summary>
+    Public ReadOnly Property ColBgBody As String
+        Get
+            Return Color2HashColor(sysColor.BgBody)
+        End Get
+    End Property
+    Public ReadOnly Property ColBgFrame As String
+        Get
+            Return Color2HashColor(sysColor.BgFrame)
+        End Get
+    End Property
+    Public ReadOnly Property ColBgItem As String
+        Get
+            Return Color2HashColor(sysColor.BgItem)
+        End Get
+    End Property
+    Public ReadOnly Property ColBgItem2 As String
+        Get
+            Return Color2HashColor(sysColor.BgItem2)
+        End Get
+    End Property
+    Public ReadOnly Property ColFgLabel As String
+        Get
+            Return Color2HashColor(sysColor.FgLabel)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A number as JavaScript literal: decimal point whatever the culture, e.g. 20.5.
+    ''' </summary>
+    Friend Function Single2String(Value As Single) As String
+        Return Value.ToString(System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Friend Function Color2HashColor(col As Color) As String
         ' The output has the form "#RRGGBB", and alpha is dropped.
         Dim hashColor = String.Format("#{0:X2}{1:X2}{2:X2}", col.R, col.G, col.B)
@@ -577,5 +613,262 @@ Partial Public Module modTools
         Return ret
     End Function
 
+
+#Region "Exceptions"
+    ''' <summary>
+    ''' Set while an exception is being stored on this thread, so a failure inside the reporting
+    ''' is not reported again.
+    ''' </summary>
+    <ThreadStatic> Private m_inStoreException As Boolean
+    Private ReadOnly m_ExceptionFileLock As New Object
+
+    Public Sub storeException(ex As Exception)
+        storeException(ex, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Stores an exception with an optional hint where it came from. The short text goes to the
+    ''' error list of the IO report (during boot to ExceptionList, which MainInit hands over); the
+    ''' full text with stack trace goes to ExceptionFile when writing to the file is switched on.
+    ''' </summary>
+    Public Sub storeException(ex As Exception, info As String)
+        If ex Is Nothing Then Exit Sub
+        Dim txt As String = If(bShowExceptionLong, ex.ToString, ex.Message)
+        If Not String.IsNullOrEmpty(info) Then txt = $"{info}: {txt}"
+        Dim fileTxt As String = If(String.IsNullOrEmpty(info), ex.ToString, $"{info}: {ex}")
+        writeException(txt, fileTxt)
+    End Sub
+
+    Public Sub storeException(msg As String)
+        writeException(msg, msg)
+    End Sub
+
+    Private Sub writeException(txt As String, fileTxt As String)
+        If m_inStoreException Then Exit Sub
+        m_inStoreException = True
+        Try
+            Dim line As String = $"{Format(Now, ProtocolTimeFormat)} {txt}"
+            Debug.WriteLine(line)
+
+            Dim report As csOptionIOReport = Nothing
+            If public_frmOption IsNot Nothing Then report = public_frmOption.ctrOptionIOReport
+            If SystemBoot OrElse report Is Nothing OrElse Not report.IsHandleCreated Then
+                ' Kept until MainInit moves the list to the IO report; only the first
+                ' ExceptionListMax entries are kept.
+                SyncLock ExceptionList
+                    If ExceptionList.Count < ExceptionListMax Then ExceptionList.Add(line)
+                End SyncLock
+            ElseIf report.InvokeRequired Then
+                report.BeginInvoke(Sub()
+                                       m_inStoreException = True
+                                       Try
+                                           report.addErrorCmd(line)
+                                       Finally
+                                           m_inStoreException = False
+                                       End Try
+                                   End Sub)
+            Else
+                report.addErrorCmd(line)
+            End If
+
+            If bWriteException2File AndAlso Not String.IsNullOrEmpty(ExceptionFile) Then
+                SyncLock m_ExceptionFileLock
+                    IO.File.AppendAllText(ExceptionFile, $"{Format(Now, "yyyy-MM-dd HH:mm:ss")} {fileTxt}{vbCrLf}")
+                End SyncLock
+            End If
+        Catch
+            ' reporting an error never throws
+        Finally
+            m_inStoreException = False
+        End Try
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Brings the main strip, the active module form and the info form to the front, in this
+    ''' order, so the info form ends on top of the module form.
+    ''' </summary>
+    Public Sub ApplicationBringToFront()
+        Try
+            If public_frmMain IsNot Nothing Then public_frmMain.BringToFront()
+            If ActivMainForm IsNot Nothing Then ActivMainForm.BringToFront()
+            If public_frmInfo IsNot Nothing Then public_frmInfo.BringToFront()
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' KeyPress filter: digits, control keys (e.g. Backspace) and the characters in Allowed pass,
+    ''' every other key is swallowed.
+    ''' </summary>
+    Public Sub onlyNumeric(e As KeyPressEventArgs, Allowed As String)
+        Try
+            If Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) Then Exit Sub
+            If Allowed IsNot Nothing AndAlso Allowed.Contains(e.KeyChar) Then Exit Sub
+            e.Handled = True
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens the address in the default browser.
+    ''' </summary>
+    Public Sub link2WebSite(Url As String)
+        Try
+            Process.Start(New ProcessStartInfo(Url) With {.UseShellExecute = True})
+        Catch ex As Exception
+            storeException(ex, Url)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A click on the sorted column reverses the order, a click on another column sorts it
+    ''' ascending.
+    ''' </summary>
+    Public Sub LV_ColumnClick(LV As ListView, Sorter As ListViewColumnSorter, e As ColumnClickEventArgs)
+        Try
+            If e.Column = Sorter.SortColumn Then
+                Sorter.Order = If(Sorter.Order = SortOrder.Ascending, SortOrder.Descending, SortOrder.Ascending)
+            Else
+                Sorter.SortColumn = e.Column
+                Sorter.Order = SortOrder.Ascending
+            End If
+            LV.ListViewItemSorter = Sorter
+            LV.Sort()
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Asks for a file name and saves the lines of the list box to it.
+    ''' </summary>
+    Public Sub SaveDialogListBox(Lst As csListBox, Filter As String, FileName As String)
+        Try
+            Using dlg As New SaveFileDialog With {.Filter = Filter,
+                                                  .FileName = FileName,
+                                                  .InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments}
+                If dlg.ShowDialog <> DialogResult.OK Then Exit Sub
+                IO.File.WriteAllLines(dlg.FileName, Lst.Lines)
+            End Using
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The cell of the panel that holds the point (client coordinates of the panel); column and
+    ''' row are -1 where the point lies outside the cells.
+    ''' </summary>
+    Friend Function getPanelCellPosition(Panel As TableLayoutPanel, pt As Point) As TableLayoutPanelCellPosition
+        Dim Column As Integer = -1, Row As Integer = -1
+        Try
+            Dim Pos As Integer = 0
+            Dim Widths As Integer() = Panel.GetColumnWidths
+            For i As Integer = 0 To Widths.Length - 1
+                If pt.X >= Pos AndAlso pt.X < Pos + Widths(i) Then Column = i : Exit For
+                Pos += Widths(i)
+            Next
+            Pos = 0
+            Dim Heights As Integer() = Panel.GetRowHeights
+            For i As Integer = 0 To Heights.Length - 1
+                If pt.Y >= Pos AndAlso pt.Y < Pos + Heights(i) Then Row = i : Exit For
+                Pos += Heights(i)
+            Next
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+        Return New TableLayoutPanelCellPosition(Column, Row)
+    End Function
+
+    ''' <summary>
+    ''' True if the stream address belongs to one of the favourite stations.
+    ''' </summary>
+    Friend Function isRadioFavorit(Url As String) As Boolean
+        Try
+            Return RadioFavorits.Any(Function(f) f.url = Url)
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The address of the favourite after the one with this address; after the last one comes
+    ''' the first again. Nothing without favourites.
+    ''' </summary>
+    Friend Function getNextRadioFavorit(Url As String) As String
+        Try
+            If RadioFavorits.Count = 0 Then Return Nothing
+            Dim i As Integer = RadioFavorits.FindIndex(Function(f) f.url = Url)
+            Return RadioFavorits((i + 1) Mod RadioFavorits.Count).url
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Runs Callback once after Interval ms on the UI thread.
+    ''' </summary>
+    Friend Sub TimerOnce(Interval As Integer, Callback As Action)
+        Try
+            Dim t As New Timer With {.Interval = Interval}
+            AddHandler t.Tick, Sub(sender As Object, e As EventArgs)
+                                   t.Stop()
+                                   t.Dispose()
+                                   Try
+                                       Callback()
+                                   Catch ex As Exception
+                                       storeException(ex, Nothing)
+                                   End Try
+                               End Sub
+            t.Start()
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Milliseconds from now to the next midnight, e.g. 3,600,000 at 23:00:00.
+    ''' </summary>
+    Friend Function getMilliSecondsToMidnight() As Integer
+        Return CInt((Today.AddDays(1) - Now).TotalMilliseconds)
+    End Function
+
+    ''' <summary>
+    ''' Returns WeekDay Montag = 0. On a holiday the weekday set for holidays (TimeProgHoliday)
+    ''' is returned, so time programs treat the holiday like that day.
+    ''' </summary>
+    Friend Function getWeekDay() As Integer
+        If isHoliday() Then Return TimeProgHoliday
+        Return (7 + CInt(Now.DayOfWeek) - 1) Mod 7
+    End Function
+
+    ''' <summary>
+    ''' Sets the folders the program takes its files from: next to the executable.
+    ''' </summary>
+    Public Sub setAppSourcePath()
+        Try
+            IO.Directory.SetCurrentDirectory(Application.StartupPath)
+            ApplicationScriptPath = IO.Path.Combine(Application.StartupPath, "Script")
+            ApplicationPatchPath = IO.Path.Combine(Application.StartupPath, "Patches")
+            HttpFilePath = ApplicationScriptPath
+            ESPUpdatePath = IO.Path.Combine(Application.StartupPath, "ESPupdate")
+            setIconPath()
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    Public Sub setIconPath()
+        Try
+            IconPath = IO.Path.Combine(Application.StartupPath, "Icons")
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
 
 End Module

@@ -148,8 +148,7 @@ Partial Public Module modWifiServer
         Try
 
             public_frmOption?.BeginInvoke(Sub()
-                                              Dim txEvent = String.Format("{0} {1}: {2}", Format(Now, "ddd HH:mm:ss"), Host, Cmd)
-                                              frmOption.EventOrder.Add(txEvent)
+                                              public_frmOption.DalmeRex_EventOutgoingData($"{Host}:", Cmd)
                                           End Sub)
 
         Catch ex As Exception
@@ -166,7 +165,7 @@ Partial Public Module modWifiServer
         Try
 
             public_DalmeRexControl?.BeginInvoke(Sub()
-                                                        public_DalmeRexControl.setupController(Data)
+                                                        public_DalmeRexControl.redrawController(Data)
                                                     End Sub)
 
         Catch ex As Exception
@@ -248,6 +247,13 @@ Partial Public Module modWifiServer
         Public Sub New(ByVal context As HttpListenerContext)
             Me.context = context
         End Sub
+
+        ''' <summary>
+        ''' Entry of the worker task started by the listener loop for one request.
+        ''' </summary>
+        Public Function referenceState() As Task
+            Return handleWifiRequestAsync()
+        End Function
 
         Public Async Function handleWifiRequestAsync() As Task
 

@@ -103,6 +103,38 @@ Partial Public Module modWifiServer
     End Function
 
     ''' <summary>
+    ''' Tells an active controller the server given by name or IP. Returns the name the controller
+    ''' answers with, or "" when it does not answer with a device record.
+    ''' </summary>
+    Public Async Function setSMServerAndPort(ByVal smCtrl As modPublic.clSMController, ByVal SMServer As String) As Task(Of String)
+        Dim _response As String = ""
+
+        Try
+            If smCtrl Is Nothing OrElse smCtrl.IP Is Nothing OrElse Not smCtrl.Activ Then
+                Return ""
+            End If
+
+            Using client As New HttpClient()
+                client.Timeout = TimeSpan.FromSeconds(HttpClientTimeOut)
+                _response = Await client.GetStringAsync($"http://{smCtrl.IP}:{smCtrl.Port}?" +
+                                                         $"HtmlServer={SMServer}&" +
+                                                         $"HtmlPort={WebPort}&" +
+                                                         $"SMServer={SMServer}&" +
+                                                         $"SMPort={WifiPort}&")
+                Dim ESPRespons As clSMControllerDevice = JsonConvert.DeserializeObject(Of clSMControllerDevice)(_response, json_settings)
+                If ESPRespons?.ESP IsNot Nothing Then
+                    EventOutgoingData(smCtrl.Name, $"setSMServerAndPort({SMServer})")
+                    Return ESPRespons.ESP.Name
+                End If
+            End Using
+
+        Catch ex As Exception
+            storeException(ex, $"From: {NameOf(modWifiServer)}.setSMServerAndPort({smCtrl?.Name}\n{_response})")
+        End Try
+        Return ""
+    End Function
+
+    ''' <summary>
     ''' Returns the device status as indented JSON, or an empty string when the request, parsing or
     ''' filling in the response time fails.
     ''' </summary>

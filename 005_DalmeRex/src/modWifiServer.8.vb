@@ -268,7 +268,7 @@ Partial Public Module modWifiServer
 
                 ' The stream is sent to the reporting controller's own IP with fade on and a fixed
                 ' volume of 30.
-                Await sendPostCmdAsync(String.Format("{0}://{1}", WifiProtocol, smCtrl.IP), "/stream/play", New With {.Url = data.Url, .Fade = True, .Volume = 30})
+                Await sendPostCmdAsync(String.Format("{0}://{1}:{2}", WifiProtocol, smCtrl.IP, smCtrl.Port), "/stream/play", New With {.Url = data.Url, .Fade = True, .Volume = 30})
             End If
         Catch ex As Exception
             storeException(ex, Nothing)

@@ -18,10 +18,10 @@ Partial Public Module modWifiServer
                 If IR.Code = 0 Then Return True
 
                 'Find Sensor
-                If Not public_SensorProp Is Nothing Then public_SensorProp.BeginInvoke(Sub() public_SensorProp.Sensor_Response(IR))
+                If Not public_SensorProp Is Nothing Then public_SensorProp.BeginInvoke(Sub() public_SensorProp.setIRSignal(IR))
                 ' Both property windows get the code through BeginInvoke, which queues the call on
                 ' their UI thread and does not wait for it.
-                If Not public_AktorProp Is Nothing Then public_AktorProp.BeginInvoke(Sub() public_AktorProp.Aktor_Response(IR))
+                If Not public_AktorProp Is Nothing Then public_AktorProp.BeginInvoke(Sub() public_AktorProp.setIRSignal(IR))
 
                 Dim sensor = modTools.getSensor(smCtrl, IR)
                 If sensor IsNot Nothing Then

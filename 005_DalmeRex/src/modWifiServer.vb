@@ -261,7 +261,7 @@ Partial Public Module modWifiServer
         Try
             For Each Url As String In urlList
                 Dim requestUrl As String = Url
-                System.Threading.Tasks.Task.Run(Function() sendSingleRequest(requestUrl, path, data))
+                System.Threading.Tasks.Task.Run(Function() sendPostCmdAsync(requestUrl, path, data))
             Next
         Catch ex As Exception
             storeException(ex, Nothing)
@@ -458,6 +458,22 @@ Partial Public Module modWifiServer
 
     Private Sub Event_Heating(smCtrl As clSMController, Data As ESP_Heating_)
         Try
+            ' Each reported output goes to the heating actor of that function on this controller.
+            For Each Funktion As eAktorFunktion In HeatingAktors
+                Dim Aktor As clDalmeRex_Aktor = getAktor(Funktion)
+                If Aktor Is Nothing OrElse Not smCtrl.Equals(Aktor.Controller) Then Continue For
+                Dim State As Boolean
+                Select Case Funktion
+                    Case eAktorFunktion.WP1 : State = Data.WP1
+                    Case eAktorFunktion.WP2 : State = Data.WP2
+                    Case eAktorFunktion.LoadPump : State = Data.LoadPump
+                    Case eAktorFunktion.SolePump : State = Data.SolePump
+                    Case eAktorFunktion.HeatingPump : State = Data.HeatingPump
+                    Case eAktorFunktion.E_Heating : State = Data.E_Heating
+                    Case eAktorFunktion.CirculationPump : State = Data.CirculationPump
+                End Select
+                AktorChanged(Aktor, State)
+            Next
         Catch ex As Exception
             storeException(ex, $"From: modWifiServer.Event_Heating({smCtrl.Name})")
         End Try

@@ -423,5 +423,59 @@ Public Class class_Lüftung
         Return l
     End Function
 
+    ''' <summary>
+    ''' Exhaust (Abluft) and supply (Zuluft) air temperature as the web pages read it.
+    ''' </summary>
+    Public ReadOnly Property TempAbLuft(Web As Boolean) As Single
+        Get
+            Return TempLuftOut
+        End Get
+    End Property
+
+    Public ReadOnly Property TempZuLuft(Web As Boolean) As Single
+        Get
+            Return TempLuftIn
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Readers of the web pages pass True; they get the same values as the plain properties.
+    ''' </summary>
+    Public ReadOnly Property LeistungTag(Web As Boolean) As Integer
+        Get
+            Return LeistungTag
+        End Get
+    End Property
+
+    Public ReadOnly Property LeistungNacht(Web As Boolean) As Integer
+        Get
+            Return LeistungNacht
+        End Get
+    End Property
+
+    Public ReadOnly Property FensterAus(Web As Boolean) As Integer
+        Get
+            Return FensterAus
+        End Get
+    End Property
+
+    Public ReadOnly Property StossLuftTime(Web As Boolean) As Integer
+        Get
+            Return StossLuftTime
+        End Get
+    End Property
+
+    Public ReadOnly Property OnOff(Web As Boolean) As Boolean
+        Get
+            Return OnOff
+        End Get
+    End Property
+
+    Public ReadOnly Property StossLuftOnOff(Web As Boolean) As Boolean
+        Get
+            Return StossLuftOnOff
+        End Get
+    End Property
+
 End Class
 #End Region

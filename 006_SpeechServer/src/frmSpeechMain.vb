@@ -1,10 +1,14 @@
 Imports System.Data.SqlClient
 Imports System.Net.Sockets
-Imports CommonVar.modGlobal
+Imports CommonTools.modGlobal
 Public Class frmSpeechMain
     Friend AudioGraph As New List(Of Integer)
+    Private isLoaded As Boolean
 
     Private Sub frmSpeechMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' The Me.Show() below raises Load again before the first Load has returned.
+        If isLoaded Then Return
+        isLoaded = True
         Try
             Lab_Busy.Parent = Me
             ' The label is reparented from PanelRight to the form, so this centres it on the whole

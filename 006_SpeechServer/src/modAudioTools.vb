@@ -10,7 +10,7 @@ Imports Grpc.Auth
 Imports System.Security
 Imports Google.Apis.Auth.OAuth2
 Imports Google.Cloud.Speech.V1
-Imports CommonVar.modGlobal
+Imports CommonTools.modGlobal
 Imports System.Net.Http
 Imports System.Net.Sockets
 

@@ -40,8 +40,20 @@ Module modChatGPT
 
     ' Globale Variablen und Konstanten
     Friend Property ChatGPTApiKey As String = "" 'Inserr API-key
-    Private Const ChatGPT_EnginesURL As String = "https://api.openai.com/v1/engines"
-    Private Const ChatGPT_CompletionURL As String = "https://api.openai.com/v1/chat/completions"
+    ''' <summary>
+    ''' Base address of the chat API (command line chatgpturl=...).
+    ''' </summary>
+    Friend Property ChatGPTBaseURL As String = "https://api.openai.com/v1"
+    Private ReadOnly Property ChatGPT_EnginesURL As String
+        Get
+            Return ChatGPTBaseURL.TrimEnd("/"c) & "/engines"
+        End Get
+    End Property
+    Private ReadOnly Property ChatGPT_CompletionURL As String
+        Get
+            Return ChatGPTBaseURL.TrimEnd("/"c) & "/chat/completions"
+        End Get
+    End Property
     Private Const ChatGPT_Model As String = "gpt-3.5-turbo"
     Private Const ChatGPT_MaxTokens As Integer = 1000
     Private Property conversationHistory As List(Of clsGPTMessage)

@@ -1,6 +1,6 @@
 Imports System.Net
 Imports System.Text
-Imports CommonVar
+Imports CommonTools
 
 Module modHTTPServer
     Dim myHttpListener As HttpListener
@@ -111,6 +111,7 @@ Module modHTTPServer
             Dim response As HttpListenerResponse = context.Response
             Dim RemIPEndPoint As System.Net.IPEndPoint = context.Request.RemoteEndPoint
             Dim hostname As String
+            Buffer = Encoding.UTF8.GetBytes("{}")
 
             Try
                 hostname = modUDPServer.GetClientHostname(RemIPEndPoint.Address)

@@ -1,5 +1,5 @@
-Imports CommonVar
-Imports CommonVar.modGlobal
+Imports CommonTools
+Imports CommonTools.modGlobal
 Imports Google.Cloud.Speech.V1
 Imports NAudio.Lame
 Imports System.Collections.Concurrent

@@ -1,4 +1,4 @@
-Imports CommonVar.modGlobal
+Imports CommonTools.modGlobal
 
 Module modUDPInit
     ''' <summary>

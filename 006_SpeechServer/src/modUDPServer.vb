@@ -1,7 +1,7 @@
 Imports System.Net.Sockets
 Imports System.Net
 Imports System.Collections.Concurrent
-Imports CommonVar
+Imports CommonTools
 
 Module modUDPServer
     Private Property udpClient As UdpClient

@@ -38,6 +38,8 @@ Partial Friend Class MyApplication
                             BrakeWords = value.Split("|"c, ","c, ";"c).ToList
                         Case "smserver"
                             SMServer = value
+                        Case "chatgpturl"
+                            ChatGPTBaseURL = value
                         Case "hide"
                             ' Any value other than "true", in any letter case, sets hideForm to
                             ' False.

@@ -1,0 +1,234 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Threading
+Imports Newtonsoft.Json
+Imports CommonTools
+Imports CommonTools.modGlobal
+Imports SpeechServer
+
+''' <summary>One test per job of the SpeechServer (issue 17), run through its own modules.</summary>
+Public Class SpeechServerTests
+
+    Private Shared Sub InitRecognizer()
+        ' an existing folder lets the Vosk stand-in load; the voices come from espeak-ng
+        Dim modelDir = IO.Path.Combine(IO.Path.GetTempPath(), "speechserver-test-vosk-model")
+        IO.Directory.CreateDirectory(modelDir)
+        modSpeechRecognizer.initSpeechRecognizer(modelDir, "")
+    End Sub
+
+    Private Shared Function Fetch(url As String) As Byte()
+        Return Ui.Await_(Task.Run(Function()
+                                      Using c As New WebClient()
+                                          Return c.DownloadData(url)
+                                      End Using
+                                  End Function))
+    End Function
+
+    Private Shared Function Messages(l As LoopbackListener) As List(Of clsSpeechServerMessage)
+        Return l.Requests.Where(Function(r) r.StartsWith("POST ")).Select(Function(r) JsonConvert.DeserializeObject(Of clsSpeechServerMessage)(r.Split({" "c}, 3)(2))).ToList()
+    End Function
+
+    ' Job 1: settings from key=value (case-insensitive key, arguments without exactly one "=" ignored).
+    <Fact>
+    Public Sub Job1_CommandLineSetsTheSettings()
+        Ui.Run(Sub()
+                   Dim app As New Global.SpeechServer.My.MyApplication()
+                   Dim init = GetType(Global.SpeechServer.My.MyApplication).GetMethod("init", BindingFlags.NonPublic Or BindingFlags.Instance)
+                   modSpeechRecognizer.GoogleAuthFile = "keep"
+                   init.Invoke(app, New Object() {New String() {"SMServer=127.0.0.2", "wakewords=hallo|welt", "hide=TRUE", "chatgpturl=http://127.0.0.1:9/v1", "googleauthfile=a=b"}})
+                   Assert.Equal("127.0.0.2", modSpeechRecognizer.SMServer)
+                   Assert.Equal(New String() {"hallo", "welt"}, modSpeechRecognizer.WakeWords.ToArray())
+                   Assert.True(modSpeechRecognizer.hideForm)
+                   Assert.Equal("http://127.0.0.1:9/v1", modChatGPT.ChatGPTBaseURL)
+                   Assert.Equal("keep", modSpeechRecognizer.GoogleAuthFile)
+               End Sub)
+    End Sub
+
+    ' Job 1: the program starts hidden and stays up; a second start hands its arguments over and ends.
+    <Fact>
+    Public Sub Job1_StartsAndASecondStartHandsOver()
+        Dim exe = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SpeechServer.exe")
+        Dim home = IO.Path.Combine(IO.Path.GetTempPath(), "speechserver-test-home-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(home)
+        Dim start = Function(args As String) As Process
+                        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False}
+                        psi.EnvironmentVariables("HOME") = home
+                        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+                        Return Process.Start(psi)
+                    End Function
+        Dim first = start("hide=true smserver=127.0.0.1")
+        Try
+            ' its sound-file server answers on modGlobal's default HTTPPort (8083) once Load has run
+            Dim up = False
+            For i = 1 To 60
+                Try
+                    Using c As New WebClient()
+                        up = c.DownloadString("http://127.0.0.1:8083/") = "{}"
+                    End Using
+                Catch
+                End Try
+                If up OrElse first.HasExited Then Exit For
+                Thread.Sleep(500)
+            Next
+            Assert.True(up, "SpeechServer did not come up")
+            Dim second = start("wakewords=hallo")
+            Assert.True(second.WaitForExit(30000), "second start did not end")
+            Assert.False(first.HasExited, "first instance ended")
+        Finally
+            If Not first.HasExited Then first.Kill()
+        End Try
+    End Sub
+
+    ' Jobs 2-4 in one pass: UDP audio from a loopback microphone is cut into utterances, a wake word
+    ' tells DalmeRex, the next utterance is transcribed and sent to DalmeRex (AnalyseText), its answer
+    ' is spoken to a file the speaker from the room settings fetches over HTTP, and a stop word stops it.
+    <Fact>
+    Public Sub Job2to4_WakeWordQuestionAnswerAndStopWord()
+        Dim roomKey = RegPath & "\RaumParameter\SpeechServerTest"
+        Using dalmeRex As New LoopbackListener(), speaker As New LoopbackListener()
+            dalmeRex.Reply = Function(b) If(b.Contains("""evtName"":0"), JsonConvert.SerializeObject(New clsSpeechTextPhrase With {.isLocalCmd = True, .response = "Das Licht ist an."}), "{}")
+            speaker.Reply = Function(b) "Ok"
+            Try
+                Ui.Run(Sub()
+                           Dim micHost = modUDPServer.GetClientHostname(IPAddress.Loopback)
+                           Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(roomKey)
+                               k.SetValue("Microphone", micHost)
+                               k.SetValue("Speaker", "127.0.0.1:" & speaker.Port)
+                           End Using
+                           InitRecognizer()
+                           modUDPInit.readRegRooms()
+                           ' nothing in 006 sets the answer voice; without one the code asks for a Google voice
+                           modSpeechRecognizer.GPTSpeaker = modAudioTools.VoiceSpeaker.First(Function(v) v.isLocal)
+                           WifiPort = dalmeRex.Port
+                           UDPPort = Ui.FreePort()
+                           HTTPPort = Ui.FreePort()
+                           modSpeechRecognizer.SMServer = "127.0.0.1"
+                           modSpeechRecognizer.WakeWords = New List(Of String) From {"computer"}
+                           modSpeechRecognizer.BrakeWords = New List(Of String) From {"stop"}
+                           Dim s As String = Nothing
+                           While Vosk.VoskRecognizer.Heard.TryDequeue(s) : End While
+                           For Each t In {"guten morgen", "hallo computer", "stop"}
+                               Vosk.VoskRecognizer.Heard.Enqueue(t)
+                           Next
+                           Google.Cloud.Speech.V1.SpeechClient.Heard.Enqueue("mach das Licht an")
+                           modUDPServer.startUDPserver()
+                           modHTTPServer.startHTTPServer()
+                           Try
+                               Using mic As New UdpClient()
+                                   ' one utterance: 10 packets of 32 ms (16 kHz, 16 bit, mono), then more than 200 ms silence
+                                   Dim speak = Sub()
+                                                   For i = 1 To 10
+                                                       mic.Send(New Byte(1023) {}, 1024, "127.0.0.1", UDPPort)
+                                                       Ui.PumpUntil(Function() False, 20)
+                                                   Next
+                                               End Sub
+                                   speak()
+                                   Assert.True(Ui.PumpUntil(Function() Messages(dalmeRex).Any(Function(m) m.evtText = "guten morgen")), Ui.EventLog())
+                                   Dim rec = modSpeechRecognizer.SpeechRecognizer.Single()
+                                   Assert.Equal("127.0.0.1:" & speaker.Port, rec.SpeakerHost)
+                                   Assert.True(Ui.PumpUntil(Function() rec.MicStatus = eMicStatus.Idle))
+                                   speak()
+                                   Assert.True(Ui.PumpUntil(Function() Messages(dalmeRex).Any(Function(m) m.evtName = eSpeechServerEvent.WakeWordDetect AndAlso m.evtState)), Ui.EventLog())
+                                   Assert.Equal(eMicStatus.StartSTT, rec.MicStatus)
+                                   speak()
+                                   Assert.True(Ui.PumpUntil(Function() speaker.Requests.Count > 0 AndAlso rec.MicStatus = eMicStatus.StartSpeaker), Ui.EventLog())
+                                   Dim ask = Messages(dalmeRex).Single(Function(m) m.evtName = eSpeechServerEvent.AnalyseText)
+                                   Assert.Equal("mach das Licht an", ask.evtText)
+                                   Dim play = speaker.Requests.First()
+                                   Assert.Contains("/?Voiceurl=http://", play)
+                                   Dim file = play.Substring(play.IndexOf(":" & HTTPPort & "/") + 1).Split("&"c)(0).Split("/"c)(1)
+                                   Dim mp3 = Fetch("http://127.0.0.1:" & HTTPPort & "/" & file)
+                                   Assert.True(mp3.Length > 1000 AndAlso (mp3(0) = &HFF OrElse Text.Encoding.ASCII.GetString(mp3, 0, 3) = "ID3"), "no MP3 served: " & file & " " & mp3.Length & " " & Ui.EventLog())
+                                   speak()
+                                   Assert.True(Ui.PumpUntil(Function() speaker.Requests.Any(Function(r) r.StartsWith("GET /stopaudio"))), Ui.EventLog())
+                                   Assert.Empty(Vosk.VoskRecognizer.Heard)
+                                   Assert.Equal(eMicStatus.Idle, rec.MicStatus)
+                               End Using
+                           Finally
+                               modUDPServer.stopUDPserver()
+                               modHTTPServer.stopHTTPServer()
+                           End Try
+                       End Sub)
+            Finally
+                Dim hkcu = Microsoft.Win32.Registry.CurrentUser
+                hkcu.DeleteSubKeyTree(roomKey, False)
+                For Each k In {RegPath & "\RaumParameter", RegPath}   ' keys this test made, if left empty
+                    Dim empty As Boolean
+                    Using rk = hkcu.OpenSubKey(k)
+                        empty = rk IsNot Nothing AndAlso rk.SubKeyCount = 0 AndAlso rk.ValueCount = 0
+                    End Using
+                    If empty Then hkcu.DeleteSubKey(k, False)
+                Next
+            End Try
+        End Using
+    End Sub
+
+    ' Job 3: AnalyseText posts to DalmeRex; the AI (base URL from the settings) answers, 503 = overloaded.
+    <Fact>
+    Public Sub Job3_AnalyseTextAndTheAIAnswer()
+        Using dalmeRex As New LoopbackListener(), ai As New LoopbackListener()
+            dalmeRex.Reply = Function(b) JsonConvert.SerializeObject(New clsSpeechTextPhrase With {.isLocalCmd = True, .response = "Das Licht ist an."})
+            ai.Reply = Function(b) "{""choices"":[{""index"":0,""message"":{""role"":""assistant"",""content"":""Hallo!""}}],""usage"":{""total_tokens"":12}}"
+            Ui.Run(Sub()
+                       WifiPort = dalmeRex.Port
+                       modSpeechRecognizer.SMServer = "127.0.0.1"
+                       Dim rec As New modSpeechRecognizer.clsSpeechRecognizer("SM-MicTest")
+                       Dim phrase = Ui.Await_(rec.AnalyseText(rec, "Licht an"))
+                       Assert.True(phrase.isLocalCmd)
+                       Assert.Equal("Das Licht ist an.", phrase.response)
+                       Dim sent = Messages(dalmeRex).Single()
+                       Assert.Equal(eSpeechServerEvent.AnalyseText, sent.evtName)
+                       Assert.Equal("SM-MicTest", sent.Host)
+                       Assert.Equal("Licht an", sent.evtText)
+
+                       modChatGPT.ChatGPTBaseURL = ai.Url & "/v1"
+                       Assert.Equal("Hallo!", Ui.Await_(modChatGPT.getChatGPTResponseAsync("Wer bist du?")))
+                       Assert.StartsWith("POST /v1/chat/completions ", ai.Requests.Single())
+                       ai.Status = 503
+                       Assert.StartsWith("Im Moment bin ich", Ui.Await_(modChatGPT.getChatGPTResponseAsync("Noch da?")))
+                   End Sub)
+        End Using
+    End Sub
+
+    ' Job 4: the HTTP server serves GET /<name>.wav from the temp folder, answers "{}" for GET / after
+    ' it (no stale buffer), and nothing outside the temp folder.
+    <Fact>
+    Public Sub Job4_HttpServerServesTempSoundFilesOnly()
+        Dim name = "speechserver-test-" & Guid.NewGuid().ToString("N") & ".wav"
+        Dim inTemp = IO.Path.Combine(IO.Path.GetTempPath(), name)
+        IO.File.WriteAllBytes(inTemp, {82, 73, 70, 70, 1, 2, 3})
+        Dim outsideDir = AppDomain.CurrentDomain.BaseDirectory
+        If IO.Path.GetFullPath(outsideDir).StartsWith(IO.Path.GetFullPath(IO.Path.GetTempPath())) Then outsideDir = "/var/tmp"
+        Dim outside = IO.Path.Combine(outsideDir, name)
+        IO.File.WriteAllBytes(outside, {9, 9, 9})
+        Try
+            Ui.Run(Sub()
+                       HTTPPort = Ui.FreePort()
+                       modHTTPServer.startHTTPServer()
+                       Try
+                           Dim base = "http://127.0.0.1:" & HTTPPort & "/"
+                           Assert.Equal(IO.File.ReadAllBytes(inTemp), Fetch(base & name))
+                           Assert.Equal("{}", Text.Encoding.UTF8.GetString(Fetch(base)))
+                           ' a raw request line, so no client tidies the "../" away
+                           Dim rel = "../../../../../../../.." & IO.Path.GetFullPath(outside)
+                           Dim raw = Ui.Await_(Task.Run(Function()
+                                                             Using tcp As New TcpClient("127.0.0.1", HTTPPort)
+                                                                 Dim req = Text.Encoding.ASCII.GetBytes("GET /" & rel & " HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                                                                 tcp.GetStream().Write(req, 0, req.Length)
+                                                                 Using r As New IO.StreamReader(tcp.GetStream())
+                                                                     Return r.ReadToEnd()
+                                                                 End Using
+                                                             End Using
+                                                         End Function))
+                           Assert.EndsWith(vbCrLf & vbCrLf & "Ok", raw)
+                       Finally
+                           modHTTPServer.stopHTTPServer()
+                       End Try
+                   End Sub)
+        Finally
+            IO.File.Delete(inTemp)
+            IO.File.Delete(outside)
+        End Try
+    End Sub
+End Class
