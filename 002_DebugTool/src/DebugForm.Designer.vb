@@ -733,16 +733,11 @@ Partial Class DebugForm
         Me.CsListBox3.BackColor = System.Drawing.Color.White
         Me.CsListBox3.Capacity = 1000
         Me.CsListBox3.EnsureLastItemVisible = True
-        Me.CsListBox3.LineSpace = 0!
         Me.CsListBox3.Location = New System.Drawing.Point(811, 20)
         Me.CsListBox3.Name = "CsListBox3"
-        Me.CsListBox3.ScrollButtonColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.CsListBox3.SelectedItemBackColor = System.Drawing.SystemColors.Highlight
-        Me.CsListBox3.SelectedItemForeColor = System.Drawing.SystemColors.HighlightText
-        Me.CsListBox3.showLogo = False
         Me.CsListBox3.Size = New System.Drawing.Size(312, 688)
         Me.CsListBox3.TabIndex = 16
-        Me.CsListBox3.TextColor = System.Drawing.SystemColors.ControlText
+        Me.CsListBox3.ForeColor = System.Drawing.SystemColors.ControlText
         '
         'CsListBox2
         '
@@ -751,16 +746,11 @@ Partial Class DebugForm
         Me.CsListBox2.BackColor = System.Drawing.Color.White
         Me.CsListBox2.Capacity = 1000
         Me.CsListBox2.EnsureLastItemVisible = True
-        Me.CsListBox2.LineSpace = 0!
         Me.CsListBox2.Location = New System.Drawing.Point(601, 20)
         Me.CsListBox2.Name = "CsListBox2"
-        Me.CsListBox2.ScrollButtonColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.CsListBox2.SelectedItemBackColor = System.Drawing.SystemColors.Highlight
-        Me.CsListBox2.SelectedItemForeColor = System.Drawing.SystemColors.HighlightText
-        Me.CsListBox2.showLogo = False
         Me.CsListBox2.Size = New System.Drawing.Size(204, 688)
         Me.CsListBox2.TabIndex = 15
-        Me.CsListBox2.TextColor = System.Drawing.SystemColors.ControlText
+        Me.CsListBox2.ForeColor = System.Drawing.SystemColors.ControlText
         '
         'CsDalmeRex1
         '

@@ -5,12 +5,14 @@ Imports DalmeRex.modRegistry
 Imports DalmeRex.modSecurity
 Imports CommonTools.modGlobal
 
-Friend Class DebugForm
+Public Class DebugForm
 	Private License As tLicense
 	
 	Friend SMController As New List(Of clSMController)
 
 	Private m_smCtrl As New clSMController
+	' the board protocol of this form (GET /?ID=1&CMD1=…&CMD2=…&VALUE=…, server and port)
+	Friend WithEvents WifiControl As New csWifiControl
 
     Private Sub DebugForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any error jumps to ende and silently skips the remaining steps, including starting the
@@ -30,9 +32,9 @@ Friend Class DebugForm
                 sLizenz = "Demo (Verbindung zu Controllern nicht möglich) " & License.ErrMsg
             Case eLicenseMode.Evaluate
                 sLizenz = "Evaluate (noch " & License.EvaluationsDays.ToString & " Tage)"
-            Case eLicenseMode.eSingleUser
+            Case eLicenseMode.Hardware
                 sLizenz = "auf diesen Computer beschränkt"
-            Case eLicenseMode.eFullMode
+            Case eLicenseMode.Full
                 sLizenz = "uneingeschränkt"
         End Select
         Text = "Lizenz: " & sLizenz
@@ -69,10 +71,10 @@ Friend Class DebugForm
 
         SystemBoot = False
         DebugMode = True
-        CsDalmeRex1.WifiServerStart()
+        WifiServerStart()
 
         Dim List As String() = readRegistrySubKeys("System\Controller")
-        CsDalmeRex1.updateControllerList(List.ToList)
+        SMController.AddRange(List.Select(Function(ctrName) New clSMController(ctrName)))
 
         GoTo ende
 Err:
@@ -81,53 +83,53 @@ ende:
 
     Private Sub DebugForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Stops the server started in DebugForm_Load.
-        CsDalmeRex1.WifiServerStop()
+        WifiServerStop()
     End Sub
 
     Private Sub cmdRollPos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRollPos.Click
         On Error Resume Next
         ' Position and angle are offset by 32 into printable characters, so motor 0, pos 50 and
         ' angle 50 give "0RR0".
-        CsDalmeRex1.sendCMD(CsDalmeRex1.Host, "C", "?", Int(Val(txt_Motor.Text)).ToString & Chr(Val(txt_RollPos.Text) + 32) & Chr(Val(txt_Winkel.Text) + 32) & "0")
+        WifiControl.sendSMCmd(m_smCtrl.Host, "C", "?", Int(Val(txt_Motor.Text)).ToString & Chr(Val(txt_RollPos.Text) + 32) & Chr(Val(txt_Winkel.Text) + 32) & "0")
     End Sub
 
     Private Sub cmdRollReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRollReset.Click
         On Error Resume Next
-        CsDalmeRex1.sendCMD(CsDalmeRex1.Host, "A", "1", Int(Val(txt_Motor.Text)).ToString & "000")
+        WifiControl.sendSMCmd(m_smCtrl.Host, "A", "1", Int(Val(txt_Motor.Text)).ToString & "000")
     End Sub
 
     Private Sub chkOutPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkOutPort.Click
         On Error Resume Next
         ' Abs turns the checked state into 0 or 1, so port 3 checked gives "0301".
-        CsDalmeRex1.sendCMD(CsDalmeRex1.Host, "F", "?", Format(Val(txt_OutPort.Text), "00") & Format(Math.Abs(Val(chkOutPort.Checked)), "00"))
+        WifiControl.sendSMCmd(m_smCtrl.Host, "F", "?", Format(Val(txt_OutPort.Text), "00") & Format(Math.Abs(Val(chkOutPort.Checked)), "00"))
     End Sub
 
     Private Sub cmdDimmen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDimmen.Click
         On Error Resume Next
         ' The port becomes one character counted from "0". Port 2 with value 100 gives "2100", and
         ' ports above 9 give non-digit characters.
-        CsDalmeRex1.sendCMD(CsDalmeRex1.Host, "J", "?", Chr(48 + Val(txt_OutPort.Text)) & Format(Val(txt_DimVal.Text), "000"))
+        WifiControl.sendSMCmd(m_smCtrl.Host, "J", "?", Chr(48 + Val(txt_OutPort.Text)) & Format(Val(txt_DimVal.Text), "000"))
     End Sub
 
 
     Private Sub cmdDimmerRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDimmerRead.Click
         On Error Resume Next
-        CsDalmeRex1.sendCMD(CsDalmeRex1.Host, "J", "0", Chr(48 + Val(txt_OutPort.Text)) & "000")
+        WifiControl.sendSMCmd(m_smCtrl.Host, "J", "0", Chr(48 + Val(txt_OutPort.Text)) & "000")
     End Sub
 
     Private Sub cmd_ClearList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_ClearList.Click
-        CsListBox2.Items.Clear()
-        CsListBox3.Items.Clear()
+        CsListBox2.Clear()
+        CsListBox3.Clear()
     End Sub
 
-    Private Sub ListBox2_DoubleClick(sender As Object) Handles CsListBox2.DoubleClick
-        CsListBox2.Items.Clear()
+    Private Sub ListBox2_DoubleClick(sender As Object, e As EventArgs) Handles CsListBox2.DoubleClick
+        CsListBox2.Clear()
     End Sub
-    Private Sub ListBox3_DoubleClick(sender As Object) Handles CsListBox3.DoubleClick
-        CsListBox3.Items.Clear()
+    Private Sub ListBox3_DoubleClick(sender As Object, e As EventArgs) Handles CsListBox3.DoubleClick
+        CsListBox3.Clear()
     End Sub
 
-    Private Sub CsDalmeRex1_EventMultimedia(ByRef smCtrl As clSMController, ByVal Device As String, ByVal OnOff As Boolean) Handles CsDalmeRex1.EventMultimedia
+    Private Sub CsDalmeRex1_EventMultimedia(ByRef smCtrl As clSMController, ByVal Device As String, ByVal OnOff As Boolean)
         On Error GoTo Err
         Select Case Device
             Case "Amplifier"
@@ -143,21 +145,21 @@ ende:
     End Sub
 
 
-    Private Sub CsDalmeRex1_InfoSendCmd(ByVal Host As String, ByVal Cmd1 As String, ByVal Cmd2 As String, ByVal Value As String) Handles CsDalmeRex1.EventDataSend
+    Private Sub CsDalmeRex1_InfoSendCmd(ByVal Host As String, ByVal Cmd1 As String, ByVal Cmd2 As String, ByVal Value As String)
         On Error GoTo Err
 
-        CsListBox2.Items.Add(Format(Now, "HH:mm:ss") & ": " & Host & "  " & Cmd1 & "  " & Cmd2 & "  " & Value)
+        CsListBox2.Add(Format(Now, "HH:mm:ss") & ": " & Host & "  " & Cmd1 & "  " & Cmd2 & "  " & Value)
         GoTo ende
 Err:
 ende:
     End Sub
 
 
-    Private Sub DalmeRex_InfoController(ByRef smCtrl As clSMController, ByVal ControllerBoot As Boolean) Handles CsDalmeRex1.InfoController
+    Private Sub DalmeRex_InfoController(ByRef smCtrl As clSMController, ByVal ControllerBoot As Boolean)
         On Error GoTo Err
         If ControllerBoot Then
             ' Only boot reports are logged, and the time has no seconds, unlike the send log.
-            CsListBox3.Items.Add(Format(Now, "HH:mm") & " Host=" & smCtrl.Host & "  Booting...")
+            CsListBox3.Add(Format(Now, "HH:mm") & " Host=" & smCtrl.Host & "  Booting...")
         End If
 
         GoTo ende
@@ -167,7 +169,7 @@ ende:
 
     End Sub
 
-    Private Sub CsDalmeRex1_InfoEEProm(ByRef smCtrl As DalmeRex.modPublic.clSMController, ByVal Addr As Integer, ByVal Data As Integer) Handles CsDalmeRex1.InfoEEProm
+    Private Sub CsDalmeRex1_InfoEEProm(ByRef smCtrl As DalmeRex.modPublic.clSMController, ByVal Addr As Integer, ByVal Data As Integer)
         Select Case Addr
             Case 0
                 ' A value of 255 at address 0 is taken as an uninitialised EEPROM.
@@ -208,7 +210,7 @@ ende:
         On Error GoTo Err
         ' The combo index is sent, so index 3 gives "0003". It follows the GetValues order, which
         ' is sorted by value, and need not equal the enum value itself.
-        CsDalmeRex1.sendCMD(CsDalmeRex1.Host, "T", "?", Format(cbo_InfraredCmd.SelectedIndex, "0000"))
+        WifiControl.sendSMCmd(m_smCtrl.Host, "T", "?", Format(cbo_InfraredCmd.SelectedIndex, "0000"))
         GoTo ende
 Err:
 ende:
@@ -223,11 +225,11 @@ ende:
 
     Private Sub cmdReadEEProm_Click(sender As Object, e As EventArgs) Handles cmdReadEEProm.Click
         ' Reads always send Data 0.
-        EEProm(CsDalmeRex1.Host, False, Val(txt_ReadEEPromAddress.Text), 0)
+        EEProm(m_smCtrl.Host, False, Val(txt_ReadEEPromAddress.Text), 0)
 
     End Sub
     Private Sub cmdWriteEEProm_Click(sender As Object, e As EventArgs) Handles cmdWriteEEProm.Click
-        EEProm(CsDalmeRex1.Host, True, Val(txt_WriteEEPromAddress.Text), Val(txt_WriteEEPromData.Text))
+        EEProm(m_smCtrl.Host, True, Val(txt_WriteEEPromAddress.Text), Val(txt_WriteEEPromData.Text))
     End Sub
     Private Sub EEProm(ByVal Host As String, ByVal rw As Boolean, ByVal Addr As Integer, ByVal Data As Integer)
         Try
@@ -235,7 +237,7 @@ ende:
             setLimit(Data, 0, 255)
 
             ' "00" only sets a minimum width, so Addr 300 and Data 7 give "30007".
-            CsDalmeRex1.sendCMD(Host, "M", IIf(rw, "1", "0"), Format(Addr, "00") & Format(Data, "00"))
+            WifiControl.sendSMCmd(Host, "M", IIf(rw, "1", "0"), Format(Addr, "00") & Format(Data, "00"))
 
         Catch ex As Exception
             storeException(ex, "")
@@ -245,10 +247,10 @@ ende:
 
     Private Sub btnUsedInPort_Click(sender As Object, e As EventArgs) Handles btnUsedInPort.Click
         ' Cmd2 "0" goes with the in port; the out-port handler sends "1".
-        CsDalmeRex1.SetUsedPort(CsDalmeRex1.Host, "0", Val(txt_UsedInPort.Text))
+        setInPortUsedAsync(m_smCtrl, Val(txt_UsedInPort.Text))
     End Sub
     Private Sub btnUsedOutPort_Click(sender As Object, e As EventArgs) Handles btnUsedOutPort.Click
-        CsDalmeRex1.SetUsedPort(CsDalmeRex1.Host, "1", Val(txt_UsedOutPort.Text))
+        setOutPortUsedAsync(m_smCtrl, Val(txt_UsedOutPort.Text))
     End Sub
 
     Private Sub txt_Host_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_Host.KeyDown
@@ -257,9 +259,9 @@ ende:
                 Dim Host As String = txt_Host.Text
                 ' An empty host is neither applied nor stored.
                 If Host <> "" Then
-                    m_smCtrl.Host = Host
+                    m_smCtrl.IP = Host
                     If chk_SetSMServerPort.Checked Then
-                        CsDalmeRex1.WifiControl.setSMServerAndPort(m_smCtrl)
+                        WifiControl.setSMServerAndPort(m_smCtrl)
                     End If
                     My.Computer.Registry.SetValue(RegPath & "\Debug", "Host", m_smCtrl.Host)
                 End If
@@ -362,11 +364,11 @@ ende:
         Panel_Bin2Dec.Visible = False
     End Sub
     Private Sub btn_ResetAVR_Click(sender As Object, e As EventArgs) Handles btn_ResetAVR.Click
-        CsDalmeRex1.sendCMD(CsDalmeRex1.Host, "A", "9", "0000")
+        WifiControl.sendSMCmd(m_smCtrl.Host, "A", "9", "0000")
     End Sub
 
     Private Sub btn_ResetIO_Click(sender As Object, e As EventArgs) Handles btn_ResetIO.Click
-        CsDalmeRex1.sendCMD(CsDalmeRex1.Host, "R", "9", "1100")
+        WifiControl.sendSMCmd(m_smCtrl.Host, "R", "9", "1100")
     End Sub
 
 End Class

@@ -133,9 +133,9 @@ namespace SchaltplanEditor
         }
 
         [System.Diagnostics.DebuggerBrowsable(System.Diagnostics.DebuggerBrowsableState.Never)]
-        private System.Collections.Generic.List<DalmeRex.modPublic.tTimeProgItemTimes> _GhostTimeProg;
+        private System.Collections.Generic.List<DalmeRex.clTimeProgItemTimes> _GhostTimeProg;
 
-        internal System.Collections.Generic.List<DalmeRex.modPublic.tTimeProgItemTimes> GhostTimeProg
+        internal System.Collections.Generic.List<DalmeRex.clTimeProgItemTimes> GhostTimeProg
         {
             get
             {
@@ -200,7 +200,7 @@ namespace SchaltplanEditor
         {
             Load += MainForm_Load;
             FormClosing += MainForm_FormClosing;
-            GhostTimeProg = new System.Collections.Generic.List<DalmeRex.modPublic.tTimeProgItemTimes>();
+            GhostTimeProg = new System.Collections.Generic.List<DalmeRex.clTimeProgItemTimes>();
             AktorList = new System.Collections.Generic.List<string>();
             SensorList = new System.Collections.Generic.List<string>();
 
@@ -221,9 +221,9 @@ namespace SchaltplanEditor
                 var tempLicense = License;
                 if (tempLicense.Mode == DalmeRex.eLicenseMode.Evaluate)
                     EvalText = "Evaluate (noch " + Conversions.ToString(tempLicense.EvaluationsDays) + " Tage)";
-                else if (tempLicense.Mode == DalmeRex.eLicenseMode.Single)
+                else if (tempLicense.Mode == DalmeRex.eLicenseMode.Hardware)
                     EvalText = "auf diesen Computer beschränkt";
-                else if (tempLicense.Mode == DalmeRex.eLicenseMode.Unlimited)
+                else if (tempLicense.Mode == DalmeRex.eLicenseMode.Full)
                     EvalText = "uneingeschränkt";
                 else
                     EvalText = "Demo";
@@ -232,22 +232,23 @@ namespace SchaltplanEditor
                 loadParameters();
                 csSchaltplanEditor.SingleProgrammMode = true;
                 My.MyProject.Forms.frmSchaltplanSimulator.Hide();
-                short Idx = (short)(csSchaltplanEditor.SensorList.Count - 1);
+                short Idx = (short)(SensorList.Count - 1);
                 for (short I = 0, loopTo = Idx; I <= loopTo; I++)
-                    My.MyProject.Forms.frmSchaltplanSimulator.cbo_Sensor.Items.Add(csSchaltplanEditor.SensorList[I]);
+                    My.MyProject.Forms.frmSchaltplanSimulator.cbo_Sensor.Items.Add(SensorList[I]);
                 DalmeRex.modPublic.SystemBoot = false;
+                DalmeRex.modPublic.SystemReady = true;
                 DalmeRex.modPublic.SaveSettingsEnabled = true;
                 csSchaltplanEditor.loadObjectsFromReg();
-                GhostTimeProg.Add(new DalmeRex.modPublic.tTimeProgItemTimes(480, // morgens hoch
+                GhostTimeProg.Add(new DalmeRex.clTimeProgItemTimes(480, // morgens hoch
                 660, // tagsüber hoch
                 0, 4));
-                GhostTimeProg.Add(new DalmeRex.modPublic.tTimeProgItemTimes(1020, // nachmittags runter
+                GhostTimeProg.Add(new DalmeRex.clTimeProgItemTimes(1020, // nachmittags runter
                 1260, // nachts runter
                 0, 4));
-                GhostTimeProg.Add(new DalmeRex.modPublic.tTimeProgItemTimes(530, // morgens hoch
+                GhostTimeProg.Add(new DalmeRex.clTimeProgItemTimes(530, // morgens hoch
                 690, // tagsüber hoch
                 5, 6));
-                GhostTimeProg.Add(new DalmeRex.modPublic.tTimeProgItemTimes(1050, // nachmittags runter
+                GhostTimeProg.Add(new DalmeRex.clTimeProgItemTimes(1050, // nachmittags runter
                 1290, // nachts runter
                 5, 6));
                 csSchaltplanEditor.BackColor = System.Drawing.Color.DarkGray;
@@ -326,15 +327,15 @@ namespace SchaltplanEditor
             {
                 var mAktor = DalmeRex.modTools.getAktor(AktorName);
                 mAktor.setValue(Value != 0);
-                switch (mAktor.AktorTyp)
+                switch (mAktor.Funktion)
                 {
-                    case DalmeRex.modPublic.eAktorTyp.Ausgang:
+                    case DalmeRex.eAktorFunktion.OnOff:
                         {
                             My.MyProject.Forms.frmSchaltplanSimulator.lst_AktorEvents.Items.Add(AktorName + " = " + Conversions.ToString(Value != 0));
                             break;
                         }
 
-                    case DalmeRex.modPublic.eAktorTyp.Drehzahl:
+                    case DalmeRex.eAktorFunktion.Ventilation:
                         {
                             My.MyProject.Forms.frmSchaltplanSimulator.lst_AktorEvents.Items.Add(AktorName + " = " + Conversions.ToString(Value));
                             break;

@@ -8,7 +8,7 @@ Imports Grpc.Auth
 Imports Grpc.Core
 Imports NAudio.Lame
 Imports NAudio.Wave
-Imports Windows.Media.SpeechSynthesis
+Imports System.Speech.Synthesis
 
 Public Module clsAudioTools
 
@@ -345,12 +345,12 @@ Public Module clsAudioTools
 
     End Function
 
-    Private Function getVoice4Name(name As String) As VoiceInformation
+    Private Function getVoice4Name(name As String) As VoiceInfo
         Try
 
-            Dim voices = SpeechSynthesizer.AllVoices
-            For Each v As VoiceInformation In voices
-                If v.DisplayName = name Then
+            Dim voices = New SpeechSynthesizer().GetInstalledVoices().Select(Function(iv) iv.VoiceInfo)
+            For Each v As VoiceInfo In voices
+                If v.Name = name Then
                     Return v
                 End If
             Next
@@ -582,13 +582,13 @@ Public Module clsAudioTools
         Dim voices As New List(Of clVoice)
         Try
             ' init Windows Voice
-            Dim AllSynthVoices As IReadOnlyList(Of VoiceInformation) = SpeechSynthesizer.AllVoices
-            For Each v As VoiceInformation In AllSynthVoices
+            Dim AllSynthVoices As IEnumerable(Of VoiceInfo) = New SpeechSynthesizer().GetInstalledVoices().Select(Function(iv) iv.VoiceInfo)
+            For Each v As VoiceInfo In AllSynthVoices
                 Dim voice As New clVoice
                 voice.isLocal = True
-                voice.Name = v.DisplayName
+                voice.Name = v.Name
                 voice.Description = v.Description
-                voice.LanguageCode = v.Language
+                voice.LanguageCode = v.Culture.Name
                 voice.NaturalSampleRateHertz = 0
                 voice.SsmlGender = SsmlVoiceGender.Neutral
                 voices.Add(voice)
@@ -909,19 +909,16 @@ Public Module clsAudioTools
                 If File.Exists(AudioFileWav) Then File.Delete(AudioFileWav)
 
                 Using synth As New SpeechSynthesizer
-                    synth.Voice = getVoice4Name(AudioMsg.Voice.Name)
-                    Dim stream As SpeechSynthesisStream
+                    Dim voice As VoiceInfo = getVoice4Name(AudioMsg.Voice.Name)
+                    If voice IsNot Nothing Then synth.SelectVoice(voice.Name)
+                    synth.SetOutputToWaveFile(AudioFileWav)
                     If AudioMsg.isSsml Then
                         ' The text is wrapped in a speak root, so SSML messages must hold only the
                         ' body without their own speak element.
-                        stream = Await synth.SynthesizeSsmlToStreamAsync($"<speak>{txt}</speak>")
+                        Await Task.Run(Sub() synth.SpeakSsml($"<speak>{txt}</speak>"))
                     Else
-                        stream = Await synth.SynthesizeTextToStreamAsync(txt)
+                        Await Task.Run(Sub() synth.Speak(txt))
                     End If
-                    Console.WriteLine(stream.Size)
-                    Using outputStream As New FileStream(AudioFileWav, FileMode.Create, FileAccess.Write)
-                        Await stream.AsStreamForRead().CopyToAsync(outputStream)
-                    End Using
                 End Using
                 ' convert wav to mp3
                 ConvertWavToMp3(AudioFileWav, FileName)

@@ -158,7 +158,7 @@ Public Class clsGoogleAuth
     ''' loads, token_uri is an absolute HTTPS URL, and optionally a real token request succeeds. The
     ''' cached GoogleAccessToken is not touched.
     ''' </summary>
-    Public Shared Function ValidateGoogleAuthFile(AuthFile As String, Optional testTokenRequest As Boolean = False) As (Boolean, String)
+    Public Shared Function ValidateGoogleAuthFile(AuthFile As String, Optional testTokenRequest As Boolean = False) As (valid As Boolean, msg As String)
         Try
             If String.IsNullOrWhiteSpace(AuthFile) OrElse Not File.Exists(AuthFile) Then
                 Return (False, "Datei nicht gefunden.")

@@ -11,28 +11,28 @@ Partial Public Class csGrafikEditor
 
             ' All timers are created stopped and started elsewhere. The intervals are 40 ms blink,
             ' 250 ms up/down repeat, one minute for sun and settings, and 25 ms auto move.
-            TimerObjBlink = New System.Windows.Forms.Timer
+            TimerObjBlink = New Timer
             AddHandler TimerObjBlink.Tick, New EventHandler(AddressOf TimerObjBlink_Tick)
             TimerObjBlink.Interval = 40
             TimerObjBlink.Stop()
 
 
-            TimerUpDownMover = New System.Windows.Forms.Timer
+            TimerUpDownMover = New Timer
             AddHandler TimerUpDownMover.Tick, New EventHandler(AddressOf TimerUpDownMover_Tick)
             TimerUpDownMover.Interval = 250
             TimerUpDownMover.Stop()
 
-            TimerUpdateSunPosition = New System.Windows.Forms.Timer
+            TimerUpdateSunPosition = New Timer
             AddHandler TimerUpdateSunPosition.Tick, New EventHandler(AddressOf TimerUpdateSunPosition_Tick)
             TimerUpdateSunPosition.Interval = 60000
             TimerUpdateSunPosition.Stop()
 
-            TimerSaveSettings = New System.Windows.Forms.Timer
+            TimerSaveSettings = New Timer
             AddHandler TimerSaveSettings.Tick, New EventHandler(AddressOf TimerSaveSettings_Tick)
             TimerSaveSettings.Interval = 60000
             TimerSaveSettings.Stop()
 
-            TimerAutoMover = New System.Windows.Forms.Timer
+            TimerAutoMover = New Timer
             AddHandler TimerAutoMover.Tick, New EventHandler(AddressOf TimerAutoMover_Tick)
             TimerAutoMover.Interval = 25
             TimerAutoMover.Stop()

@@ -497,6 +497,35 @@ Partial Public Class csGrafikEditor
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The list is drawn by its owner (DrawMode OwnerDrawVariable): a square in the object's
+    ''' colour, then its name; fixed objects in grey.
+    ''' </summary>
+    Private Sub lst_GrafikObject_DrawItem(sender As Object, e As DrawItemEventArgs) Handles lst_GrafikObject.DrawItem
+        Try
+            e.DrawBackground()
+            If e.Index < 0 OrElse e.Index >= lst_GrafikObject.Items.Count Then Exit Sub
+            Dim go As tGrafikObject = Nothing
+            If isinLimit(m_Etage, 0, GrafikObjects.Count - 1) AndAlso e.Index < GrafikObjects(m_Etage).Count Then go = GrafikObjects(m_Etage)(e.Index)
+            Dim box As New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Height - 4, e.Bounds.Height - 4)
+            If go IsNot Nothing Then
+                Using b As New SolidBrush(go.Pen(0).Color)
+                    e.Graphics.FillRectangle(b, box)
+                End Using
+                e.Graphics.DrawRectangle(Pens.Gray, box)
+            End If
+            Dim col As Color = If((e.State And DrawItemState.Selected) = DrawItemState.Selected, SystemColors.HighlightText, If(go IsNot Nothing AndAlso go.Fixed, Color.Gray, e.ForeColor))
+            TextRenderer.DrawText(e.Graphics, lst_GrafikObject.Items(e.Index).ToString, e.Font, New Point(box.Right + 4, e.Bounds.Y + 1), col)
+            e.DrawFocusRectangle()
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
+    Private Sub lst_GrafikObject_MeasureItem(sender As Object, e As MeasureItemEventArgs) Handles lst_GrafikObject.MeasureItem
+        e.ItemHeight = lst_GrafikObject.ItemHeight
+    End Sub
+
     Private Sub lst_GrafikObject_KeyUp(sender As Object, e As KeyEventArgs) Handles lst_GrafikObject.KeyUp
         Select Case e.KeyCode
             Case Keys.Delete : btn_ObjectDel_Click(Nothing, Nothing)
@@ -968,7 +997,7 @@ Partial Public Class csGrafikEditor
         fp.Sys.AngleTime = csUpDown_RollSysWinkelZeit.Value
         Dim aktor As clDalmeRex_Aktor = getAktor(fp.Motor)
         If aktor IsNot Nothing AndAlso fp.hasMotor Then
-            RaiseEvent setMotorTime(getSMController4AktorName(fp.Motor), aktor.Port, fp.Sys.DriveTime, fp.Sys.AngleTime)
+            RaiseEvent setMotorTime(If(aktor.Controller, getSMController4AktorName(fp.Motor)), aktor.Port, fp.Sys.DriveTime, fp.Sys.AngleTime)
         End If
         RestartTimerSaveSettings()
     End Sub
@@ -982,8 +1011,9 @@ Partial Public Class csGrafikEditor
             Dim fp As clFensterParameter = activFensterPar()
             If fp Is Nothing OrElse Not fp.hasMotor Then Exit Sub
             Dim aktor As clDalmeRex_Aktor = getAktor(fp.Motor)
-            Dim ctrl As clSMController = getSMController4AktorName(fp.Motor)
-            If aktor Is Nothing OrElse ctrl Is Nothing Then Exit Sub
+            If aktor Is Nothing Then Exit Sub
+            Dim ctrl As clSMController = If(aktor.Controller, getSMController4AktorName(fp.Motor))
+            If ctrl Is Nothing Then Exit Sub
             For n As Integer = 0 To ctrl.OutPort.Count - 1
                 If ctrl.OutPort(n).Mode = eOutPortMode.Motor AndAlso ctrl.OutPort(n).MotorID = aktor.Port Then
                     RaiseEvent setPortMode(ctrl, True, n, eOutPortMode.Motor, aktor.Port, ctrl.OutPort(n).MotorDir)
@@ -1032,8 +1062,9 @@ Partial Public Class csGrafikEditor
         Dim lp As clLichtParameter = activLichtPar()
         If lp Is Nothing Then Exit Sub
         Dim aktor As clDalmeRex_Aktor = getAktor(lp.Aktor)
-        Dim ctrl As clSMController = getSMController4AktorName(lp.Aktor)
-        If aktor Is Nothing OrElse ctrl Is Nothing Then Exit Sub
+        If aktor Is Nothing Then Exit Sub
+        Dim ctrl As clSMController = If(aktor.Controller, getSMController4AktorName(lp.Aktor))
+        If ctrl Is Nothing Then Exit Sub
         RaiseEvent setPortMode(ctrl, True, aktor.Port, eOutPortMode.EinAus, 0, eMotorDir.Up)
     End Sub
 

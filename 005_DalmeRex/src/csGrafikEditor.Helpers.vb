@@ -148,7 +148,7 @@ Partial Public Class csGrafikEditor
 
     Private Function isPointOnObject(ByVal go As tGrafikObject, ByVal pt As PointF) As Boolean
         If go.Path Is Nothing OrElse go.Path.PointCount = 0 Then Return False
-        If go.isImage OrElse go.isText OrElse go.Filled Then
+        If go.isImage OrElse go.isText OrElse go.Filled OrElse go.Closed Then
             If go.Path.IsVisible(pt) Then Return True
         End If
         Using p As New Pen(Color.Black, Math.Max(go.Pen(0).Width, 6))

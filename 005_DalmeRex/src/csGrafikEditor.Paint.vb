@@ -216,11 +216,11 @@ Partial Public Class csGrafikEditor
     End Sub
 
     ''' <summary>
-    ''' Arrow of the incoming sunlight (SonnenWinkelHaus), at the left edge of the plan.
+    ''' Arrow towards the sun (SonnenWinkelHaus), in the lower left corner of the plan.
     ''' </summary>
     Private Sub drawSunArrow(ByVal g As Graphics)
         Dim st As GraphicsState = g.Save()
-        g.TranslateTransform(60, 60)
+        g.TranslateTransform(60, m_PicBox.Height - 60)
         g.RotateTransform(SonnenWinkelHaus)
         Using b As New SolidBrush(Color.FromArgb(200, Color.Gold)), p As New Pen(Color.DarkOrange, 1)
             g.FillPath(b, m_SunLightArrow)

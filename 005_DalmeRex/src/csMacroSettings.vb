@@ -55,6 +55,30 @@ Public Class csMacroSettings
         csUpDown_MacSun.Image = My.Resources.Resources.Sonne
     End Sub
     ''' <summary>
+    ''' Fills X10Key with the keys of the remote (name and the command the receiver reports),
+    ''' unless it already holds keys.
+    ''' </summary>
+    Private Sub loadDefaultX10CmdList()
+        Try
+            If X10Key.Count > 0 Then Exit Sub
+            Dim keys As String(,) = {{"TV", "MTTV"}, {"VCR", "MTVCR"}, {"DVD", "DVD"}, {"Music", "Book"}, {"Radio", "MTRadio"}, {"Photo", "Web"},
+                                     {"TV-Preview", "MTPC"}, {"ChannelList", "MTChannelList"}, {"Setup", "D"}, {"Video Desktop", "MTAlbum"},
+                                     {"Vol +", "VolumeDown"}, {"Vol -", "VolumeUp"}, {"Chan +", "ChannelUp"}, {"Chan -", "ChannelDown"}, {"Mute", "A"},
+                                     {"Rot", "MTArtist"}, {"Grün", "MTGenre"}, {"Gelb", "MTTrack"}, {"Blau", "MTUp"}, {"TXT", "MTAddDelete"},
+                                     {"1", "One"}, {"2", "Two"}, {"3", "Three"}, {"4", "Four"}, {"5", "Five"}, {"6", "Six"}, {"7", "Seven"}, {"8", "Eight"}, {"9", "Nine"}, {"0", "Zero"},
+                                     {"TV/Radio", "Bookmark"}, {"Back", "Resize"}, {"Rename", "MTLeft"}, {"SnapShot", "MTAB"},
+                                     {"Right", "Right"}, {"Up", "Up"}, {"Left", "Left"}, {"Down", "Down"}, {"Ok", "Ok"},
+                                     {"Aquire Image", "MTDown"}, {"Edit Image", "MTRight"}, {"Rewind", "Rewind"}, {"Play", "Play"}, {"Forward", "Forward"},
+                                     {"Record", "Record"}, {"Stop", "Stop"}, {"Pause", "Pause"}, {"Prev", "E"}, {"Next", "F"}, {"FullScreen", "MTEnter"},
+                                     {"DVDMenü", "C"}, {"Power", "Power"}, {"DVD-Audio", "MTPlayList"}}
+            For i As Integer = 0 To keys.GetLength(0) - 1
+                X10Key.Add(New clX10Key(keys(i, 0), keys(i, 1)))
+            Next
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+    ''' <summary>
     ''' The count check leaves empty lists untouched instead of indexing them.
     ''' </summary>
     Private Sub setFirstComboItem(sender As ComboBox)

@@ -55,6 +55,9 @@ Public Class csOptionLocation
             webMap.CoreWebView2.Navigate("https://map.dalmerex.local/LocationMap.html" & query)
 
         Catch ex As Exception
+            ' Without a WebView2 runtime the control cannot paint either; hidden, the page stays
+            ' usable without the map.
+            webMap.Visible = False
             storeException(ex, "Fehler beim Initialisieren von WebView2")
         End Try
     End Sub

@@ -215,18 +215,18 @@ Public Class csOptionNetwork
     End Sub
 
     Private Sub btn_ShowDebugForm_Click(sender As Object, e As EventArgs) Handles btn_ShowDebugForm.Click
-        frmDebug.Show()
+        DebugForm.Show()
     End Sub
 
-    Private Sub txt_KiloWattStundenPreis0_GotFocus(sender As Object, e As EventArgs)
+    Private Sub txt_KiloWattStundenPreis0_GotFocus(sender As Object, e As EventArgs) Handles txt_KiloWattStundenPreis0.GotFocus
         txt_KiloWattStundenPreis0.SelectAll()
     End Sub
 
-    Private Sub txt_KiloWattStundenPreis1_GotFocus(sender As Object, e As EventArgs)
+    Private Sub txt_KiloWattStundenPreis1_GotFocus(sender As Object, e As EventArgs) Handles txt_KiloWattStundenPreis1.GotFocus
         txt_KiloWattStundenPreis1.SelectAll()
     End Sub
 
-    Private Sub txt_KiloWattStundenPreis0_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txt_KiloWattStundenPreis0_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txt_KiloWattStundenPreis0.KeyPress
         ' A typed dot becomes a comma, so the only decimal separator onlyNumeric has to allow is
         ' the comma.
         If CStr(e.KeyChar) = "." Then
@@ -236,14 +236,14 @@ Public Class csOptionNetwork
         onlyNumeric(e, ",")
     End Sub
 
-    Private Sub txt_KiloWattStundenPreis1_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txt_KiloWattStundenPreis1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txt_KiloWattStundenPreis1.KeyPress
         If CStr(e.KeyChar) = "." Then
             e.KeyChar = ","c
         End If
         onlyNumeric(e, ",")
     End Sub
 
-    Private Sub txt_KiloWattStundenPreis0_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txt_KiloWattStundenPreis0_TextChanged(sender As Object, e As EventArgs) Handles txt_KiloWattStundenPreis0.TextChanged
         Try
             ' Single.Parse follows the current culture. The text is normalised to a comma so that
             ' a comma-decimal culture reads "0,15" as 0.15.
@@ -257,7 +257,7 @@ Public Class csOptionNetwork
         End Try
     End Sub
 
-    Private Sub txt_KiloWattStundenPreis1_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txt_KiloWattStundenPreis1_TextChanged(sender As Object, e As EventArgs) Handles txt_KiloWattStundenPreis1.TextChanged
         Try
             Dim value As String = Replace(txt_KiloWattStundenPreis1.Text, ".", ",")
             If value = "" Then Exit Sub
@@ -269,7 +269,7 @@ Public Class csOptionNetwork
     End Sub
 
 
-    Private Sub chk_writeExceptions2File_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chk_writeExceptions2File_CheckedChanged(sender As Object, e As EventArgs) Handles chk_writeExceptions2File.CheckedChanged
         ' Unlike the screen size, this setting takes effect and is saved on every toggle.
         bWriteException2File = chk_writeExceptions2File.Checked
         writeRegistryValue("System", "WriteException2File", bWriteException2File.ToString, False)

@@ -30,6 +30,8 @@ Public Class csWetter
     Private m_ForeCast As New clWeatherForeCast
     Private m_NoDataText As String = "Keine Wetterdaten vorhanden."
     Private m_isUpdating As Boolean
+    ' Update was called again while reading (e.g. a new place): it runs once more afterwards.
+    Private m_UpdateAgain As Boolean
     ''' <summary>
     ''' Index of the first forecast zone drawn (the page position).
     ''' </summary>
@@ -88,7 +90,10 @@ Public Class csWetter
     ''' and a failed request are stored as exception and shown on the panel.
     ''' </summary>
     Public Shadows Async Sub Update()
-        If m_isUpdating Then Exit Sub
+        If m_isUpdating Then
+            m_UpdateAgain = True
+            Exit Sub
+        End If
         m_isUpdating = True
         Try
             If String.IsNullOrEmpty(WetterApiKey) Then
@@ -110,6 +115,10 @@ Public Class csWetter
             BeginInvoke(New MethodInvoker(AddressOf Invalidate))
         Else
             Invalidate()
+        End If
+        If m_UpdateAgain Then
+            m_UpdateAgain = False
+            Update()
         End If
     End Sub
 

@@ -45,6 +45,8 @@ Public Class frmEditCamProperties
                     Me.cbo_WebCamRaum.Text = m_Cam.RaumName
                     Me.chk_WebCamHistoryOnOff.Checked = m_Cam.HistoryOnOff
                     Me.txt_WebCamHistoryPath.Text = m_Cam.HistoryPath
+                    Me.txt_WebCamHistoryInterval.Text = m_Cam.HistoryInterval.ToString
+                    Me.txt_WebCamHistoryCount.Text = m_Cam.HistoryCount.ToString
                     Me.chk_WebCamCompare.Checked = m_Cam.CompareOnOff
                     Me.txt_WebCamCompareLevel.Text = m_Cam.CompareLevel.ToString
 
@@ -387,6 +389,8 @@ Public Class frmEditCamProperties
             m_Cam.RaumName = Me.cbo_WebCamRaum.Text
             m_Cam.HistoryOnOff = Me.chk_WebCamHistoryOnOff.Checked
             m_Cam.HistoryPath = Me.txt_WebCamHistoryPath.Text
+            m_Cam.HistoryInterval = CInt(Val(Me.txt_WebCamHistoryInterval.Text))
+            m_Cam.HistoryCount = CInt(Val(Me.txt_WebCamHistoryCount.Text))
             m_Cam.CompareOnOff = Me.chk_WebCamCompare.Checked
             ' Single.Parse follows the current culture and throws on empty or non-numeric text.
             ' The fields above are then already written, the list and position updates are
@@ -402,6 +406,9 @@ Public Class frmEditCamProperties
                     .SubItems(3).Text = Cam.HistoryCount.ToString
                 End With
             End If
+
+            ' Die Kameras mit den neuen Werten in der Registry sichern
+            writeRegWebCam()
 
 
             ' Dialog Position in Registry speichern 

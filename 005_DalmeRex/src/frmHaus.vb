@@ -24,15 +24,18 @@ Friend Class frmHaus
             ' par.Etage lookups in the setFocused methods depend on it.
             rb_HausEtage.AddRange(New csRadioButton() {rb_HausEtageOG, rb_HausEtageEG, rb_HausEtageUG})
             For ii = 0 To rb_HausEtage.Count - 1
-                AddHandler rb_HausEtage(ii).Click, Sub(sender, e) rb_HausEtage_Click(sender, e, ii)
+                ' Each handler keeps its own index; the loop variable itself ends at Count.
+                Dim idx As Integer = ii
+                AddHandler rb_HausEtage(ii).Click, Sub(sender, e) rb_HausEtage_Click(sender, e, idx)
             Next
             ' The order here sets the page index that rb_HausSettings_Click, loadImages and
             ' setToolTips use. The last entry must stay the setup page, because the code treats
             ' index Count - 1 as edit mode and as "Setup ist gesperrt".
             rb_HausSettings.AddRange(New csRadioButton() {rb_HausSettingsHand, rb_HausSettingsTimer, rb_HausSettingsSun, rb_HausSettingsDusk, rb_HausSettingsWindIce, rb_HausSettingsLight, rb_HausSettingsWindow, rb_HausSettingsSimulator, rb_HausSettingsSettings})
             For ii = 0 To rb_HausSettings.Count - 1
-                AddHandler rb_HausSettings(ii).Click, Sub(sender, e) rb_HausSettings_Click(sender, e, ii)
-                AddHandler rb_HausSettings(ii).DisabledClick, Sub(sender, e) rb_HausSettings_DisableClick(sender, e, ii)
+                Dim idx As Integer = ii
+                AddHandler rb_HausSettings(ii).Click, Sub(sender, e) rb_HausSettings_Click(sender, e, idx)
+                AddHandler rb_HausSettings(ii).DisabledClick, Sub(sender, e) rb_HausSettings_DisableClick(sender, e, idx)
             Next
             ' These fields are WithEvents, so assigning a new instance moves every Handles-bound
             ' handler, including all csHausEditor events, onto the instance created here. The

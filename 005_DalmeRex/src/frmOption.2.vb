@@ -11,7 +11,7 @@ Partial Friend Class frmOption
 
     Private WithEvents ctrOptionLocation As New csOptionLocation()
     Private WithEvents ctrOptionKennlinie As New csOptionKennLinie()
-    Friend WithEvents ctrOptionOther As New csOptionOther()
+    Friend WithEvents ctrOptionOther As New csOptionNetwork()
     ''' <summary>
     ''' The timer fires once a minute (60000 ms) and starts disabled.
     ''' </summary>
@@ -27,7 +27,7 @@ Partial Friend Class frmOption
             rbDefColor = New RadioButton() {opt_DefCol_LightGray, opt_DefCol_Gray, opt_DefCol_DarkGray, opt_DefCol_Standard, opt_DefCol_Red, opt_DefCol_Green, opt_DefCol_Blue}
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
 
         End Try
     End Sub
@@ -148,7 +148,7 @@ Partial Friend Class frmOption
             csOnOff_AutoUpdate.Value = AutoUpdateEnabled
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
 
@@ -180,7 +180,7 @@ Partial Friend Class frmOption
             setFormGlobals(Me)
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
 
     End Sub
@@ -197,7 +197,7 @@ Partial Friend Class frmOption
             frmWetter.csWetter.Update()
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
 
@@ -318,7 +318,7 @@ Partial Friend Class frmOption
             btn_ExportSettings.Enabled = True
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
 
     End Sub
@@ -355,7 +355,7 @@ Partial Friend Class frmOption
             btn_ImportSettings.Enabled = True
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
 
@@ -371,7 +371,7 @@ Partial Friend Class frmOption
             btn_ImportSettings.Enabled = True
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub cbo_ArchivSettings_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_ArchivSettings.SelectedIndexChanged
@@ -380,7 +380,7 @@ Partial Friend Class frmOption
             writeRegistryValue("Optionen", "ArchivSettings", ArchivSettingsInterval, False)
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub txt_ArchivMaxCount_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_ArchivMaxCount.KeyPress
@@ -428,7 +428,7 @@ Partial Friend Class frmOption
             btn_CreateHardwareKey.Enabled = True
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub btn_ReReadLicenseKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_ReReadLicenseKey.Click
@@ -453,7 +453,7 @@ Partial Friend Class frmOption
             showLicenseMode()
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub Lab_NewVersion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lab_NewVersion.Click
@@ -466,13 +466,13 @@ Partial Friend Class frmOption
                 System.Diagnostics.Process.Start(sURL)
 
             Catch ex As Exception
-                StoreException(ex, Nothing)
+                storeException(ex, Nothing)
                 MsgBox("Beim Aufruf der Website ist ein Fehler aufgetreten!", MsgBoxStyle.Exclamation)
 
             End Try
 
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
 
@@ -497,7 +497,7 @@ Partial Friend Class frmOption
             Lab_ScreenTransparencyTime.Text = If(ScreenSaver.MonitorPowerTime > 0, "Transparenz beim Ausblenden halten:", "Monitor ausschalten deaktiviert!")
             writeRegistryValue("Optionen", "BackLight", ScreenSaver.MonitorPowerTime, False)
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub csUpDown_ScreenSaver_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles csUpDown_ScreenSaver.Changed
@@ -507,7 +507,7 @@ Partial Friend Class frmOption
             Lab_ScreenSaverTime.Text = If(ScreenSaver.ScreenSaverTime > 0, "Bildschirmschoner:", "Bildschirmschoner deaktiviert!")
             writeRegistryValue("Optionen", "Bildschirmschoner", ScreenSaver.ScreenSaverTime, False)
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub csUpDown_ScreenTransparency_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles csUpDown_ScreenTransparency.Changed
@@ -515,7 +515,7 @@ Partial Friend Class frmOption
             ScreenSaver.ScreenTransparencyTime = CInt(csUpDown_ScreenTransparency.Value)
             writeRegistryValue("Optionen", "OpacityHold", ScreenSaver.ScreenTransparencyTime, False)
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
 
     End Sub
@@ -525,7 +525,7 @@ Partial Friend Class frmOption
             FormFade.Steps = CInt(csUpDown_FormFadeSteps.Value)
             writeRegistryValue("System", "FormFadeSteps", FormFade.Steps, False)
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub csUpDown_FormFadeSpeed_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles csUpDown_FormFadeSpeed.Changed
@@ -533,7 +533,7 @@ Partial Friend Class frmOption
             FormFade.Speed = CInt(csUpDown_FormFadeSpeed.Value)
             writeRegistryValue("System", "FormFadeSpeed", FormFade.Speed, False)
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
 
@@ -548,7 +548,7 @@ Partial Friend Class frmOption
             ' The value is stored as text and read back as a Boolean in Load.
             writeRegistryValue("Optionen", "SchulFerien", csOnOff_Ferien.Value.ToString, False)
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub csOnOff_Feiertag_Change(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles csOnOff_Feiertag.Change
@@ -557,7 +557,7 @@ Partial Friend Class frmOption
             setOptionFormFerienText()
             writeRegistryValue("Optionen", "Feiertag", csOnOff_Feiertag.Value.ToString, False)
         Catch ex As Exception
-            StoreException(ex, Nothing)
+            storeException(ex, Nothing)
         End Try
     End Sub
 

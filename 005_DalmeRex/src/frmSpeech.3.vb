@@ -170,7 +170,7 @@ Partial Friend Class frmSpeech
             ' their default handling.
             e.IsInputKey = True
 
-            Dim clMsg As clChatMessage = ChatHistory.item(direction)
+            Dim clMsg As clChatMessage = ChatHistory.getRecallChatMessage(direction)
             txt_AssistantQuery.Text = clMsg.query
             txt_AssistantQuery.SelectionStart = txt_AssistantQuery.Text.Length
 

@@ -207,7 +207,7 @@ Partial Friend Class frmSpeech
     Private Sub btn_GoogleAuthTest_Click(sender As Object, e As EventArgs) Handles btn_GoogleAuthTest.Click
         Try
             ' The message returned by the check is shown under the valid/invalid line.
-            Dim result = ValidateGoogleAuthFile(txt_GoogleAuthFile.Text, False)
+            Dim result = clsGoogleAuth.ValidateGoogleAuthFile(txt_GoogleAuthFile.Text, False)
             Dim msg As String = If(result.valid, "Die Google Authentifizierungsdatei ist gültig.", "Die Google Authentifizierungsdatei ist ungültig!")
             Dim icon As MessageBoxIcon = If(result.valid, MessageBoxIcon.Information, MessageBoxIcon.Error)
             System.Windows.Forms.MessageBox.Show(msg & vbNewLine & result.msg, "Info", System.Windows.Forms.MessageBoxButtons.OK, icon)
@@ -253,6 +253,7 @@ Partial Friend Class frmSpeech
                 ' and the history stay in step.
                 ChatHistory.History.Clear()
                 chatPanelControl.ClearMessages()
+                If File.Exists(ChatHistoryStorage) Then File.Delete(ChatHistoryStorage)
             End If
         Catch ex As Exception
             storeException(ex, Nothing)

@@ -10,6 +10,9 @@ Partial Friend Class frmTaskBar
     ''' Values are indexes into mmCtrlNotifyIcon and must stay within its bounds 0 to 5.
     ''' </summary>
     Friend Enum eNotifyItems
+        StartStop = 5
+        Prev = 4
+        [Next] = 3
         VolDown = 2
         Mute = 1
         VolUp = 0
@@ -43,16 +46,25 @@ Partial Friend Class frmTaskBar
             AddHandler mmCtrlNotifyIcon(eNotifyItems.VolUp).Click, AddressOf mmCtrlNotiVolUp_Click
             AddHandler mmCtrlNotifyIcon(eNotifyItems.Mute).Click, AddressOf mmCtrlNotiMute_Click
             AddHandler mmCtrlNotifyIcon(eNotifyItems.VolDown).Click, AddressOf mmCtrlNotiVolDown_Click
+            AddHandler mmCtrlNotifyIcon(eNotifyItems.Next).Click, AddressOf mmCtrlNotiNext_Click
+            AddHandler mmCtrlNotifyIcon(eNotifyItems.Prev).Click, AddressOf mmCtrlNotiPrev_Click
+            AddHandler mmCtrlNotifyIcon(eNotifyItems.StartStop).Click, AddressOf mmCtrlNotiStartStop_Click
 
             ' mmCtrlNotifyIcon () Resourcen zuweisen
             mmCtrlNotifyIcon(eNotifyItems.VolUp).Icon = System.Drawing.Icon.FromHandle(My.Resources.VolumeUp.GetHicon())
             mmCtrlNotifyIcon(eNotifyItems.Mute).Icon = System.Drawing.Icon.FromHandle(My.Resources.VolumeMute.GetHicon())
             mmCtrlNotifyIcon(eNotifyItems.VolDown).Icon = System.Drawing.Icon.FromHandle(My.Resources.VolumeDown.GetHicon())
+            mmCtrlNotifyIcon(eNotifyItems.Next).Icon = System.Drawing.Icon.FromHandle(My.Resources.mmNext.GetHicon())
+            mmCtrlNotifyIcon(eNotifyItems.Prev).Icon = System.Drawing.Icon.FromHandle(My.Resources.mmPrev.GetHicon())
+            mmCtrlNotifyIcon(eNotifyItems.StartStop).Icon = System.Drawing.Icon.FromHandle(My.Resources.mmPlay.GetHicon())
 
             ' mmCtrlNotifyIcon () Text
             mmCtrlNotifyIcon(eNotifyItems.VolUp).Text = "Lauter"
             mmCtrlNotifyIcon(eNotifyItems.Mute).Text = "Stumm"
             mmCtrlNotifyIcon(eNotifyItems.VolDown).Text = "Leiser"
+            mmCtrlNotifyIcon(eNotifyItems.Next).Text = "Nächster Titel"
+            mmCtrlNotifyIcon(eNotifyItems.Prev).Text = "Vorheriger Titel"
+            mmCtrlNotifyIcon(eNotifyItems.StartStop).Text = "Start/Stop"
 
         Catch ex As Exception
             storeException(ex, Nothing)

@@ -543,15 +543,15 @@ Module modAssistant
     Private Const maxHistoryLength As Integer = 5
 
     ' Konstanten für die API-Endpunkte
-    Private Const chatGPTApiUrl As String = "https://api.openai.com/v1/chat/completions"
+    Private Property chatGPTApiUrl As String = "https://api.openai.com/v1/chat/completions"
     ''' <summary>
     ''' Used only for the key check in ValidateGPTApiKeyAsync.
     ''' </summary>
-    Private Const chatGPTEngineUrl As String = "https://api.openai.com/v1/engines"
-    Private Const chatGPTModelsUrl As String = "https://api.openai.com/v1/models"
-    Private Const GeminiBaseUrl As String = "https://generativelanguage.googleapis.com/v1beta/models"
-    Private Const ClaudeApiUrl As String = "https://api.anthropic.com/v1/messages"
-    Private Const ClaudeModelsUrl As String = "https://api.anthropic.com/v1/models"
+    Private Property chatGPTEngineUrl As String = "https://api.openai.com/v1/engines"
+    Private Property chatGPTModelsUrl As String = "https://api.openai.com/v1/models"
+    Private Property GeminiBaseUrl As String = "https://generativelanguage.googleapis.com/v1beta/models"
+    Private Property ClaudeApiUrl As String = "https://api.anthropic.com/v1/messages"
+    Private Property ClaudeModelsUrl As String = "https://api.anthropic.com/v1/models"
 
 
     ''' <summary>
@@ -599,6 +599,13 @@ Module modAssistant
             GeminiApiKey = readRegistryValue("System\Assistant", "GeminiApiKey", "")
             ClaudeApiKey = readRegistryValue("System\Assistant", "ClaudeApiKey", "")
             OllamaServer = readRegistryValue("System\Assistant", "OllamaServer", "localhost")
+            ' The provider hosts are settings too (scheme and host, e.g. "https://api.openai.com").
+            chatGPTApiUrl = readRegistryValue("System\Assistant", "OpenAIServer", "https://api.openai.com") & "/v1/chat/completions"
+            chatGPTEngineUrl = readRegistryValue("System\Assistant", "OpenAIServer", "https://api.openai.com") & "/v1/engines"
+            chatGPTModelsUrl = readRegistryValue("System\Assistant", "OpenAIServer", "https://api.openai.com") & "/v1/models"
+            GeminiBaseUrl = readRegistryValue("System\Assistant", "GeminiServer", "https://generativelanguage.googleapis.com") & "/v1beta/models"
+            ClaudeApiUrl = readRegistryValue("System\Assistant", "ClaudeServer", "https://api.anthropic.com") & "/v1/messages"
+            ClaudeModelsUrl = readRegistryValue("System\Assistant", "ClaudeServer", "https://api.anthropic.com") & "/v1/models"
 
             ' The registry value is compared against the lower-cased provider Name, so it must be
             ' stored in lower case, e.g. "claude". If nothing matches, CurrentAssistant is Nothing
@@ -872,7 +879,7 @@ Module modAssistant
             Return (From room In RaumPar.Where(Function(room) room.Etage = etage)
                     Select New clSmartHomeRoom With {
                             .name = room.Name,
-                            .aliasName = room.Nicknames.First,
+                            .aliasName = If(room.Nicknames.FirstOrDefault, room.Name),
                             .lights = getLichtStatusObject(room.Name),
                             .windows = getFensterStatusObject(room.Name),
                             .heating = If(room.hatHeizung, If(room.HeatingIsOn, "On", "Off"), "NoHeating"),
@@ -888,7 +895,7 @@ Module modAssistant
         Try
             Return (From light In LichtPar.Where(Function(light) light.Raum = room)
                     Select New clSmartHomeLight With {
-                            .name = light.NickNames.First,
+                            .name = If(light.NickNames.FirstOrDefault, light.Name),
                             .state = light.OnOff
                         }
                     ).ToList
@@ -902,7 +909,7 @@ Module modAssistant
         Try
             Return (From f In FensterPar.Where(Function(f) f.Raum = room)
                     Select New clSmartHomeWindow With {
-                            .name = f.NickNames.First,
+                            .name = If(f.NickNames.FirstOrDefault, f.Name),
                             .closed = f.Closed,
                             .cover = If(f.hasMotor, f.CurPos, 0)
                         }

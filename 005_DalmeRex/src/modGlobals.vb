@@ -50,7 +50,7 @@ Public Module modGlobals
     Friend Property public_frmInfoMessage As frmInfoMessage
     Friend Property public_frmNetScanner As frmNetScanner
     Friend Property public_RemoteControl As frmRemoteControl
-    Friend Property public_frmDebug As frmDebug
+    Friend Property public_frmDebug As DebugForm
     ''' <summary>
     ''' Reading My.Forms creates each default instance if none exists yet, so the first use of this
     ''' module builds all ten forms.

@@ -658,7 +658,7 @@ Module modInit
 
     Public Async Sub check4NewVersion()
         Try
-            Dim FileVersionAdr As String = "http://updates.example/download/Version.txt"
+            Dim FileVersionAdr As String = readRegistryValue("System", "UpdateHost", "http://updates.example").TrimEnd("/"c) & "/download/Version.txt"
             Using MyHttpClient As New HttpClient()
                 Dim NewestVersion As String = Await MyHttpClient.GetStringAsync(FileVersionAdr)
                 Dim IsNewer As Boolean

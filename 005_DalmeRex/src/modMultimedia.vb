@@ -94,7 +94,15 @@ Public Module modMultimedia
     ''' RadioFavorits enthält die Lieblingssender; sie werden in der Registry gespeichert
     ''' </summary>
     Friend Property RadioFavorits As New List(Of clsRadioStation)
-    Private Property RadioServerListUrl As String = "https://all.api.radio-browser.info/json/servers"
+    ''' <summary>
+    ''' The radio directory's server list; its host is the setting System\RadioHost. The servers
+    ''' it names are asked with the same scheme.
+    ''' </summary>
+    Private ReadOnly Property RadioServerListUrl As String
+        Get
+            Return readRegistryValue("System", "RadioHost", "https://all.api.radio-browser.info").TrimEnd("/"c) & "/json/servers"
+        End Get
+    End Property
     Public Class clsRadioServerEntry
         Public Property ip As String
         Public Property name As String
@@ -820,7 +828,7 @@ Public Module modMultimedia
                     strJson = Await client.GetStringAsync(RadioServerListUrl)
                     If strJson IsNot Nothing Then
                         ServerEntries = JsonConvert.DeserializeObject(Of List(Of clsRadioServerEntry))(strJson)
-                        RadioServers = (From Entry In ServerEntries Select String.Format("https://{0}/", Entry.name)).Distinct.ToList
+                        RadioServers = (From Entry In ServerEntries Select String.Format("{0}://{1}/", New Uri(RadioServerListUrl).Scheme, Entry.name)).Distinct.ToList
                     End If
                 Catch ex As Exception
                 End Try
@@ -897,7 +905,7 @@ Public Module modMultimedia
 
             Dim ContainsTerms As List(Of String)
 
-            Dim InputText As String = Regex.Replace(searchTerm, "[\.,;-_]", "")
+            Dim InputText As String = Regex.Replace(searchTerm, "[\.,;\-_]", "")
             InputText = Regex.Replace(InputText, "\s+", " ").Trim()
 
             ' Only the first word is sent to the server as the name search. Every further word

@@ -74,8 +74,12 @@ Public Module modWebServer
         Return retVal
     End Function
 
+    ''' <summary>
+    ''' Stops the listener and ends all sessions. Returns the time-stamped status line the shutdown
+    ''' shows, or the error message.
+    ''' </summary>
     Public Function WebServerStop() As String
-        Dim retVal As String = ""
+        Dim retVal As String = "Webserver gestoppt..."
         Try
             If mainWebCts IsNot Nothing Then
                 Try : mainWebCts.Cancel() : Catch : End Try
@@ -94,12 +98,12 @@ Public Module modWebServer
             SyncLock WebSessions
                 WebSessions.Clear()
             End SyncLock
-            addWebRequestLog("Webserver gestoppt...")
+            addWebRequestLog(retVal)
         Catch ex As Exception
             storeException(ex, "From: modWebServer.WebServerStop()")
             retVal = ex.Message
         End Try
-        Return retVal
+        Return $"{Format(Now, "ddd HH:mm:ss")} {retVal}"
     End Function
 
     Private Async Function mainRequestLoopAsync(token As CancellationToken) As Task
@@ -114,6 +118,7 @@ Public Module modWebServer
             Catch ex As HttpListenerException
                 Exit Do
             Catch ex As Exception
+                If token.IsCancellationRequested OrElse Not listener.IsListening Then Exit Do
                 storeException(ex, "From: modWebServer.mainRequestLoopAsync()")
             End Try
         Loop
@@ -277,6 +282,23 @@ Public Module modWebServer
                     sendText(response, If(cmd.Length >= 3, getMmData(CInt(Val(cmd(1))), CInt(Val(cmd(2)))), ""), "text/plain; charset=utf-8")
                 Case "getWebCam"
                     sendWebCamImage(response, CInt(Val(If(cmd.Length > 1, cmd(1), "-1"))))
+                Case "mmPlay", "mmStop", "mmPause", "mmNext", "mmPrev"
+                    If cmd.Length >= 2 Then mmWebCommand(cmd)
+                    sendText(response, "", "text/plain; charset=utf-8")
+                Case "mmVolumeUp", "mmVolumeDown", "mmVolumeMute"
+                    public_frmMultimedia.Invoke(Sub() public_frmMultimedia.webVolume(cmd(0).Substring("mmVolume".Length)))
+                    sendText(response, "", "text/plain; charset=utf-8")
+                Case "mmSetPlayPos"
+                    If cmd.Length >= 3 Then public_frmMultimedia.Invoke(Sub() public_frmMultimedia.webSetPlayPos(Val(cmd(2))))
+                    sendText(response, "", "text/plain; charset=utf-8")
+                Case "getMediaCover"
+                    sendMediaCover(response, cmd)
+                Case "getMmSource"
+                    sendMmSource(response, cmd)
+                Case "getMediaFile"
+                    sendMediaFile(response, cmd)
+                Case "getVideoTxt"
+                    sendText(response, If(cmd.Length >= 2, CStr(public_frmMultimedia.Invoke(Function() public_frmMultimedia.getVideoText(CInt(Val(cmd(1)))))), ""), "text/plain; charset=utf-8")
                 Case Else
                     response.StatusCode = 404
             End Select
@@ -760,15 +782,221 @@ Public Module modWebServer
     End Sub
 
     ''' <summary>
-    ''' POST Schematic from the Schaltplan page: records 'Kind={...}' joined with '&amp;'. The page
-    ''' keeps the sheets itself; the program takes them through csSchaltplanEditor.updateFromWeb.
+    ''' POST Schematic from the Schaltplan page (saveToServer): records 'Kind={key:value,…}'
+    ''' joined with '&amp;'. Each Sheet record is followed by its Component, Wire, String and Box
+    ''' records. The sheets replace those of the editor through updateFromWeb.
     ''' </summary>
     Private Sub setSchematic(data As String)
         Try
-            addWebRequestLog($"Schaltplan empfangen ({data.Length} Zeichen)")
+            Dim sheets As New ComponentModel.BindingList(Of clSheet)
+            Dim sh As clSheet = Nothing
+            For Each record As String In data.Split("&"c)
+                Dim eq As Integer = record.IndexOf("="c)
+                If eq < 0 Then Continue For
+                Dim kind As String = record.Substring(0, eq)
+                Dim f As Dictionary(Of String, String) = parseWebObject(record.Substring(eq + 1))
+                If kind = "Sheet" Then
+                    sh = New clSheet(webField(f, "name")) With {.Origin = New PointF(CSng(Val(webField(f, "x"))), CSng(Val(webField(f, "y")))),
+                                                                 .Zoom = CSng(Val(webField(f, "z")))}
+                    If sh.Zoom <= 0 Then sh.Zoom = 1
+                    sheets.Add(sh)
+                    Continue For
+                End If
+                If sh Is Nothing Then Continue For
+                Select Case kind
+                    Case "Component"
+                        Dim typ As eCompType
+                        If Not [Enum].TryParse(webField(f, "typ"), typ) Then Continue For
+                        Dim c As New clComponentObject(typ, New PointF(CSng(Val(webField(f, "x"))), CSng(Val(webField(f, "y")))))
+                        With c
+                            .ID = CInt(Val(webField(f, "id")))
+                            .AktorName = webField(f, "aktor")
+                            .SensorName = webField(f, "sensor")
+                            .InportCount = CInt(Val(webField(f, "inport")))
+                            .SchwelleMin = CSng(Val(webField(f, "min")))
+                            .SchwelleMax = CSng(Val(webField(f, "max")))
+                            .Gain = CSng(Val(webField(f, "gain")))
+                            .PWMInterval = CInt(Val(webField(f, "pwmi")))
+                            .ReglerTimeTn = CInt(Val(webField(f, "tn")))
+                            .CntMax = CInt(Val(webField(f, "counter")))
+                            .DurationOn = CInt(Val(webField(f, "on")))
+                            .DurationOff = CInt(Val(webField(f, "off")))
+                            .Mirror = webBool(webField(f, "mirror"))
+                            .Enabled = webBool(webField(f, "enabled"))
+                            .EdgeUp = webBool(webField(f, "edgeUp"))
+                            .EdgeDown = webBool(webField(f, "edgeDown"))
+                            .TimeProgs = TimeProgListFromString(webField(f, "Tcl"))
+                            .Message = webField(f, "message")
+                            ' pinNetList: the net ids of the inputs, then of the output, each ended by ';'.
+                            Dim nets As String() = webField(f, "pinNetList").Split(";"c)
+                            For i As Integer = 0 To .InportCount - 1
+                                If i < nets.Length AndAlso nets(i) <> "" Then
+                                    Dim pin As clComponentPin = .Inport(i)
+                                    pin.NetID = CInt(Val(nets(i)))
+                                    .Inport(i) = pin
+                                End If
+                            Next
+                            If .InportCount < nets.Length AndAlso nets(.InportCount) <> "" Then
+                                Dim pin As clComponentPin = .Outport
+                                pin.NetID = CInt(Val(nets(.InportCount)))
+                                pin.Value = CSng(Val(webField(f, "outport")))
+                                .Outport = pin
+                            End If
+                        End With
+                        sh.Component.Add(c)
+                    Case "Wire"
+                        Dim pts As New List(Of PointF)
+                        For Each pt As String In webField(f, "points").Split("|"c)
+                            Dim xy As String() = pt.Split(";"c)
+                            If xy.Length = 2 Then pts.Add(New PointF(CSng(Val(xy(0))), CSng(Val(xy(1)))))
+                        Next
+                        Dim w As New clWireObject(pts.ToArray) With {.NetID = CInt(Val(webField(f, "id"))),
+                                                                    .SignalType = CType(CInt(Val(webField(f, "typ"))), eSignalType)}
+                        For Each nd As String In webField(f, "nodes").Split("|"c)
+                            Dim cp As String() = nd.Split(";"c)
+                            If cp.Length = 2 Then w.Nodes.Add(New tNode(CInt(Val(cp(0))), CInt(Val(cp(1)))))
+                        Next
+                        sh.Wire.Add(w)
+                    Case "String"
+                        Dim t As New clStringObject(webField(f, "text"), New PointF(CSng(Val(webField(f, "x"))), CSng(Val(webField(f, "y")))), Color.White, Color.Transparent)
+                        With t
+                            .FontFamily = webField(f, "font")
+                            .FontSize = CSng(Val(webField(f, "fontSize")))
+                            .FontStyle = webField(f, "fontStyle")
+                            .rgbaForeColor = webField(f, "foreColor").Replace("#", ",")
+                            .rgbaBackColor = webField(f, "backColor").Replace("#", ",")
+                        End With
+                        sh.TextString.Add(t)
+                    Case "Box"
+                        Dim b As New clTextBoxObject(webField(f, "title"), New PointF(CSng(Val(webField(f, "x"))), CSng(Val(webField(f, "y")))),
+                                                     New SizeF(CSng(Val(webField(f, "w"))), CSng(Val(webField(f, "h")))))
+                        b.rgbaForeColor = webField(f, "foreColor").Replace("#", ",")
+                        b.rgbaBackColor = webField(f, "backColor").Replace("#", ",")
+                        sh.TextBox.Add(b)
+                End Select
+            Next
+            If sheets.Count = 0 Then Exit Sub
+            Dim editor As csSchaltplanEditor = public_frmSchaltplan.csSchaltplanEditor
+            editor.Invoke(Sub() editor.updateFromWeb(sheets))
+            addWebRequestLog($"Schaltplan übernommen ({sheets.Count} Seiten)")
         Catch ex As Exception
             storeException(ex, "From: modWebServer.setSchematic()")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A record body '{key:value,key:'text',…}' as key/value pairs. Quotes are removed and the
+    ''' %auml%-style marks of placeUml are turned back into their characters.
+    ''' </summary>
+    Private Function parseWebObject(body As String) As Dictionary(Of String, String)
+        Dim result As New Dictionary(Of String, String)
+        body = body.Trim.TrimStart("{"c).TrimEnd("}"c)
+        Dim parts As New List(Of String)
+        Dim cur As New StringBuilder
+        Dim inQuote As Boolean
+        For Each ch As Char In body
+            If ch = "'"c Then
+                inQuote = Not inQuote
+            ElseIf ch = ","c AndAlso Not inQuote Then
+                parts.Add(cur.ToString) : cur.Clear()
+            Else
+                cur.Append(ch)
+            End If
+        Next
+        parts.Add(cur.ToString)
+        Dim marks As String(,) = {{"%auml%", "ä"}, {"%Auml%", "Ä"}, {"%ouml%", "ö"}, {"%Ouml%", "Ö"}, {"%uuml%", "ü"}, {"%Uuml%", "Ü"}, {"%szlig%", "ß"}, {"%apos%", "'"}}
+        For Each part As String In parts
+            Dim c As Integer = part.IndexOf(":"c)
+            If c < 0 Then Continue For
+            Dim value As String = part.Substring(c + 1)
+            For m As Integer = 0 To marks.GetLength(0) - 1
+                value = value.Replace(marks(m, 0), marks(m, 1))
+            Next
+            result(part.Substring(0, c).Trim) = value
+        Next
+        Return result
+    End Function
+
+    Private Function webField(f As Dictionary(Of String, String), key As String) As String
+        Dim value As String = Nothing
+        Return If(f.TryGetValue(key, value), value, "")
+    End Function
+
+#End Region
+
+#Region "Multimedia player"
+
+    ''' <summary>
+    ''' mmPlay_&lt;typ&gt;_&lt;ref&gt;, mmStop_&lt;typ&gt;, mmPause_&lt;typ&gt;, mmNext_&lt;typ&gt;, mmPrev_&lt;typ&gt;:
+    ''' the page drives the player of the Multimedia screen on its own thread.
+    ''' </summary>
+    Private Sub mmWebCommand(cmd As String())
+        Dim typ As mmType = CType(CInt(Val(cmd(1))), mmType)
+        Dim frm As frmMultimedia = public_frmMultimedia
+        Select Case cmd(0)
+            Case "mmPlay" : If cmd.Length >= 3 Then frm.Invoke(Sub() frm.webPlay(typ, CInt(Val(cmd(2)))))
+            Case "mmStop" : frm.Invoke(Sub() frm.webStop(typ))
+            Case "mmPause" : frm.Invoke(Sub() frm.webPause(typ))
+            Case "mmNext" : frm.Invoke(Sub() frm.webStep(typ, 1))
+            Case "mmPrev" : frm.Invoke(Sub() frm.webStep(typ, -1))
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' The media file of getMmSource_/getMediaFile_/getMediaCover_ &lt;typ&gt;_&lt;ref&gt;; ref "current"
+    ''' is the title playing now.
+    ''' </summary>
+    Private Function getWebMediaFile(cmd As String()) As String
+        If cmd.Length < 3 Then Return Nothing
+        Dim typ As mmType = CType(CInt(Val(cmd(1))), mmType)
+        If cmd(2).Equals("current", StringComparison.OrdinalIgnoreCase) Then Return mmFileName(mmType.Musik)
+        Return CStr(public_frmMultimedia.Invoke(Function() public_frmMultimedia.getMediaFilePath(typ, CInt(Val(cmd(2))))))
+    End Function
+
+    ''' <summary>
+    ''' getMediaCover_&lt;typ&gt;_&lt;ref&gt;: the cover of a title as PNG.
+    ''' </summary>
+    Private Sub sendMediaCover(response As HttpListenerResponse, cmd As String())
+        Dim file As String = getWebMediaFile(cmd)
+        Dim img As Image = CType(public_frmMultimedia.Invoke(Function() public_frmMultimedia.getCoverImage(file)), Image)
+        sendImage(response, img, ImageFormat.Png)
+    End Sub
+
+    ''' <summary>
+    ''' getMmSource_&lt;typ&gt;_&lt;ref&gt;_&lt;w&gt;_&lt;h&gt;: a photo fitted into w x h as JPEG.
+    ''' </summary>
+    Private Sub sendMmSource(response As HttpListenerResponse, cmd As String())
+        Dim file As String = getWebMediaFile(cmd)
+        If String.IsNullOrEmpty(file) OrElse Not IO.File.Exists(file) Then
+            response.StatusCode = 404
+            Exit Sub
+        End If
+        Using src As Image = Image.FromFile(file)
+            Dim w As Integer = If(cmd.Length >= 4, CInt(Val(cmd(3))), src.Width)
+            Dim h As Integer = If(cmd.Length >= 5, CInt(Val(cmd(4))), src.Height)
+            Dim scale As Double = Math.Min(Math.Max(1, w) / src.Width, Math.Max(1, h) / src.Height)
+            Using bmp As New Bitmap(Math.Max(1, CInt(src.Width * scale)), Math.Max(1, CInt(src.Height * scale)))
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.DrawImage(src, 0, 0, bmp.Width, bmp.Height)
+                End Using
+                sendImage(response, bmp, ImageFormat.Jpeg)
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' getMediaFile_&lt;typ&gt;_&lt;ref&gt;: the media file itself, for the browser's own player.
+    ''' </summary>
+    Private Sub sendMediaFile(response As HttpListenerResponse, cmd As String())
+        Dim file As String = getWebMediaFile(cmd)
+        If String.IsNullOrEmpty(file) OrElse Not IO.File.Exists(file) Then
+            response.StatusCode = 404
+            Exit Sub
+        End If
+        Dim data As Byte() = IO.File.ReadAllBytes(file)
+        response.ContentType = getContentType(file)
+        response.ContentLength64 = data.Length
+        response.OutputStream.Write(data, 0, data.Length)
     End Sub
 
 #End Region

@@ -17,7 +17,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.DebugTool.DebugForm
+            Me.MainForm = New Global.DalmeRex.DebugForm()
         End Sub
     End Class
 End Namespace

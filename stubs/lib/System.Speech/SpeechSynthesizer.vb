@@ -1,6 +1,7 @@
 ' Stand-in for System.Speech (Windows text-to-speech; Mono has no System.Speech.dll). Only the
-' members the SpeechServer (006) calls. The voices are espeak-ng's German and English voices, and
-' Speak really speaks into the WAV file through Debian's `espeak-ng` (stubs/lib/espeak-ng).
+' members the SpeechServer (006) and DalmeRex's clsAudioTools (005) call. The voices are
+' espeak-ng's German and English voices, and Speak/SpeakSsml really speak into the WAV file
+' through Debian's `espeak-ng` (stubs/lib/espeak-ng).
 Imports System.Collections.ObjectModel
 Imports System.Globalization
 
@@ -54,6 +55,10 @@ Namespace System.Speech.Synthesis
 
         Public Sub Speak(textToSpeak As String)
             EspeakNg.SpeakToWave(textToSpeak, If(m_Voice Is Nothing, "", m_Voice.Id), m_WaveFile)
+        End Sub
+
+        Public Sub SpeakSsml(textToSpeak As String)
+            EspeakNg.SpeakToWave(textToSpeak, If(m_Voice Is Nothing, "", m_Voice.Id), m_WaveFile, True)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,397 @@
+Imports System.Drawing.Drawing2D
+Imports System.Reflection
+Imports System.Threading
+Imports DalmeRex
+Imports DalmeRex.modPublic
+
+''' <summary>
+''' Issue 6: the Haus screen — plan view and plan editor (csGrafikEditor), the csHaus* panels and
+''' the window/light parameters they edit — driven through the program's own classes.
+''' </summary>
+<Collection("HouseGlobals")>
+Public Class HouseTests
+
+    Private Shared Sub RunUi(body As Action)
+        Dim err As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Try
+                                    body()
+                                Catch ex As Exception
+                                    err = ex
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If err IsNot Nothing Then Throw New Exception(err.Message, err)
+    End Sub
+
+    ''' <summary>
+    ''' Calls the control's protected On&lt;name&gt;, as the real input would.
+    ''' </summary>
+    Private Shared Sub Raise(ctrl As Control, name As String, arg As EventArgs)
+        Dim m = GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        m.Invoke(ctrl, New Object() {arg})
+    End Sub
+
+    Private Shared Sub Mouse(ctrl As Control, name As String, x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left, Optional clicks As Integer = 1)
+        Raise(ctrl, name, New MouseEventArgs(button, clicks, x, y, 0))
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+        Return CType(parent.Controls.Find(name, True).First, T)
+    End Function
+
+    Private Shared Sub ResetGlobals()
+        SystemBoot = False
+        SaveSettingsEnabled = True
+        RaumPar.Clear()
+        FensterPar.Clear()
+        LichtPar.Clear()
+        GrafikPar.Clear()
+        modGlobals.SMController.Clear()
+        cMasterAutomatik.Master = True
+        cMasterAutomatik.Zeit = True
+    End Sub
+
+    ''' <summary>
+    ''' An editor with its plan picture box on a shown form, as frmHaus sets it up.
+    ''' </summary>
+    Private Shared Function NewEditor(ByRef pb As PictureBox, ByRef f As Form) As csGrafikEditor
+        f = New Form With {.Width = 1200, .Height = 800, .ShowInTaskbar = False}
+        pb = New PictureBox With {.Bounds = New Rectangle(0, 0, 500, 400)}
+        Dim ed As New csGrafikEditor With {.Bounds = New Rectangle(510, 0, 600, 760)}
+        f.Controls.Add(pb)
+        f.Controls.Add(ed)
+        f.Show()
+        Application.DoEvents()
+        ed.setPicBox(pb)
+        Return ed
+    End Function
+
+    Private Shared Function AddObject(ed As csGrafikEditor, etage As Integer, typ As eHausObjType, name As String, r As Rectangle) As csGrafikEditor.tGrafikObject
+        Dim go As New csGrafikEditor.tGrafikObject With {.Name = name, .Closed = True}
+        go.HausObjectTyp = typ
+        go.Path.AddPolygon({New PointF(r.Left, r.Top), New PointF(r.Right, r.Top), New PointF(r.Right, r.Bottom), New PointF(r.Left, r.Bottom)})
+        ed.GrafikObjects(etage).Add(go)
+        Return go
+    End Function
+
+    ' Job 10: a click in the plan selects the light (SelectedObjectChanged with its parameter),
+    ' a double click asks to switch it, and another floor shows its own objects.
+    <Fact>
+    Public Sub PlanView_ClickSelectsLight_DoubleClickAsksToSwitch()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim pb As PictureBox = Nothing, f As Form = Nothing
+                  Dim ed = NewEditor(pb, f)
+                  Using f
+                      AddObject(ed, 0, eHausObjType.Raum, "Wohnen", New Rectangle(20, 20, 200, 150))
+                      AddObject(ed, 0, eHausObjType.Licht, "Deckenlicht", New Rectangle(100, 80, 20, 20))
+                      AddObject(ed, 1, eHausObjType.Raum, "Keller", New Rectangle(20, 20, 100, 100))
+                      ed.TidyParameter()
+                      Assert.Equal(2, RaumPar.Count)
+                      Assert.Single(LichtPar)
+
+                      Dim selected As New List(Of String)
+                      Dim dbl As New List(Of String)
+                      AddHandler ed.SelectedObjectChanged, Sub(t, id) selected.Add(t.ToString & ":" & id)
+                      AddHandler ed.SelectedObjectDblClick, Sub(t, id) dbl.Add(t.ToString & ":" & id)
+
+                      Mouse(pb, "OnMouseDown", 110, 90)
+                      Assert.Equal("Licht:0", selected.Last)
+                      Assert.Equal(eHausObjType.Licht, ed.ActivObjectTyp)
+
+                      Mouse(pb, "OnMouseDoubleClick", 110, 90, MouseButtons.Left, 2)
+                      Assert.Equal(New String() {"Licht:0"}, dbl.ToArray)
+
+                      Mouse(pb, "OnMouseDown", 50, 50)
+                      Assert.Equal("Raum:" & RaumPar.FindIndex(Function(p) p.Name = "Wohnen"), selected.Last)
+
+                      ed.Etage = 1
+                      Assert.Equal(eHausObjType.None, ed.ActivObjectTyp)
+                      Mouse(pb, "OnMouseDown", 50, 50)
+                      Assert.Equal("Raum:" & RaumPar.FindIndex(Function(p) p.Name = "Keller"), selected.Last)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 19: in edit mode a figure is drawn with the mouse, renamed, saved to the settings and
+    ' read back by a new editor (as after a restart).
+    <Fact>
+    Public Sub Editor_DrawRenameSaveAndLoad()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim pb As PictureBox = Nothing, f As Form = Nothing
+                  Dim ed = NewEditor(pb, f)
+                  Using f
+                      ed.EditMode = True
+                      Raise(Find(Of Button)(ed, "btn_AddObject"), "OnClick", EventArgs.Empty)
+                      Mouse(pb, "OnMouseDown", 40, 40)
+                      Mouse(pb, "OnMouseMove", 240, 40, MouseButtons.None)
+                      Mouse(pb, "OnMouseDown", 240, 40)
+                      Mouse(pb, "OnMouseMove", 240, 200, MouseButtons.None)
+                      Mouse(pb, "OnMouseDown", 240, 200)
+                      Mouse(pb, "OnMouseDown", 240, 200, MouseButtons.Right)
+
+                      Assert.Single(ed.GrafikObjects(0))
+                      Dim go = ed.GrafikObjects(0)(0)
+                      Assert.Equal("Grafik1", go.Name)
+                      Assert.Equal(3, go.Path.PointCount)
+
+                      Dim txt = Find(Of TextBox)(ed, "txt_ObjName")
+                      txt.Text = "Wand"
+                      Raise(txt, "OnKeyUp", New KeyEventArgs(Keys.D))
+                      Raise(Find(Of Button)(ed, "btn_ObjektlistEditName"), "OnClick", EventArgs.Empty)
+                      Assert.Equal("Wand", go.Name)
+
+                      ed.saveObjectsToReg(False)
+                  End Using
+
+                  Dim pb2 As PictureBox = Nothing, f2 As Form = Nothing
+                  Dim ed2 = NewEditor(pb2, f2)
+                  Using f2
+                      ed2.loadObjectsFromReg()
+                      Assert.Single(ed2.GrafikObjects(0))
+                      Assert.Equal("Wand", ed2.GrafikObjects(0)(0).Name)
+                      Assert.Equal(New PointF(240, 200), ed2.GrafikObjects(0)(0).Path.PathPoints(2))
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 19: objects are deleted with the delete button, their parameters with them.
+    <Fact>
+    Public Sub Editor_DeleteRemovesObjectAndParameter()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim pb As PictureBox = Nothing, f As Form = Nothing
+                  Dim ed = NewEditor(pb, f)
+                  Using f
+                      AddObject(ed, 0, eHausObjType.Fenster, "Fenster1", New Rectangle(50, 50, 40, 10))
+                      ed.TidyParameter()
+                      Assert.Single(FensterPar)
+                      ed.EditMode = True
+                      Find(Of CheckBox)(ed, "chk_DeleteConfirm").Checked = False
+                      ed.setActivObject(0)
+                      Raise(Find(Of Button)(ed, "btn_ObjectDel"), "OnClick", EventArgs.Empty)
+                      Assert.Empty(ed.GrafikObjects(0))
+                      Assert.Empty(FensterPar)
+                      Assert.False(ed.ParameterExists("Fenster1"))
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 11: the master switch sets the global automation flag and every window's timer.
+    <Fact>
+    Public Sub Master_AutomatikSwitchSetsGlobalFlag()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim m As New csHausMaster
+                  Using f As New Form With {.ShowInTaskbar = False}
+                      f.Controls.Add(m)
+                      f.Show()
+                      m.csOnOff_MasterAutomatik.Value = True
+                      Mouse(m.csOnOff_MasterAutomatik.PicBox, "OnMouseDown", 5, 5)
+                      Assert.False(cMasterAutomatik.Master)
+                      Mouse(m.csOnOff_MasterAutomatik.PicBox, "OnMouseDown", 5, 5)
+                      Assert.True(cMasterAutomatik.Master)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 12: the time program switch of csHausZeit is stored in the window's parameters.
+    <Fact>
+    Public Sub Zeit_SwitchStoresTimeControlOfWindow()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim fp As New clFensterParameter With {.Name = "Fenster1", .hasMotor = True}
+                  FensterPar.Add(fp)
+                  Dim z As New csHausZeit
+                  Using f As New Form With {.ShowInTaskbar = False}
+                      f.Controls.Add(z)
+                      f.Show()
+                      z.setParameter(fp, 0)
+                      Assert.True(z.csOnOff_Zeit.Enabled)
+                      Mouse(z.csOnOff_Zeit.PicBox, "OnMouseDown", 5, 5)
+                      Assert.True(FensterPar(0).TimeControlOnOff)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 13: a sun-protection slider of csHausSonne writes its value into the window's Sun.
+    <Fact>
+    Public Sub Sonne_SliderStoresLightnessUp()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim fp As New clFensterParameter With {.Name = "Fenster1", .hasMotor = True}
+                  FensterPar.Add(fp)
+                  Dim s As New csHausSonne
+                  Using f As New Form With {.ShowInTaskbar = False}
+                      f.Controls.Add(s)
+                      f.Show()
+                      s.setParameter(fp, 0)
+                      s.csUpDown_RollSonneHoch.Value = 33
+                      ' The slider raises Click when the mouse is released over its track.
+                      Mouse(s.csUpDown_RollSonneHoch.Controls(0), "OnMouseUp", 5, 5)
+                      Assert.Equal(33, FensterPar(0).Sun.LightnessUp)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 15: the frost switch of csHausWindEis turns the window's ice lock rule on and off; off
+    ' also releases a set lock.
+    <Fact>
+    Public Sub WindEis_IceSwitchStoresOnOff()
+        RunUi(Sub()
+                  ResetGlobals()
+                  cMasterAutomatik.EisWind = True
+                  Dim fp As New clFensterParameter With {.Name = "Fenster1", .hasMotor = True}
+                  fp.Ice.Locked = True
+                  FensterPar.Add(fp)
+                  Dim w As New csHausWindEis
+                  Using f As New Form With {.ShowInTaskbar = False}
+                      f.Controls.Add(w)
+                      f.Show()
+                      w.setParameter(fp, 0)
+                      w.csOnOff_RollEis.Value = True
+                      Mouse(w.csOnOff_RollEis.PicBox, "OnMouseDown", 5, 5)
+                      Assert.False(FensterPar(0).Ice.OnOff)
+                      Assert.False(FensterPar(0).Ice.Locked)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 16: the timer switch of csHausLicht (auto-off after a time) is stored in the light's fx.
+    <Fact>
+    Public Sub Licht_AutoZeitSwitchStoresFx()
+        RunUi(Sub()
+                  ResetGlobals()
+                  cMasterAutomatik.Licht = True
+                  Dim lp As New clLichtParameter With {.Name = "Licht1"}
+                  lp.fx.MasterOnOff = True
+                  LichtPar.Add(lp)
+                  Dim l As New csHausLicht
+                  Using f As New Form With {.ShowInTaskbar = False}
+                      f.Controls.Add(l)
+                      f.Show()
+                      l.setParameter(lp, 0)
+                      Dim before As Boolean = l.csOnOff_LichtAutoZeit.Value
+                      Mouse(l.csOnOff_LichtAutoZeit.PicBox, "OnMouseDown", 5, 5)
+                      Assert.Equal(Not before, LichtPar(0).fx.ZeitOnOff)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 20/21: the light's "Ins Steuergerät übertragen" sets its output port to on/off mode on
+    ' the actor's controller (setPortMode, which frmHaus sends to the device).
+    <Fact>
+    Public Sub Editor_TransferLightSetsPortMode()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim ctrl As New modPublic.clSMController("Ctrl1", "127.0.0.2", 80, True)
+                  ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "L1", .Port = 3, .Controller = ctrl})
+                  modGlobals.SMController.Add(ctrl)
+                  Dim pb As PictureBox = Nothing, f As Form = Nothing
+                  Dim ed = NewEditor(pb, f)
+                  Using f
+                      AddObject(ed, 0, eHausObjType.Licht, "Licht1", New Rectangle(50, 50, 20, 20))
+                      ed.TidyParameter()
+                      LichtPar(0).Aktor = "L1"
+                      Dim calls As New List(Of String)
+                      AddHandler ed.setPortMode, Sub(c, rw, port, mode, motor, dir) calls.Add(c.Name & ":" & port & ":" & mode.ToString)
+                      ed.EditMode = True
+                      ed.setActivObject(0)
+                      Raise(Find(Of Button)(ed, "btn_rwDalmeRexLicht"), "OnClick", EventArgs.Empty)
+                      Assert.Equal(New String() {"Ctrl1:3:EinAus"}, calls.ToArray)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Jobs 10/19: on the Haus screen the floor buttons switch the plan's floor and the last page
+    ' button opens the plan editor (edit mode), the first one returns to the plan view.
+    <Fact>
+    Public Sub HausScreen_FloorAndPageButtons()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Using f As New frmHaus With {.ShowInTaskbar = False, .Size = New Size(1300, 800)}
+                      f.Show()
+                      Application.DoEvents()
+                      Raise(f.rb_HausEtage(1), "OnClick", EventArgs.Empty)
+                      Assert.Equal(1, f.csHausEditor.Etage)
+                      Raise(f.rb_HausEtage(0), "OnClick", EventArgs.Empty)
+                      Assert.Equal(0, f.csHausEditor.Etage)
+
+                      Raise(f.rb_HausSettings(f.rb_HausSettings.Count - 1), "OnClick", EventArgs.Empty)
+                      Assert.True(f.csHausEditor.EditMode)
+                      Assert.True(f.csHausEditor.Visible)
+                      Raise(f.rb_HausSettings(0), "OnClick", EventArgs.Empty)
+                      Assert.False(f.csHausEditor.EditMode)
+                      Assert.True(f.csHausMaster.Visible)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 20: "simulate object event" of the Haus screen toggles a light as if its actor had
+    ' reported it (the handler Ctrl+double-click in the plan raises).
+    <Fact>
+    Public Sub HausScreen_SimulateLightEvent()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim ctrl As New modPublic.clSMController("Ctrl1", "127.0.0.2", 80, True)
+                  ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "L1", .Port = 3, .Controller = ctrl})
+                  modGlobals.SMController.Add(ctrl)
+                  LichtPar.Add(New clLichtParameter With {.Name = "Licht1", .Aktor = "L1"})
+                  Using f As New frmHaus With {.ShowInTaskbar = False}
+                      f.Show()
+                      Application.DoEvents()
+                      Dim m = GetType(frmHaus).GetMethod("csHausEditor_SimulateObjectEvent", BindingFlags.NonPublic Or BindingFlags.Instance)
+                      m.Invoke(f, New Object() {eHausObjType.Licht, 0})
+                      Assert.True(LichtPar(0).OnOff)
+                      Assert.Single(LichtPar(0).EventLog)
+                      m.Invoke(f, New Object() {eHausObjType.Licht, 0})
+                      Assert.False(LichtPar(0).OnOff)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 82: the sun position is computed from date and place: high at a summer noon, below the
+    ' horizon at a winter midnight.
+    <Fact>
+    Public Sub SunPosition_DayAndNight()
+        modGlobals.Standort.GeoLat = 50
+        modGlobals.Standort.GeoLon = 10
+        Assert.True(modGeografics.getSunPosition(New Date(2024, 6, 21, 13, 0, 0)).Height > 30)
+        Assert.True(modGeografics.getSunPosition(New Date(2024, 12, 21, 0, 30, 0)).Height < 0)
+    End Sub
+
+    ' Job 10/80: a window's sun angle follows its position on the plan: a window on the south wall
+    ' of a room faces the light coming from the south (0° = north, into the room).
+    <Fact>
+    Public Sub Editor_WindowSunAngleFromPlan()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Dim pb As PictureBox = Nothing, f As Form = Nothing
+                  Dim ed = NewEditor(pb, f)
+                  Using f
+                      AddObject(ed, 0, eHausObjType.Raum, "Kind", New Rectangle(100, 100, 100, 100))
+                      ed.TidyParameter()
+                      ed.EditMode = True
+                      Raise(Find(Of Button)(ed, "btn_AddObject"), "OnClick", EventArgs.Empty)
+                      Mouse(pb, "OnMouseDown", 130, 200)
+                      Mouse(pb, "OnMouseMove", 170, 200, MouseButtons.None)
+                      Mouse(pb, "OnMouseDown", 170, 200)
+                      Mouse(pb, "OnMouseDown", 170, 200, MouseButtons.Right)
+                      Dim win = ed.GrafikObjects(0).Last
+                      Dim tab = Find(Of TabControl)(ed, "TabObjectType")
+                      tab.SelectedIndex = CInt(eHausObjType.Fenster)
+                      Raise(tab, "OnClick", EventArgs.Empty)
+                      Assert.Equal(eHausObjType.Fenster, win.HausObjectTyp)
+                      Dim fp = FensterPar.Find(Function(p) p.Name = win.Name)
+                      Assert.NotNull(fp)
+                      Assert.Equal("Kind", fp.Raum)
+                      Assert.Equal(0.0F, ed.getFensterSonnenWinkel(win.Name), 1)
+                  End Using
+              End Sub)
+    End Sub
+
+End Class
