@@ -684,13 +684,16 @@ Public Class clsCamera
             Dim httpWebRequest As HttpWebRequest = TryCast(WebRequest.Create(Url.ToString()), HttpWebRequest)
             httpWebRequest.Credentials = New NetworkCredential(User, Pwd)
             httpWebRequest.Timeout = TimeOut
-            Dim httpWebResponse As HttpWebResponse = TryCast(httpWebRequest.GetResponse(), HttpWebResponse)
-            ' The previous image becomes the reference before the new one is stored, so the
-            ' history tick compares two consecutive snapshots.
-            If m_Image IsNot Nothing Then
-                m_ImageOld = m_Image.Clone
-            End If
-            m_Image = Image.FromStream(httpWebResponse.GetResponseStream())
+            ' The response is closed after the picture is copied out of it, so the connection
+            ' goes back to the pool for the next snapshot.
+            Using httpWebResponse As HttpWebResponse = TryCast(httpWebRequest.GetResponse(), HttpWebResponse)
+                ' The previous image becomes the reference before the new one is stored, so the
+                ' history tick compares two consecutive snapshots.
+                If m_Image IsNot Nothing Then
+                    m_ImageOld = m_Image.Clone
+                End If
+                m_Image = New Bitmap(Image.FromStream(httpWebResponse.GetResponseStream()))
+            End Using
         Catch ex As WebException
             Dim s As String = ex.Message
         Catch ex As Exception

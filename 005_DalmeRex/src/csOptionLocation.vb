@@ -104,9 +104,9 @@ Public Class csOptionLocation
             Standort.GeoLon = readRegistryValue("Optionen", "LängenGrad", 10.0F)
             Standort.Zoom = readRegistryValue("Optionen", "Zoom", 6)
             Standort.MapLayer = readRegistryValue("Optionen", "MapLayer", "")
-            ' Any stored value other than 12 or 18, including the default 0, selects 6°, and Apply
-            ' then saves 6.
-            Standort.DämmerungsWinkel = readRegistryValue("Optionen", "DämmerungsVerhalten", 0)
+            ' Any stored value other than 12 or 18 selects 6°, and Apply then saves 6. Without a
+            ' stored value the angle is 6°.
+            Standort.DämmerungsWinkel = readRegistryValue("Optionen", "DämmerungsVerhalten", 6)
             m_Standort = Standort
 
             Lab_CurrentCountry.Text = m_Standort.Country

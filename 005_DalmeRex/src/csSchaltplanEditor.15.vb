@@ -152,8 +152,9 @@ Partial Public Class csSchaltplanEditor
                     Dim comp = Sheets(ipage).Component(icomp)
                     ' The stored component name is the Like pattern, not the incoming name. A
                     ' component named "Temp*" reacts to "Temp1" and "Temp2". Every matching
-                    ' component is updated, not just the first.
-                    If (comp.CompType = eCompType.Sensor Or comp.CompType = eCompType.Kontakt) AndAlso SensorName Like comp.SensorName Then
+                    ' component is updated, not just the first. Case is ignored, as the settings may
+                    ' hand the names back in lower case.
+                    If (comp.CompType = eCompType.Sensor Or comp.CompType = eCompType.Kontakt) AndAlso SensorName.ToLower Like comp.SensorName.ToLower Then
                         ' The pin is changed on a local copy and written back through Outport and
                         ' the list indexer. This works whether the pin and component are classes
                         ' or structures.
@@ -185,7 +186,7 @@ Partial Public Class csSchaltplanEditor
             For ipage = 0 To Sheets.Count - 1
                 For icomp = 0 To Sheets(ipage).Component.Count - 1
                     Dim comp = Sheets(ipage).Component(icomp)
-                    If (comp.CompType = eCompType.Sensor Or comp.CompType = eCompType.Kontakt) AndAlso SensorName Like comp.SensorName Then
+                    If (comp.CompType = eCompType.Sensor Or comp.CompType = eCompType.Kontakt) AndAlso SensorName.ToLower Like comp.SensorName.ToLower Then
                         Dim pin = comp.Outport
                         pin.Value = Value
                         pin.SignalType = eSignalType.Analog
@@ -218,7 +219,7 @@ Partial Public Class csSchaltplanEditor
                     ' An actor change also drives Sensor and Kontakt components whose SensorName
                     ' pattern matches the actor name, so one name can feed both kinds of
                     ' component.
-                    If (comp.CompType = eCompType.Sensor Or comp.CompType = eCompType.Kontakt) AndAlso AktorName Like comp.SensorName Then
+                    If (comp.CompType = eCompType.Sensor Or comp.CompType = eCompType.Kontakt) AndAlso AktorName.ToLower Like comp.SensorName.ToLower Then
                         Dim pin = comp.Outport
                         ' Val converts True to -1 and False to 0, so Math.Abs turns on into 1 and
                         ' off into 0.
@@ -233,7 +234,7 @@ Partial Public Class csSchaltplanEditor
                     End If
 
                     'Aktoren finden
-                    If (comp.CompType = eCompType.Aktor) AndAlso AktorName Like comp.AktorName Then
+                    If (comp.CompType = eCompType.Aktor) AndAlso AktorName.ToLower Like comp.AktorName.ToLower Then
                         ' The actor state always goes to the last inport (index PinCount - 1). A
                         ' component with PinCount 0 gives index -1, and the exception ends the
                         ' whole scan, so later sheets get no update.
@@ -267,7 +268,7 @@ Partial Public Class csSchaltplanEditor
                     Dim comp = Sheets(ipage).Component(icomp)
                     ' Only Sensor components take motor positions; Kontakt components are skipped,
                     ' unlike in SensorChanged.
-                    If comp.CompType = eCompType.Sensor AndAlso AktorName Like comp.SensorName Then
+                    If comp.CompType = eCompType.Sensor AndAlso AktorName.ToLower Like comp.SensorName.ToLower Then
                         Dim pin = comp.Outport
                         pin.Value = Position
                         pin.SignalType = eSignalType.Analog

@@ -33,17 +33,20 @@ Partial Friend Class frmInfo
             lab_eingeschalteteLichter.AddRange({lab_eingeschalteteLichter0, lab_eingeschalteteLichter1, lab_eingeschalteteLichter2})
             For x As Integer = 0 To lab_eingeschalteteLichter.Count - 1
                 ' The index passed along picks the floor row in both the label lists and the
-                ' RaumPar Etage numbers.
-                AddHandler lab_eingeschalteteLichter(x).Click, Sub(sender As Object, e As System.EventArgs) lab_eingeschalteteLichter_Click(sender, e, x)
-                AddHandler lab_eingeschalteteLichter(x).DoubleClick, Sub(sender As Object, e As System.EventArgs) lab_eingeschalteteLichter_DoubleClick(sender, e, x)
-                AddHandler lab_eingeschalteteLichter(x).TextChanged, Sub(sender As Object, e As System.EventArgs) lab_eingeschalteteLichter_TextChanged(sender, e, x)
+                ' RaumPar Etage numbers. Each handler keeps its own index; the loop variable
+                ' itself ends at Count.
+                Dim idx As Integer = x
+                AddHandler lab_eingeschalteteLichter(x).Click, Sub(sender As Object, e As System.EventArgs) lab_eingeschalteteLichter_Click(sender, e, idx)
+                AddHandler lab_eingeschalteteLichter(x).DoubleClick, Sub(sender As Object, e As System.EventArgs) lab_eingeschalteteLichter_DoubleClick(sender, e, idx)
+                AddHandler lab_eingeschalteteLichter(x).TextChanged, Sub(sender As Object, e As System.EventArgs) lab_eingeschalteteLichter_TextChanged(sender, e, idx)
             Next
             'die Fenster
             lab_offeneFenster.AddRange({lab_offeneFenster0, lab_offeneFenster1, lab_offeneFenster2})
             For x As Integer = 0 To lab_offeneFenster.Count - 1
-                AddHandler lab_offeneFenster(x).Click, Sub(sender As Object, e As System.EventArgs) lab_offeneFenster_Click(sender, e, x)
-                AddHandler lab_offeneFenster(x).DoubleClick, Sub(sender As Object, e As System.EventArgs) lab_offeneFenster_DoubleClick(sender, e, x)
-                AddHandler lab_offeneFenster(x).TextChanged, Sub(sender As Object, e As System.EventArgs) lab_offeneFenster_TextChanged(sender, e, x)
+                Dim idx As Integer = x
+                AddHandler lab_offeneFenster(x).Click, Sub(sender As Object, e As System.EventArgs) lab_offeneFenster_Click(sender, e, idx)
+                AddHandler lab_offeneFenster(x).DoubleClick, Sub(sender As Object, e As System.EventArgs) lab_offeneFenster_DoubleClick(sender, e, idx)
+                AddHandler lab_offeneFenster(x).TextChanged, Sub(sender As Object, e As System.EventArgs) lab_offeneFenster_TextChanged(sender, e, idx)
             Next
             'etagen
             lab_Etage.AddRange({lab_Etage0, lab_Etage1, lab_Etage2})

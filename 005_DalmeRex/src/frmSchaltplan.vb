@@ -87,6 +87,8 @@ Partial Friend Class frmSchaltplan
 
     Private Sub csSchaltplanEditor_ExecuteAktor(ByVal AktorName As String, ByVal Value As Integer) Handles csSchaltplanEditor.ExecuteAktor
         Try
+            ' Actor, motor and macro commands of the schematic go out only while its automatic is on.
+            If Not cMasterAutomatik.Schaltplan Then Exit Sub
             Dim Aktors = getMatchedAktors(AktorName)
             If Not IsNothing(Aktors) Then
                 For Each A In Aktors
@@ -101,6 +103,7 @@ Partial Friend Class frmSchaltplan
 
     Private Sub csSchaltplanEditor_ExecuteMotor(ByVal MotorName As String, ByVal Value As Integer) Handles csSchaltplanEditor.ExecuteMotor
         Try
+            If Not cMasterAutomatik.Schaltplan Then Exit Sub
             Dim Motors = getMatchedAktors(MotorName)
 
             For Each M In Motors
@@ -116,6 +119,7 @@ Partial Friend Class frmSchaltplan
 
     Private Sub csSchaltplanEditor_ExecuteMacro(ByVal MacroName As String) Handles csSchaltplanEditor.ExecuteMacro
         Try
+            If Not cMasterAutomatik.Schaltplan Then Exit Sub
             For Each M As clMacro In Macro
                 ' Every macro with this name runs, not only the first.
                 If M.Name = MacroName Then M.Execute()

@@ -51,11 +51,6 @@ Public Module modGlobals
     Friend Property public_frmNetScanner As frmNetScanner
     Friend Property public_RemoteControl As frmRemoteControl
     Friend Property public_frmDebug As DebugForm
-    ''' <summary>
-    ''' Reading My.Forms creates each default instance if none exists yet, so the first use of this
-    ''' module builds all ten forms.
-    ''' </summary>
-    Friend Property mainForms() As Form() = {My.Forms.frmHaus, My.Forms.frmHeiz, My.Forms.frmLuft, My.Forms.frmDiagramm, My.Forms.frmMultimedia, My.Forms.frmSchaltplan, My.Forms.frmWeb, My.Forms.frmWetter, My.Forms.frmSpeech, My.Forms.frmOption}
 
     Public Property public_DalmeRexControl As csDalmeRex
     Public Property public_AktorProp As frmOptionEditAktor = Nothing
@@ -184,6 +179,12 @@ Public Module modGlobals
     Friend Property AutoUpdateEnabled As Boolean
     Public Property ApplicationScriptPath As String
     Public Property ApplicationPatchPath As String
+    ''' <summary>
+    ''' Reading My.Forms creates each default instance if none exists yet, so the first use of this
+    ''' module builds all ten forms. It stays the last field: the forms' constructors read the fields
+    ''' above, which are initialised in textual order.
+    ''' </summary>
+    Friend Property mainForms() As Form() = {My.Forms.frmHaus, My.Forms.frmHeiz, My.Forms.frmLuft, My.Forms.frmDiagramm, My.Forms.frmMultimedia, My.Forms.frmSchaltplan, My.Forms.frmWeb, My.Forms.frmWetter, My.Forms.frmSpeech, My.Forms.frmOption}
 
 #Region "Wetter Events"
     ''' <summary>

@@ -334,7 +334,7 @@ Public Module modRegistry
             '  Anlage|MinderLicht|Sensor=-all-
             Dim Name As String, A As String(), A1 As String(), A2 As String()
 
-            A = readRegistrySubKeys("Macro")
+            A = If(readRegistrySubKeys("Macro"), New String() {})
             For Each Name In A
                 setStartUpList(String.Format("Lade Macro {0}", Name), 0.1)
                 ' Each subkey of Macro is one macro. Its Aktor and Sensor subkeys hold one key per
@@ -613,6 +613,8 @@ Public Module modRegistry
                                                   .User = readRegistryValue(Of String)(Sect, "User", ""),
                                                   .Pwd = Decrypt(readRegistryValue(Of String)(Sect, "Pwd", "")),
                                                   .HistoryOnOff = readRegistryValue(Of Boolean)(Sect, "HistoryOnOff", False),
+                                                  .CompareOnOff = readRegistryValue(Of Boolean)(Sect, "CompareOnOff", False),
+                                                  .CompareLevel = readRegistryValue(Of Single)(Sect, "CompareLevel", 10),
                                                   .HistoryInterval = readRegistryValue(Of Integer)(Sect, "HistoryInterval", 60),
                                                   .HistoryCount = readRegistryValue(Of Integer)(Sect, "HistoryCount", 100),
                                                   .HistoryPath = readRegistryValue(Of String)(Sect, "HistoryPath", System.IO.Path.GetTempPath),
@@ -1637,6 +1639,8 @@ Public Module modRegistry
                     writeRegistryValue(Sect, "Address", .Url)
                     writeRegistryValue(Sect, "User", .User)
                     writeRegistryValue(Sect, "HistoryOnOff", .HistoryOnOff.ToString)
+                    writeRegistryValue(Sect, "CompareOnOff", .CompareOnOff.ToString)
+                    writeRegistryValue(Sect, "CompareLevel", .CompareLevel.ToString)
                     writeRegistryValue(Sect, "HistoryInterval", .HistoryInterval.ToString)
                     writeRegistryValue(Sect, "HistoryCount", .HistoryCount.ToString)
                     writeRegistryValue(Sect, "HistoryPath", .HistoryPath)

@@ -266,7 +266,7 @@ Public Module modSpeechAnalyser
                     If cmd.action = "on" OrElse cmd.action = "off" Then
                         cHeizung.setHeizungOnOff(cmd.action = "on")
                         text = If(cmd.action = "on", "Die Heizung ist eingeschaltet.", "Die Heizung ist ausgeschaltet.")
-                    ElseIf cmd.action = "set" AndAlso Single.TryParse(cmd.value.Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, temp) Then
+                    ElseIf cmd.action = "set" AndAlso Single.TryParse(If(cmd.value, "").Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, temp) Then
                         cHeizung.setTempSollTag(temp)
                         text = $"Die Temperatur ist auf {formatSpeechTextValue(temp)} Grad eingestellt."
                     End If

@@ -8,32 +8,6 @@ Imports DalmeRex
 Public Class ControlsTests
 
     ''' <summary>
-    ''' Runs body on an STA thread of its own; WinForms timers fire while the body pumps messages.
-    ''' </summary>
-    Private Shared Sub RunUi(body As Action)
-        Dim err As Exception = Nothing
-        Dim t As New Thread(Sub()
-                                Try
-                                    body()
-                                Catch ex As Exception
-                                    err = ex
-                                End Try
-                            End Sub)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        t.Join()
-        If err IsNot Nothing Then Throw New Exception(err.Message, err)
-    End Sub
-
-    Private Shared Sub Pump(ms As Integer)
-        Dim sw = Stopwatch.StartNew()
-        Do While sw.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Thread.Sleep(5)
-        Loop
-    End Sub
-
-    ''' <summary>
     ''' Calls the control's protected On&lt;name&gt; (virtual, so an override runs), as a real mouse
     ''' event would.
     ''' </summary>

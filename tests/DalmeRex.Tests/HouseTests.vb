@@ -11,21 +11,6 @@ Imports DalmeRex.modPublic
 <Collection("HouseGlobals")>
 Public Class HouseTests
 
-    Private Shared Sub RunUi(body As Action)
-        Dim err As Exception = Nothing
-        Dim t As New Thread(Sub()
-                                Try
-                                    body()
-                                Catch ex As Exception
-                                    err = ex
-                                End Try
-                            End Sub)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        t.Join()
-        If err IsNot Nothing Then Throw New Exception(err.Message, err)
-    End Sub
-
     ''' <summary>
     ''' Calls the control's protected On&lt;name&gt;, as the real input would.
     ''' </summary>

@@ -27,90 +27,6 @@ Public Class MultimediaTests
         End Try
     End Sub
 
-    Friend Shared Sub RunUi(body As Action)
-        Dim err As Exception = Nothing
-        Dim t As New Thread(Sub()
-                                Try
-                                    ' The program's awaits continue on this thread through a context
-                                    ' of its own that WaitFor runs (Mono's WinForms context stays with
-                                    ' the first thread that made a control).
-                                    UseQueueContext()
-                                    body()
-                                Catch ex As Exception
-                                    err = ex
-                                End Try
-                            End Sub)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        t.Join()
-        If err IsNot Nothing Then Throw New Exception(err.Message, err)
-    End Sub
-
-    <ThreadStatic> Private Shared s_Context As UiQueueContext
-
-    ''' <summary>
-    ''' Makes the thread's queue context current again; creating a control puts Mono's own back.
-    ''' </summary>
-    Friend Shared Sub UseQueueContext()
-        If s_Context Is Nothing Then s_Context = New UiQueueContext
-        If SynchronizationContext.Current IsNot s_Context Then SynchronizationContext.SetSynchronizationContext(s_Context)
-    End Sub
-
-    ''' <summary>
-    ''' Keeps the continuations posted to the test's UI thread until WaitFor runs them there.
-    ''' </summary>
-    Private Class UiQueueContext
-        Inherits SynchronizationContext
-
-        Private ReadOnly m_Queue As New Concurrent.ConcurrentQueue(Of Action)
-        Private ReadOnly m_Thread As Thread = Thread.CurrentThread
-
-        Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
-            m_Queue.Enqueue(Sub() d(state))
-        End Sub
-
-        Public Overrides Sub Send(d As SendOrPostCallback, state As Object)
-            If Thread.CurrentThread Is m_Thread Then
-                d(state)
-            Else
-                Using done As New ManualResetEventSlim
-                    m_Queue.Enqueue(Sub()
-                                        d(state)
-                                        done.Set()
-                                    End Sub)
-                    done.Wait()
-                End Using
-            End If
-        End Sub
-
-        Public Overrides Function CreateCopy() As SynchronizationContext
-            Return Me
-        End Function
-
-        Public Sub Run()
-            Dim a As Action = Nothing
-            While m_Queue.TryDequeue(a)
-                a()
-            End While
-        End Sub
-    End Class
-
-    ''' <summary>
-    ''' Pumps messages (the awaits of the program continue on them) until cond holds or the time
-    ''' is up.
-    ''' </summary>
-    Friend Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        Do While sw.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            UseQueueContext()
-            s_Context.Run()
-            If cond() Then Return True
-            Thread.Sleep(10)
-        Loop
-        Return cond()
-    End Function
-
     ''' <summary>
     ''' A half-second silent WAV with ID3 tags.
     ''' </summary>
@@ -285,7 +201,6 @@ Public Class MultimediaTests
                   Try
                       f.Show()
                       Application.DoEvents()
-                      UseQueueContext()
                       Assert.Same(f, public_frmMultimedia)
 
                       ' read as the settings page's button does
@@ -364,7 +279,6 @@ Public Class MultimediaTests
                       Try
                           f.Show()
                           Application.DoEvents()
-                          UseQueueContext()
                           RadioInit()
                           ' 255 stations in Germany; the two entries of "Testradio Eins" with the same
                           ' stream count once, so the first page shows 99.
@@ -476,7 +390,6 @@ Public Class MultimediaTests
                   Try
                       f.Show()
                       Application.DoEvents()
-                      UseQueueContext()
                       readMusicLibrary(True)
                       Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 3), $"songs: {SongNodes(f.TVMusic.Nodes).Count}, errors: {String.Join(" | ", ExceptionList)}")
                       Dim first As TreeNode = SongNodes(f.TVMusic.Nodes).First(Function(n) CType(n.Tag, clSongInfo).Title = "Erster Titel")
@@ -544,7 +457,6 @@ Public Class MultimediaTests
                       host.Controls.Add(ed)
                       host.Show()
                       Application.DoEvents()
-                      UseQueueContext()
                       Dim nodes As New List(Of TreeNode)
                       For Each s In ml.Items.Where(Function(x) x.Album = "Album X")
                           nodes.Add(New TreeNode(s.Title) With {.Tag = s})
@@ -588,7 +500,6 @@ Public Class MultimediaTests
                   Try
                       f.Show()
                       Application.DoEvents()
-                      UseQueueContext()
                       f.rbMacroSettings.Value = True
                       Application.DoEvents()
                       Assert.True(f.ctlMacroSettings.Visible)
@@ -656,7 +567,6 @@ Public Class MultimediaTests
                   Try
                       f.Show()
                       Application.DoEvents()
-                      UseQueueContext()
                       f.rbMediaPhoto.Value = True
                       readPhotoLibrary(True)
                       Assert.True(WaitFor(Function() PhotoLibrary IsNot Nothing AndAlso f.TVPhoto.GetNodeCount(True) >= 3))
@@ -700,7 +610,6 @@ Public Class MultimediaTests
                   Try
                       f.Show()
                       Application.DoEvents()
-                      UseQueueContext()
                       ' the tray form is loaded without showing it (showing it resizes the house page)
                       CallPrivate(tb, "frmTaskBar_Load", tb, EventArgs.Empty)
                       Macro.Add(New clMacro With {.Name = "Lauter"})
@@ -778,10 +687,10 @@ Public Class MultimediaWebTests
             ' thread does in the program.
             Dim request = Function(path As String) As Net.Http.HttpResponseMessage
                               Dim t = Task.Run(Function() client.GetAsync(path).Result)
-                              Assert.True(MultimediaTests.WaitFor(Function() t.IsCompleted, 20000))
+                              Assert.True(WaitFor(Function() t.IsCompleted, 20000))
                               Return t.Result
                           End Function
-            MultimediaTests.RunUi(Sub()
+            RunUi(Sub()
                                       mmInit()
                                       mmInitPath(mmType.Musik).Path = Path.Combine(m_Root, "Musik")
                                       mmInitPath(mmType.Musik).Filter = "*.wav"
@@ -789,9 +698,8 @@ Public Class MultimediaWebTests
                                       Try
                                           f.Show()
                                           Application.DoEvents()
-                                          MultimediaTests.UseQueueContext()
                                           readMusicLibrary(True)
-                                          Assert.True(MultimediaTests.WaitFor(Function() MusicLibrary IsNot Nothing AndAlso f.TVMusic.GetNodeCount(True) = 3))
+                                          Assert.True(WaitFor(Function() MusicLibrary IsNot Nothing AndAlso f.TVMusic.GetNodeCount(True) = 3))
                                           ' root, folder "Album", song: the song is ref 2
                                           Assert.Equal(songFile, f.getMediaFilePath(mmType.Musik, 2))
 

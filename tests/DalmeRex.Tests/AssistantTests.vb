@@ -1,0 +1,154 @@
+Imports System.IO
+Imports System.Threading
+Imports DalmeRex
+Imports DalmeRex.modPublic
+Imports DalmeRex.modSpeechAnalyser
+
+''' <summary>
+''' Issue 13: the voice assistant — typed chat through AnalyseSpeechText, the user rules, text to
+''' speech, the provider settings and the delayed actions of clSmartHomeScheduler — through the
+''' program's own classes. The light actor is an external one (a script, here /bin/true), so it
+''' switches without a board.
+''' </summary>
+<Collection("HouseGlobals")>
+Public Class AssistantTests
+
+    Private ReadOnly m_Aktor As clDalmeRex_Aktor
+
+    Public Sub New()
+        SystemBoot = False
+        SaveSettingsEnabled = True
+        RaumPar.Clear()
+        FensterPar.Clear()
+        LichtPar.Clear()
+        modGlobals.SMController.Clear()
+        ChatHistory.History.Clear()
+        SpeechAssiRules.Clear()
+        SpeechUserRules = False
+        SpeechUseLocalIntent = True
+        SpeechDebugLogging = False
+
+        Dim ctrl As New clSMController With {.Name = "TestCtrl"}
+        m_Aktor = New clDalmeRex_Aktor With {.Name = "LichtKueche", .Funktion = eAktorFunktion.External, .ScriptPath = "/bin/true", .Controller = ctrl}
+        ctrl.Aktor.Add(m_Aktor)
+        modGlobals.SMController.Add(ctrl)
+
+        Dim raum As New clRaumParameter("Küche") With {.Etage = eEtage.EG}
+        raum.Nicknames.Add("Küche")
+        RaumPar.Add(raum)
+        LichtPar.Add(New clLichtParameter With {.Name = "Küchenlicht", .Raum = "Küche", .Aktor = "LichtKueche", .isMainLight = True, .OnOff = False})
+    End Sub
+
+    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        Do Until cond() OrElse sw.ElapsedMilliseconds > ms
+            Thread.Sleep(50)
+        Loop
+        Return cond()
+    End Function
+
+    ''' <summary>
+    ''' Runs the program's async code on the thread pool: the test thread has the WinForms
+    ''' synchronization context of the forms in modGlobals, but no message loop.
+    ''' </summary>
+    Private Shared Function Run(Of T)(f As Func(Of Task(Of T))) As T
+        Return Task.Run(f).Result
+    End Function
+
+    Private Shared Function Ask(text As String) As clAssistantResponse
+        Return Run(Function() AnalyseSpeechText(New clChatMessage With {.query = text, .source = eSpeechMessageSource.KeyBoard, .ControllerName = "PC"}))
+    End Function
+
+    ' Job 1: a typed light command is recognised locally and carried out; query and answer go into
+    ' the history, which is recalled and saved.
+    <Fact>
+    Public Sub Typed_light_command_is_carried_out_and_kept_in_the_history()
+        Dim resp = Ask("schalte das licht in der küche an")
+
+        Assert.Equal("Das Licht wird eingeschaltet.", resp.Text)
+        Assert.True(WaitFor(Function() m_Aktor.State), "the kitchen light was not switched on")
+        Assert.Equal("schalte das licht in der küche an", ChatHistory(eRecallHistoryDirection.last).query)
+        Assert.Equal(resp.Text, ChatHistory.History.Last.answer)
+        Assert.Contains("schalte das licht in der küche an", File.ReadAllText(ChatHistoryStorage))
+    End Sub
+
+    ' Job 3: a matching phrase switches the rule's actor and answers with its message, the special
+    ' strings filled in; the rules are stored in SpeechAssiRules.json and read back.
+    <Fact>
+    Public Sub User_rule_switches_its_actor_and_speaks_its_message()
+        SpeechUserRules = True
+        SpeechAssiRules.Add(New clsSpeechAssiRule With {.Name = "Lampe", .UserQuery = {"Lampe an", "Licht bitte"}, .SourceName = "alle",
+                                                        .isAktor = True, .AktorName = "LichtKueche", .AktorState = True,
+                                                        .isVoiceMessage = True, .VoiceMessage = "Es ist %Time% und die Lampe ist %Aktor(LichtKueche)%"})
+
+        Dim resp = Ask("Lampe an!")
+
+        Assert.True(m_Aktor.State)
+        Assert.Contains($"{Now.Hour} Uhr", resp.Text)
+        Assert.Contains("Ein", resp.Text)
+        Assert.DoesNotContain("%", resp.Text)
+
+        SaveSpeechAssiRules()
+        SpeechAssiRules.Clear()
+        LoadSpeechAssiRules()
+        Assert.Equal({"Lampe an", "Licht bitte"}, SpeechAssiRules.Single().UserQuery)
+        Assert.Equal("LichtKueche", SpeechAssiRules.Single().AktorName)
+    End Sub
+
+    ' Job 2: the provider host is a setting, and a request without key is answered as such.
+    <Fact>
+    Public Sub Provider_without_key_is_reported()
+        writeRegistryValue("System\Assistant", "GeminiServer", "http://127.0.0.1:9")
+        InitAssistantModule()
+        Dim saved = CurrentAssistant
+        Try
+            CurrentAssistant = AssistantProviders.First(Function(p) p.Name = "Gemini")
+            GeminiApiKey = ""
+            Dim answer = Run(Function() askAssistantWithHistoryAsync(New clChatHistory(New clChatMessage With {.query = "Hallo"})))
+            Assert.False(answer.success)
+            Assert.Equal("Der API Schlüssel ist ungültig!", answer.response)
+        Finally
+            CurrentAssistant = saved
+        End Try
+    End Sub
+
+    ' Job 5: the voices are listed and a text is spoken into an mp3 file.
+    <Fact>
+    Public Sub Voices_are_listed_and_a_text_is_spoken_into_a_file()
+        Dim voices = Run(Function() clsAudioTools.initVoiceSpeaker())
+        Assert.NotEmpty(voices.Where(Function(v) v.isLocal))
+
+        Dim msg As New clAudioMessage With {.Message = "Hallo Welt", .Voice = voices.First(Function(v) v.isLocal),
+                                                                               .Settings = New clsAudioTools.clVoiceSettings, .SourceID = 913}
+        Dim file As String = Run(Function() clsAudioTools.TTS_Speak(msg))
+        Assert.True(IO.File.Exists(file), "no mp3 written")
+        Assert.True(New FileInfo(file).Length > 1000)
+    End Sub
+
+    ' Job 7: a delayed action is persisted to SmartHomeScheduler.json, reloaded by a new scheduler,
+    ' and one that is due is carried out on time.
+    <Fact>
+    Public Sub Delayed_action_is_persisted_reloaded_and_carried_out()
+        Dim sched As New clSmartHomeScheduler
+        Dim later As New clSmartHomeAction With {.Aktors = New List(Of clDalmeRex_Aktor) From {m_Aktor}, .AktorState = True, .ExecutionDelay = 3600, .Description = "später"}
+        sched.Enqueue(later)
+        Dim reloaded As New clSmartHomeScheduler
+        Try
+            Assert.Contains(later.Id.ToString, File.ReadAllText(SmartHomeSchedulerStorage))
+            reloaded.LoadQueue()
+            Dim task = reloaded.GetScheduledTasks().Single(Function(t) t.Id = later.Id)
+            Assert.InRange(task.ExecutionDelay, 3500, 3600)
+            Assert.Equal("LichtKueche", task.Aktors.Single().Name)
+        Finally
+            sched.Cancel(later.Id)
+            reloaded.Cancel(later.Id)
+        End Try
+
+        Dim executed As Boolean = False
+        AddHandler sched.TaskExecuted, Sub(t, ok) executed = ok
+        sched.Enqueue(New clSmartHomeAction With {.Aktors = New List(Of clDalmeRex_Aktor) From {m_Aktor}, .AktorState = True, .ExecutionDelay = 1})
+        Assert.False(m_Aktor.State)
+        Assert.True(WaitFor(Function() executed AndAlso m_Aktor.State), "the delayed action did not run")
+    End Sub
+
+End Class

@@ -1,0 +1,266 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Http
+Imports System.Net.Sockets
+Imports System.Text
+Imports System.Threading
+Imports DalmeRex
+
+''' <summary>
+''' Issue 18: DalmeRex.exe started as a process under Mono with HOME set to a fresh folder
+''' (frmStartup → MainInit → frmMain with the info bar), the command line handed to the running
+''' program by a second start, and "stop" ending it. The settings for a headless start are
+''' written through the program's own modRegistry (in this test process) and the registry folder
+''' is copied into the new HOME. No licence file: the program runs in Demo mode.
+''' </summary>
+Public Class StartTests
+
+    ''' <summary>
+    ''' CodeBase, not Location: a shadow copy holds the exe without its .config and libraries.
+    ''' </summary>
+    Private Shared ReadOnly ExePath As String = New Uri(GetType(modRegistry).Assembly.CodeBase).LocalPath
+
+    ''' <summary>
+    ''' Writes the keys a headless start needs (jobs.md §0b): no firewall question, no Chromecast
+    ''' search, no controller probing, the update/weather/holiday/geocoding/radio hosts on a closed
+    ''' loopback port, and one controller with one actor and one sensor (names in lower case,
+    ''' as Mono's registry returns key names). Returns the new HOME.
+    ''' </summary>
+    Private Shared Function MakeHome() As String
+        SystemBoot = False
+        SaveSettingsEnabled = True
+        writeRegistryValue("", "InstallPath", ExePath)
+        writeRegistryValue("System", "showFireWallWarning", "False")
+        writeRegistryValue("System", "searchGoogleDevices", "False")
+        writeRegistryValue("System", "SkipControllerInit", "True")
+        For Each k As String In {"UpdateHost", "WetterHost", "HolidayHost", "GeoCodingHost", "RadioHost"}
+            writeRegistryValue("System", k, "http://127.0.0.1:9")
+        Next
+        writeRegistryValue("System\Controller\starttestctr", "IP", "127.0.0.2")
+        writeRegistryValue("System\Controller\starttestctr", "Port", "80")
+        writeRegistryValue("System\Controller\starttestctr\Aktor\lichtstarttest", "Port", "1")
+        writeRegistryValue("System\Controller\starttestctr\Sensor\tempstarttest", "Port", "1")
+        writeRegistryValue("System\Controller\starttestctr\Sensor\tempstarttest", "Tarif", "none")
+
+        Dim home As String = Path.Combine(Path.GetTempPath(), "dalmerex-start-" & Guid.NewGuid().ToString("N"))
+        Dim src As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".mono", "registry", "CurrentUser", "software", "dalmerex")
+        CopyDir(src, Path.Combine(home, ".mono", "registry", "CurrentUser", "software", "dalmerex"))
+        ' the test controller stays out of the other tests' settings
+        deleteRegistryKey("System\Controller\starttestctr")
+        Return home
+    End Function
+
+    Private Shared Sub CopyDir(src As String, dst As String)
+        Directory.CreateDirectory(dst)
+        For Each f As String In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(dst, Path.GetFileName(f)), True)
+        Next
+        For Each d As String In Directory.GetDirectories(src)
+            CopyDir(d, Path.Combine(dst, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    Private Shared Function StartExe(home As String, args As String) As Process
+        Dim psi As New ProcessStartInfo("mono", $"""{ExePath}"" {args}") With {
+            .UseShellExecute = False,
+            .RedirectStandardOutput = True,
+            .RedirectStandardError = True,
+            .WorkingDirectory = Path.GetDirectoryName(ExePath)}
+        psi.EnvironmentVariables("HOME") = home
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Return Process.Start(psi)
+    End Function
+
+    Private Shared Function PortAnswers(url As String) As Boolean
+        Try
+            Using c As New HttpClient With {.Timeout = TimeSpan.FromSeconds(2)}
+                Dim r As HttpResponseMessage = c.GetAsync(url).Result
+                Return True
+            End Using
+        Catch
+            Return False
+        End Try
+    End Function
+
+    Private Shared Function PortFree(port As Integer) As Boolean
+        Try
+            Dim l As New TcpListener(IPAddress.Any, port)
+            l.Start()
+            l.Stop()
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
+
+    Private Shared Function WaitFor(cond As Func(Of Boolean), ms As Integer) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < ms
+            If cond() Then Return True
+            Thread.Sleep(500)
+        Loop
+        Return cond()
+    End Function
+
+    <Fact>
+    Public Sub StartedProgramBootsAnswersTheCommandLineAndStops()
+        Dim webPort As Integer = CommonTools.modGlobal.WebPort
+        Dim wifiPort As Integer = CommonTools.modGlobal.WifiPort
+        Assert.True(PortFree(webPort), $"port {webPort} is taken by another program")
+        Assert.True(PortFree(wifiPort), $"port {wifiPort} is taken by another program")
+
+        Dim home As String = MakeHome()
+        Dim output As New StringBuilder
+        Dim prog As Process = StartExe(home, "")
+        AddHandler prog.OutputDataReceived, Sub(s, e)
+                                                SyncLock output
+                                                    If e.Data IsNot Nothing Then output.AppendLine(e.Data)
+                                                End SyncLock
+                                            End Sub
+        AddHandler prog.ErrorDataReceived, Sub(s, e)
+                                               SyncLock output
+                                                   If e.Data IsNot Nothing Then output.AppendLine(e.Data)
+                                               End SyncLock
+                                           End Sub
+        prog.BeginOutputReadLine()
+        prog.BeginErrorReadLine()
+        Try
+            ' The web server is switched on by the third boot stage (modInit.TimerBoot3_Tick),
+            ' 15 s after MainInit has started the timers near its end.
+            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{webPort}/"), 120000),
+                        "the web server did not come up: MainInit or the boot timers did not run")
+            Assert.False(prog.HasExited, "the program ended during the start: " & output.ToString)
+
+            ' Without a licence MainInit leaves the device server off (modInternet.checkFireWallPorts
+            ' returns False in Demo mode), so /status is not served.
+            Assert.False(PortAnswers($"http://127.0.0.1:{wifiPort}/status"), "device server runs in Demo mode")
+
+            ' A second start hands its command line to the running program and ends. The actor
+            ' is no light's, so "=Ein" switches nothing (modCmdLine); the program stays up.
+            For Each cmd As String In {"Liste:Aktor", "Liste:Sensor", "Sensor:tempstarttest", "Aktor:lichtstarttest=Ein"}
+                Using second As Process = StartExe(home, cmd)
+                    Assert.True(second.WaitForExit(60000), $"second start with {cmd} did not end")
+                End Using
+            Next
+            Assert.True(WaitFor(Function()
+                                    SyncLock output
+                                        Dim lines As String() = output.ToString.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                                        Return lines.Contains("lichtstarttest") AndAlso lines.Contains("tempstarttest") AndAlso
+                                               lines.Any(Function(l) l.StartsWith("tempstarttest="))
+                                    End SyncLock
+                                End Function, 20000), "the running program did not print the lists and the sensor: " & output.ToString)
+
+            Using second As Process = StartExe(home, "stop")
+                Assert.True(second.WaitForExit(60000), "second start with stop did not end")
+            End Using
+            Assert.True(prog.WaitForExit(60000), "stop did not end the running program")
+        Finally
+            If Not prog.HasExited Then prog.Kill()
+            prog.Dispose()
+            Try
+                Directory.Delete(home, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Puts the program's forms where their Load handlers put them (public_frm*) without showing
+    ''' them, and switches "save settings" on, as writeReg needs.
+    ''' </summary>
+    Friend Shared Sub UseMainForms()
+        public_frmMain = DalmeRex.My.MyProject.Forms.frmMain
+        public_frmHaus = mainForms.OfType(Of frmHaus).Single
+        public_frmDiagramm = mainForms.OfType(Of frmDiagramm).Single
+        public_frmSchaltplan = mainForms.OfType(Of frmSchaltplan).Single
+        public_frmWeb = mainForms.OfType(Of frmWeb).Single
+        public_frmOption = mainForms.OfType(Of frmOption).Single
+        public_frmOption.csOnOff_SaveSettings.Value = True
+    End Sub
+
+    ' Job 4: the exit (SystemStop(False), as the Option screen's exit button and "stop" call it)
+    ' saves the settings, switches the heating actors off and stops the web and device servers.
+    ' In this process, behind the licence check; the test's forms cancel the closing
+    ' Application.Exit asks for, so the test host keeps its windows.
+    <Fact>
+    Public Sub Exit_saves_switches_the_heating_off_and_stops_the_servers()
+        Dim ports As Integer() = {CommonTools.modGlobal.WebPort, CommonTools.modGlobal.WifiPort}
+        Dim oldPrefix As String = CommonTools.modGlobal.Prefix
+        Dim board As New HttpListener
+        Dim boardPort As Integer = CoreTests.freePort()
+        board.Prefixes.Add($"http://127.0.0.2:{boardPort}/")
+        board.Start()
+        SystemBoot = False
+        SaveSettingsEnabled = True
+        Try
+            Dim ctrl As New clSMController("ExitCtrl", "127.0.0.2", boardPort, True)
+            ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "Waermepumpe", .Port = 5, .Funktion = eAktorFunktion.WP1})
+            SMController.Clear()
+            SMController.Add(ctrl)
+            writeRegControllers(False)
+            writeRegistryValue("System\Controller\ExitCtrl", "Port", boardPort.ToString)
+            writeRegistryValue("System", "SkipControllerInit", "True")
+            SMController.Clear()
+            readRegControllers().Wait()
+            CommonTools.modGlobal.Prefix = "127.0.0.1"
+            CommonTools.modGlobal.WebPort = CoreTests.freePort()
+            CommonTools.modGlobal.WifiPort = CoreTests.freePort()
+            Assert.Equal("", WebServerStart())
+            WifiServerStart()
+            Assert.True(PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WebPort}/"))
+            Assert.True(PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/status"))
+            Dim request = board.GetContextAsync()
+            RunUi(Sub()
+                      ' the start form has loaded (and read the licence) before, as in the program
+                      Dim startForm As frmStartup = DalmeRex.My.MyProject.Forms.frmStartup
+                      startForm.Show()
+                      Pump(1500)
+                      ' MainInit's loadForms makes the task bar form during the boot
+                      SystemBoot = True
+                      Dim taskBar As frmTaskBar = DalmeRex.My.MyProject.Forms.frmTaskBar
+                      SystemBoot = False
+                      UseMainForms()
+                      ' the timers MainInit has started (modInit.startTimers)
+                      modInit.TimerSekundenTakt = New DalmeRex.Timer()
+                      modInit.TimerMinuten2Takt = New DalmeRex.Timer()
+                      modInit.TimerDayTakt = New DalmeRex.Timer()
+                      isProductivSystem = True
+                      modSecurity.License.Mode = eLicenseMode.Full
+                      writeRegistryValue("", "LastSave", "nie")
+                      Using guard As New Form With {.Opacity = 0, .ShowInTaskbar = False}
+                          guard.Show()
+                          Dim keep As FormClosingEventHandler = Sub(s, e) e.Cancel = (e.CloseReason = CloseReason.ApplicationExitCall)
+                          Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList
+                          For Each f As Form In open : AddHandler f.FormClosing, keep : Next
+                          Try
+                              SystemStop(False)
+                          Finally
+                              For Each f As Form In open : RemoveHandler f.FormClosing, keep : Next
+                          End Try
+                      End Using
+                      startForm.Hide()
+                  End Sub)
+            Assert.NotEqual("nie", readRegistryValue(Of String)("", "LastSave", "nie"))
+            Assert.True(request.Wait(10000), "the heat pump got no command")
+            Dim ctx = request.Result
+            Dim body = New StreamReader(ctx.Request.InputStream).ReadToEnd()
+            ctx.Response.Close()
+            Assert.Contains("""Aktor"":""WP1""", body)
+            Assert.Contains("""State"":false", body)
+            Assert.False(PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WebPort}/"), "the web server still runs")
+            Assert.False(PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/status"), "the device server still runs")
+        Finally
+            modSecurity.License.Mode = eLicenseMode.Demo
+            isProductivSystem = False
+            WebServerStop()
+            WifiServerStop()
+            CommonTools.modGlobal.WebPort = ports(0)
+            CommonTools.modGlobal.WifiPort = ports(1)
+            CommonTools.modGlobal.Prefix = oldPrefix
+            SMController.Clear()
+            deleteRegistryKey("System\Controller")
+            board.Close()
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,118 @@
+Imports System.Globalization
+Imports System.Threading
+
+''' <summary>
+''' One long-lived STA thread for every UI test: it runs a message loop on a hidden form, the test
+''' bodies run on it one after another (RunUi), and the program's awaits continue on it through a
+''' context of its own, so WaitFor's message pumping runs them. (Mono's WinForms context posts to the
+''' thread that first made a control; a fresh thread per test would never see its continuations.)
+''' </summary>
+Friend Module TestUi
+
+    Private ReadOnly s_Lock As New Object
+    Private s_Form As Form
+    Private s_Thread As Thread
+    Private s_Context As UiContext
+
+    Private Sub EnsureStarted()
+        SyncLock s_Lock
+            If s_Thread IsNot Nothing Then Return
+            Using ready As New ManualResetEventSlim
+                Dim t As New Thread(Sub()
+                                        ' no control shall put Mono's own context in place of ours
+                                        WindowsFormsSynchronizationContext.AutoInstall = False
+                                        Try
+                                            Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                                        Catch
+                                        End Try
+                                        ' an exception left in a posted callback must not end the loop or open a dialog
+                                        AddHandler Application.ThreadException, Sub(s, e) Console.Error.WriteLine("UI thread: " & e.Exception.ToString)
+                                        s_Form = New Form With {.ShowInTaskbar = False}
+                                        Dim h As IntPtr = s_Form.Handle
+                                        s_Context = New UiContext(s_Form)
+                                        SynchronizationContext.SetSynchronizationContext(s_Context)
+                                        ready.Set()
+                                        Application.Run()
+                                    End Sub)
+                t.Name = "Test UI"
+                t.IsBackground = True
+                t.SetApartmentState(ApartmentState.STA)
+                t.Start()
+                ready.Wait()
+                s_Thread = t
+            End Using
+        End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Runs body on the shared UI thread and waits for it; an exception of the body is thrown here.
+    ''' </summary>
+    Public Sub RunUi(body As Action)
+        EnsureStarted()
+        Dim err As Exception = Nothing
+        s_Form.Invoke(New MethodInvoker(Sub()
+                                            Dim culture = Thread.CurrentThread.CurrentCulture
+                                            Dim uiCulture = Thread.CurrentThread.CurrentUICulture
+                                            Try
+                                                SynchronizationContext.SetSynchronizationContext(s_Context)
+                                                body()
+                                            Catch ex As Exception
+                                                err = ex
+                                            Finally
+                                                Thread.CurrentThread.CurrentCulture = culture
+                                                Thread.CurrentThread.CurrentUICulture = uiCulture
+                                            End Try
+                                        End Sub))
+        If err IsNot Nothing Then Throw New Exception(err.Message, err)
+    End Sub
+
+    ''' <summary>
+    ''' Pumps messages (the awaits of the program continue on them) until cond holds or the time
+    ''' is up. Off the UI thread it only polls.
+    ''' </summary>
+    Public Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < ms
+            If Thread.CurrentThread Is s_Thread Then
+                Application.DoEvents()
+                If SynchronizationContext.Current IsNot s_Context Then SynchronizationContext.SetSynchronizationContext(s_Context)
+            End If
+            If cond() Then Return True
+            Thread.Sleep(10)
+        Loop
+        Return cond()
+    End Function
+
+    ''' <summary>
+    ''' Pumps messages for ms milliseconds (WinForms timers fire meanwhile).
+    ''' </summary>
+    Public Sub Pump(ms As Integer)
+        WaitFor(Function() False, ms)
+    End Sub
+
+    ''' <summary>
+    ''' Posts the continuations to the UI thread's message loop.
+    ''' </summary>
+    Private Class UiContext
+        Inherits SynchronizationContext
+
+        Private ReadOnly m_Form As Form
+
+        Public Sub New(f As Form)
+            m_Form = f
+        End Sub
+
+        Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
+            m_Form.BeginInvoke(d, state)
+        End Sub
+
+        Public Overrides Sub Send(d As SendOrPostCallback, state As Object)
+            If m_Form.InvokeRequired Then m_Form.Invoke(d, state) Else d(state)
+        End Sub
+
+        Public Overrides Function CreateCopy() As SynchronizationContext
+            Return Me
+        End Function
+    End Class
+
+End Module
