@@ -263,7 +263,7 @@ ende:
                     If chk_SetSMServerPort.Checked Then
                         WifiControl.setSMServerAndPort(m_smCtrl)
                     End If
-                    My.Computer.Registry.SetValue(RegPath & "\Debug", "Host", m_smCtrl.Host)
+                    My.Computer.Registry.SetValue("HKEY_CURRENT_USER\" & RegPath & "\Debug", "Host", m_smCtrl.Host)
                 End If
                 ' Keeps the Enter key from reaching the text box.
                 e.SuppressKeyPress = True

@@ -524,7 +524,7 @@ Public Class frmEditCamProperties
                     ' Anpassungen in die Kamera übernehmen und sofort speichern
                     WebCam(CamId).TimeProgs = fepz.TimeCtrl.TimeProgs
                     ' Kameraspezifische Zeitprogramme in die Registry sichern
-                    writeRegistryValue("System\WebCam\" & CamId.ToString, "TimeProgList", TimeProgsListToString(WebCam(CamId).TimeProgs), False)
+                    writeRegistryValue("System\WebCam\" & CamId.ToString, "HistoryTime", TimeProgsListToString(WebCam(CamId).TimeProgs), False)
                 End If
             End Using
 

@@ -292,8 +292,11 @@ Partial Public Module modWifiServer
                         ' when Finally closes the response.
                         If postRsp.Success Then
 
+                            ' A microphone's question is answered with the assistant's phrase.
+                            Dim reply As Byte() = If(postUri = "/", Await getMicrophoneReplyAsync(postRsp.Data), Nothing)
+
                             ' Empfangsbestätigung
-                            Await sendResponseAsync(response, Encoding.UTF8.GetBytes(postRsp.response), "application/json", $"{ip} POST Response accepted")
+                            Await sendResponseAsync(response, If(reply, Encoding.UTF8.GetBytes(postRsp.response)), "application/json", $"{ip} POST Response accepted")
 
                             ' Anfrage bearbeiten
                             Select Case postUri.ToLower

@@ -65,6 +65,18 @@ Partial Public Module modWifiServer
 
                         End If
 
+                    Case "smmicrophone"
+                        ' the SpeechServer's state: listening, transcribing, speaker stopped
+                        Dim msg = JsonConvert.DeserializeObject(Of CommonTools.modGlobal.clsSpeechServerMessage)(postData, json_settings)
+                        Select Case msg?.evtName
+                            Case CommonTools.modGlobal.eSpeechServerEvent.WakeWordDetect
+                                public_frmInfo?.BeginInvoke(Sub() public_frmInfo.updSpeechListen(msg.evtState))
+                            Case CommonTools.modGlobal.eSpeechServerEvent.RunTranscription
+                                public_frmInfo?.BeginInvoke(Sub() public_frmInfo.updSpeechRunChatGPT(msg.evtState))
+                            Case CommonTools.modGlobal.eSpeechServerEvent.StopSpeaker
+                                public_frmInfo?.BeginInvoke(Sub() public_frmInfo.updSpeechSpeaking(False))
+                        End Select
+
                     Case "shelly", "plus1pm", "plus2pm", "plusi4", "pro3em"
                         Dim json_dev = JsonConvert.DeserializeObject(Of clSMControllerDevice)(postData, json_settings)
                         If json_dev IsNot Nothing AndAlso smCtrl.Activ Then
@@ -84,6 +96,26 @@ Partial Public Module modWifiServer
             storeException(ex, $"From: modWifiServer.handlePostRequest({smCtrl.Name})")
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' The SpeechServer's question (AnalyseText) is answered with the assistant's phrase; any other
+    ''' post gets the usual acknowledgement (Nothing).
+    ''' </summary>
+    Private Async Function getMicrophoneReplyAsync(postData As String) As Task(Of Byte())
+        Try
+            Dim msg = JsonConvert.DeserializeObject(Of CommonTools.modGlobal.clsSpeechServerMessage)(postData, json_settings)
+            If msg?.Device?.ToLower <> "smmicrophone" OrElse msg.evtName <> CommonTools.modGlobal.eSpeechServerEvent.AnalyseText Then Return Nothing
+            Dim answer = Await modSpeechAnalyser.AnalyseSpeechText(New modAssistant.clChatMessage With {
+                                                                  .query = msg.evtText,
+                                                                  .source = eSpeechMessageSource.Speech,
+                                                                  .ControllerName = msg.Host})
+            Dim phrase As New CommonTools.modGlobal.clsSpeechTextPhrase With {.isLocalCmd = Not String.IsNullOrEmpty(answer?.Text), .response = answer?.Text}
+            Return Encoding.UTF8.GetBytes(JsonConvert.SerializeObject(phrase))
+        Catch ex As Exception
+            storeException(ex, "From: modWifiServer.getMicrophoneReplyAsync")
+        End Try
+        Return Nothing
     End Function
 
     Private Async Function handleGetRequestAudioAsync(smCtrl As clSMController, request As HttpListenerRequest, response As HttpListenerResponse) As Task

@@ -353,7 +353,7 @@ Module modSpeechRecognizer
         Public Async Function AnalyseText(sender As clsSpeechRecognizer, Text As String) As Task(Of modGlobal.clsSpeechTextPhrase)
             Try
                 If SMServer.Trim = "" Then Exit Try
-                Dim msg As New modGlobal.clsSpeechServerMessage With {.Device = "Microphone", .Host = sender.Host, .evtName = eSpeechServerEvent.AnalyseText, .evtText = Text}
+                Dim msg As New modGlobal.clsSpeechServerMessage With {.Host = sender.Host, .evtName = eSpeechServerEvent.AnalyseText, .evtText = Text}
                 Dim json As String = JsonConvert.SerializeObject(msg)
                 Dim content As New StringContent(json, System.Text.Encoding.UTF8, "application/json")
                 Using client As New HttpClient()

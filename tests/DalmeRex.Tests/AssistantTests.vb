@@ -151,4 +151,50 @@ Public Class AssistantTests
         Assert.True(WaitFor(Function() executed AndAlso m_Aktor.State), "the delayed action did not run")
     End Sub
 
+    ' Job 2: each provider's test button (key check), model list and chat against the AI stand-in
+    ' (stubs/ai); a wrong key fails the check. Ollama is reached on its fixed port 11434.
+    <Fact>
+    Public Sub Each_provider_checks_its_key_lists_models_and_answers_against_the_stand_in()
+        Dim rnd As New Random
+        Dim ip As String = $"127.0.{rnd.Next(20, 250)}.{rnd.Next(2, 250)}"
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Parse(ip), 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim stub As New AiStub.AiServer With {.IP = ip, .Port = port, .OllamaPort = 11434}
+        stub.Start()
+        Dim hosts As New Dictionary(Of String, String) From {{"OpenAIServer", "https://api.openai.com"}, {"GeminiServer", "https://generativelanguage.googleapis.com"},
+                                                             {"ClaudeServer", "https://api.anthropic.com"}, {"OllamaServer", "localhost"}}
+        Dim firstModel As New Dictionary(Of String, String) From {{"ChatGPT", "gpt-4o"}, {"Gemini", "gemini-2.0-flash"}, {"Claude", "claude-sonnet-4-5"}, {"Ollama", "llama3.2:latest"}}
+        Try
+            For Each h In hosts.Keys
+                writeRegistryValue("System\Assistant", h, If(h = "OllamaServer", ip, $"http://{ip}:{port}"))
+            Next
+            InitAssistantModule()
+            For Each p In AssistantProviders
+                ChatGPTApiKey = "invalid" : GeminiApiKey = "invalid" : ClaudeApiKey = "invalid"
+                Assert.Equal(p.Name = "Ollama", Run(Function() p.ValidateApiKeyAsync()))
+                ChatGPTApiKey = "sk-test" : GeminiApiKey = "g-test" : ClaudeApiKey = "c-test"
+                Assert.True(Run(Function() p.ValidateApiKeyAsync()), p.Name)
+                Assert.Equal(firstModel(p.Name), Run(Function() p.GetAvailableModelsAsync()).First)
+
+                p.Model = ""
+                Dim cmd = Run(Function() p.GetAssistantResponseAsync(New clChatHistory(New clChatMessage With {.query = "Schalte das Licht in der Küche aus"})))
+                Assert.Equal(Net.HttpStatusCode.OK, cmd.StatusCode)
+                Assert.Equal({"command", "light", "off", "Küche"}, {cmd.intent, cmd.category, cmd.action, cmd.location.room})
+            Next
+            Assert.Contains("POST /api/chat", stub.Requests)
+        Finally
+            stub.Stop()
+            For Each h In hosts
+                writeRegistryValue("System\Assistant", h.Key, h.Value)
+            Next
+            InitAssistantModule()
+            For Each p In AssistantProviders
+                p.Model = ""
+            Next
+            ChatGPTApiKey = "" : GeminiApiKey = "" : ClaudeApiKey = ""
+        End Try
+    End Sub
+
 End Class
