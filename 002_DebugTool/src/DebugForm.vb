@@ -12,7 +12,7 @@ Public Class DebugForm
 
 	Private m_smCtrl As New clSMController
 	' the board protocol of this form (GET /?ID=1&CMD1=…&CMD2=…&VALUE=…, server and port)
-	Friend WithEvents WifiControl As New csWifiControl
+	Friend WithEvents WifiControl As New csWifiControl With {.SMController = SMController}
 
     Private Sub DebugForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any error jumps to ende and silently skips the remaining steps, including starting the
@@ -74,7 +74,7 @@ Public Class DebugForm
         WifiServerStart()
 
         Dim List As String() = readRegistrySubKeys("System\Controller")
-        SMController.AddRange(List.Select(Function(ctrName) New clSMController(ctrName)))
+        SMController.AddRange(List.Select(Function(ctrName) New clSMController(ctrName) With {.IP = readRegistryValue(Of String)("System\Controller\" & ctrName, "IP", "")}))
 
         GoTo ende
 Err:
@@ -145,7 +145,7 @@ ende:
     End Sub
 
 
-    Private Sub CsDalmeRex1_InfoSendCmd(ByVal Host As String, ByVal Cmd1 As String, ByVal Cmd2 As String, ByVal Value As String)
+    Private Sub CsDalmeRex1_InfoSendCmd(ByVal Host As String, ByVal Cmd1 As String, ByVal Cmd2 As String, ByVal Value As String) Handles WifiControl.EventDataSend
         On Error GoTo Err
 
         CsListBox2.Add(Format(Now, "HH:mm:ss") & ": " & Host & "  " & Cmd1 & "  " & Cmd2 & "  " & Value)
@@ -154,6 +154,12 @@ Err:
 ende:
     End Sub
 
+
+    Private Sub WifiControl_DalmeRexPostResponse(smCtrl As clSMController, Data As clSMControllerDevice) Handles WifiControl.DalmeRexPostResponse
+        ' The board's answer reports its boot and, with an AVR part, its EEPROM cell.
+        DalmeRex_InfoController(smCtrl, If(Data.ESP?.boot, False))
+        If Data.AVR IsNot Nothing Then CsDalmeRex1_InfoEEProm(smCtrl, Data.AVR.EEPromAddr, Data.AVR.EEPromData)
+    End Sub
 
     Private Sub DalmeRex_InfoController(ByRef smCtrl As clSMController, ByVal ControllerBoot As Boolean)
         On Error GoTo Err

@@ -451,6 +451,8 @@ namespace SchaltplanEditor
                             AktorList.Add(AktorKey);
                     }
                 }
+                // the actors the schematic switches (ExecuteAktor) are those of the controllers in the settings
+                _ = DalmeRex.modRegistry.readRegControllers();
             }
             catch (Exception ex)
             {

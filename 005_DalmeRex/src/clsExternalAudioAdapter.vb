@@ -90,7 +90,7 @@ Public Class ExternalAudioAdapter
                     ' and volume: duration, position and fade are not sent.
                     Me.sendGoogleChromeCastPlayCmdAsync(oDevice.ChromeCastReceiver, streamUrl, Me.MediaInfo)
                 Else
-                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}", "/stream/play", playCommand)
+                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}:{oDevice.Port}", "/stream/play", playCommand)
                 End If
             Next
         Catch ex As Exception
@@ -110,7 +110,7 @@ Public Class ExternalAudioAdapter
                 ' Streams are sent to non-Chromecast devices only.
                 If oDevice.SMType = eESPType.GoogleChromeCast Then
                 Else
-                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}", "/stream/play", playCommand)
+                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}:{oDevice.Port}", "/stream/play", playCommand)
                 End If
             Next
         Catch ex As Exception
@@ -132,7 +132,7 @@ Public Class ExternalAudioAdapter
                 Me.m_ChromeCastPlayer?.StopAudioAsync()
             Else
                 Dim fade = New With {.Fade = fadeOut}
-                sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}", "/stream/stop", fade)
+                sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}:{oDevice.Port}", "/stream/stop", fade)
             End If
         Next
     End Sub
@@ -151,7 +151,7 @@ Public Class ExternalAudioAdapter
             Else
                 ' The guard above ensures this always sends Paused = True.
                 Dim paused = New With {.Paused = Me.m_isPaused}
-                sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}", "/stream/pause", paused)
+                sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}:{oDevice.Port}", "/stream/pause", paused)
             End If
         Next
     End Sub
@@ -168,7 +168,7 @@ Public Class ExternalAudioAdapter
             If oDevice.SMType = eESPType.GoogleChromeCast Then
                 Me.m_ChromeCastPlayer?.ResumeAudioAsync()
             Else
-                sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}", "/stream/resume", Nothing)
+                sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}:{oDevice.Port}", "/stream/resume", Nothing)
             End If
         Next
     End Sub
@@ -197,7 +197,7 @@ Public Class ExternalAudioAdapter
                     Me.m_ChromeCastPlayer?.setVolumeAsync(Me.m_volume)
                 Else
                     Dim vol = New With {.Volume = Me.m_volume}
-                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}", "/stream/volume", vol)
+                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}:{oDevice.Port}", "/stream/volume", vol)
                 End If
             Next
         End Set
@@ -215,7 +215,7 @@ Public Class ExternalAudioAdapter
                 If oDevice.SMType = eESPType.GoogleChromeCast Then
                 Else
                     Dim equalizer = New With {.Equalizer = Me.m_EqualizerGain}
-                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}", "/stream/equalizer", equalizer)
+                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}:{oDevice.Port}", "/stream/equalizer", equalizer)
                 End If
             Next
         End Set
@@ -234,7 +234,7 @@ Public Class ExternalAudioAdapter
                 If oDevice.SMType = eESPType.GoogleChromeCast Then
                 Else
                     Dim position = New With {.Position = value}
-                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}", "/stream/position", position)
+                    sendPostCmdAsync($"{WifiProtocol}://{oDevice.IP}:{oDevice.Port}", "/stream/position", position)
                 End If
             Next
         End Set

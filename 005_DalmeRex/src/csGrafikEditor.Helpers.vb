@@ -502,7 +502,8 @@ Partial Public Class csGrafikEditor
 
     ''' <summary>
     ''' Compass direction from outside into the room through the window (the angle check_Sun
-    ''' compares with the sun azimuth + 180). Plan up is north when the wind rose is not turned.
+    ''' compares with the azimuth of getSunPosition, which counts from south). Plan up is north
+    ''' when the wind rose is not turned.
     ''' </summary>
     Private Sub setFensterSonneWinkel(ByVal go As tGrafikObject)
         Try

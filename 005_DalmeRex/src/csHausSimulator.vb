@@ -225,15 +225,13 @@ Public Class csHausSimulator
 
     Private Sub LV_Devices_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles LV_Devices.ItemChecked
         Try
-            ' Set while refreshSimulationDevices checks items, so restoring the selection does not
-            ' write back to the registry.
-            If m_LVRefresh Then Exit Sub
-
             ' Names are joined with ";", so an actor name containing ";" would split when read
             ' back.
             Dim tmpDevices As List(Of String) = LV_Devices.CheckedItems.Cast(Of ListViewItem).Select(Function(x) x.Name).ToList
 
-            writeRegistryValue("Simulator", "Devices", String.Join(";", tmpDevices))
+            ' Set while refreshSimulationDevices checks items, so restoring the selection does not
+            ' write back to the registry.
+            If Not m_LVRefresh Then writeRegistryValue("Simulator", "Devices", String.Join(";", tmpDevices))
 
             ' Lichtparameter-Liste updaten
             m_Devices.Clear()
@@ -241,7 +239,7 @@ Public Class csHausSimulator
             For Each tmpName As String In tmpDevices
                 ' Names with no matching light parameter are left out of m_Devices but stay in the
                 ' saved string.
-                Dim tmpLicht As clLichtParameter = getLichtPar4Name(tmpName)
+                Dim tmpLicht As clLichtParameter = getLichtPar4Aktor(tmpName)
                 If tmpLicht IsNot Nothing Then
                     m_Devices.Add(tmpLicht)
                 End If
@@ -401,6 +399,7 @@ Public Class csHausSimulator
 
     Public Sub initSimulator()
         Try
+            refreshSimulationDevices()
             ' TimeProgliste einlesen, alle untergeordneten Zeiteinstellungen
             TimeControlSimulator.TimeProgs = readRegTimeProg("Simulator", "TimeProgList")
 

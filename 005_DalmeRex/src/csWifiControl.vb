@@ -35,6 +35,9 @@ Public Class csWifiControl
     Friend Event onWifiServerStart(ByVal result As String)
     Friend Event onWifiServerStop(ByVal result As String)
     Friend Event SendFailMessage(WifiReq As sWifiRequest)
+    Friend Event EventDataSend(ByVal Host As String, ByVal Cmd1 As String, ByVal Cmd2 As String, ByVal Value As String)
+    ' the boards an answer of sendSMCmd is matched against (DebugForm hands in its own list)
+    Friend SMController As List(Of clSMController) = modGlobals.SMController
 
     Friend Sub startWifiServer()
         Dim result As String = ""
@@ -241,29 +244,30 @@ Public Class csWifiControl
                     For i = 1 To Value.Length
                         hexValue += Format(Asc(Mid(Value, i, 1)), "000") 'Fixbug: durch dezimal verhindert, dass die DirectionHint funktioniert.
                     Next
+                    RaiseEvent EventDataSend(Host, Cmd1, Cmd2, Value)
                     Using client As New Net.Http.HttpClient()
 
                         Dim smCtrl As clSMController
 
                         Dim response As String = Await client.GetStringAsync(modGlobal.WifiProtocol & "://" & Host & "/?ID=1&CMD1=" & Cmd1 & "&CMD2=" & Cmd2 & "&VALUE=" & hexValue)
-                        smCtrl = modTools.getSMController(Host)
+                        smCtrl = (From itm In SMController Where itm.IP Like Host & "*").FirstOrDefault
 
 
                         If Not smCtrl Is Nothing Then
                             Dim Result As Boolean
                             If response.StartsWith("{") Then
                                 Dim cControl = JsonConvert.DeserializeObject(Of clSMControllerDevice)(response)
-                                Invoke(Sub() RaiseEvent DalmeRexPostResponse(smCtrl, cControl))
+                                RaiseEvent DalmeRexPostResponse(smCtrl, cControl)
                                 Result = True
                             Else
                                 Result = (response.ToLower = "ok")
                             End If
                             If smCtrl.Alive = Not Result Then
                                 If Not SystemBoot Then smCtrl.Alive = Result
-                                Invoke(Sub() RaiseEvent AliveChanged(smCtrl))
+                                RaiseEvent AliveChanged(smCtrl)
                             End If
                             If Not Result Then
-                                Invoke(Sub() RaiseEvent SendFailMessage(New sWifiRequest With {.Host = Host}))
+                                RaiseEvent SendFailMessage(New sWifiRequest With {.Host = Host})
                             End If
                         End If
                     End Using

@@ -224,7 +224,7 @@ Partial Public Module modPublic
             Try
                 Dim sp As tSunPosition = getSunPosition(Now)
                 If sp.Height < Sun.Altitude Then Return False
-                Dim diff As Double = (sp.Azimut + 180 - WindowSunAngle) Mod 360
+                Dim diff As Double = (sp.Azimut - WindowSunAngle) Mod 360
                 If diff < 0 Then diff += 360
                 If diff > 180 Then diff = 360 - diff
                 Return diff <= Sun.Azimut

@@ -1610,8 +1610,8 @@ Public Module modRegistry
 
     Friend Sub writeRegWebServer(Optional ByVal ShowIt As Boolean = False)
         Try
-            ' The whole WebServer key is deleted before the users are rewritten.
-            deleteRegistryKey("WebServer")
+            ' The users key is deleted before the users are rewritten.
+            deleteRegistryKey("WebServer\Users")
             If ShowIt Then setStartUpList("Sichere Webuser...", 3)
             For v = 0 To WebUser.Count - 1
                 writeRegistryValue(String.Format("WebServer\Users\{0}", v), "Name", WebUser(v).Name)

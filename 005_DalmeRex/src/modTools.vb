@@ -524,9 +524,9 @@ Partial Public Module modTools
     ''' <returns>instance clSMController oder Nothing</returns>
     Public Function getSMController(Host As String) As clSMController
         Try
-            ' Like with a trailing "*" is a prefix match on the IP field. Wildcard characters in
-            ' Host also act as patterns, and the first match wins.
-            Return (From itm In modGlobals.SMController Where itm.IP Like Host & "*").FirstOrDefault
+            ' The station name matches exactly; else Like with a trailing "*" is a prefix match on
+            ' the IP field. Wildcard characters in Host also act as patterns, and the first match wins.
+            Return (From itm In modGlobals.SMController Where itm.Name = Host OrElse itm.IP Like Host & "*").FirstOrDefault
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try

@@ -1,12 +1,15 @@
+Imports System.IO
 Imports System.Net
 Imports System.Net.Http
+Imports System.Reflection
 Imports System.Net.Sockets
 Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
 ''' Issue 10: the built-in web server (modWebServer) on a free loopback port — login page, refused
-''' and accepted login, menu page, logout, the script poll and a setValue request.
+''' and accepted login, menu page, logout, the script poll and a setValue request; the switch and
+''' access timeout, web users and request log of frmWeb; Google Home SYNC, QUERY and EXECUTE.
 ''' </summary>
 <Collection("HouseGlobals")>
 Public Class WebServerTests
@@ -16,6 +19,8 @@ Public Class WebServerTests
     Private ReadOnly m_oldPort As Integer
     Private ReadOnly m_oldPrefix As String
     Private ReadOnly m_client As HttpClient
+    Private ReadOnly m_oldReady As Boolean = SystemReady
+    Private ReadOnly m_oldTimeOut As Integer = WebAccessTimeOut
 
     Public Sub New()
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
@@ -28,6 +33,8 @@ Public Class WebServerTests
         CommonTools.modGlobal.WebPort = m_port
         CommonTools.modGlobal.Prefix = "127.0.0.1"
 
+        SystemBoot = False
+        SaveSettingsEnabled = True
         WebUser.Clear()
         WebUser.Add(New tWebUser With {.Name = "anna", .PWD = "geheim", .MenuId = eModule.Wetter})
 
@@ -41,6 +48,13 @@ Public Class WebServerTests
         m_client.Dispose()
         WebServerStop()
         WebUser.Clear()
+        SMController.Clear()
+        FensterPar.Clear()
+        LichtPar.Clear()
+        public_frmWeb = Nothing
+        SystemReady = m_oldReady
+        WebAccessTimeOut = m_oldTimeOut
+        deleteRegistryKey("WebServer")
         CommonTools.modGlobal.WebPort = m_oldPort
         CommonTools.modGlobal.Prefix = m_oldPrefix
     End Sub
@@ -131,6 +145,164 @@ Public Class WebServerTests
             Assert.DoesNotContain("Kellerlicht", json)
         Finally
             LichtPar.Clear()
+        End Try
+    End Sub
+
+    Private Shared Function OpenWeb() As frmWeb
+        Dim web As New frmWeb With {.ShowInTaskbar = False}
+        web.Show()
+        Application.DoEvents()
+        Return web
+    End Function
+
+    ' Job 43: the switch on the Web screen stops and starts the server; a session left longer than
+    ' the access timeout set on the screen gets the login page again.
+    <Fact>
+    Public Sub SwitchStopsAndStartsServer_TimeoutEndsSession()
+        RunUi(Sub()
+                  Using web = OpenWeb()
+                      web.csOnOff_WebServer.Value = True
+                      web.csOnOff_WebServer.Value = False
+                      Assert.ThrowsAny(Of Exception)(Sub() GetText(""))
+                      web.csOnOff_WebServer.Value = True
+                      Assert.StartsWith("<!DOCTYPE html", GetText(""))
+
+                      SystemReady = True
+                      web.csUpDownWebTimeOut.Value = 1
+                      Assert.Equal(HttpStatusCode.OK, Login("anna", "geheim").StatusCode)
+                      Assert.DoesNotContain("Bitte Anmelden", GetText("getChangedPar"))
+                      Dim sessions = CType(GetType(modWebServer).GetField("WebSessions", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), IDictionary)
+                      For Each s In sessions.Values : s.LastAccess = Now.AddMinutes(-2) : Next
+                      Assert.Contains("Bitte Anmelden", GetText("getChangedPar"))
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Job 42: web users added, edited and deleted on the Web screen are kept in the settings with
+    ' the password encrypted (the access timeout kept beside them); the request log is saved to a file.
+    <Fact>
+    Public Sub WebUsersAddEditDelete_Stored_RequestLogSaved()
+        RunUi(Sub()
+                  Using web = OpenWeb()
+                      SystemReady = True
+                      web.csUpDownWebTimeOut.Value = 7
+                      WebUser.Clear()
+                      web.btn_WebUserAdd.PerformClick()
+                      web.txt_WebUserName.Text = "bert" : web.txt_WebUserPwd.Text = "pw1" : web.txt_WebUserPwd2.Text = "pw1"
+                      web.btn_WebUserAddOk.PerformClick()
+                      Dim stored = readRegistryValue(Of String)("WebServer\Users\0", "Password", "")
+                      Assert.NotEqual("", stored)
+                      Assert.NotEqual("pw1", stored)
+                      WebUser.Clear() : WebAccessTimeOut = 0
+                      readRegWebServer()
+                      Assert.Equal("pw1", WebUser.Single(Function(u) u.Name = "bert").PWD)
+                      Assert.Equal(7, WebAccessTimeOut)
+
+                      web.lst_WebUser.SelectedIndex = 0
+                      web.btn_WebUserEdit.PerformClick()
+                      web.txt_WebUserPwd.Text = "pw2" : web.txt_WebUserPwd2.Text = "pw2"
+                      web.btn_WebUserAddOk.PerformClick()
+                      WebUser.Clear()
+                      readRegWebServer()
+                      Assert.Equal("pw2", WebUser.Single.PWD)
+                      Assert.Equal(HttpStatusCode.OK, Login("bert", "pw2").StatusCode)
+
+                      web.lst_WebUser.SelectedIndex = 0
+                      web.btn_WebUserDelete.PerformClick()
+                      WebUser.Clear()
+                      readRegWebServer()
+                      Assert.Empty(WebUser)
+
+                      Assert.True(WaitFor(Function() web.lst_WebRequests.Text.Contains("Anmeldung: bert")))
+                      Dim file = Path.Combine(Path.GetTempPath, $"web{Guid.NewGuid:N}.log")
+                      Dim answer As New Timer With {.Interval = 200}
+                      AddHandler answer.Tick, Sub() AnswerSaveDialog(file)
+                      answer.Start()
+                      GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(web.lst_WebRequests, {EventArgs.Empty})
+                      answer.Stop()
+                      Try
+                          Assert.Contains("Anmeldung: bert", IO.File.ReadAllText(file))
+                      Finally
+                          IO.File.Delete(file)
+                      End Try
+                  End Using
+              End Sub)
+    End Sub
+
+    ''' <summary>Types the file name into the open save dialog and presses its Save button.</summary>
+    Private Shared Sub AnswerSaveDialog(file As String)
+        For Each dlg As Form In Application.OpenForms.Cast(Of Form).ToList
+            Dim all = AllControls(dlg)
+            Dim name = all.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+            Dim save = all.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save" OrElse b.Text.Replace("&", "") = "Speichern")
+            If name IsNot Nothing AndAlso save IsNot Nothing Then
+                name.Text = file
+                save.PerformClick()
+                Exit Sub
+            End If
+        Next
+    End Sub
+
+    Private Shared Function AllControls(c As Control) As List(Of Control)
+        Dim l As New List(Of Control)
+        For Each child As Control In c.Controls
+            l.Add(child)
+            l.AddRange(AllControls(child))
+        Next
+        Return l
+    End Function
+
+    Private Function Google(intent As String, payload As String) As String
+        Dim body As New StringContent($"{{""requestId"":""r1"",""inputs"":[{{""intent"":""action.devices.{intent}"",""payload"":{payload}}}]}}", System.Text.Encoding.UTF8, "application/json")
+        Return m_client.PostAsync("smarthome", body).Result.Content.ReadAsStringAsync().Result
+    End Function
+
+    ' Job 45: QUERY reports the published light's and blind's states, EXECUTE OnOff and OpenClose
+    ' reach their actors' board (on 127.0.0.2, behind the licence check).
+    <Fact>
+    Public Sub GoogleQueryReportsStates_ExecuteSwitches()
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Dim board As New HttpListener
+        board.Prefixes.Add($"http://127.0.0.2:{port}/")
+        board.Start()
+        Dim bodies As New Concurrent.ConcurrentQueue(Of String)
+        Task.Run(Sub()
+                     Try
+                         Do
+                             Dim ctx = board.GetContext()
+                             bodies.Enqueue(ctx.Request.Url.AbsolutePath & " " & New StreamReader(ctx.Request.InputStream).ReadToEnd())
+                             ctx.Response.Close()
+                         Loop
+                     Catch
+                     End Try
+                 End Sub)
+        Try
+            Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", port, True)
+            ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "L1", .Port = 3, .Funktion = eAktorFunktion.OnOff, .Controller = ctrl})
+            ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "M1", .Port = 5, .Funktion = eAktorFunktion.Motor, .Controller = ctrl})
+            SMController.Add(ctrl)
+            LichtPar.Add(New clLichtParameter With {.Name = "Stehlampe", .Aktor = "L1", .isPublic = True, .OnOff = True})
+            FensterPar.Add(New clFensterParameter With {.Name = "Rollo", .Motor = "M1", .hasMotor = True, .isPublic = True, .CurPos = 30})
+
+            Dim json = Google("QUERY", "{""devices"":[{""id"":""Stehlampe""},{""id"":""Rollo""}]}")
+            Assert.Matches("""on"":\s*true", json)
+            Assert.Matches("""openPercent"":\s*30", json)
+
+            modSecurity.License.Mode = eLicenseMode.Full
+            Dim exec = "{{""commands"":[{{""devices"":[{{""id"":""{0}""}}],""execution"":[{{""command"":""action.devices.commands.{1}"",""params"":{2}}}]}}]}}"
+            Assert.Contains("SUCCESS", Google("EXECUTE", String.Format(exec, "Stehlampe", "OnOff", "{""on"":false}")))
+            Assert.True(WaitFor(Function() bodies.Count = 1, 5000))
+            Assert.StartsWith("/OutPortState", bodies.ElementAt(0))
+            Assert.Contains("""State"":false", bodies.ElementAt(0))
+            Google("EXECUTE", String.Format(exec, "Rollo", "OpenClose", "{""openPercent"":40}"))
+            Assert.True(WaitFor(Function() bodies.Count = 2, 5000))
+            Assert.StartsWith("/MotorPos", bodies.ElementAt(1))
+            Assert.Contains("""Position"":60", bodies.ElementAt(1))
+        Finally
+            board.Stop()
         End Try
     End Sub
 

@@ -147,4 +147,26 @@ Public Class DebugFormTests
                      End Sub)
     End Sub
 
+    ' Job 3: a command button's send lands in the send log, the board's answer (here its boot
+    ' report) in the board log, the board found in the form's own controller list.
+    <Fact>
+    Public Sub Command_send_and_board_answer_land_in_the_logs()
+        writeRegistryValue("System\Controller\dbgctrl", "IP", "127.0.0.9")
+        Try
+            TestUi.RunUi(Sub()
+                             Using f As New DebugForm
+                                 f.Show()
+                                 modSecurity.License.Mode = eLicenseMode.Full
+                                 EnterHost(f, "127.0.0.9")
+                                 f.txt_Motor.Text = "0"
+                                 Click(f.cmdRollReset)
+                                 Assert.Contains("127.0.0.9  A  1  0000", f.CsListBox2.Text)
+                                 Assert.True(TestUi.WaitFor(Function() f.CsListBox3.Text.Contains("Host=127.0.0.9  Booting..."), 10000), "board answer not logged")
+                             End Using
+                         End Sub)
+        Finally
+            My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\DalmeRex\System\Controller\dbgctrl", False)
+        End Try
+    End Sub
+
 End Class

@@ -243,19 +243,18 @@ namespace SchaltplanEditor.Tests
         // Job: the simulator window drives the running schematic; the actor the schematic switches
         // goes through ExecuteAktor to the named actor, and the simulator logs it.
         [Fact]
-        public async System.Threading.Tasks.Task Simulator_SensorDrivesSchematic_ExecuteAktorSwitchesNamedActor()
+        public void Simulator_SensorDrivesSchematic_ExecuteAktorSwitchesNamedActor()
         {
             SeedController();
             SeedSchematic();
-            await modRegistry.readRegControllers();
-            var licht = modTools.getAktor("licht");
-            Assert.NotNull(licht);
-            Assert.False(licht.State);
             RunUi(() =>
             {
                 var f = StartEditor();
                 try
                 {
+                    var licht = modTools.getAktor("licht");
+                    Assert.NotNull(licht);
+                    Assert.False(licht.State);
                     f.chk_ShowSimulatorForm.Checked = true;
                     Pump(100);
                     var sim = My.MyProject.Forms.frmSchaltplanSimulator;
