@@ -540,6 +540,7 @@ Partial Friend Class frmOption
     Private Sub cbo_TimeProgHolliday_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbo_TimeProgHolliday.SelectedIndexChanged
         ' The holiday text also depends on the chosen weekday, so it is rebuilt here as well.
         setOptionFormFerienText()
+        writeRegistryValue("Optionen", "TimeProgHolliday", cbo_TimeProgHolliday.Text, False)
     End Sub
     Private Sub csOnOff_Ferien_Change(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles csOnOff_Ferien.Change
         Try

@@ -502,12 +502,12 @@ Public Module modRegistry
             Dim S As String = ""
             Dim A As String()
             ' Each colour entry is "name=value". The appended "=" keeps A(1) in range when the
-            ' separator is missing, and both parts go into the list one after the other.
+            ' separator is missing; the name goes to the scheme list, the value to the colour list.
             For v = 0 To readRegistryValue(Of Integer)("System\Color", "Count", 0) - 1
                 S = readRegistryValue(Of String)("System\Color", v.ToString, "")
                 A = Split(S & "=", "=")
                 public_frmOption.lst_ColorSchema.Items.Add(A(0))
-                public_frmOption.lst_ColorSchema.Items.Add(A(1))
+                public_frmOption.lst_ColorSchemaColor.Items.Add(A(1))
             Next
         Catch ex As Exception
             storeException(ex)
@@ -1407,8 +1407,9 @@ Public Module modRegistry
             ' The colour key is rebuilt from the list on every save.
             deleteRegistryKey("System\Color")
             For v = 0 To public_frmOption.lst_ColorSchema.Items.Count - 1
-                writeRegistryValue("System\Color", v.ToString, String.Format("{0}={1}", public_frmOption.lst_ColorSchema.Items(v), public_frmOption.lst_ColorSchema.Items(v)))
+                writeRegistryValue("System\Color", v.ToString, String.Format("{0}={1}", public_frmOption.lst_ColorSchema.Items(v), public_frmOption.lst_ColorSchemaColor.Items(v)))
             Next
+            writeRegistryValue("System\Color", "Count", public_frmOption.lst_ColorSchema.Items.Count.ToString)
             ' Room, window and light parameters are written last, after the house editor has saved
             ' its objects.
             writeRegParameter(ShowIt)
