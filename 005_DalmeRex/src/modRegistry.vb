@@ -1404,8 +1404,10 @@ Public Module modRegistry
             writeRegDiagramm()
             writeRegOption()
 
-            ' The colour key is rebuilt from the list on every save.
+            ' The colour key is rebuilt from the list on every save; the chosen ColorID is kept.
+            Dim ColorID As String = readRegistryValue(Of String)("System\Color", "ColorID", "")
             deleteRegistryKey("System\Color")
+            If ColorID <> "" Then writeRegistryValue("System\Color", "ColorID", ColorID)
             For v = 0 To public_frmOption.lst_ColorSchema.Items.Count - 1
                 writeRegistryValue("System\Color", v.ToString, String.Format("{0}={1}", public_frmOption.lst_ColorSchema.Items(v), public_frmOption.lst_ColorSchemaColor.Items(v)))
             Next

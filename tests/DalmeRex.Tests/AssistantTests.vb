@@ -197,4 +197,82 @@ Public Class AssistantTests
         End Try
     End Sub
 
+    ''' <summary>A service-account file as Google's console hands it out, with a fresh RSA key.</summary>
+    Private Shared Function WriteGoogleAuthFile(tokenUri As String, Optional email As String = "dalmerex@test.iam.gserviceaccount.com") As String
+        Dim gen As New Org.BouncyCastle.Crypto.Generators.RsaKeyPairGenerator
+        gen.Init(New Org.BouncyCastle.Crypto.KeyGenerationParameters(New Org.BouncyCastle.Security.SecureRandom, 2048))
+        Dim pem As New StringWriter
+        Dim w As New Org.BouncyCastle.OpenSsl.PemWriter(pem)
+        w.WriteObject(New Org.BouncyCastle.OpenSsl.Pkcs8Generator(gen.GenerateKeyPair().Private))
+        w.Writer.Flush()
+        Dim file = Path.Combine(Path.GetTempPath, "serviceaccount-test.json")
+        IO.File.WriteAllText(file, Newtonsoft.Json.JsonConvert.SerializeObject(New With {.type = "service_account", .client_email = email, .private_key = pem.ToString, .token_uri = tokenUri}))
+        Return file
+    End Function
+
+    ' Job 6: a service-account file whose token_uri is the token stand-in (stubs/googletoken: https
+    ' with a certificate of its own) is chosen, tested and saved on the Speech screen;
+    ' a device's GET /getgoogleaccesstoken then gets the token GenerateJWT fetched with its signed JWT.
+    <Fact>
+    Public Sub Google_service_account_file_is_tested_saved_and_a_token_fetched_with_it()
+        Dim stub As New GoogleTokenStub.TokenServer With {.Port = CoreTests.freePort()}
+        stub.Start()
+        Dim file = WriteGoogleAuthFile(stub.TokenUri)
+        Dim saved = (GoogleAuthFile, CommonTools.modGlobal.WifiPort)
+        ' Mono's HttpClient checks a server certificate only against the trust store, never through
+        ' ServicePointManager: the stand-in's certificate goes into the test home's store.
+        Dim trust = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".config/.mono/new-certs/Trust", stub.CertificateHash & ".0")
+        Directory.CreateDirectory(Path.GetDirectoryName(trust))
+        IO.File.WriteAllText(trust, stub.CertificatePem)
+        Try
+            Dim shown As String = Nothing
+            TestUi.RunUi(Sub()
+                             Dim frm = mainForms.OfType(Of frmSpeech).Single
+                             Dim click = Sub(name As String) frm.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {Nothing, EventArgs.Empty})
+                             Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+                             AddHandler t.Tick, Sub()
+                                                    Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
+                                                    If box Is Nothing Then Return
+                                                    t.Stop()
+                                                    shown = CStr(box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                                                    box.Close()
+                                                End Sub
+                             t.Start()
+                             frm.txt_GoogleAuthFile.Text = file
+                             click("btn_GoogleAuthTest_Click")
+                             click("btn_SaveAuthKeys_Click")
+                         End Sub)
+            Assert.Equal("Die Google Authentifizierungsdatei ist gültig." & vbNewLine & "Validierung erfolgreich.", shown)
+            Assert.Equal(file, GoogleAuthFile)
+
+            modWifiServer.GoogleAccessToken = New modWifiServer.clsGoogleAccessToken
+            CommonTools.modGlobal.WifiPort = CoreTests.freePort()
+            Task.Run(AddressOf WifiServerStart).Wait()
+            Dim got = Newtonsoft.Json.Linq.JObject.Parse(New Net.WebClient().DownloadString($"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/getgoogleaccesstoken"))
+            Assert.True(stub.Tokens.Count = 1, String.Join(" | ", ExceptionList))
+            Assert.Equal(stub.Tokens.Single, CStr(got("access_token")))
+            Assert.Equal("Bearer", CStr(got("token_type")))
+            Assert.Equal(3599, CInt(got("expires_in")))
+        Finally
+            IO.File.Delete(trust)
+            WifiServerStop()
+            stub.Stop()
+            modWifiServer.GoogleAccessToken = New modWifiServer.clsGoogleAccessToken
+            GoogleAuthFile = saved.Item1
+            writeRegistryValue("System\Assistant", "GoogleAuthFile", saved.Item1)
+            CommonTools.modGlobal.WifiPort = saved.Item2
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ' Job 6: the file check refuses a file with a key left empty and a token_uri that is not https.
+    <Fact>
+    Public Sub Google_service_account_file_with_empty_key_or_plain_http_token_uri_is_invalid()
+        Dim file = WriteGoogleAuthFile("https://127.0.0.1:9/token", "")
+        Assert.Equal((False, "Fehlender oder leerer Key: client_email"), clsGoogleAuth.ValidateGoogleAuthFile(file, True))
+        file = WriteGoogleAuthFile("http://127.0.0.1:9/token")
+        Assert.Equal((False, "token_uri ist keine gültige HTTPS-URL."), clsGoogleAuth.ValidateGoogleAuthFile(file, True))
+        IO.File.Delete(file)
+    End Sub
+
 End Class

@@ -85,23 +85,6 @@ Public Class CameraTests
         Return WebCam.Single
     End Function
 
-    ''' <summary>Presses the button with this text in the open message box.</summary>
-    Private Shared Sub Answer(text As String)
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            Dim b = AllControls(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = text)
-            If b IsNot Nothing Then b.PerformClick() : Exit Sub
-        Next
-    End Sub
-
-    Private Shared Function AllControls(c As Control) As List(Of Control)
-        Dim l As New List(Of Control)
-        For Each child As Control In c.Controls
-            l.Add(child)
-            l.AddRange(AllControls(child))
-        Next
-        Return l
-    End Function
-
     ' Job 39: a webcam added, set up in its dialog (address, login, history, motion compare,
     ' window and light areas), edited and deleted on the Web screen; the settings keep it.
     <Fact>

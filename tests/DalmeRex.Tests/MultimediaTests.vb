@@ -441,6 +441,50 @@ Public Class MultimediaTests
     End Sub
 
     ''' <summary>
+    ''' A Chromecast chosen in the screen's device box (Sharpcaster stand-in) is sent the song's
+    ''' stream URL, and the stop button stops it there. (On TestUi's thread: the player's awaits
+    ''' continue on the caller's context, and off it nobody pumps them.)
+    ''' </summary>
+    <Fact>
+    Public Sub Player_PlaysOnAChromecastAndStops()
+        MakeMusicFolder()
+        Dim cast As New clSMController("Fernseher") With {.SMType = eESPType.GoogleChromeCast,
+            .ChromeCastReceiver = New Sharpcaster.Models.ChromecastReceiver With {.Name = "Fernseher", .Address = "127.0.0.2"}}
+        Dim received = Sharpcaster.Channels.MediaChannel.Received
+        modGlobals.SMController.Add(cast)
+        RunUi(Sub()
+                  mmInit()
+                  mmInitPath(mmType.Musik).Path = Path.Combine(m_Root, "Musik")
+                  mmInitPath(mmType.Musik).Filter = "*.wav"
+                  Dim f As New frmMultimedia
+                  Try
+                      f.Show()
+                      Application.DoEvents()
+                      readMusicLibrary(True)
+                      Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 3))
+                      f.TVMusic.SelectedNode = SongNodes(f.TVMusic.Nodes).First(Function(n) CType(n.Tag, clSongInfo).Title = "Love Song")
+                      f.updateAudioDeviceList()
+                      f.cboAudioDevice1.SelectedItem = "Fernseher"
+                      received.Clear()
+                      CallPrivate(f.PlayerCtrlMusic, "csCmd_Play_Click", f.PlayerCtrlMusic.csCmd_Play, EventArgs.Empty)
+                      Assert.True(mmIsPlay(mmType.Musik))
+                      Assert.True(WaitFor(Function() received.Count > 0), $"errors: {String.Join(" | ", ExceptionList)}")
+                      Assert.Equal($"LOAD {CommonTools.modGlobal.WifiProtocol}://{LocalIPv4}:{CommonTools.modGlobal.WifiPort}/stream?file={Uri.EscapeDataString(Path.Combine(m_Root, "Musik", "Album Y", "01.wav"))}", received(0))
+                      CallPrivate(f.PlayerCtrlMusic, "csCmd_Stop_Click", f.PlayerCtrlMusic.csCmd_Stop, EventArgs.Empty)
+                      Assert.False(mmIsPlay(mmType.Musik))
+                      Assert.False(audio_player.isPlaying)
+                      Assert.Equal({"STOP"}, received.Skip(1))
+                  Finally
+                      modGlobals.SMController.Remove(cast)
+                      deleteRegistryValue("Multimedia", "AudioDevice")
+                      audio_player.StopPlayback(False)
+                      audio_player.setAudioDevice(clsAudioPlayer.getDefaultAudioDevice.FriendlyName)
+                      f.Dispose()
+                  End Try
+              End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The ID3 tag editor writes title, interpret, genre, year and album into the files of the
     ''' marked nodes.
     ''' </summary>

@@ -21,15 +21,6 @@ Public Class OptionPagesTests
         o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(o, {Nothing, EventArgs.Empty})
     End Sub
 
-    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
-        For Each x As Control In c.Controls
-            Yield x
-            For Each y In AllControls(x)
-                Yield y
-            Next
-        Next
-    End Function
-
     ''' <summary>
     ''' A timer that answers every modal dialog other than owner: a file dialog gets its preset
     ''' name put into dir and its save button pressed, a message box its first button; the click
@@ -137,6 +128,7 @@ Public Class OptionPagesTests
                             Dim colours As String = CStr(f.lst_ColorSchemaColor.Items(idx))
                             License.Mode = eLicenseMode.Full
                             writeReg(False, True)
+                            Assert.Equal("4", readRegistryValue(Of String)("System\Color", "ColorID", ""))
                             f.lst_ColorSchema.Items.Clear() : f.lst_ColorSchemaColor.Items.Clear()
                             readRegMainParameter()
                             idx = f.lst_ColorSchema.Items.IndexOf("TestRot")
@@ -251,6 +243,44 @@ Public Class OptionPagesTests
             SMController.Remove(ctrl)
             ExceptionFile = oldExc
             board.Close()
+        End Try
+    End Sub
+
+    ' Job 7, local patch: the update button finds the files in Patches\, backs them up in Backup\
+    ' and writes the restart batch that moves them over the program's files. Mono cannot start
+    ' the .bat (Process.Start throws), so SystemStop is not reached and the host lives on.
+    <Fact>
+    Public Sub Local_patch_is_found_backed_up_and_put_into_the_restart_batch()
+        Dim startup As String = Application.StartupPath
+        Dim oldPatch As String = ApplicationPatchPath
+        ApplicationPatchPath = Path.Combine(startup, "Patches")
+        Dim bat As String = Path.Combine(Path.GetTempPath(), "DalmeRexUpdateScript.bat")
+        File.Delete(bat)
+        Directory.CreateDirectory(ApplicationPatchPath)
+        For Each n In {"Patch.dll", "app.js"} : File.WriteAllText(Path.Combine(ApplicationPatchPath, n), n) : Next
+        Try
+            WithOptions(Sub(f)
+                            Dim closer = DialogCloser(f, startup)
+                            Try
+                                Handler(f, "btn_RunUpdate_Click")
+                                Assert.True(WaitFor(Function() File.Exists(bat), 30000), String.Join(" | ", ExceptionList))
+                            Finally
+                                closer.Dispose()
+                            End Try
+                        End Sub)
+            Using z = ZipFile.OpenRead(Directory.GetFiles(Path.Combine(startup, "Backup"), "Backup_*.zip").Single)
+                Assert.Equal({"Patch.dll", "app.js"}, z.Entries.Select(Function(e) e.Name).OrderBy(Function(n) n, StringComparer.Ordinal))
+            End Using
+            Dim text As String = File.ReadAllText(bat)
+            Assert.Contains($"move /Y ""{Path.Combine(ApplicationPatchPath, "Patch.dll")}"" ""{Path.Combine(startup, "Patch.dll")}""", text)
+            Assert.Contains($"move /Y ""{Path.Combine(ApplicationPatchPath, "app.js")}"" ""{Path.Combine(startup, "Script", "app.js")}""", text)
+            Assert.Contains($"start """" ""{Application.ExecutablePath}""", text)
+        Finally
+            ApplicationPatchPath = oldPatch
+            For Each d In {"Patches", "Backup"}
+                If Directory.Exists(Path.Combine(startup, d)) Then Directory.Delete(Path.Combine(startup, d), True)
+            Next
+            File.Delete(bat)
         End Try
     End Sub
 

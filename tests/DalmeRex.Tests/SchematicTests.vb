@@ -143,29 +143,6 @@ Public Class SchematicTests
               End Sub)
     End Sub
 
-    ''' <summary>Types the file name into the open save dialog and presses its Save button.</summary>
-    Private Shared Sub AnswerSaveDialog(file As String)
-        For Each dlg As Form In Application.OpenForms.Cast(Of Form).ToList
-            Dim all = AllControls(dlg)
-            Dim name = all.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-            Dim save = all.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save" OrElse b.Text.Replace("&", "") = "Speichern")
-            If name IsNot Nothing AndAlso save IsNot Nothing Then
-                name.Text = file
-                save.PerformClick()
-                Exit Sub
-            End If
-        Next
-    End Sub
-
-    Private Shared Function AllControls(c As Control) As List(Of Control)
-        Dim l As New List(Of Control)
-        For Each child As Control In c.Controls
-            l.Add(child)
-            l.AddRange(AllControls(child))
-        Next
-        Return l
-    End Function
-
     ' Job 38: a temperature from the board flows through a comparator (Schmitt trigger) and an
     ' on-delay timer to the actor's switch command and an on-screen message, only while the
     ' schematic automatic (cMasterAutomatik.Schaltplan) is on. Settings as the program starts.

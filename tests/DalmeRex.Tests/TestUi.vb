@@ -90,6 +90,41 @@ Friend Module TestUi
         WaitFor(Function() False, ms)
     End Sub
 
+    ''' <summary>Every control inside c, at any depth.</summary>
+    Public Function AllControls(c As Control) As List(Of Control)
+        Dim l As New List(Of Control)
+        For Each child As Control In c.Controls
+            l.Add(child)
+            l.AddRange(AllControls(child))
+        Next
+        Return l
+    End Function
+
+    ''' <summary>
+    ''' Presses the button with this text in a shown form (the dialog; a screen an earlier test has
+    ''' shown and hidden stays in OpenForms with buttons of its own).
+    ''' </summary>
+    Public Sub Answer(text As String)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList
+            Dim b = AllControls(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = text)
+            If b IsNot Nothing Then b.PerformClick() : Exit Sub
+        Next
+    End Sub
+
+    ''' <summary>Types the file name into the shown save dialog and presses its Save button.</summary>
+    Public Sub AnswerSaveDialog(file As String)
+        For Each dlg As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList
+            Dim all = AllControls(dlg)
+            Dim name = all.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+            Dim save = all.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save" OrElse b.Text.Replace("&", "") = "Speichern")
+            If name IsNot Nothing AndAlso save IsNot Nothing Then
+                name.Text = file
+                save.PerformClick()
+                Exit Sub
+            End If
+        Next
+    End Sub
+
     ''' <summary>
     ''' Posts the continuations to the UI thread's message loop.
     ''' </summary>

@@ -229,29 +229,6 @@ Public Class WebServerTests
               End Sub)
     End Sub
 
-    ''' <summary>Types the file name into the open save dialog and presses its Save button.</summary>
-    Private Shared Sub AnswerSaveDialog(file As String)
-        For Each dlg As Form In Application.OpenForms.Cast(Of Form).ToList
-            Dim all = AllControls(dlg)
-            Dim name = all.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-            Dim save = all.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save" OrElse b.Text.Replace("&", "") = "Speichern")
-            If name IsNot Nothing AndAlso save IsNot Nothing Then
-                name.Text = file
-                save.PerformClick()
-                Exit Sub
-            End If
-        Next
-    End Sub
-
-    Private Shared Function AllControls(c As Control) As List(Of Control)
-        Dim l As New List(Of Control)
-        For Each child As Control In c.Controls
-            l.Add(child)
-            l.AddRange(AllControls(child))
-        Next
-        Return l
-    End Function
-
     Private Function Google(intent As String, payload As String) As String
         Dim body As New StringContent($"{{""requestId"":""r1"",""inputs"":[{{""intent"":""action.devices.{intent}"",""payload"":{payload}}}]}}", System.Text.Encoding.UTF8, "application/json")
         Return m_client.PostAsync("smarthome", body).Result.Content.ReadAsStringAsync().Result

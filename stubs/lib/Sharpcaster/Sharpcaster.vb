@@ -2,7 +2,7 @@
 ' device: this plain stand-in lets the code run. ChromecastLocator finds no receivers; a
 ' ChromecastClient connected to a receiver answers as an idle receiver would (volume 1.0, not
 ' muted, no running application) and accepts launch, load, play, pause, stop and volume commands
-' without sending anything.
+' without sending anything; MediaChannel.Received lists the loads and stops it was given.
 Imports Sharpcaster.Channels
 Imports Sharpcaster.Models
 Imports Sharpcaster.Models.ChromecastStatus
@@ -81,12 +81,16 @@ Namespace Sharpcaster.Channels
     Public Class MediaChannel
         Private ReadOnly m_status As New MediaStatus
 
+        ''' <summary>What every receiver of the stand-in was sent: "LOAD url" and "STOP".</summary>
+        Public Shared ReadOnly Property Received As New List(Of String)
+
         Public Event StatusChanged As EventHandler(Of MediaStatus)
 
         ''' <summary>The stand-in knows no duration of the loaded media: it reports the one given, else 0.</summary>
         Public Function LoadAsync(media As Media) As Task(Of MediaStatus)
             If media.Duration Is Nothing Then media.Duration = 0
             m_status.Media = media
+            SyncLock Received : Received.Add("LOAD " & media.ContentUrl) : End SyncLock
             Return Changed()
         End Function
 
@@ -100,6 +104,7 @@ Namespace Sharpcaster.Channels
 
         Public Function StopAsync() As Task(Of MediaStatus)
             m_status.Media = Nothing
+            SyncLock Received : Received.Add("STOP") : End SyncLock
             Return Changed()
         End Function
 
