@@ -656,6 +656,16 @@ Partial Public Class csGrafikEditor
         Return LichtPar(m_ActivParameterID)
     End Function
 
+    ''' <summary>
+    ''' Applies a change to the parameters of the active room, window or light, or to the
+    ''' selected object (when there is one), and restarts the save timer.
+    ''' </summary>
+    Private Sub changePar(Of T As Class)(ByVal par As T, ByVal change As Action(Of T))
+        If par Is Nothing Then Exit Sub
+        change(par)
+        RestartTimerSaveSettings()
+    End Sub
+
     Private Shared Function comboValue(ByVal cbo As ComboBox) As String
         Return If(cbo.Text = "---", "", cbo.Text)
     End Function
@@ -829,10 +839,7 @@ Partial Public Class csGrafikEditor
     End Sub
 
     Private Sub csOnOff_hatHeizung_Click(sender As Object, e As EventArgs) Handles csOnOff_hatHeizung.Click
-        Dim rp As clRaumParameter = activRaumPar()
-        If rp Is Nothing Then Exit Sub
-        rp.hatHeizung = csOnOff_hatHeizung.Value
-        RestartTimerSaveSettings()
+        changePar(activRaumPar(), Sub(rp) rp.hatHeizung = csOnOff_hatHeizung.Value)
     End Sub
 
     Private Sub cbo_RaumAktor_Click(sender As Object, e As EventArgs) Handles cbo_RaumAktor.Click, cbo_LichtAktor.Click, cbo_GrafikAktor.Click, cbo_RollAktor.Click
@@ -844,24 +851,15 @@ Partial Public Class csGrafikEditor
     End Sub
 
     Private Sub cbo_RaumAktor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_RaumAktor.SelectedIndexChanged
-        Dim rp As clRaumParameter = activRaumPar()
-        If rp Is Nothing Then Exit Sub
-        rp.VentilName = comboValue(cbo_RaumAktor)
-        RestartTimerSaveSettings()
+        changePar(activRaumPar(), Sub(rp) rp.VentilName = comboValue(cbo_RaumAktor))
     End Sub
 
     Private Sub cbo_RaumSensor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_RaumSensor.SelectedIndexChanged
-        Dim rp As clRaumParameter = activRaumPar()
-        If rp Is Nothing Then Exit Sub
-        rp.TempSensor = comboValue(cbo_RaumSensor)
-        RestartTimerSaveSettings()
+        changePar(activRaumPar(), Sub(rp) rp.TempSensor = comboValue(cbo_RaumSensor))
     End Sub
 
     Private Sub cbo_RaumLeistung_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_RaumLeistung.SelectedIndexChanged
-        Dim rp As clRaumParameter = activRaumPar()
-        If rp Is Nothing Then Exit Sub
-        rp.Power.Sensor = If(cbo_RaumLeistung.Text = "", "---", cbo_RaumLeistung.Text)
-        RestartTimerSaveSettings()
+        changePar(activRaumPar(), Sub(rp) rp.Power.Sensor = If(cbo_RaumLeistung.Text = "", "---", cbo_RaumLeistung.Text))
     End Sub
 
     Private Sub cbo_VentilTyp_Click(sender As Object, e As EventArgs) Handles cbo_VentilTyp.Click
@@ -869,10 +867,7 @@ Partial Public Class csGrafikEditor
     End Sub
 
     Private Sub cbo_VentilTyp_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_VentilTyp.SelectedIndexChanged
-        Dim rp As clRaumParameter = activRaumPar()
-        If rp Is Nothing Then Exit Sub
-        rp.VentilTyp = cbo_VentilTyp.Text
-        RestartTimerSaveSettings()
+        changePar(activRaumPar(), Sub(rp) rp.VentilTyp = cbo_VentilTyp.Text)
     End Sub
 
     Private Sub cbo_Audio_Click(sender As Object, e As EventArgs) Handles cbo_Microphone.Click, cbo_Speaker.Click
@@ -887,17 +882,11 @@ Partial Public Class csGrafikEditor
     End Sub
 
     Private Sub cbo_Microphone_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_Microphone.SelectedIndexChanged
-        Dim rp As clRaumParameter = activRaumPar()
-        If rp Is Nothing Then Exit Sub
-        rp.Microphone = cbo_Microphone.Text
-        RestartTimerSaveSettings()
+        changePar(activRaumPar(), Sub(rp) rp.Microphone = cbo_Microphone.Text)
     End Sub
 
     Private Sub cbo_Speaker_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_Speaker.SelectedIndexChanged
-        Dim rp As clRaumParameter = activRaumPar()
-        If rp Is Nothing Then Exit Sub
-        rp.Speaker = cbo_Speaker.Text
-        RestartTimerSaveSettings()
+        changePar(activRaumPar(), Sub(rp) rp.Speaker = cbo_Speaker.Text)
     End Sub
 
     Private Sub cbo_GraphName_Click(sender As Object, e As EventArgs) Handles cbo_RaumGraphName.Click, cbo_LichtGraphName.Click
@@ -911,10 +900,7 @@ Partial Public Class csGrafikEditor
 
     Private Sub cbo_GraphName_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_RaumGraphName.SelectedIndexChanged, cbo_LichtGraphName.SelectedIndexChanged
         If m_CtrlInitializing Then Exit Sub
-        Dim go As tGrafikObject = getFirstSelectedObject()
-        If go Is Nothing Then Exit Sub
-        go.GraphName = CType(sender, ComboBox).Text
-        RestartTimerSaveSettings()
+        changePar(getFirstSelectedObject(), Sub(go) go.GraphName = CType(sender, ComboBox).Text)
     End Sub
 
     Private Sub txt_NickNames_KeyUp(sender As Object, e As KeyEventArgs) Handles txt_NickNamesRaum.KeyUp, txt_NickNamesFenster.KeyUp, txt_NickNamesLicht.KeyUp
@@ -938,18 +924,14 @@ Partial Public Class csGrafikEditor
     End Sub
 
     Private Sub csOnOff_isKontakt_Click(sender As Object, e As EventArgs) Handles csOnOff_isKontakt.Click
-        Dim fp As clFensterParameter = activFensterPar()
-        If fp Is Nothing Then Exit Sub
-        fp.hasSensor = csOnOff_isKontakt.Value
-        If Not fp.hasSensor Then fp.Closed = True
-        RestartTimerSaveSettings()
+        changePar(activFensterPar(), Sub(fp)
+                                         fp.hasSensor = csOnOff_isKontakt.Value
+                                         If Not fp.hasSensor Then fp.Closed = True
+                                     End Sub)
     End Sub
 
     Private Sub cbo_FensterSensor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_FensterSensor.SelectedIndexChanged
-        Dim fp As clFensterParameter = activFensterPar()
-        If fp Is Nothing Then Exit Sub
-        fp.Sensor = comboValue(cbo_FensterSensor)
-        RestartTimerSaveSettings()
+        changePar(activFensterPar(), Sub(fp) fp.Sensor = comboValue(cbo_FensterSensor))
     End Sub
 
     Private Sub csOnOff_isRoll_Change(sender As Object, e As EventArgs) Handles csOnOff_isRoll.Change
@@ -959,31 +941,20 @@ Partial Public Class csGrafikEditor
     End Sub
 
     Private Sub csOnOff_isRoll_Click(sender As Object, e As EventArgs) Handles csOnOff_isRoll.Click
-        Dim fp As clFensterParameter = activFensterPar()
-        If fp Is Nothing Then Exit Sub
-        fp.hasMotor = csOnOff_isRoll.Value
-        RestartTimerSaveSettings()
+        changePar(activFensterPar(), Sub(fp) fp.hasMotor = csOnOff_isRoll.Value)
     End Sub
 
     Private Sub csOnOff_HeizLuftCtrl_Click(sender As Object, e As EventArgs) Handles csOnOff_HeizLuftCtrl.Click
-        Dim fp As clFensterParameter = activFensterPar()
-        If fp Is Nothing Then Exit Sub
-        fp.HeatingAirCtrl = csOnOff_HeizLuftCtrl.Value
-        RestartTimerSaveSettings()
+        changePar(activFensterPar(), Sub(fp) fp.HeatingAirCtrl = csOnOff_HeizLuftCtrl.Value)
     End Sub
 
     Private Sub cbo_RollAktor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_RollAktor.SelectedIndexChanged
-        Dim fp As clFensterParameter = activFensterPar()
-        If fp Is Nothing Then Exit Sub
-        fp.Motor = comboValue(cbo_RollAktor)
-        RestartTimerSaveSettings()
+        changePar(activFensterPar(), Sub(fp) fp.Motor = comboValue(cbo_RollAktor))
     End Sub
 
     Private Sub cbo_MotorMWG_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_MotorMWG.SelectedIndexChanged
-        Dim fp As clFensterParameter = activFensterPar()
-        If fp Is Nothing OrElse cbo_MotorMWG.Text = "" Then Exit Sub
-        fp.Sys.MWG = CType([Enum].Parse(GetType(eHimmelsrichtung), cbo_MotorMWG.Text), eHimmelsrichtung)
-        RestartTimerSaveSettings()
+        If cbo_MotorMWG.Text = "" Then Exit Sub
+        changePar(activFensterPar(), Sub(fp) fp.Sys.MWG = CType([Enum].Parse(GetType(eHimmelsrichtung), cbo_MotorMWG.Text), eHimmelsrichtung))
     End Sub
 
     ''' <summary>
@@ -1028,31 +999,20 @@ Partial Public Class csGrafikEditor
     ' ---- Licht ----
 
     Private Sub cbo_LichtAktor_DropDownClosed(sender As Object, e As EventArgs) Handles cbo_LichtAktor.DropDownClosed
-        Dim lp As clLichtParameter = activLichtPar()
-        If lp Is Nothing Then Exit Sub
-        lp.Aktor = comboValue(cbo_LichtAktor)
-        RestartTimerSaveSettings()
+        changePar(activLichtPar(), Sub(lp) lp.Aktor = comboValue(cbo_LichtAktor))
     End Sub
 
     Private Sub cbo_LichtLeistung_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_LichtLeistung.SelectedIndexChanged
-        Dim lp As clLichtParameter = activLichtPar()
-        If lp Is Nothing Then Exit Sub
-        lp.Power.Sensor = If(cbo_LichtLeistung.Text = "", "---", cbo_LichtLeistung.Text)
-        RestartTimerSaveSettings()
+        changePar(activLichtPar(), Sub(lp) lp.Power.Sensor = If(cbo_LichtLeistung.Text = "", "---", cbo_LichtLeistung.Text))
     End Sub
 
     Private Sub cbo_LichtTyp_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_LichtTyp.SelectedIndexChanged
-        Dim lp As clLichtParameter = activLichtPar()
-        If lp Is Nothing OrElse cbo_LichtTyp.Text = "" Then Exit Sub
-        lp.LichtTyp = CType([Enum].Parse(GetType(eLichtTyp), cbo_LichtTyp.Text), eLichtTyp)
-        RestartTimerSaveSettings()
+        If cbo_LichtTyp.Text = "" Then Exit Sub
+        changePar(activLichtPar(), Sub(lp) lp.LichtTyp = CType([Enum].Parse(GetType(eLichtTyp), cbo_LichtTyp.Text), eLichtTyp))
     End Sub
 
     Private Sub csOnOff_isHauptLicht_Click(sender As Object, e As EventArgs) Handles csOnOff_isHauptLicht.Click
-        Dim lp As clLichtParameter = activLichtPar()
-        If lp Is Nothing Then Exit Sub
-        lp.isMainLight = csOnOff_isHauptLicht.Value
-        RestartTimerSaveSettings()
+        changePar(activLichtPar(), Sub(lp) lp.isMainLight = csOnOff_isHauptLicht.Value)
     End Sub
 
     ''' <summary>
@@ -1072,20 +1032,18 @@ Partial Public Class csGrafikEditor
 
     Private Sub cbo_GrafikAktor_DropDownClosed(sender As Object, e As EventArgs) Handles cbo_GrafikAktor.DropDownClosed
         If m_CtrlInitializing Then Exit Sub
-        Dim go As tGrafikObject = getFirstSelectedObject()
-        If go Is Nothing Then Exit Sub
-        go.AktorName = cbo_GrafikAktor.Text
-        TidyParameter()
-        RestartTimerSaveSettings()
+        changePar(getFirstSelectedObject(), Sub(go)
+                                                go.AktorName = cbo_GrafikAktor.Text
+                                                TidyParameter()
+                                            End Sub)
     End Sub
 
     Private Sub cbo_GrafikSensor_DropDownClosed(sender As Object, e As EventArgs) Handles cbo_GrafikSensor.DropDownClosed
         If m_CtrlInitializing Then Exit Sub
-        Dim go As tGrafikObject = getFirstSelectedObject()
-        If go Is Nothing Then Exit Sub
-        go.SensorName = cbo_GrafikSensor.Text
-        TidyParameter()
-        RestartTimerSaveSettings()
+        changePar(getFirstSelectedObject(), Sub(go)
+                                                go.SensorName = cbo_GrafikSensor.Text
+                                                TidyParameter()
+                                            End Sub)
     End Sub
 
 #End Region

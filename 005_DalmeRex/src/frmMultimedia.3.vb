@@ -413,21 +413,13 @@ Partial Class frmMultimedia
         ctlMacroSettings.updateAudioDeviceList()
     End Sub
 
-    Private Sub cboAudioDevice1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboAudioDevice1.SelectedIndexChanged
+    Private Sub cboAudioDevice_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboAudioDevice1.SelectedIndexChanged, cboAudioDevice2.SelectedIndexChanged
         Try
-            If cboAudioDevice1.SelectedIndex < 0 Then Exit Sub
-            writeRegistryValue("Multimedia", "AudioDevice", cboAudioDevice1.Text, False)
-            If mmCurType = mmType.Musik Then audio_player.setAudioDevice(cboAudioDevice1.Text, True)
-        Catch ex As Exception
-            storeException(ex, Nothing)
-        End Try
-    End Sub
-
-    Private Sub cboAudioDevice2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboAudioDevice2.SelectedIndexChanged
-        Try
-            If cboAudioDevice2.SelectedIndex < 0 Then Exit Sub
-            writeRegistryValue("Radio", "AudioDevice", cboAudioDevice2.Text, False)
-            If mmCurType = mmType.Radio Then audio_player.setAudioDevice(cboAudioDevice2.Text, True)
+            Dim cbo As ComboBox = CType(sender, ComboBox)
+            If cbo.SelectedIndex < 0 Then Exit Sub
+            Dim typ As mmType = If(cbo Is cboAudioDevice1, mmType.Musik, mmType.Radio)
+            writeRegistryValue(If(typ = mmType.Musik, "Multimedia", "Radio"), "AudioDevice", cbo.Text, False)
+            If mmCurType = typ Then audio_player.setAudioDevice(cbo.Text, True)
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
@@ -551,7 +543,7 @@ Partial Class frmMultimedia
         pauseMusic()
     End Sub
 
-    Private Sub PlayerCtrlMusic_mmStop(mmTyp As mmType) Handles PlayerCtrlMusic.mmStop
+    Private Sub PlayerCtrlMusic_mmStop(mmTyp As mmType) Handles PlayerCtrlMusic.mmStop, PlayerCtrlRadio.mmStop
         stopMusic()
     End Sub
 
@@ -814,7 +806,7 @@ Partial Class frmMultimedia
 
     Private Sub txt_mmSearchYear_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txt_mmSearchYear.KeyPress
         ' Das Jahr nimmt nur Ziffern an.
-        If Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then e.Handled = True
+        onlyNumeric(e, "")
     End Sub
 
 #End Region
@@ -863,10 +855,9 @@ Partial Class frmMultimedia
     Private Sub mmTreeViewContextMenu_Click(tv As TreeView, id As eContextMenuItem)
         Try
             Dim node As TreeNode = tv.SelectedNode
+            Dim folderNode As TreeNode = If(node Is Nothing OrElse TypeOf node.Tag Is String OrElse node.Tag Is Nothing, node, node.Parent)
             Select Case id
                 Case eContextMenuItem.SelectContentFiles, eContextMenuItem.SelectRecursiveFiles
-                    If node Is Nothing Then Exit Sub
-                    Dim folderNode As TreeNode = If(TypeOf node.Tag Is String OrElse node.Tag Is Nothing, node, node.Parent)
                     If folderNode Is Nothing Then Exit Sub
                     For Each n In getSongNodes(folderNode, id = eContextMenuItem.SelectRecursiveFiles)
                         If Not mmSelectedNodes.Contains(n) Then mmSelectedNodes.Add(n)
@@ -875,7 +866,6 @@ Partial Class frmMultimedia
                     Next
                 Case eContextMenuItem.ClearSelection
                     If node Is Nothing Then Exit Sub
-                    Dim folderNode As TreeNode = If(TypeOf node.Tag Is String OrElse node.Tag Is Nothing, node, node.Parent)
                     Dim toClear As List(Of TreeNode) = If(folderNode Is Nothing, New List(Of TreeNode) From {node}, getSongNodes(folderNode, True))
                     For Each n In toClear
                         mmSelectedNodes.Remove(n)
@@ -1290,10 +1280,6 @@ Partial Class frmMultimedia
 
     Private Sub PlayerCtrlRadio_mmPlay(mmTyp As mmType) Handles PlayerCtrlRadio.mmPlay
         playRadio()
-    End Sub
-
-    Private Sub PlayerCtrlRadio_mmStop(mmTyp As mmType) Handles PlayerCtrlRadio.mmStop
-        stopMusic()
     End Sub
 
     Private Sub PlayerCtrlRadio_mmNext(mmTyp As mmType) Handles PlayerCtrlRadio.mmNext

@@ -200,6 +200,10 @@ Public Module modSpeechAnalyser
         Return String.Join(" ", text.ToLower.Split({" "c, "."c, ","c, "!"c, "?"c, ";"c}, StringSplitOptions.RemoveEmptyEntries))
     End Function
 
+    Private Function isNamed(name As String, nickNames As List(Of String), text As String) As Boolean
+        Return String.Equals(name, text, StringComparison.OrdinalIgnoreCase) OrElse nickNames.Any(Function(n) String.Equals(n, text, StringComparison.OrdinalIgnoreCase))
+    End Function
+
     ''' <summary>
     ''' Carries out a command (intent "command") and returns the text to answer with: the provider's
     ''' response, else a text built here (the local recogniser writes none).
@@ -216,7 +220,7 @@ Public Module modSpeechAnalyser
             ' A room named by its alias is looked up by its name; an unknown name is passed on as a
             ' pattern, like the floor ("*" = whole house).
             Dim room As String = If(cmd.location?.room, "none")
-            Dim raum = RaumPar.FirstOrDefault(Function(r) String.Equals(r.Name, room, StringComparison.OrdinalIgnoreCase) OrElse r.Nicknames.Any(Function(n) String.Equals(n, room, StringComparison.OrdinalIgnoreCase)))
+            Dim raum = RaumPar.FirstOrDefault(Function(r) isNamed(r.Name, r.Nicknames, room))
             If raum IsNot Nothing Then room = raum.Name
             Dim floor As String = If(cmd.location?.floor, "none")
             If room = "none" OrElse room = "" Then room = Nothing
@@ -231,7 +235,7 @@ Public Module modSpeechAnalyser
                 Case "light"
                     If cmd.action = "on" OrElse cmd.action = "off" Then
                         shAction.AktorState = (cmd.action = "on")
-                        Dim licht = LichtPar.FirstOrDefault(Function(l) String.Equals(l.Name, cmd.target, StringComparison.OrdinalIgnoreCase) OrElse l.NickNames.Any(Function(n) String.Equals(n, cmd.target, StringComparison.OrdinalIgnoreCase)))
+                        Dim licht = LichtPar.FirstOrDefault(Function(l) isNamed(l.Name, l.NickNames, cmd.target))
                         If licht IsNot Nothing Then
                             Dim aktor As clDalmeRex_Aktor = getAktor(licht.Aktor)
                             shAction.Aktors = New List(Of clDalmeRex_Aktor)
@@ -251,7 +255,7 @@ Public Module modSpeechAnalyser
                         Case Else : Return answer
                     End Select
                     shAction.CoverPosition = pos
-                    Dim fenster = FensterPar.FirstOrDefault(Function(f) String.Equals(f.Name, cmd.target, StringComparison.OrdinalIgnoreCase) OrElse f.NickNames.Any(Function(n) String.Equals(n, cmd.target, StringComparison.OrdinalIgnoreCase)))
+                    Dim fenster = FensterPar.FirstOrDefault(Function(f) isNamed(f.Name, f.NickNames, cmd.target))
                     If fenster IsNot Nothing Then
                         shAction.Fenster = New List(Of clFensterParameter) From {fenster}
                     Else

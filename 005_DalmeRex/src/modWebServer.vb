@@ -313,10 +313,13 @@ Public Module modWebServer
     End Sub
 
     Private Sub sendText(response As HttpListenerResponse, text As String, contentType As String)
-        Dim buffer As Byte() = Encoding.UTF8.GetBytes(If(text, ""))
+        sendBytes(response, Encoding.UTF8.GetBytes(If(text, "")), contentType)
+    End Sub
+
+    Private Sub sendBytes(response As HttpListenerResponse, data As Byte(), contentType As String)
         response.ContentType = contentType
-        response.ContentLength64 = buffer.Length
-        response.OutputStream.Write(buffer, 0, buffer.Length)
+        response.ContentLength64 = data.Length
+        response.OutputStream.Write(data, 0, data.Length)
     End Sub
 
     Private Sub sendPage(response As HttpListenerResponse, text As String, path As String)
@@ -334,10 +337,7 @@ Public Module modWebServer
         Dim name As String = IO.Path.GetFileName(fileName)
         Dim filePath As String = IO.Path.Combine(HttpFilePath, name)
         If HttpFilePath <> "" AndAlso File.Exists(filePath) Then
-            Dim data As Byte() = File.ReadAllBytes(filePath)
-            response.ContentType = getContentType(filePath)
-            response.ContentLength64 = data.Length
-            response.OutputStream.Write(data, 0, data.Length)
+            sendBytes(response, File.ReadAllBytes(filePath), getContentType(filePath))
             Exit Sub
         End If
         Dim img As Image = TryCast(My.Resources.ResourceManager.GetObject(IO.Path.GetFileNameWithoutExtension(name)), Image)
@@ -354,10 +354,7 @@ Public Module modWebServer
             SyncLock img
                 img.Save(ms, format)
             End SyncLock
-            Dim data As Byte() = ms.ToArray
-            response.ContentType = If(format Is ImageFormat.Jpeg, "image/jpeg", "image/png")
-            response.ContentLength64 = data.Length
-            response.OutputStream.Write(data, 0, data.Length)
+            sendBytes(response, ms.ToArray, If(format Is ImageFormat.Jpeg, "image/jpeg", "image/png"))
         End Using
     End Sub
 
@@ -993,10 +990,7 @@ Public Module modWebServer
             response.StatusCode = 404
             Exit Sub
         End If
-        Dim data As Byte() = IO.File.ReadAllBytes(file)
-        response.ContentType = getContentType(file)
-        response.ContentLength64 = data.Length
-        response.OutputStream.Write(data, 0, data.Length)
+        sendBytes(response, IO.File.ReadAllBytes(file), getContentType(file))
     End Sub
 
 #End Region

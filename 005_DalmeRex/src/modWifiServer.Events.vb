@@ -56,52 +56,39 @@ Partial Public Module modWifiServer
         End Try
     End Sub
 
-    Private Sub Event_PowerSensor(smCtrl As clSMController, Port As Integer, func() As eSensorFunktion, Value As Single)
-        Dim Sensor As clDalmeRex_Sensor = getSensor(smCtrl, Port, func)
-        If Sensor IsNot Nothing Then
-            Sensor.setFeedBack(Value)
-            SensorChanged(Sensor)
-        End If
+    ''' <summary>
+    ''' The sensor of this port and function takes the value; caller names the Event_ sub in the log.
+    ''' </summary>
+    Private Sub Event_PowerSensor(smCtrl As clSMController, Port As Integer, func() As eSensorFunktion, Value As Single, caller As String)
+        Try
+            Dim Sensor As clDalmeRex_Sensor = getSensor(smCtrl, Port, func)
+            If Sensor IsNot Nothing Then
+                Sensor.setFeedBack(Value)
+                SensorChanged(Sensor)
+            End If
+        Catch ex As Exception
+            storeException(ex, $"From: modWifiServer.{caller}({smCtrl.Name})")
+        End Try
     End Sub
 
     Private Sub Event_Power(smCtrl As clSMController, Port As Integer, Value As Single)
-        Try
-            Event_PowerSensor(smCtrl, Port, {eSensorFunktion.Power, eSensorFunktion.Power3P}, Value)
-        Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.Event_Power({smCtrl.Name})")
-        End Try
+        Event_PowerSensor(smCtrl, Port, {eSensorFunktion.Power, eSensorFunktion.Power3P}, Value, "Event_Power")
     End Sub
 
     Private Sub Event_Voltage(smCtrl As clSMController, Port As Integer, Value As Single)
-        Try
-            Event_PowerSensor(smCtrl, Port, {eSensorFunktion.Voltage}, Value)
-        Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.Event_Voltage({smCtrl.Name})")
-        End Try
+        Event_PowerSensor(smCtrl, Port, {eSensorFunktion.Voltage}, Value, "Event_Voltage")
     End Sub
 
     Private Sub Event_Current(smCtrl As clSMController, Port As Integer, Value As Single)
-        Try
-            Event_PowerSensor(smCtrl, Port, {eSensorFunktion.Current}, Value)
-        Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.Event_Current({smCtrl.Name})")
-        End Try
+        Event_PowerSensor(smCtrl, Port, {eSensorFunktion.Current}, Value, "Event_Current")
     End Sub
 
     Private Sub Event_Energy(smCtrl As clSMController, Port As Integer, Value As Single)
-        Try
-            Event_PowerSensor(smCtrl, Port, {eSensorFunktion.Energy}, Value)
-        Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.Event_Energy({smCtrl.Name})")
-        End Try
+        Event_PowerSensor(smCtrl, Port, {eSensorFunktion.Energy}, Value, "Event_Energy")
     End Sub
 
     Private Sub Event_EnergyReturn(smCtrl As clSMController, Port As Integer, Value As Single)
-        Try
-            Event_PowerSensor(smCtrl, Port, {eSensorFunktion.EnergyReturn}, Value)
-        Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.Event_EnergyReturn({smCtrl.Name})")
-        End Try
+        Event_PowerSensor(smCtrl, Port, {eSensorFunktion.EnergyReturn}, Value, "Event_EnergyReturn")
     End Sub
 
     ''' <summary>

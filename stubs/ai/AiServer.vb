@@ -37,49 +37,13 @@ Public Class AiServer
     Private m_Listener As HttpListener
 
     Public Sub Start()
-        m_Listener = New HttpListener
-        m_Listener.Prefixes.Add($"http://{IP}:{Port}/")
-        If OllamaPort > 0 AndAlso OllamaPort <> Port Then m_Listener.Prefixes.Add($"http://{IP}:{OllamaPort}/")
-        m_Listener.Start()
-        m_Listener.BeginGetContext(AddressOf onContext, Nothing)
+        Dim prefixes As New List(Of String) From {$"http://{IP}:{Port}/"}
+        If OllamaPort > 0 AndAlso OllamaPort <> Port Then prefixes.Add($"http://{IP}:{OllamaPort}/")
+        m_Listener = Listen(AddressOf handle, prefixes.ToArray)
     End Sub
 
     Public Sub [Stop]()
-        Try
-            m_Listener.Stop()
-            m_Listener.Close()
-        Catch
-        End Try
-    End Sub
-
-    Private Sub onContext(ar As IAsyncResult)
-        Dim ctx As HttpListenerContext
-        Try
-            ctx = m_Listener.EndGetContext(ar)
-        Catch
-            Exit Sub ' stopped
-        End Try
-        Try
-            m_Listener.BeginGetContext(AddressOf onContext, Nothing)
-        Catch
-        End Try
-        Try
-            handle(ctx)
-        Catch ex As Exception
-            Try
-                answer(ctx, 500, New JObject From {{"error", ex.Message}})
-            Catch
-            End Try
-        End Try
-    End Sub
-
-    Private Sub answer(ctx As HttpListenerContext, status As Integer, json As JToken)
-        Dim data As Byte() = Encoding.UTF8.GetBytes(json.ToString(Formatting.None))
-        ctx.Response.StatusCode = status
-        ctx.Response.ContentType = "application/json; charset=utf-8"
-        ctx.Response.ContentLength64 = data.Length
-        ctx.Response.OutputStream.Write(data, 0, data.Length)
-        ctx.Response.OutputStream.Close()
+        StopListening(m_Listener)
     End Sub
 
     Private Function keyOk(key As String) As Boolean

@@ -48,14 +48,7 @@ Module Program
         Next
         Console.WriteLine("ready")
 
-        Do
-            Dim line As String = Console.ReadLine()
-            If line Is Nothing Then
-                ' No console (started detached): keep running until killed.
-                Threading.Thread.Sleep(Threading.Timeout.Infinite)
-            End If
-            If line.Trim.ToLower = "quit" Then Exit Do
-        Loop
+        WaitForQuit()
         For Each b In boards
             b.Stop()
         Next

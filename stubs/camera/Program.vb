@@ -12,40 +12,27 @@
 Module Program
 
     Function Main(args As String()) As Integer
-        If args.Length = 0 OrElse Not IsNumeric(args(0)) Then
-            Console.Error.WriteLine("usage: CameraStub.exe <port> [--ip 127.0.0.1] [--user <name> --pwd <password>] [--fps 5]")
-            Return 2
-        End If
+        If Not PortGiven(args, "usage: CameraStub.exe <port> [--ip 127.0.0.1] [--user <name> --pwd <password>] [--fps 5]") Then Return 2
         Dim server As New CameraServer With {.Port = CInt(args(0))}
-        Dim i As Integer = 1
-        While i < args.Length - 1
-            Dim value As String = args(i + 1)
-            Select Case args(i).ToLower
-                Case "--ip" : server.IP = value
-                Case "--user" : server.User = value
-                Case "--pwd" : server.Password = value
-                Case "--fps" : server.Fps = Math.Max(1, CInt(Val(value)))
-                Case Else
-                    Console.Error.WriteLine($"unknown argument {args(i)}")
-                    Return 2
-            End Select
-            i += 2
-        End While
+        If Not ReadOptions(args, Function(name, value)
+                                     Select Case name
+                                         Case "--ip" : server.IP = value
+                                         Case "--user" : server.User = value
+                                         Case "--pwd" : server.Password = value
+                                         Case "--fps" : server.Fps = Math.Max(1, CInt(Val(value)))
+                                         Case Else : Return False
+                                     End Select
+                                     Return True
+                                 End Function) Then Return 2
         server.Start()
         Console.WriteLine($"ready http://{server.IP}:{server.Port}/videostream")
 
-        Do
-            Dim line As String = Console.ReadLine()
-            If line Is Nothing Then
-                ' No console (started detached): keep running until killed.
-                Threading.Thread.Sleep(Threading.Timeout.Infinite)
-            End If
-            Select Case line.Trim.ToLower
-                Case "quit" : Exit Do
-                Case "still" : server.Moving = False
-                Case "move" : server.Moving = True
-            End Select
-        Loop
+        WaitForQuit(Sub(line)
+                        Select Case line
+                            Case "still" : server.Moving = False
+                            Case "move" : server.Moving = True
+                        End Select
+                    End Sub)
         server.Stop()
         Return 0
     End Function

@@ -11,35 +11,18 @@
 Module Program
 
     Function Main(args As String()) As Integer
-        If args.Length = 0 OrElse Not IsNumeric(args(0)) Then
-            Console.Error.WriteLine("usage: GoogleTokenStub.exe <port> [--ip 127.0.0.1]")
-            Return 2
-        End If
+        If Not PortGiven(args, "usage: GoogleTokenStub.exe <port> [--ip 127.0.0.1]") Then Return 2
         Dim server As New TokenServer With {.Port = CInt(args(0))}
-        Dim i As Integer = 1
-        While i < args.Length - 1
-            Dim value As String = args(i + 1)
-            Select Case args(i).ToLower
-                Case "--ip"
-                    server.IP = value
-                Case Else
-                    Console.Error.WriteLine($"unknown argument {args(i)}")
-                    Return 2
-            End Select
-            i += 2
-        End While
+        If Not ReadOptions(args, Function(name, value)
+                                     If name <> "--ip" Then Return False
+                                     server.IP = value
+                                     Return True
+                                 End Function) Then Return 2
         server.Start()
         Console.WriteLine($"ready {server.TokenUri} (certificate, OpenSSL hash {server.CertificateHash}:)")
         Console.Write(server.CertificatePem)
 
-        Do
-            Dim line As String = Console.ReadLine()
-            If line Is Nothing Then
-                ' No console (started detached): keep running until killed.
-                Threading.Thread.Sleep(Threading.Timeout.Infinite)
-            End If
-            If line.Trim.ToLower = "quit" Then Exit Do
-        Loop
+        WaitForQuit()
         server.Stop()
         Return 0
     End Function

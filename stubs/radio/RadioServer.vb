@@ -73,29 +73,12 @@ Public Class RadioServer
 
     Public Sub Start()
         buildStations()
-        m_Listener = New HttpListener
-        m_Listener.Prefixes.Add(BaseUrl)
-        m_Listener.Start()
-        Task.Run(AddressOf requestLoop)
+        m_Listener = Listen(AddressOf handle, BaseUrl)
     End Sub
 
     Public Sub [Stop]()
-        Try
-            m_Listener.Stop()
-        Catch
-        End Try
+        StopListening(m_Listener)
     End Sub
-
-    Private Async Function requestLoop() As Task
-        While m_Listener.IsListening
-            Try
-                Dim ctx As HttpListenerContext = Await m_Listener.GetContextAsync()
-                Dim t = Task.Run(Sub() handle(ctx))
-            Catch
-                Exit While
-            End Try
-        End While
-    End Function
 
     Private Sub handle(ctx As HttpListenerContext)
         Dim res As HttpListenerResponse = ctx.Response

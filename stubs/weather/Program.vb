@@ -12,43 +12,30 @@
 Module Program
 
     Function Main(args As String()) As Integer
-        If args.Length = 0 OrElse Not IsNumeric(args(0)) Then
-            Console.Error.WriteLine("usage: WeatherStub.exe <port> [--ip 127.0.0.1] [--key <api key>] [--holiday yyyy-MM-dd[,code]] [--school from:to[,code]]")
-            Return 2
-        End If
+        If Not PortGiven(args, "usage: WeatherStub.exe <port> [--ip 127.0.0.1] [--key <api key>] [--holiday yyyy-MM-dd[,code]] [--school from:to[,code]]") Then Return 2
         Dim server As New WeatherServer With {.Port = CInt(args(0))}
-        Dim i As Integer = 1
-        While i < args.Length - 1
-            Dim value As String = args(i + 1)
-            Select Case args(i).ToLower
-                Case "--ip"
-                    server.IP = value
-                Case "--key"
-                    server.ApiKey = value
-                Case "--holiday"
-                    Dim p As String() = value.Split(","c)
-                    server.Holidays.Extra.Add(New HolidayModel.Entry(Date.Parse(p(0)), Date.Parse(p(0)), "Public", "Zusatzfeiertag", If(p.Length > 1, p(1), "")))
-                Case "--school"
-                    Dim p As String() = value.Split(","c)
-                    Dim d As String() = p(0).Split(":"c)
-                    server.Holidays.Extra.Add(New HolidayModel.Entry(Date.Parse(d(0)), Date.Parse(d(1)), "School", "Zusatzferien", If(p.Length > 1, p(1), "")))
-                Case Else
-                    Console.Error.WriteLine($"unknown argument {args(i)}")
-                    Return 2
-            End Select
-            i += 2
-        End While
+        If Not ReadOptions(args, Function(name, value)
+                                     Select Case name
+                                         Case "--ip"
+                                             server.IP = value
+                                         Case "--key"
+                                             server.ApiKey = value
+                                         Case "--holiday"
+                                             Dim p As String() = value.Split(","c)
+                                             server.Holidays.Extra.Add(New HolidayModel.Entry(Date.Parse(p(0)), Date.Parse(p(0)), "Public", "Zusatzfeiertag", If(p.Length > 1, p(1), "")))
+                                         Case "--school"
+                                             Dim p As String() = value.Split(","c)
+                                             Dim d As String() = p(0).Split(":"c)
+                                             server.Holidays.Extra.Add(New HolidayModel.Entry(Date.Parse(d(0)), Date.Parse(d(1)), "School", "Zusatzferien", If(p.Length > 1, p(1), "")))
+                                         Case Else
+                                             Return False
+                                     End Select
+                                     Return True
+                                 End Function) Then Return 2
         server.Start()
         Console.WriteLine($"ready http://{server.IP}:{server.Port}/")
 
-        Do
-            Dim line As String = Console.ReadLine()
-            If line Is Nothing Then
-                ' No console (started detached): keep running until killed.
-                Threading.Thread.Sleep(Threading.Timeout.Infinite)
-            End If
-            If line.Trim.ToLower = "quit" Then Exit Do
-        Loop
+        WaitForQuit()
         server.Stop()
         Return 0
     End Function

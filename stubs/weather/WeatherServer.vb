@@ -4,8 +4,6 @@
 ' One HttpListener on a loopback address answers all of them from small models of its own.
 Imports System.Globalization
 Imports System.Net
-Imports System.Text
-Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 
 Public Class WeatherServer
@@ -25,48 +23,11 @@ Public Class WeatherServer
     Private Shared ReadOnly cult As CultureInfo = CultureInfo.InvariantCulture
 
     Public Sub Start()
-        m_Listener = New HttpListener
-        m_Listener.Prefixes.Add($"http://{IP}:{Port}/")
-        m_Listener.Start()
-        m_Listener.BeginGetContext(AddressOf onContext, Nothing)
+        m_Listener = Listen(AddressOf handle, $"http://{IP}:{Port}/")
     End Sub
 
     Public Sub [Stop]()
-        Try
-            m_Listener.Stop()
-            m_Listener.Close()
-        Catch
-        End Try
-    End Sub
-
-    Private Sub onContext(ar As IAsyncResult)
-        Dim ctx As HttpListenerContext
-        Try
-            ctx = m_Listener.EndGetContext(ar)
-        Catch
-            Exit Sub ' stopped
-        End Try
-        Try
-            m_Listener.BeginGetContext(AddressOf onContext, Nothing)
-        Catch
-        End Try
-        Try
-            handle(ctx)
-        Catch ex As Exception
-            Try
-                answer(ctx, 500, New JObject From {{"error", ex.Message}})
-            Catch
-            End Try
-        End Try
-    End Sub
-
-    Private Sub answer(ctx As HttpListenerContext, status As Integer, json As JToken)
-        Dim data As Byte() = Encoding.UTF8.GetBytes(json.ToString(Formatting.None))
-        ctx.Response.StatusCode = status
-        ctx.Response.ContentType = "application/json; charset=utf-8"
-        ctx.Response.ContentLength64 = data.Length
-        ctx.Response.OutputStream.Write(data, 0, data.Length)
-        ctx.Response.OutputStream.Close()
+        StopListening(m_Listener)
     End Sub
 
     Private Sub handle(ctx As HttpListenerContext)

@@ -23,89 +23,48 @@ Namespace AForge.Video
     Public Delegate Sub NewFrameEventHandler(sender As Object, eventArgs As NewFrameEventArgs)
 
     Public Class MJPEGStream
-        Private ReadOnly m_reader As MjpegReader
+        Inherits MjpegReader
 
         Public Event NewFrame As NewFrameEventHandler
 
         Public Sub New()
-            m_reader = New MjpegReader(Sub(frame) RaiseEvent NewFrame(Me, New NewFrameEventArgs(frame)))
         End Sub
 
         Public Sub New(source As String)
-            Me.New()
             Me.Source = source
         End Sub
 
-        Public Property Source As String
-            Get
-                Return m_reader.Source
-            End Get
-            Set(value As String)
-                m_reader.Source = value
-            End Set
-        End Property
-
-        Public Property Login As String
-            Get
-                Return m_reader.Login
-            End Get
-            Set(value As String)
-                m_reader.Login = value
-            End Set
-        End Property
-
-        Public Property Password As String
-            Get
-                Return m_reader.Password
-            End Get
-            Set(value As String)
-                m_reader.Password = value
-            End Set
-        End Property
-
-        Public ReadOnly Property IsRunning As Boolean
-            Get
-                Return m_reader.IsRunning
-            End Get
-        End Property
-
-        Public Sub Start()
-            m_reader.Start()
-        End Sub
-
-        Public Sub SignalToStop()
-            m_reader.SignalToStop()
+        Protected Overrides Sub OnFrame(frame As Bitmap)
+            RaiseEvent NewFrame(Me, New NewFrameEventArgs(frame))
         End Sub
     End Class
 
     ''' <summary>
     ''' Reads one MJPEG stream on its own background thread. Each part of the multipart body is read
     ''' by its Content-Length header, or up to the next boundary line without one; the part's bytes
-    ''' are decoded as an image and handed to the callback, then disposed. A failed connection is
-    ''' retried every second until SignalToStop.
+    ''' are decoded as an image and handed to OnFrame, then disposed. A failed connection is
+    ''' retried every second until SignalToStop. The MJPEGStream stand-ins of AForge.Video and
+    ''' Accord.Video inherit it and raise their own NewFrame from OnFrame.
     ''' </summary>
-    Friend Class MjpegReader
-        Private ReadOnly m_onFrame As Action(Of Bitmap)
+    Public MustInherit Class MjpegReader
         Private ReadOnly m_stop As New ManualResetEvent(False)
         Private m_thread As Thread
         Private m_response As WebResponse
 
-        Friend Property Source As String
-        Friend Property Login As String
-        Friend Property Password As String
+        Public Property Source As String
+        Public Property Login As String
+        Public Property Password As String
 
-        Friend Sub New(onFrame As Action(Of Bitmap))
-            m_onFrame = onFrame
-        End Sub
+        Protected MustOverride Sub OnFrame(frame As Bitmap)
 
-        Friend ReadOnly Property IsRunning As Boolean
+        Public ReadOnly Property IsRunning As Boolean
             Get
                 Dim t = m_thread
                 Return t IsNot Nothing AndAlso t.IsAlive
             End Get
         End Property
 
-        Friend Sub Start()
+        Public Sub Start()
             If IsRunning Then Return
             If String.IsNullOrEmpty(Source) Then Throw New ArgumentException("Video source is not specified.")
             m_stop.Reset()
@@ -113,7 +72,7 @@ Namespace AForge.Video
             m_thread.Start()
         End Sub
 
-        Friend Sub SignalToStop()
+        Public Sub SignalToStop()
             m_stop.Set()
             Try
                 m_response?.Close()
@@ -190,7 +149,7 @@ Namespace AForge.Video
                 End Try
                 If frame IsNot Nothing Then
                     Try
-                        m_onFrame(frame)
+                        OnFrame(frame)
                     Finally
                         frame.Dispose()
                     End Try

@@ -18,58 +18,19 @@ Namespace Accord.Video
     Public Delegate Sub NewFrameEventHandler(sender As Object, eventArgs As NewFrameEventArgs)
 
     Public Class MJPEGStream
-        Private ReadOnly m_reader As Global.AForge.Video.MjpegReader
+        Inherits Global.AForge.Video.MjpegReader
 
         Public Event NewFrame As NewFrameEventHandler
 
         Public Sub New()
-            m_reader = New Global.AForge.Video.MjpegReader(Sub(frame) RaiseEvent NewFrame(Me, New NewFrameEventArgs(frame)))
         End Sub
 
         Public Sub New(source As String)
-            Me.New()
             Me.Source = source
         End Sub
 
-        Public Property Source As String
-            Get
-                Return m_reader.Source
-            End Get
-            Set(value As String)
-                m_reader.Source = value
-            End Set
-        End Property
-
-        Public Property Login As String
-            Get
-                Return m_reader.Login
-            End Get
-            Set(value As String)
-                m_reader.Login = value
-            End Set
-        End Property
-
-        Public Property Password As String
-            Get
-                Return m_reader.Password
-            End Get
-            Set(value As String)
-                m_reader.Password = value
-            End Set
-        End Property
-
-        Public ReadOnly Property IsRunning As Boolean
-            Get
-                Return m_reader.IsRunning
-            End Get
-        End Property
-
-        Public Sub Start()
-            m_reader.Start()
-        End Sub
-
-        Public Sub SignalToStop()
-            m_reader.SignalToStop()
+        Protected Overrides Sub OnFrame(frame As Bitmap)
+            RaiseEvent NewFrame(Me, New NewFrameEventArgs(frame))
         End Sub
     End Class
 

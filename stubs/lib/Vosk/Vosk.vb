@@ -22,18 +22,12 @@ Namespace Vosk
         End Sub
     End Class
 
-    ''' <summary>Stands in for a loaded Vosk speaker model folder.</summary>
+    ''' <summary>Stands in for a loaded Vosk speaker model folder (checked and kept as Model does).</summary>
     Public Class SpkModel
-        Implements IDisposable
-
-        Public ReadOnly Property Path As String
+        Inherits Model
 
         Public Sub New(modelPath As String)
-            If Not IO.Directory.Exists(modelPath) Then Throw New IO.DirectoryNotFoundException(modelPath)
-            Path = modelPath
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
+            MyBase.New(modelPath)
         End Sub
     End Class
 
