@@ -39,14 +39,6 @@ Public Class AssistantTests
         LichtPar.Add(New clLichtParameter With {.Name = "Küchenlicht", .Raum = "Küche", .Aktor = "LichtKueche", .isMainLight = True, .OnOff = False})
     End Sub
 
-    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        Do Until cond() OrElse sw.ElapsedMilliseconds > ms
-            Thread.Sleep(50)
-        Loop
-        Return cond()
-    End Function
-
     ''' <summary>
     ''' Runs the program's async code on the thread pool: the test thread has the WinForms
     ''' synchronization context of the forms in modGlobals, but no message loop.

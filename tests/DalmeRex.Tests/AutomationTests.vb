@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Net
 Imports System.Reflection
 Imports DalmeRex
 Imports DalmeRex.modPublic
@@ -44,58 +42,11 @@ Public Class AutomationTests
         cWetter.Rain = m_Rain
     End Sub
 
-    ''' <summary>A controller board on 127.0.0.2 that keeps "path body" of every request.</summary>
-    Private Class Board
-        Implements IDisposable
-        Private ReadOnly m_Requests As New List(Of String)
-        Private ReadOnly m_Listener As New HttpListener
-        Public ReadOnly Port As Integer = CoreTests.freePort()
-
-        Public Sub New()
-            m_Listener.Prefixes.Add($"http://127.0.0.2:{Port}/")
-            m_Listener.Start()
-            Task.Run(AddressOf Serve)
-        End Sub
-
-        Private Sub Serve()
-            Try
-                Do
-                    Dim ctx = m_Listener.GetContext()
-                    Dim body = New StreamReader(ctx.Request.InputStream).ReadToEnd()
-                    SyncLock m_Requests
-                        m_Requests.Add(ctx.Request.Url.AbsolutePath & " " & body)
-                    End SyncLock
-                    Dim answer = Text.Encoding.UTF8.GetBytes("{}")
-                    ctx.Response.OutputStream.Write(answer, 0, answer.Length)
-                    ctx.Response.Close()
-                Loop
-            Catch
-            End Try
-        End Sub
-
-        ''' <summary>Waits for a request holding all parts, and forgets the requests seen so far.</summary>
-        Public Function Saw(ParamArray parts() As String) As Boolean
-            Dim ok = WaitFor(Function()
-                                 SyncLock m_Requests
-                                     Return m_Requests.Any(Function(r) parts.All(Function(p) r.Contains(p)))
-                                 End SyncLock
-                             End Function, 5000)
-            SyncLock m_Requests
-                m_Requests.Clear()
-            End SyncLock
-            Return ok
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            m_Listener.Close()
-        End Sub
-    End Class
-
     ''' <summary>
     ''' Licence on, all master switches on, a fresh heating (20 °C inside and out) and a board with
     ''' the motors M0 (port 0) and M1 (port 1), the light L1 (port 3) and the button Taster (port 4).
     ''' </summary>
-    Private Shared Sub Setup(board As Board)
+    Private Shared Sub Setup(board As TestBoard)
         modSecurity.License.Mode = eLicenseMode.Full
         cHeizung = New class_Heizung
         cMasterAutomatik = New class_MasterAutomatik With {.Master = True, .Zeit = True, .SonneTief = True, .SonneHoch = True,
@@ -173,7 +124,7 @@ Public Class AutomationTests
     <Fact>
     Public Sub Sun_lowers_the_sunny_side_after_delay_and_raises_on_cool_or_dark()
         RunUi(Sub()
-                  Using board As New Board
+                  Using board As New TestBoard
                       Setup(board)
                       SunInTheSouth()
                       Dim süd = Window("Süd", "M0")
@@ -220,7 +171,7 @@ Public Class AutomationTests
     <Fact>
     Public Sub Dusk_moves_by_time_of_day_rain_and_open_window_move_the_blind()
         RunUi(Sub()
-                  Using board As New Board
+                  Using board As New TestBoard
                       Setup(board)
                       Dim fp = Window("Bad", "M0")
                       fp.hasSensor = True
@@ -263,7 +214,7 @@ Public Class AutomationTests
     <Fact>
     Public Sub Wind_and_ice_raise_and_lock_the_blind()
         RunUi(Sub()
-                  Using board As New Board
+                  Using board As New TestBoard
                       Setup(board)
                       SunInTheSouth()
                       Dim fp = Window("Süd", "M0")
@@ -306,7 +257,7 @@ Public Class AutomationTests
     <Fact>
     Public Sub Light_auto_off_by_time_and_lux_and_copy_of_another_actor()
         RunUi(Sub()
-                  Using board As New Board
+                  Using board As New TestBoard
                       Setup(board)
                       Dim lp As New clLichtParameter With {.Name = "Flur", .Aktor = "L1"}
                       lp.TimerEnabled = False
@@ -357,7 +308,7 @@ Public Class AutomationTests
     <Fact>
     Public Sub Simulator_replays_light_events_when_dark_enough()
         RunUi(Sub()
-                  Using board As New Board
+                  Using board As New TestBoard
                       Setup(board)
                       Dim lp As New clLichtParameter With {.Name = "Flur", .Aktor = "L1"}
                       lp.TimerEnabled = False

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports DalmeRex
 Imports DalmeRex.modPublic
@@ -25,7 +23,7 @@ Public Class CameraTests
         SMController.Clear()
         LichtPar.Clear()
         FensterPar.Clear()
-        m_Server = New CameraStub.CameraServer With {.Port = FreePort(), .User = "cam", .Password = "geheim", .Fps = 10}
+        m_Server = New CameraStub.CameraServer With {.Port = CoreTests.freePort(), .User = "cam", .Password = "geheim", .Fps = 10}
         m_Server.Start()
         m_Url = $"http://127.0.0.1:{m_Server.Port}/videostream"
         Directory.CreateDirectory(m_Dir)
@@ -45,13 +43,6 @@ Public Class CameraTests
         public_frmWeb = Nothing
         Try : Directory.Delete(m_Dir, True) : Catch : End Try
     End Sub
-
-    Private Shared Function FreePort() As Integer
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        FreePort = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-    End Function
 
     Private Shared Sub Invoke(target As Object, name As String, ParamArray args As Object())
         target.GetType.GetMethod(name, Flags Or BindingFlags.Public).Invoke(target, args)
@@ -204,26 +195,9 @@ Public Class CameraTests
     ' window's area moves its blind to the dragged height.
     <Fact>
     Public Sub Click_InLightAndWindowArea_SwitchesAndMoves()
-        Dim port = FreePort()
-        Dim board As New HttpListener
-        board.Prefixes.Add($"http://127.0.0.2:{port}/")
-        board.Start()
-        Dim bodies As New List(Of String)
-        Task.Run(Sub()
-                     Try
-                         Do
-                             Dim ctx = board.GetContext()
-                             SyncLock bodies
-                                 bodies.Add(ctx.Request.Url.AbsolutePath & " " & New StreamReader(ctx.Request.InputStream).ReadToEnd())
-                             End SyncLock
-                             ctx.Response.Close()
-                         Loop
-                     Catch
-                     End Try
-                 End Sub)
-        Try
+        Using board As New TestBoard With {.Answer = ""}
             RunUi(Sub()
-                      Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", port, True)
+                      Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", board.Port, True)
                       ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "L1", .Port = 3, .Funktion = eAktorFunktion.OnOff, .Controller = ctrl})
                       ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "M1", .Port = 5, .Funktion = eAktorFunktion.Motor, .Controller = ctrl})
                       SMController.Add(ctrl)
@@ -234,21 +208,19 @@ Public Class CameraTests
                           modSecurity.License.Mode = eLicenseMode.Full
                           Raise(pb, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 250, 150, 0))
                           Raise(pb, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 250, 150, 0))
-                          Assert.True(WaitFor(Function() bodies.Count = 1, 5000))
-                          Assert.StartsWith("/OutPortState", bodies(0))
-                          Assert.Contains("""State"":true", bodies(0))
+                          Assert.True(WaitFor(Function() board.Requests.Count = 1, 5000))
+                          Assert.StartsWith("/OutPortState", board.Requests(0))
+                          Assert.Contains("""State"":true", board.Requests(0))
 
                           Raise(pb, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 150, 120, 0))
                           Raise(pb, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 150, 200, 0))
                           Raise(pb, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 150, 200, 0))
-                          Assert.True(WaitFor(Function() bodies.Count = 2, 5000))
-                          Assert.StartsWith("/MotorPos", bodies(1))
-                          Assert.Contains("""Position"":50", bodies(1))
+                          Assert.True(WaitFor(Function() board.Requests.Count = 2, 5000))
+                          Assert.StartsWith("/MotorPos", board.Requests(1))
+                          Assert.Contains("""Position"":50", board.Requests(1))
                       End Using
                   End Sub)
-        Finally
-            board.Stop()
-        End Try
+        End Using
     End Sub
 
 End Class

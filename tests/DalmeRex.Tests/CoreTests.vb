@@ -31,14 +31,19 @@ Public Class CoreTests
         Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", port, True)
         ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "LichtFlur", .Port = 3, .Funktion = eAktorFunktion.OnOff})
         ctrl.Sensor.Add(New clDalmeRex_Sensor With {.Name = "TempInnen", .Port = 1, .Funktion = eSensorFunktion.TempInside})
+        storeController(ctrl)
+        Return SMController.Single()
+    End Function
+
+    ''' <summary>Stores the controller (with its port) by writeRegControllers and reads the controllers back by readRegControllers, as at a start.</summary>
+    Friend Shared Sub storeController(ctrl As clSMController)
         SMController.Add(ctrl)
         writeRegControllers(False)
-        writeRegistryValue("System\Controller\Ctrl1", "Port", port.ToString)
+        writeRegistryValue("System\Controller\" & ctrl.Name, "Port", ctrl.Port.ToString)
         writeRegistryValue("System", "SkipControllerInit", "True")
         SMController.Clear()
         readRegControllers().Wait()
-        Return SMController.Single()
-    End Function
+    End Sub
 
     <Fact>
     Public Sub Settings_are_kept_and_controllers_read_back()

@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Net
 Imports System.Net.Http
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Text
 Imports DalmeRex
@@ -24,7 +23,7 @@ Public Class DeviceServerTests
         SaveSettingsEnabled = True
         SMController.Clear()
         modSecurity.License.Mode = eLicenseMode.Demo
-        CommonTools.modGlobal.WifiPort = FreePort()
+        CommonTools.modGlobal.WifiPort = CoreTests.freePort()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -38,16 +37,8 @@ Public Class DeviceServerTests
         CommonTools.modGlobal.WifiPort = m_WifiPort
     End Sub
 
-    Private Shared Function FreePort() As Integer
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        Return port
-    End Function
-
     Private Function StartBoard(name As String, ip As String, Optional device As String = "smcontroller", Optional motors As Integer = 0, Optional port As Integer = 0) As BoardStub.Board
-        Dim b As New BoardStub.Board With {.Name = name, .IP = ip, .Port = If(port = 0, FreePort(), port), .Device = device,
+        Dim b As New BoardStub.Board With {.Name = name, .IP = ip, .Port = If(port = 0, CoreTests.freePort(), port), .Device = device,
                                             .ServerUrl = $"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/"}
         b.Setup(8, 8, motors, 0, 0, 1)
         b.Start()
@@ -199,7 +190,7 @@ Public Class DeviceServerTests
     ' loopback range, and edits it to another board.
     <Fact>
     Public Sub Controller_page_adds_and_edits_a_scanned_controller()
-        Dim port = FreePort()
+        Dim port = CoreTests.freePort()
         writeRegistryValue("System", "ControllerPort", CStr(port))
         Dim base = LocalBaseIP
         LocalBaseIP = {127, 0, 0, 1}

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Net
 Imports System.Reflection
 Imports DalmeRex
 Imports DalmeRex.modPublic
@@ -43,60 +42,8 @@ Public Class HeatingTests
         RaumPar.Clear()
     End Sub
 
-    ''' <summary>
-    ''' A controller board on 127.0.0.2: keeps "path body" of every request and answers /status
-    ''' with Status, everything else with "{}".
-    ''' </summary>
-    Private Class Board
-        Implements IDisposable
-        Private ReadOnly m_Requests As New List(Of String)
-        Private ReadOnly m_Listener As New HttpListener
-        Public Property Status As String = "{}"
-        Public ReadOnly Port As Integer = CoreTests.freePort()
-
-        Public Sub New()
-            m_Listener.Prefixes.Add($"http://127.0.0.2:{Port}/")
-            m_Listener.Start()
-            Task.Run(AddressOf Serve)
-        End Sub
-
-        Private Sub Serve()
-            Try
-                Do
-                    Dim ctx = m_Listener.GetContext()
-                    Dim body = New StreamReader(ctx.Request.InputStream).ReadToEnd()
-                    SyncLock m_Requests
-                        m_Requests.Add(ctx.Request.Url.AbsolutePath & " " & body)
-                    End SyncLock
-                    Dim answer = Text.Encoding.UTF8.GetBytes(If(ctx.Request.Url.AbsolutePath = "/status", Status, "{}"))
-                    ctx.Response.OutputStream.Write(answer, 0, answer.Length)
-                    ctx.Response.Close()
-                Loop
-            Catch
-            End Try
-        End Sub
-
-        ''' <summary>Waits for a request holding all parts, and forgets the requests seen so far.</summary>
-        Public Function Saw(ParamArray parts() As String) As Boolean
-            Dim ok = WaitFor(Function()
-                                 SyncLock m_Requests
-                                     Return m_Requests.Any(Function(r) parts.All(Function(p) r.Contains(p)))
-                                 End SyncLock
-                             End Function, 5000)
-            SyncLock m_Requests
-                If Not ok Then Console.WriteLine("board wanted " & String.Join(" ", parts) & " saw: " & String.Join(" | ", m_Requests))
-                m_Requests.Clear()
-            End SyncLock
-            Return ok
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            m_Listener.Close()
-        End Sub
-    End Class
-
     ''' <summary>The heating board with every heating actor, the ventilation and the valve of the bath on port 4.</summary>
-    Private Shared Function AddController(board As Board) As clSMController
+    Private Shared Function AddController(board As TestBoard) As clSMController
         Dim c As New clSMController("Heizraum", "127.0.0.2", board.Port, True) With {.Device = "smcontroller"}
         For Each f In {eAktorFunktion.WP1, eAktorFunktion.WP2, eAktorFunktion.E_Heating, eAktorFunktion.CirculationPump, eAktorFunktion.HeatingPump, eAktorFunktion.Ventilation}
             c.Aktor.Add(New clDalmeRex_Aktor With {.Name = f.ToString, .Funktion = f, .Controller = c})
@@ -176,51 +123,58 @@ Public Class HeatingTests
         f.Dispose()
     End Sub
 
+    ''' <summary>On the UI thread: a board with the heating controller (AddController) and the heating form (OpenHeiz), closed after body.</summary>
+    Private Shared Sub WithHeiz(body As Action(Of TestBoard, frmHeiz))
+        RunUi(Sub()
+                  Using board As New TestBoard
+                      AddController(board)
+                      Dim f = OpenHeiz()
+                      Try
+                          body(board, f)
+                      Finally
+                          CloseForm(f)
+                      End Try
+                  End Using
+              End Sub)
+    End Sub
+
     ' Job 22: 3 K under the day set point, outside under the limit and the flow under its maximum:
     ' the room valve opens, the heat pump starts after the delayed start, the heater rod follows
     ' below its outside limit, hot water starts below set point - delta and circulation runs in its
     ' program. The board gets each command; the display counts the run time and the open valves.
     <Fact>
     Public Sub Decisions_switch_valve_heatpump_rod_hotwater_and_circulation()
-        RunUi(Sub()
-                  Using board As New Board
-                      AddController(board)
-                      Dim f = OpenHeiz()
-                      Try
-                          modSecurity.License.Mode = eLicenseMode.Full
-                          isProductivSystem = True
-                          SystemReady = True
-                          Temp(eSensorFunktion.TempInside, 18)
-                          Temp(eSensorFunktion.TempOutside, 5)
-                          Temp(eSensorFunktion.TempVorlauf, 30)
-                          Temp(eSensorFunktion.TempBrauchwasser, 40)
+        WithHeiz(Sub(board, f)
+                     modSecurity.License.Mode = eLicenseMode.Full
+                     isProductivSystem = True
+                     SystemReady = True
+                     Temp(eSensorFunktion.TempInside, 18)
+                     Temp(eSensorFunktion.TempOutside, 5)
+                     Temp(eSensorFunktion.TempVorlauf, 30)
+                     Temp(eSensorFunktion.TempBrauchwasser, 40)
 
-                          calc_allRaumHeizVentil()
-                          Assert.True(board.Saw("/OutPortState", """port"":4", """State"":true"))
-                          Assert.True(WaitFor(Function() RaumPar(0).HeatingIsOn))
+                     calc_allRaumHeizVentil()
+                     Assert.True(board.Saw("/OutPortState", """port"":4", """State"":true"))
+                     Assert.True(WaitFor(Function() RaumPar(0).HeatingIsOn))
 
-                          calc_HeizungOnOff()
-                          Assert.True(cHeizung.HeizungSetOn)
-                          Assert.True(board.Saw("/HeatingState", """Aktor"":""WP1"",""State"":true"))
-                          Assert.True(WaitFor(Function() getAktor(eAktorFunktion.WP1).State))
-                          calc_HeizungOnOff()
-                          Assert.True(cHeizung.HeizungState)
-                          Dim laufzeit = HeizungLaufzeit
-                          calc_Display()
-                          Assert.Equal(laufzeit + 1, HeizungLaufzeit)
-                          Assert.Equal("1", f.lab_offeneVentile.Text)
+                     calc_HeizungOnOff()
+                     Assert.True(cHeizung.HeizungSetOn)
+                     Assert.True(board.Saw("/HeatingState", """Aktor"":""WP1"",""State"":true"))
+                     Assert.True(WaitFor(Function() getAktor(eAktorFunktion.WP1).State))
+                     calc_HeizungOnOff()
+                     Assert.True(cHeizung.HeizungState)
+                     Dim laufzeit = HeizungLaufzeit
+                     calc_Display()
+                     Assert.Equal(laufzeit + 1, HeizungLaufzeit)
+                     Assert.Equal("1", f.lab_offeneVentile.Text)
 
-                          calc_HeizStabOnOff()
-                          Assert.True(board.Saw("/HeatingState", """Aktor"":""E_Heating"",""State"":true"))
+                     calc_HeizStabOnOff()
+                     Assert.True(board.Saw("/HeatingState", """Aktor"":""E_Heating"",""State"":true"))
 
-                          calc_BrauchWasserOnOff()
-                          Assert.True(board.Saw("/HeatingState", """Aktor"":""WP2"",""State"":true"))
-                          Assert.True(WaitFor(Function() cHeizung.ZirkPumpe))
-                      Finally
-                          CloseForm(f)
-                      End Try
-                  End Using
-              End Sub)
+                     calc_BrauchWasserOnOff()
+                     Assert.True(board.Saw("/HeatingState", """Aktor"":""WP2"",""State"":true"))
+                     Assert.True(WaitFor(Function() cHeizung.ZirkPumpe))
+                 End Sub)
     End Sub
 
     ' Job 22: switches, set points and time programs changed on the form are stored and read back
@@ -256,20 +210,12 @@ Public Class HeatingTests
     ' Job 23: a click on the pump image asks the board for its state; the heating pump shows on.
     <Fact>
     Public Sub Click_on_pump_image_refreshes_its_state()
-        RunUi(Sub()
-                  Using board As New Board
-                      AddController(board)
-                      board.Status = "{""Heating"":{""HeatingPump"":true}}"
-                      Dim f = OpenHeiz()
-                      Try
-                          Raise(f.Img_HeizPumpe, "OnClick", EventArgs.Empty)
-                          Assert.True(WaitFor(Function() cHeizung.HeizPumpe))
-                          Assert.True(f.Img_HeizPumpe.Enabled)
-                      Finally
-                          CloseForm(f)
-                      End Try
-                  End Using
-              End Sub)
+        WithHeiz(Sub(board, f)
+                     board.Status = "{""Heating"":{""HeatingPump"":true}}"
+                     Raise(f.Img_HeizPumpe, "OnClick", EventArgs.Empty)
+                     Assert.True(WaitFor(Function() cHeizung.HeizPumpe))
+                     Assert.True(f.Img_HeizPumpe.Enabled)
+                 End Sub)
     End Sub
 
     ' Job 24: the safety reset switches heat pump, hot water, circulation, ventilation and the
@@ -277,7 +223,7 @@ Public Class HeatingTests
     <Fact>
     Public Sub ResetHeizung_switches_the_heating_actors_off()
         RunUi(Sub()
-                  Using board As New Board
+                  Using board As New TestBoard
                       Dim c = AddController(board)
                       For Each a In c.Aktor
                           a.State = True
@@ -296,7 +242,7 @@ Public Class HeatingTests
     <Fact>
     Public Sub Ventilation_onoff_windows_and_boost_go_to_the_board()
         RunUi(Sub()
-                  Using board As New Board
+                  Using board As New TestBoard
                       AddController(board)
                       modSecurity.License.Mode = eLicenseMode.Full
                       isProductivSystem = True
@@ -338,7 +284,7 @@ Public Class HeatingTests
     <Fact>
     Public Sub Diagram_records_saves_loads_and_exports_a_sensor_graph()
         RunUi(Sub()
-                  Using board As New Board
+                  Using board As New TestBoard
                       AddController(board)
                       Dim s As New clDalmeRex_Sensor With {.Name = "TempWohnen", .Funktion = eSensorFunktion.TempInside, .Controller = SMController(0)}
                       SMController(0).Sensor.Add(s)
@@ -460,52 +406,44 @@ Public Class HeatingTests
     ' until its cycle time has run.
     <Fact>
     Public Sub HeatPump_blocked_by_outside_limit_max_flow_closed_valves_and_held_for_cycle()
-        RunUi(Sub()
-                  Using board As New Board
-                      AddController(board)
-                      Dim f = OpenHeiz()
-                      Try
-                          SystemReady = True
-                          Dim wp1 = getAktor(eAktorFunktion.WP1)
-                          Temp(eSensorFunktion.TempInside, 18)
-                          Temp(eSensorFunktion.TempOutside, 16)
-                          Temp(eSensorFunktion.TempVorlauf, 30)
-                          getAktor("VentilBad").State = True
+        WithHeiz(Sub(board, f)
+                     SystemReady = True
+                     Dim wp1 = getAktor(eAktorFunktion.WP1)
+                     Temp(eSensorFunktion.TempInside, 18)
+                     Temp(eSensorFunktion.TempOutside, 16)
+                     Temp(eSensorFunktion.TempVorlauf, 30)
+                     getAktor("VentilBad").State = True
 
-                          calc_HeizungOnOff()
-                          Assert.False(cHeizung.HeizungSetOn)
-                          Assert.True(cHeizung.HeizungSetOff)
-                          Temp(eSensorFunktion.TempOutside, 5)
-                          Temp(eSensorFunktion.TempVorlauf, 40)
-                          calc_HeizungOnOff()
-                          Assert.False(cHeizung.HeizungSetOn)
-                          Temp(eSensorFunktion.TempVorlauf, 30)
-                          getAktor("VentilBad").State = False
-                          calc_HeizungOnOff()
-                          Assert.False(cHeizung.HeizungSetOn)
-                          Assert.False(f.m_TimerHeizungSetOn.Enabled)
+                     calc_HeizungOnOff()
+                     Assert.False(cHeizung.HeizungSetOn)
+                     Assert.True(cHeizung.HeizungSetOff)
+                     Temp(eSensorFunktion.TempOutside, 5)
+                     Temp(eSensorFunktion.TempVorlauf, 40)
+                     calc_HeizungOnOff()
+                     Assert.False(cHeizung.HeizungSetOn)
+                     Temp(eSensorFunktion.TempVorlauf, 30)
+                     getAktor("VentilBad").State = False
+                     calc_HeizungOnOff()
+                     Assert.False(cHeizung.HeizungSetOn)
+                     Assert.False(f.m_TimerHeizungSetOn.Enabled)
 
-                          getAktor("VentilBad").State = True
-                          f.m_TimerHeizungSetOn.Interval = 400
-                          calc_HeizungOnOff()
-                          Assert.True(cHeizung.HeizungSetOn)
-                          Assert.False(wp1.State)
-                          Assert.True(WaitFor(Function() wp1.State))
-                          Assert.True(f.m_TimerHeizTaktDelay.Enabled)
+                     getAktor("VentilBad").State = True
+                     f.m_TimerHeizungSetOn.Interval = 400
+                     calc_HeizungOnOff()
+                     Assert.True(cHeizung.HeizungSetOn)
+                     Assert.False(wp1.State)
+                     Assert.True(WaitFor(Function() wp1.State))
+                     Assert.True(f.m_TimerHeizTaktDelay.Enabled)
 
-                          Temp(eSensorFunktion.TempInside, 21)
-                          calc_HeizungOnOff()
-                          Assert.True(cHeizung.HeizungSetOff)
-                          Pump(200)
-                          Assert.True(wp1.State)
-                          f.m_TimerHeizTaktDelay.Stop()
-                          calc_HeizungOnOff()
-                          Assert.True(WaitFor(Function() Not wp1.State))
-                      Finally
-                          CloseForm(f)
-                      End Try
-                  End Using
-              End Sub)
+                     Temp(eSensorFunktion.TempInside, 21)
+                     calc_HeizungOnOff()
+                     Assert.True(cHeizung.HeizungSetOff)
+                     Pump(200)
+                     Assert.True(wp1.State)
+                     f.m_TimerHeizTaktDelay.Stop()
+                     calc_HeizungOnOff()
+                     Assert.True(WaitFor(Function() Not wp1.State))
+                 End Sub)
     End Sub
 
     ' Heater rod and hot water rules: the rod runs with the heat pump below its outside limit, is
@@ -513,43 +451,35 @@ Public Class HeatingTests
     ' set point - delta and stops at the set point.
     <Fact>
     Public Sub HeaterRod_cycle_and_HotWater_hysteresis()
-        RunUi(Sub()
-                  Using board As New Board
-                      AddController(board)
-                      Dim f = OpenHeiz()
-                      Try
-                          SystemReady = True
-                          Dim rod = getAktor(eAktorFunktion.E_Heating)
-                          Dim wp2 = getAktor(eAktorFunktion.WP2)
-                          Temp(eSensorFunktion.TempInside, 18)
-                          Temp(eSensorFunktion.TempOutside, 5)
-                          AktorChanged(getAktor(eAktorFunktion.WP1), True)
+        WithHeiz(Sub(board, f)
+                     SystemReady = True
+                     Dim rod = getAktor(eAktorFunktion.E_Heating)
+                     Dim wp2 = getAktor(eAktorFunktion.WP2)
+                     Temp(eSensorFunktion.TempInside, 18)
+                     Temp(eSensorFunktion.TempOutside, 5)
+                     AktorChanged(getAktor(eAktorFunktion.WP1), True)
 
-                          calc_HeizStabOnOff()
-                          Assert.True(WaitFor(Function() rod.State))
-                          cHeizung.HeizStabTakt = 30
-                          Temp(eSensorFunktion.TempOutside, 12)
-                          calc_HeizStabOnOff()
-                          Pump(200)
-                          Assert.True(rod.State)
-                          cHeizung.setHeizungOnOff(False)
-                          calc_HeizStabOnOff()
-                          Assert.True(WaitFor(Function() Not rod.State))
+                     calc_HeizStabOnOff()
+                     Assert.True(WaitFor(Function() rod.State))
+                     cHeizung.HeizStabTakt = 30
+                     Temp(eSensorFunktion.TempOutside, 12)
+                     calc_HeizStabOnOff()
+                     Pump(200)
+                     Assert.True(rod.State)
+                     cHeizung.setHeizungOnOff(False)
+                     calc_HeizStabOnOff()
+                     Assert.True(WaitFor(Function() Not rod.State))
 
-                          Temp(eSensorFunktion.TempBrauchwasser, 54)
-                          calc_BrauchWasserOnOff()
-                          Assert.False(f.m_TimerWasserSetOn.Enabled)
-                          Temp(eSensorFunktion.TempBrauchwasser, 50)
-                          calc_BrauchWasserOnOff()
-                          Assert.True(WaitFor(Function() wp2.State))
-                          Temp(eSensorFunktion.TempBrauchwasser, 57)
-                          calc_BrauchWasserOnOff()
-                          Assert.True(WaitFor(Function() Not wp2.State))
-                      Finally
-                          CloseForm(f)
-                      End Try
-                  End Using
-              End Sub)
+                     Temp(eSensorFunktion.TempBrauchwasser, 54)
+                     calc_BrauchWasserOnOff()
+                     Assert.False(f.m_TimerWasserSetOn.Enabled)
+                     Temp(eSensorFunktion.TempBrauchwasser, 50)
+                     calc_BrauchWasserOnOff()
+                     Assert.True(WaitFor(Function() wp2.State))
+                     Temp(eSensorFunktion.TempBrauchwasser, 57)
+                     calc_BrauchWasserOnOff()
+                     Assert.True(WaitFor(Function() Not wp2.State))
+                 End Sub)
     End Sub
 
 End Class

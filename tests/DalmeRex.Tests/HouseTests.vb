@@ -40,18 +40,28 @@ Public Class HouseTests
     End Sub
 
     ''' <summary>
-    ''' An editor with its plan picture box on a shown form, as frmHaus sets it up.
+    ''' Runs body with an editor and its plan picture box on a shown form, as frmHaus sets it up;
+    ''' the form is closed after it.
     ''' </summary>
-    Private Shared Function NewEditor(ByRef pb As PictureBox, ByRef f As Form) As csGrafikEditor
-        f = New Form With {.Width = 1200, .Height = 800, .ShowInTaskbar = False}
-        pb = New PictureBox With {.Bounds = New Rectangle(0, 0, 500, 400)}
-        Dim ed As New csGrafikEditor With {.Bounds = New Rectangle(510, 0, 600, 760)}
-        f.Controls.Add(pb)
-        f.Controls.Add(ed)
+    Private Shared Sub OnEditor(body As Action(Of csGrafikEditor, PictureBox))
+        Using f As New Form With {.Width = 1200, .Height = 800, .ShowInTaskbar = False}
+            Dim pb As New PictureBox With {.Bounds = New Rectangle(0, 0, 500, 400)}
+            Dim ed As New csGrafikEditor With {.Bounds = New Rectangle(510, 0, 600, 760)}
+            f.Controls.Add(pb)
+            f.Controls.Add(ed)
+            f.Show()
+            Application.DoEvents()
+            ed.setPicBox(pb)
+            body(ed, pb)
+        End Using
+    End Sub
+
+    ''' <summary>A shown form holding the control.</summary>
+    Private Shared Function Shown(c As Control) As Form
+        Dim f As New Form With {.ShowInTaskbar = False}
+        f.Controls.Add(c)
         f.Show()
-        Application.DoEvents()
-        ed.setPicBox(pb)
-        Return ed
+        Return f
     End Function
 
     Private Shared Function AddObject(ed As csGrafikEditor, etage As Integer, typ As eHausObjType, name As String, r As Rectangle) As csGrafikEditor.tGrafikObject
@@ -68,36 +78,34 @@ Public Class HouseTests
     Public Sub PlanView_ClickSelectsLight_DoubleClickAsksToSwitch()
         RunUi(Sub()
                   ResetGlobals()
-                  Dim pb As PictureBox = Nothing, f As Form = Nothing
-                  Dim ed = NewEditor(pb, f)
-                  Using f
-                      AddObject(ed, 0, eHausObjType.Raum, "Wohnen", New Rectangle(20, 20, 200, 150))
-                      AddObject(ed, 0, eHausObjType.Licht, "Deckenlicht", New Rectangle(100, 80, 20, 20))
-                      AddObject(ed, 1, eHausObjType.Raum, "Keller", New Rectangle(20, 20, 100, 100))
-                      ed.TidyParameter()
-                      Assert.Equal(2, RaumPar.Count)
-                      Assert.Single(LichtPar)
+                  OnEditor(Sub(ed, pb)
+                               AddObject(ed, 0, eHausObjType.Raum, "Wohnen", New Rectangle(20, 20, 200, 150))
+                               AddObject(ed, 0, eHausObjType.Licht, "Deckenlicht", New Rectangle(100, 80, 20, 20))
+                               AddObject(ed, 1, eHausObjType.Raum, "Keller", New Rectangle(20, 20, 100, 100))
+                               ed.TidyParameter()
+                               Assert.Equal(2, RaumPar.Count)
+                               Assert.Single(LichtPar)
 
-                      Dim selected As New List(Of String)
-                      Dim dbl As New List(Of String)
-                      AddHandler ed.SelectedObjectChanged, Sub(t, id) selected.Add(t.ToString & ":" & id)
-                      AddHandler ed.SelectedObjectDblClick, Sub(t, id) dbl.Add(t.ToString & ":" & id)
+                               Dim selected As New List(Of String)
+                               Dim dbl As New List(Of String)
+                               AddHandler ed.SelectedObjectChanged, Sub(t, id) selected.Add(t.ToString & ":" & id)
+                               AddHandler ed.SelectedObjectDblClick, Sub(t, id) dbl.Add(t.ToString & ":" & id)
 
-                      Mouse(pb, "OnMouseDown", 110, 90)
-                      Assert.Equal("Licht:0", selected.Last)
-                      Assert.Equal(eHausObjType.Licht, ed.ActivObjectTyp)
+                               Mouse(pb, "OnMouseDown", 110, 90)
+                               Assert.Equal("Licht:0", selected.Last)
+                               Assert.Equal(eHausObjType.Licht, ed.ActivObjectTyp)
 
-                      Mouse(pb, "OnMouseDoubleClick", 110, 90, MouseButtons.Left, 2)
-                      Assert.Equal(New String() {"Licht:0"}, dbl.ToArray)
+                               Mouse(pb, "OnMouseDoubleClick", 110, 90, MouseButtons.Left, 2)
+                               Assert.Equal(New String() {"Licht:0"}, dbl.ToArray)
 
-                      Mouse(pb, "OnMouseDown", 50, 50)
-                      Assert.Equal("Raum:" & RaumPar.FindIndex(Function(p) p.Name = "Wohnen"), selected.Last)
+                               Mouse(pb, "OnMouseDown", 50, 50)
+                               Assert.Equal("Raum:" & RaumPar.FindIndex(Function(p) p.Name = "Wohnen"), selected.Last)
 
-                      ed.Etage = 1
-                      Assert.Equal(eHausObjType.None, ed.ActivObjectTyp)
-                      Mouse(pb, "OnMouseDown", 50, 50)
-                      Assert.Equal("Raum:" & RaumPar.FindIndex(Function(p) p.Name = "Keller"), selected.Last)
-                  End Using
+                               ed.Etage = 1
+                               Assert.Equal(eHausObjType.None, ed.ActivObjectTyp)
+                               Mouse(pb, "OnMouseDown", 50, 50)
+                               Assert.Equal("Raum:" & RaumPar.FindIndex(Function(p) p.Name = "Keller"), selected.Last)
+                           End Sub)
               End Sub)
     End Sub
 
@@ -107,40 +115,36 @@ Public Class HouseTests
     Public Sub Editor_DrawRenameSaveAndLoad()
         RunUi(Sub()
                   ResetGlobals()
-                  Dim pb As PictureBox = Nothing, f As Form = Nothing
-                  Dim ed = NewEditor(pb, f)
-                  Using f
-                      ed.EditMode = True
-                      Raise(Find(Of Button)(ed, "btn_AddObject"), "OnClick", EventArgs.Empty)
-                      Mouse(pb, "OnMouseDown", 40, 40)
-                      Mouse(pb, "OnMouseMove", 240, 40, MouseButtons.None)
-                      Mouse(pb, "OnMouseDown", 240, 40)
-                      Mouse(pb, "OnMouseMove", 240, 200, MouseButtons.None)
-                      Mouse(pb, "OnMouseDown", 240, 200)
-                      Mouse(pb, "OnMouseDown", 240, 200, MouseButtons.Right)
+                  OnEditor(Sub(ed, pb)
+                               ed.EditMode = True
+                               Raise(Find(Of Button)(ed, "btn_AddObject"), "OnClick", EventArgs.Empty)
+                               Mouse(pb, "OnMouseDown", 40, 40)
+                               Mouse(pb, "OnMouseMove", 240, 40, MouseButtons.None)
+                               Mouse(pb, "OnMouseDown", 240, 40)
+                               Mouse(pb, "OnMouseMove", 240, 200, MouseButtons.None)
+                               Mouse(pb, "OnMouseDown", 240, 200)
+                               Mouse(pb, "OnMouseDown", 240, 200, MouseButtons.Right)
 
-                      Assert.Single(ed.GrafikObjects(0))
-                      Dim go = ed.GrafikObjects(0)(0)
-                      Assert.Equal("Grafik1", go.Name)
-                      Assert.Equal(3, go.Path.PointCount)
+                               Assert.Single(ed.GrafikObjects(0))
+                               Dim go = ed.GrafikObjects(0)(0)
+                               Assert.Equal("Grafik1", go.Name)
+                               Assert.Equal(3, go.Path.PointCount)
 
-                      Dim txt = Find(Of TextBox)(ed, "txt_ObjName")
-                      txt.Text = "Wand"
-                      Raise(txt, "OnKeyUp", New KeyEventArgs(Keys.D))
-                      Raise(Find(Of Button)(ed, "btn_ObjektlistEditName"), "OnClick", EventArgs.Empty)
-                      Assert.Equal("Wand", go.Name)
+                               Dim txt = Find(Of TextBox)(ed, "txt_ObjName")
+                               txt.Text = "Wand"
+                               Raise(txt, "OnKeyUp", New KeyEventArgs(Keys.D))
+                               Raise(Find(Of Button)(ed, "btn_ObjektlistEditName"), "OnClick", EventArgs.Empty)
+                               Assert.Equal("Wand", go.Name)
 
-                      ed.saveObjectsToReg(False)
-                  End Using
+                               ed.saveObjectsToReg(False)
+                           End Sub)
 
-                  Dim pb2 As PictureBox = Nothing, f2 As Form = Nothing
-                  Dim ed2 = NewEditor(pb2, f2)
-                  Using f2
-                      ed2.loadObjectsFromReg()
-                      Assert.Single(ed2.GrafikObjects(0))
-                      Assert.Equal("Wand", ed2.GrafikObjects(0)(0).Name)
-                      Assert.Equal(New PointF(240, 200), ed2.GrafikObjects(0)(0).Path.PathPoints(2))
-                  End Using
+                  OnEditor(Sub(ed2, pb2)
+                               ed2.loadObjectsFromReg()
+                               Assert.Single(ed2.GrafikObjects(0))
+                               Assert.Equal("Wand", ed2.GrafikObjects(0)(0).Name)
+                               Assert.Equal(New PointF(240, 200), ed2.GrafikObjects(0)(0).Path.PathPoints(2))
+                           End Sub)
               End Sub)
     End Sub
 
@@ -149,20 +153,18 @@ Public Class HouseTests
     Public Sub Editor_DeleteRemovesObjectAndParameter()
         RunUi(Sub()
                   ResetGlobals()
-                  Dim pb As PictureBox = Nothing, f As Form = Nothing
-                  Dim ed = NewEditor(pb, f)
-                  Using f
-                      AddObject(ed, 0, eHausObjType.Fenster, "Fenster1", New Rectangle(50, 50, 40, 10))
-                      ed.TidyParameter()
-                      Assert.Single(FensterPar)
-                      ed.EditMode = True
-                      Find(Of CheckBox)(ed, "chk_DeleteConfirm").Checked = False
-                      ed.setActivObject(0)
-                      Raise(Find(Of Button)(ed, "btn_ObjectDel"), "OnClick", EventArgs.Empty)
-                      Assert.Empty(ed.GrafikObjects(0))
-                      Assert.Empty(FensterPar)
-                      Assert.False(ed.ParameterExists("Fenster1"))
-                  End Using
+                  OnEditor(Sub(ed, pb)
+                               AddObject(ed, 0, eHausObjType.Fenster, "Fenster1", New Rectangle(50, 50, 40, 10))
+                               ed.TidyParameter()
+                               Assert.Single(FensterPar)
+                               ed.EditMode = True
+                               Find(Of CheckBox)(ed, "chk_DeleteConfirm").Checked = False
+                               ed.setActivObject(0)
+                               Raise(Find(Of Button)(ed, "btn_ObjectDel"), "OnClick", EventArgs.Empty)
+                               Assert.Empty(ed.GrafikObjects(0))
+                               Assert.Empty(FensterPar)
+                               Assert.False(ed.ParameterExists("Fenster1"))
+                           End Sub)
               End Sub)
     End Sub
 
@@ -172,9 +174,7 @@ Public Class HouseTests
         RunUi(Sub()
                   ResetGlobals()
                   Dim m As New csHausMaster
-                  Using f As New Form With {.ShowInTaskbar = False}
-                      f.Controls.Add(m)
-                      f.Show()
+                  Using Shown(m)
                       m.csOnOff_MasterAutomatik.Value = True
                       Mouse(m.csOnOff_MasterAutomatik.PicBox, "OnMouseDown", 5, 5)
                       Assert.False(cMasterAutomatik.Master)
@@ -192,9 +192,7 @@ Public Class HouseTests
                   Dim fp As New clFensterParameter With {.Name = "Fenster1", .hasMotor = True}
                   FensterPar.Add(fp)
                   Dim z As New csHausZeit
-                  Using f As New Form With {.ShowInTaskbar = False}
-                      f.Controls.Add(z)
-                      f.Show()
+                  Using Shown(z)
                       z.setParameter(fp, 0)
                       Assert.True(z.csOnOff_Zeit.Enabled)
                       Mouse(z.csOnOff_Zeit.PicBox, "OnMouseDown", 5, 5)
@@ -211,9 +209,7 @@ Public Class HouseTests
                   Dim fp As New clFensterParameter With {.Name = "Fenster1", .hasMotor = True}
                   FensterPar.Add(fp)
                   Dim s As New csHausSonne
-                  Using f As New Form With {.ShowInTaskbar = False}
-                      f.Controls.Add(s)
-                      f.Show()
+                  Using Shown(s)
                       s.setParameter(fp, 0)
                       s.csUpDown_RollSonneHoch.Value = 33
                       ' The slider raises Click when the mouse is released over its track.
@@ -234,9 +230,7 @@ Public Class HouseTests
                   fp.Ice.Locked = True
                   FensterPar.Add(fp)
                   Dim w As New csHausWindEis
-                  Using f As New Form With {.ShowInTaskbar = False}
-                      f.Controls.Add(w)
-                      f.Show()
+                  Using Shown(w)
                       w.setParameter(fp, 0)
                       w.csOnOff_RollEis.Value = True
                       Mouse(w.csOnOff_RollEis.PicBox, "OnMouseDown", 5, 5)
@@ -256,9 +250,7 @@ Public Class HouseTests
                   lp.fx.MasterOnOff = True
                   LichtPar.Add(lp)
                   Dim l As New csHausLicht
-                  Using f As New Form With {.ShowInTaskbar = False}
-                      f.Controls.Add(l)
-                      f.Show()
+                  Using Shown(l)
                       l.setParameter(lp, 0)
                       Dim before As Boolean = l.csOnOff_LichtAutoZeit.Value
                       Mouse(l.csOnOff_LichtAutoZeit.PicBox, "OnMouseDown", 5, 5)
@@ -276,19 +268,17 @@ Public Class HouseTests
                   Dim ctrl As New modPublic.clSMController("Ctrl1", "127.0.0.2", 80, True)
                   ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "L1", .Port = 3, .Controller = ctrl})
                   modGlobals.SMController.Add(ctrl)
-                  Dim pb As PictureBox = Nothing, f As Form = Nothing
-                  Dim ed = NewEditor(pb, f)
-                  Using f
-                      AddObject(ed, 0, eHausObjType.Licht, "Licht1", New Rectangle(50, 50, 20, 20))
-                      ed.TidyParameter()
-                      LichtPar(0).Aktor = "L1"
-                      Dim calls As New List(Of String)
-                      AddHandler ed.setPortMode, Sub(c, rw, port, mode, motor, dir) calls.Add(c.Name & ":" & port & ":" & mode.ToString)
-                      ed.EditMode = True
-                      ed.setActivObject(0)
-                      Raise(Find(Of Button)(ed, "btn_rwDalmeRexLicht"), "OnClick", EventArgs.Empty)
-                      Assert.Equal(New String() {"Ctrl1:3:EinAus"}, calls.ToArray)
-                  End Using
+                  OnEditor(Sub(ed, pb)
+                               AddObject(ed, 0, eHausObjType.Licht, "Licht1", New Rectangle(50, 50, 20, 20))
+                               ed.TidyParameter()
+                               LichtPar(0).Aktor = "L1"
+                               Dim calls As New List(Of String)
+                               AddHandler ed.setPortMode, Sub(c, rw, port, mode, motor, dir) calls.Add(c.Name & ":" & port & ":" & mode.ToString)
+                               ed.EditMode = True
+                               ed.setActivObject(0)
+                               Raise(Find(Of Button)(ed, "btn_rwDalmeRexLicht"), "OnClick", EventArgs.Empty)
+                               Assert.Equal(New String() {"Ctrl1:3:EinAus"}, calls.ToArray)
+                           End Sub)
               End Sub)
     End Sub
 
@@ -355,27 +345,25 @@ Public Class HouseTests
     Public Sub Editor_WindowSunAngleFromPlan()
         RunUi(Sub()
                   ResetGlobals()
-                  Dim pb As PictureBox = Nothing, f As Form = Nothing
-                  Dim ed = NewEditor(pb, f)
-                  Using f
-                      AddObject(ed, 0, eHausObjType.Raum, "Kind", New Rectangle(100, 100, 100, 100))
-                      ed.TidyParameter()
-                      ed.EditMode = True
-                      Raise(Find(Of Button)(ed, "btn_AddObject"), "OnClick", EventArgs.Empty)
-                      Mouse(pb, "OnMouseDown", 130, 200)
-                      Mouse(pb, "OnMouseMove", 170, 200, MouseButtons.None)
-                      Mouse(pb, "OnMouseDown", 170, 200)
-                      Mouse(pb, "OnMouseDown", 170, 200, MouseButtons.Right)
-                      Dim win = ed.GrafikObjects(0).Last
-                      Dim tab = Find(Of TabControl)(ed, "TabObjectType")
-                      tab.SelectedIndex = CInt(eHausObjType.Fenster)
-                      Raise(tab, "OnClick", EventArgs.Empty)
-                      Assert.Equal(eHausObjType.Fenster, win.HausObjectTyp)
-                      Dim fp = FensterPar.Find(Function(p) p.Name = win.Name)
-                      Assert.NotNull(fp)
-                      Assert.Equal("Kind", fp.Raum)
-                      Assert.Equal(0.0F, ed.getFensterSonnenWinkel(win.Name), 1)
-                  End Using
+                  OnEditor(Sub(ed, pb)
+                               AddObject(ed, 0, eHausObjType.Raum, "Kind", New Rectangle(100, 100, 100, 100))
+                               ed.TidyParameter()
+                               ed.EditMode = True
+                               Raise(Find(Of Button)(ed, "btn_AddObject"), "OnClick", EventArgs.Empty)
+                               Mouse(pb, "OnMouseDown", 130, 200)
+                               Mouse(pb, "OnMouseMove", 170, 200, MouseButtons.None)
+                               Mouse(pb, "OnMouseDown", 170, 200)
+                               Mouse(pb, "OnMouseDown", 170, 200, MouseButtons.Right)
+                               Dim win = ed.GrafikObjects(0).Last
+                               Dim tab = Find(Of TabControl)(ed, "TabObjectType")
+                               tab.SelectedIndex = CInt(eHausObjType.Fenster)
+                               Raise(tab, "OnClick", EventArgs.Empty)
+                               Assert.Equal(eHausObjType.Fenster, win.HausObjectTyp)
+                               Dim fp = FensterPar.Find(Function(p) p.Name = win.Name)
+                               Assert.NotNull(fp)
+                               Assert.Equal("Kind", fp.Raum)
+                               Assert.Equal(0.0F, ed.getFensterSonnenWinkel(win.Name), 1)
+                           End Sub)
               End Sub)
     End Sub
 

@@ -74,12 +74,7 @@ Public Class InfoBarTests
         Try
             Dim ctrl As New clSMController("InfoCtrl", "127.0.0.2", port, True)
             ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "LichtBad", .Port = 4, .Funktion = eAktorFunktion.OnOff})
-            SMController.Add(ctrl)
-            writeRegControllers(False)
-            writeRegistryValue("System\Controller\InfoCtrl", "Port", port.ToString)
-            writeRegistryValue("System", "SkipControllerInit", "True")
-            SMController.Clear()
-            readRegControllers().Wait()
+            CoreTests.storeController(ctrl)
             LichtPar.Add(New clLichtParameter With {.Name = "Bad", .Aktor = getAktor("LichtBad").Name, .OnOff = True})
             modSecurity.License.Mode = eLicenseMode.Full
             Dim request = board.GetContextAsync()

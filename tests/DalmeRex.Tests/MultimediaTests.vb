@@ -76,6 +76,17 @@ Public Class MultimediaTests
         MakeSong(Path.Combine(m_Root, "Musik", "Album Y", "01.wav"), "Love Song", "Band B", "Album Y", 1999, "Pop")
     End Sub
 
+    ''' <summary>The screen shown after mmInit, with the music folder of root and its *.wav files.</summary>
+    Friend Shared Function OpenMusicScreen(root As String) As frmMultimedia
+        mmInit()
+        mmInitPath(mmType.Musik).Path = Path.Combine(root, "Musik")
+        mmInitPath(mmType.Musik).Filter = "*.wav"
+        Dim f As New frmMultimedia
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
     Private Shared Function SongNodes(nodes As TreeNodeCollection) As List(Of TreeNode)
         Dim result As New List(Of TreeNode)
         For Each n As TreeNode In nodes
@@ -260,10 +271,7 @@ Public Class MultimediaTests
     ''' </summary>
     <Fact>
     Public Sub Radio_CountriesStationsFavouritesAndPlay()
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
+        Dim port As Integer = CoreTests.freePort()
         Dim server As New RadioStub.RadioServer With {.IP = "127.0.0.1", .Port = port, .ExtraStations = 250,
                                                       .StreamBytes = RadioStub.RadioServer.MakeToneMp3(1)}
         server.Start()
@@ -353,10 +361,7 @@ Public Class MultimediaTests
     ''' </summary>
     <Fact>
     Public Sub Radio_SearchByName()
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
+        Dim port As Integer = CoreTests.freePort()
         Dim server As New RadioStub.RadioServer With {.IP = "127.0.0.1", .Port = port}
         server.Start()
         Try
@@ -383,13 +388,8 @@ Public Class MultimediaTests
     Public Sub Player_PlayNextPrevPauseStopVolumeEqualizer()
         MakeMusicFolder()
         RunUi(Sub()
-                  mmInit()
-                  mmInitPath(mmType.Musik).Path = Path.Combine(m_Root, "Musik")
-                  mmInitPath(mmType.Musik).Filter = "*.wav"
-                  Dim f As New frmMultimedia
+                  Dim f = OpenMusicScreen(m_Root)
                   Try
-                      f.Show()
-                      Application.DoEvents()
                       readMusicLibrary(True)
                       Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 3), $"songs: {SongNodes(f.TVMusic.Nodes).Count}, errors: {String.Join(" | ", ExceptionList)}")
                       Dim first As TreeNode = SongNodes(f.TVMusic.Nodes).First(Function(n) CType(n.Tag, clSongInfo).Title = "Erster Titel")
@@ -453,13 +453,8 @@ Public Class MultimediaTests
         Dim received = Sharpcaster.Channels.MediaChannel.Received
         modGlobals.SMController.Add(cast)
         RunUi(Sub()
-                  mmInit()
-                  mmInitPath(mmType.Musik).Path = Path.Combine(m_Root, "Musik")
-                  mmInitPath(mmType.Musik).Filter = "*.wav"
-                  Dim f As New frmMultimedia
+                  Dim f = OpenMusicScreen(m_Root)
                   Try
-                      f.Show()
-                      Application.DoEvents()
                       readMusicLibrary(True)
                       Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 3))
                       f.TVMusic.SelectedNode = SongNodes(f.TVMusic.Nodes).First(Function(n) CType(n.Tag, clSongInfo).Title = "Love Song")
@@ -692,10 +687,7 @@ Public Class MultimediaWebTests
         SystemBoot = False
         SaveSettingsEnabled = True
         m_Root = Path.Combine(Path.GetTempPath, "dalmerex-mmweb-" & Guid.NewGuid.ToString("N"))
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        m_port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
+        m_port = CoreTests.freePort()
         m_oldPort = CommonTools.modGlobal.WebPort
         m_oldPrefix = CommonTools.modGlobal.Prefix
         CommonTools.modGlobal.WebPort = m_port
@@ -735,13 +727,8 @@ Public Class MultimediaWebTests
                               Return t.Result
                           End Function
             RunUi(Sub()
-                                      mmInit()
-                                      mmInitPath(mmType.Musik).Path = Path.Combine(m_Root, "Musik")
-                                      mmInitPath(mmType.Musik).Filter = "*.wav"
-                                      Dim f As New frmMultimedia
+                                      Dim f = MultimediaTests.OpenMusicScreen(m_Root)
                                       Try
-                                          f.Show()
-                                          Application.DoEvents()
                                           readMusicLibrary(True)
                                           Assert.True(WaitFor(Function() MusicLibrary IsNot Nothing AndAlso f.TVMusic.GetNodeCount(True) = 3))
                                           ' root, folder "Album", song: the song is ref 2

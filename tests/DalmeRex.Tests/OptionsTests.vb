@@ -1,7 +1,6 @@
 Imports System.Globalization
 Imports System.IO
 Imports System.Net
-Imports System.Net.Sockets
 Imports System.Threading
 Imports DalmeRex
 Imports DalmeRex.modPublic
@@ -13,14 +12,6 @@ Imports DalmeRex.modPublic
 ''' server.
 ''' </summary>
 Public Class OptionsTests
-
-    Private Shared Function freePort() As Integer
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        Return port
-    End Function
 
     Private Shared ReadOnly Property ReceiverExe As String
         Get
@@ -120,7 +111,7 @@ Public Class OptionsTests
     ' Job 7: the version check reads Version.txt from the host the setting System\UpdateHost names.
     <Fact>
     Public Sub Option_screen_opens_its_pages_and_shows_a_newer_version()
-        Dim port As Integer = freePort()
+        Dim port As Integer = CoreTests.freePort()
         Dim server As New HttpListener
         server.Prefixes.Add($"http://127.0.0.1:{port}/")
         server.Start()
@@ -168,7 +159,7 @@ Public Class OptionsTests
     <Fact>
     Public Sub Other_page_debug_button_opens_the_debug_form()
         Dim wifiPort As Integer = CommonTools.modGlobal.WifiPort
-        CommonTools.modGlobal.WifiPort = freePort()
+        CommonTools.modGlobal.WifiPort = CoreTests.freePort()
         Try
             RunUi(Sub()
                       SystemBoot = False
@@ -285,7 +276,7 @@ Public Class OptionsTests
     Public Sub Receiver_key_post_selects_the_key_in_the_open_remote_control()
         Dim placed = PlaceReceiver()
         Dim wifiPort As Integer = CommonTools.modGlobal.WifiPort
-        Dim port As Integer = freePort()
+        Dim port As Integer = CoreTests.freePort()
         CommonTools.modGlobal.WifiPort = port
         WifiServerStart()
         Try

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports DalmeRex
 Imports DalmeRex.modPublic
@@ -148,37 +146,13 @@ Public Class SchematicTests
     ' schematic automatic (cMasterAutomatik.Schaltplan) is on. Settings as the program starts.
     <Fact>
     Public Sub Runtime_SensorThroughGatesToActorAndMessage()
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        Dim board As New HttpListener
-        board.Prefixes.Add($"http://127.0.0.2:{port}/")
-        board.Start()
-        Dim bodies As New List(Of String)
-        Dim serve = Task.Run(Sub()
-                                 Try
-                                     Do
-                                         Dim ctx = board.GetContext()
-                                         SyncLock bodies
-                                             bodies.Add(ctx.Request.Url.AbsolutePath & " " & New StreamReader(ctx.Request.InputStream).ReadToEnd())
-                                         End SyncLock
-                                         ctx.Response.Close()
-                                     Loop
-                                 Catch
-                                 End Try
-                             End Sub)
+        Dim board As New TestBoard With {.Answer = ""}
         Try
             ' the board's sensor and actor as the program reads them at start
-            Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", port, True)
+            Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", board.Port, True)
             ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "LichtFlur", .Port = 3, .Funktion = eAktorFunktion.OnOff})
             ctrl.Sensor.Add(New clDalmeRex_Sensor With {.Name = "TempInnen", .Port = 1, .Funktion = eSensorFunktion.Analog})
-            SMController.Add(ctrl)
-            writeRegControllers(False)
-            writeRegistryValue("System\Controller\Ctrl1", "Port", port.ToString)
-            writeRegistryValue("System", "SkipControllerInit", "True")
-            SMController.Clear()
-            readRegControllers().Wait()
+            CoreTests.storeController(ctrl)
 
             RunUi(Sub()
                       ' the schematic as saved before: Sensor -> SMT(20..25) -> Verz(1 s on) -> Aktor + Meldung
@@ -222,10 +196,10 @@ Public Class SchematicTests
 
                           sensor.Value = 30
                           SensorChanged(sensor)
-                          Assert.Empty(bodies) ' the timer holds it back
-                          Assert.True(WaitFor(Function() bodies.Count > 0, 5000))
-                          Assert.StartsWith("/OutPortState", bodies(0))
-                          Assert.Contains("""State"":true", bodies(0))
+                          Assert.Empty(board.Requests) ' the timer holds it back
+                          Assert.True(WaitFor(Function() board.Requests.Count > 0, 5000))
+                          Assert.StartsWith("/OutPortState", board.Requests(0))
+                          Assert.Contains("""State"":true", board.Requests(0))
                           Assert.Contains(InfoMessage, Function(m) m.Text = "Zu warm")
 
                           ' with the schematic automatic off the actor gets no command
@@ -233,14 +207,14 @@ Public Class SchematicTests
                           sensor.Value = 10
                           SensorChanged(sensor)
                           Pump(1500)
-                          Assert.Single(bodies)
+                          Assert.Single(board.Requests)
                           For Each frm In Application.OpenForms.OfType(Of frmInfoMessage).ToList : frm.Close() : Next
                       End Using
                   End Sub)
         Finally
             cMasterAutomatik.Schaltplan = False
             cMasterAutomatik.Master = False
-            board.Stop()
+            board.Dispose()
         End Try
     End Sub
 

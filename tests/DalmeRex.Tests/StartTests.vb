@@ -71,7 +71,7 @@ Public Class StartTests
         Return Process.Start(psi)
     End Function
 
-    Private Shared Function PortAnswers(url As String) As Boolean
+    Friend Shared Function PortAnswers(url As String) As Boolean
         Try
             Using c As New HttpClient With {.Timeout = TimeSpan.FromSeconds(2)}
                 Dim r As HttpResponseMessage = c.GetAsync(url).Result
@@ -91,15 +91,6 @@ Public Class StartTests
         Catch
             Return False
         End Try
-    End Function
-
-    Private Shared Function WaitFor(cond As Func(Of Boolean), ms As Integer) As Boolean
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        Do While sw.ElapsedMilliseconds < ms
-            If cond() Then Return True
-            Thread.Sleep(500)
-        Loop
-        Return cond()
     End Function
 
     <Fact>
@@ -196,12 +187,7 @@ Public Class StartTests
             Dim ctrl As New clSMController("ExitCtrl", "127.0.0.2", boardPort, True)
             ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "Waermepumpe", .Port = 5, .Funktion = eAktorFunktion.WP1})
             SMController.Clear()
-            SMController.Add(ctrl)
-            writeRegControllers(False)
-            writeRegistryValue("System\Controller\ExitCtrl", "Port", boardPort.ToString)
-            writeRegistryValue("System", "SkipControllerInit", "True")
-            SMController.Clear()
-            readRegControllers().Wait()
+            CoreTests.storeController(ctrl)
             CommonTools.modGlobal.Prefix = "127.0.0.1"
             CommonTools.modGlobal.WebPort = CoreTests.freePort()
             CommonTools.modGlobal.WifiPort = CoreTests.freePort()

@@ -1,5 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Threading
 Imports DalmeRex
@@ -16,10 +14,7 @@ Public Class WeatherTests
     Private ReadOnly m_Server As WeatherStub.WeatherServer
 
     Public Sub New()
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
+        Dim port As Integer = CoreTests.freePort()
         m_Server = New WeatherStub.WeatherServer With {.IP = "127.0.0.1", .Port = port, .ApiKey = "testkey"}
         m_Server.Start()
         ' writeRegistryValue writes only after boot and with saving switched on

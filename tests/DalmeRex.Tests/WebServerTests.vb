@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Net
 Imports System.Net.Http
 Imports System.Reflection
-Imports System.Net.Sockets
 Imports DalmeRex
 Imports DalmeRex.modPublic
 
@@ -23,10 +22,7 @@ Public Class WebServerTests
     Private ReadOnly m_oldTimeOut As Integer = WebAccessTimeOut
 
     Public Sub New()
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        m_port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
+        m_port = CoreTests.freePort()
 
         m_oldPort = CommonTools.modGlobal.WebPort
         m_oldPrefix = CommonTools.modGlobal.Prefix
@@ -238,26 +234,8 @@ Public Class WebServerTests
     ' reach their actors' board (on 127.0.0.2, behind the licence check).
     <Fact>
     Public Sub GoogleQueryReportsStates_ExecuteSwitches()
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Dim board As New HttpListener
-        board.Prefixes.Add($"http://127.0.0.2:{port}/")
-        board.Start()
-        Dim bodies As New Concurrent.ConcurrentQueue(Of String)
-        Task.Run(Sub()
-                     Try
-                         Do
-                             Dim ctx = board.GetContext()
-                             bodies.Enqueue(ctx.Request.Url.AbsolutePath & " " & New StreamReader(ctx.Request.InputStream).ReadToEnd())
-                             ctx.Response.Close()
-                         Loop
-                     Catch
-                     End Try
-                 End Sub)
-        Try
-            Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", port, True)
+        Using board As New TestBoard With {.Answer = ""}
+            Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", board.Port, True)
             ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "L1", .Port = 3, .Funktion = eAktorFunktion.OnOff, .Controller = ctrl})
             ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "M1", .Port = 5, .Funktion = eAktorFunktion.Motor, .Controller = ctrl})
             SMController.Add(ctrl)
@@ -271,16 +249,14 @@ Public Class WebServerTests
             modSecurity.License.Mode = eLicenseMode.Full
             Dim exec = "{{""commands"":[{{""devices"":[{{""id"":""{0}""}}],""execution"":[{{""command"":""action.devices.commands.{1}"",""params"":{2}}}]}}]}}"
             Assert.Contains("SUCCESS", Google("EXECUTE", String.Format(exec, "Stehlampe", "OnOff", "{""on"":false}")))
-            Assert.True(WaitFor(Function() bodies.Count = 1, 5000))
-            Assert.StartsWith("/OutPortState", bodies.ElementAt(0))
-            Assert.Contains("""State"":false", bodies.ElementAt(0))
+            Assert.True(WaitFor(Function() board.Requests.Count = 1, 5000))
+            Assert.StartsWith("/OutPortState", board.Requests.ElementAt(0))
+            Assert.Contains("""State"":false", board.Requests.ElementAt(0))
             Google("EXECUTE", String.Format(exec, "Rollo", "OpenClose", "{""openPercent"":40}"))
-            Assert.True(WaitFor(Function() bodies.Count = 2, 5000))
-            Assert.StartsWith("/MotorPos", bodies.ElementAt(1))
-            Assert.Contains("""Position"":60", bodies.ElementAt(1))
-        Finally
-            board.Stop()
-        End Try
+            Assert.True(WaitFor(Function() board.Requests.Count = 2, 5000))
+            Assert.StartsWith("/MotorPos", board.Requests.ElementAt(1))
+            Assert.Contains("""Position"":60", board.Requests.ElementAt(1))
+        End Using
     End Sub
 
 End Class
