@@ -24,6 +24,8 @@ Public Class ScreensTests
                   Dim fade = (FormFade.Steps, FormFade.Speed)
                   FormFade.Steps = 15 ' as the start form reads them
                   FormFade.Speed = 15
+                  ' with the Option screen shown, storeException writes to its IO report instead of ExceptionList
+                  Dim opt = public_frmOption
                   StartTests.UseMainForms()
                   Dim main As frmMain = public_frmMain
                   SystemBoot = True
@@ -52,6 +54,7 @@ Public Class ScreensTests
                       PrevMainForm = Nothing
                       FormFade.Steps = fade.Item1
                       FormFade.Speed = fade.Item2
+                      public_frmOption = opt
                   End Try
               End Sub)
     End Sub
