@@ -57,10 +57,6 @@ Public Class DeviceServerTests
         End Using
     End Function
 
-    Private Shared Function Wait(cond As Func(Of Boolean), Optional ms As Integer = 10000) As Boolean
-        Return TestUi.WaitFor(cond, ms)
-    End Function
-
     ''' <summary>
     ''' Runs a call of the program on the UI thread, as the program's pages call it, and pumps
     ''' until its task ends.
@@ -69,7 +65,7 @@ Public Class DeviceServerTests
         Dim tk As Task(Of T) = Nothing
         TestUi.RunUi(Sub()
                          tk = call_()
-                         Wait(Function() tk.IsCompleted, 20000)
+                         WaitFor(Function() tk.IsCompleted, 20000)
                      End Sub)
         Assert.True(tk.IsCompleted, "call did not end")
         Return tk.Result
@@ -97,7 +93,7 @@ Public Class DeviceServerTests
         Dim url = $"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/"
         Using cli As New HttpClient
             Dim status As String = Nothing
-            Assert.True(Wait(Function()
+            Assert.True(WaitFor(Function()
                                  Try
                                      status = cli.GetStringAsync(url & "status").Result
                                      Return True
@@ -108,16 +104,16 @@ Public Class DeviceServerTests
             Assert.Equal("Ok", CStr(JObject.Parse(status)("Status")))
 
             Sim(b, "input?port=0&state=1")
-            Assert.True(Wait(Function() taster.State), "input report not applied")
+            Assert.True(WaitFor(Function() taster.State), "input report not applied")
             Sim(b, "temp?port=0&value=21.5")
-            Assert.True(Wait(Function() temp.Value = 21.5F), "temperature report not applied")
+            Assert.True(WaitFor(Function() temp.Value = 21.5F), "temperature report not applied")
             cli.PostAsync($"http://{b.IP}:{b.Port}/OutPortState", New StringContent("{""port"":1,""State"":true}")).Wait()
             Sim(b, "push")
-            Assert.True(Wait(Function() licht.State), "output report not applied")
+            Assert.True(WaitFor(Function() licht.State), "output report not applied")
 
             Dim api = cli.PostAsync(url & "api", New StringContent("{""Device"":""External"",""ObjectType"":""analog"",""ObjectName"":""Aussen"",""State"":7.5}", Encoding.UTF8, "application/json")).Result
             Assert.True(api.IsSuccessStatusCode)
-            Assert.True(Wait(Function() aussen.Value = 7.5F), "api post not applied")
+            Assert.True(WaitFor(Function() aussen.Value = 7.5F), "api post not applied")
 
             WifiServerStop()
             Assert.ThrowsAny(Of Exception)(Sub() cli.GetStringAsync(url & "status").Wait())
@@ -242,7 +238,7 @@ Public Class DeviceServerTests
                                  Assert.True(f.btn_Start.Enabled)
                                  Dim maxProgress As Integer = 0
                                  f.btn_Start.PerformClick()
-                                 Assert.True(Wait(Function()
+                                 Assert.True(WaitFor(Function()
                                                       maxProgress = Math.Max(maxProgress, f.ProgBar1.Value)
                                                       Return f.btn_Exit.Enabled
                                                   End Function, 30000), "update did not end")
