@@ -102,7 +102,7 @@ Public Class ControlsTests
                   Assert.Equal(480, tc.TimeProgs(0).StartTime)
                   Assert.Equal(tc.getTimeProgsAsString(), TimeProgsListToString(TimeProgListFromString(tc.getTimeProgsAsString())))
 
-                  Dim today As Integer = (7 + CInt(Now.DayOfWeek) - 1) Mod 7
+                  Dim today As Integer = getWeekDay() ' a holiday flag set by another test counts as its own day
                   tc.TimeProgs = New List(Of clTimeProgItemTimes)
                   Assert.False(tc.getDayTime())
                   dayTimes.Clear()
