@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Net
 Imports System.Reflection
 Imports DalmeRex
@@ -158,6 +158,8 @@ Public Class InfoBarTests
                           Assert.InRange(modInit.TimerDayTakt.Interval, 5000, 24 * 3600 * 1000 + 5000)
                           Assert.Contains(Format(Now, "dd.MM.yyyy"), f.Lab_Date.Text)
                           Assert.True(WaitFor(Function()
+                                                  ' storeException writes to the IO report once an earlier test has shown it
+                                                  If public_frmOption.ctrOptionIOReport.lst_SMError.Lines.Any(Function(l) l.Contains("check4NewVersion")) Then Return True
                                                   SyncLock ExceptionList
                                                       Return ExceptionList.Any(Function(l) l.Contains("check4NewVersion"))
                                                   End SyncLock
