@@ -142,6 +142,8 @@ Public Class InfoBarTests
         Dim light As New clLichtParameter With {.Name = "Flur"}
         light.Power.CounterDay = 5
         LichtPar.Add(light)
+        ' UseMainForms puts the main Option screen in place; given back, as other tests read ExceptionList
+        Dim opt = public_frmOption
         Try
             RunUi(Sub()
                       Using f As New frmInfo
@@ -174,6 +176,7 @@ Public Class InfoBarTests
             writeRegistryValue("System", "UpdateHost", "http://updates.example")
             writeRegistryValue("System", "HolidayHost", oldHoliday)
             modInit.TimerDayTakt.Stop()
+            public_frmOption = opt
         End Try
     End Sub
 

@@ -183,6 +183,7 @@ Public Class StartTests
         board.Start()
         SystemBoot = False
         SaveSettingsEnabled = True
+        Dim opt = public_frmOption
         Try
             Dim ctrl As New clSMController("ExitCtrl", "127.0.0.2", boardPort, True)
             ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "Waermepumpe", .Port = 5, .Funktion = eAktorFunktion.WP1})
@@ -246,6 +247,7 @@ Public Class StartTests
             SMController.Clear()
             deleteRegistryKey("System\Controller")
             board.Close()
+            public_frmOption = opt
         End Try
     End Sub
 

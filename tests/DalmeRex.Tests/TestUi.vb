@@ -18,19 +18,26 @@ Friend Module TestUi
         SyncLock s_Lock
             If s_Thread IsNot Nothing Then Return
             Using ready As New ManualResetEventSlim
+                Dim startError As Exception = Nothing
                 Dim t As New Thread(Sub()
-                                        ' no control shall put Mono's own context in place of ours
-                                        WindowsFormsSynchronizationContext.AutoInstall = False
                                         Try
-                                            Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
-                                        Catch
+                                            ' no control shall put Mono's own context in place of ours
+                                            WindowsFormsSynchronizationContext.AutoInstall = False
+                                            Try
+                                                Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                                            Catch
+                                            End Try
+                                            ' an exception left in a posted callback must not end the loop or open a dialog
+                                            AddHandler Application.ThreadException, Sub(s, e) Console.Error.WriteLine("UI thread: " & e.Exception.ToString)
+                                            s_Form = New Form With {.ShowInTaskbar = False}
+                                            Dim h As IntPtr = s_Form.Handle
+                                            s_Context = New UiContext(s_Form)
+                                            SynchronizationContext.SetSynchronizationContext(s_Context)
+                                        Catch ex As Exception
+                                            startError = ex
+                                            ready.Set()
+                                            Return
                                         End Try
-                                        ' an exception left in a posted callback must not end the loop or open a dialog
-                                        AddHandler Application.ThreadException, Sub(s, e) Console.Error.WriteLine("UI thread: " & e.Exception.ToString)
-                                        s_Form = New Form With {.ShowInTaskbar = False}
-                                        Dim h As IntPtr = s_Form.Handle
-                                        s_Context = New UiContext(s_Form)
-                                        SynchronizationContext.SetSynchronizationContext(s_Context)
                                         ready.Set()
                                         Application.Run()
                                     End Sub)
@@ -38,7 +45,8 @@ Friend Module TestUi
                 t.IsBackground = True
                 t.SetApartmentState(ApartmentState.STA)
                 t.Start()
-                ready.Wait()
+                ' seen once under Mono: the thread ended before it was ready, and the run waited for ever
+                If Not ready.Wait(60000) OrElse startError IsNot Nothing Then Throw New Exception("the test UI thread did not start", startError)
                 s_Thread = t
             End Using
         End SyncLock
