@@ -207,6 +207,32 @@ Public Class OptionsTests
     ' (a contact named after the key) and shows the remote indicator of the info bar.
     <Fact>
     Public Sub Receiver_key_without_the_remote_control_screen_drives_the_schematic_remote_input()
+        WithX10Screens(Sub(mm, info, sch)
+                           Assert.Same(mm, public_frmMultimedia)
+                           Assert.Same(info, public_frmInfo)
+                           Assert.Same(sch, public_frmSchaltplan)
+                           ' the key table the macro page loads: "TV" is the key the receiver reports as MTTV
+                           Assert.Contains(X10Key, Function(k) k.Name = "TV" AndAlso k.Command = "MTTV")
+                           mm.ctlMediaSettings.onoff_RemoteControl.Value = True
+                           modX10.stopX10Receifer()
+
+                           Dim comp As New clComponentObject(eCompType.Kontakt, New PointF(100, 100), False) With {.ID = 901, .SensorName = "TV"}
+                           sch.csSchaltplanEditor.Sheets(0).Component.Add(comp)
+                           Dim outValue = Function() sch.csSchaltplanEditor.Sheets(0).Component.Single(Function(c) c.ID = 901).Outport.Value
+
+                           X10_Event("MTTV", X10KeyState.X10KEY_ON, 1)
+                           Assert.True(WaitFor(Function() outValue() = 1, 5000), $"contact not switched on: {String.Join(" | ", ExceptionList)}")
+                           Assert.True(info.Img_Activity2.Visible)
+                           X10_Event("MTTV", X10KeyState.X10KEY_OFF, 1)
+                           Assert.True(WaitFor(Function() outValue() = 0, 5000), "contact not switched off")
+                       End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs body with the screens an X10 key reaches while the remote-control screen is closed
+    ''' (Multimedia, info bar, schematic) shown, and closes them afterwards.
+    ''' </summary>
+    Friend Shared Sub WithX10Screens(body As Action(Of frmMultimedia, frmInfo, frmSchaltplan))
         RunUi(Sub()
                   SystemBoot = False
                   public_RemoteControl = Nothing
@@ -219,23 +245,7 @@ Public Class OptionsTests
                       info.Show()
                       sch.Show()
                       Application.DoEvents()
-                      Assert.Same(mm, public_frmMultimedia)
-                      Assert.Same(info, public_frmInfo)
-                      Assert.Same(sch, public_frmSchaltplan)
-                      ' the key table the macro page loads: "TV" is the key the receiver reports as MTTV
-                      Assert.Contains(X10Key, Function(k) k.Name = "TV" AndAlso k.Command = "MTTV")
-                      mm.ctlMediaSettings.onoff_RemoteControl.Value = True
-                      modX10.stopX10Receifer()
-
-                      Dim comp As New clComponentObject(eCompType.Kontakt, New PointF(100, 100), False) With {.ID = 901, .SensorName = "TV"}
-                      sch.csSchaltplanEditor.Sheets(0).Component.Add(comp)
-                      Dim outValue = Function() sch.csSchaltplanEditor.Sheets(0).Component.Single(Function(c) c.ID = 901).Outport.Value
-
-                      X10_Event("MTTV", X10KeyState.X10KEY_ON, 1)
-                      Assert.True(WaitFor(Function() outValue() = 1, 5000), $"contact not switched on: {String.Join(" | ", ExceptionList)}")
-                      Assert.True(info.Img_Activity2.Visible)
-                      X10_Event("MTTV", X10KeyState.X10KEY_OFF, 1)
-                      Assert.True(WaitFor(Function() outValue() = 0, 5000), "contact not switched off")
+                      body(mm, info, sch)
                   Finally
                       sch.Dispose()
                       info.Dispose()

@@ -63,40 +63,27 @@ Public Class ScreensTests
     ' (and no other).
     <Fact>
     Public Sub X10_key_runs_the_macro_bound_to_it()
-        RunUi(Sub()
-                  SystemBoot = False
-                  public_RemoteControl = Nothing
-                  mmInit()
-                  Dim mm As New frmMultimedia
-                  Dim info As New frmInfo With {.Opacity = 0}
-                  Dim sch As New frmSchaltplan With {.ShowInTaskbar = False}
-                  Dim macros = Macro.ToList
-                  Try
-                      mm.Show()
-                      info.Show()
-                      sch.Show()
-                      Application.DoEvents()
-                      mm.ctlMediaSettings.onoff_RemoteControl.Value = True
-                      mm.csOnOff_MasterMacro.Value = True
-                      Macro.Clear()
-                      For Each key In {"TV", "VCR"}
-                          Dim m As New clMacro With {.Name = "Makro" & key}
-                          m.macSensor.Add(New clMacro.clMacSensor(key) With {.Type = mmIcon.Remote})
-                          m.macAktor.Add(New clMacro.clMacAktor("---") With {.Type = mmIcon.Licht})
-                          Macro.Add(m)
-                      Next
-                      X10_Event("MTTV", X10KeyState.X10KEY_ON, 1)
-                      Dim log = mm.ctlMacroSettings.csLstMacAction
-                      Assert.Contains("Starte Macro MakroTV", log.Text)
-                      Assert.DoesNotContain("MakroVCR", log.Text)
-                  Finally
-                      Macro.Clear()
-                      Macro.AddRange(macros)
-                      sch.Dispose()
-                      info.Dispose()
-                      mm.Dispose()
-                  End Try
-              End Sub)
+        OptionsTests.WithX10Screens(Sub(mm, info, sch)
+                                        Dim macros = Macro.ToList
+                                        Try
+                                            mm.ctlMediaSettings.onoff_RemoteControl.Value = True
+                                            mm.csOnOff_MasterMacro.Value = True
+                                            Macro.Clear()
+                                            For Each key In {"TV", "VCR"}
+                                                Dim m As New clMacro With {.Name = "Makro" & key}
+                                                m.macSensor.Add(New clMacro.clMacSensor(key) With {.Type = mmIcon.Remote})
+                                                m.macAktor.Add(New clMacro.clMacAktor("---") With {.Type = mmIcon.Licht})
+                                                Macro.Add(m)
+                                            Next
+                                            X10_Event("MTTV", X10KeyState.X10KEY_ON, 1)
+                                            Dim log = mm.ctlMacroSettings.csLstMacAction
+                                            Assert.Contains("Starte Macro MakroTV", log.Text)
+                                            Assert.DoesNotContain("MakroVCR", log.Text)
+                                        Finally
+                                            Macro.Clear()
+                                            Macro.AddRange(macros)
+                                        End Try
+                                    End Sub)
     End Sub
 
     ' Issue 11, job 1: the scanner button of the camera dialog opens the network scanner (on the
