@@ -20,6 +20,7 @@ Public Class WebServerTests
     Private ReadOnly m_client As HttpClient
     Private ReadOnly m_oldReady As Boolean = SystemReady
     Private ReadOnly m_oldTimeOut As Integer = WebAccessTimeOut
+    Private ReadOnly m_oldFilePath As String = HttpFilePath
 
     Public Sub New()
         m_port = CoreTests.freePort()
@@ -28,6 +29,8 @@ Public Class WebServerTests
         m_oldPrefix = CommonTools.modGlobal.Prefix
         CommonTools.modGlobal.WebPort = m_port
         CommonTools.modGlobal.Prefix = "127.0.0.1"
+        ' The web files are copied to the test's output as to the program's (setAppSourcePath).
+        HttpFilePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Script")
 
         SystemBoot = False
         SaveSettingsEnabled = True
@@ -50,6 +53,7 @@ Public Class WebServerTests
         public_frmWeb = Nothing
         SystemReady = m_oldReady
         WebAccessTimeOut = m_oldTimeOut
+        HttpFilePath = m_oldFilePath
         deleteRegistryKey("WebServer")
         CommonTools.modGlobal.WebPort = m_oldPort
         CommonTools.modGlobal.Prefix = m_oldPrefix
@@ -107,6 +111,43 @@ Public Class WebServerTests
         ' Logout ends the session.
         Assert.Contains("Bitte Anmelden", GetText("?Logout"))
         Assert.StartsWith("<!DOCTYPE html", GetText("getChangedPar"))
+    End Sub
+
+    ' Demo: every menu link of the main page answers with its static Demo page.
+    <Fact>
+    Public Sub DemoMenuLinksAnswerTheirDemoPages()
+        Dim page As String = Login("anna", "geheim").Content.ReadAsStringAsync().Result
+        Dim links = Text.RegularExpressions.Regex.Matches(page, "href='(Demo(\d)\.html)'")
+        Assert.Equal(WebSite.Length, links.Count)
+        For Each link As Text.RegularExpressions.Match In links
+            Dim response As HttpResponseMessage = m_client.GetAsync(link.Groups(1).Value).Result
+            Assert.Equal(HttpStatusCode.OK, response.StatusCode)
+            Dim demo As String = response.Content.ReadAsStringAsync().Result
+            Assert.Contains(WebSite(CInt(link.Groups(2).Value)).Name, demo)
+            Assert.Contains("Demoversion", demo)
+        Next
+    End Sub
+
+    ' Behind the licence: the switch, banner and icon images of the pages come back, and a click
+    ' on a light's switch (the request switchOnOff sends) reaches its board.
+    <Fact>
+    Public Sub PageImagesComeBack_LightSwitchReachesBoard()
+        modSecurity.License.Mode = eLicenseMode.Full
+        Using board As New TestBoard With {.Answer = ""}
+            Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", board.Port, True)
+            ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "L1", .Port = 3, .Funktion = eAktorFunktion.OnOff, .Controller = ctrl})
+            SMController.Add(ctrl)
+            LichtPar.Add(New clLichtParameter With {.Name = "Stehlampe", .Aktor = "L1"})
+            Dim page As String = Login("anna", "geheim").Content.ReadAsStringAsync().Result
+            Assert.Contains("panorama2.jpg", page)
+            For Each image In {"OnOff1.png", "panorama2.jpg", "icon.png"}
+                Dim response As HttpResponseMessage = m_client.GetAsync(image).Result
+                Assert.Equal(HttpStatusCode.OK, response.StatusCode)
+                Assert.StartsWith("image/", response.Content.Headers.ContentType.MediaType)
+            Next
+            GetText("setValue_Licht_0_LiOn_true")
+            Assert.True(board.Saw("/OutPortState", """State"":true"))
+        End Using
     End Sub
 
     <Fact>
