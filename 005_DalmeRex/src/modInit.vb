@@ -611,6 +611,7 @@ Module modInit
             public_frmOption.showLicenseMode()
             setStartUpLabel("")
             SystemBoot = False
+            public_frmInfo?.updInfoLichtFensterStatus()
 
             AppFormSize = getAppFormSize()
             setFormSize()

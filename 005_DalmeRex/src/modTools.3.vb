@@ -394,6 +394,7 @@ Partial Public Module modTools
             cLüftung.setSensorFeedBack(Sensor)
             cWetter.setSensorFeedBack(Sensor)
             If PowerSensors.Contains(Sensor.Funktion) Then updateRaumLichtPower(Sensor.Name, Sensor.Value)
+            If Sensor.Funktion = eSensorFunktion.IRcmd Then Input2Macro(Sensor.Name, Sensor.State)
             If public_frmSchaltplan IsNot Nothing Then public_frmSchaltplan.csSchaltplanEditor.SensorChanged(Sensor.Name, Sensor.Value)
             If public_frmDiagramm IsNot Nothing Then public_frmDiagramm.csDiagramm.GraphDataAddNow(Sensor)
         Catch ex As Exception
@@ -403,7 +404,8 @@ Partial Public Module modTools
 
     ''' <summary>
     ''' A digital input changed (State set before the call). A window contact reads True as closed,
-    ''' a rain sensor sets the weather's rain; light automatics, schematic and diagram follow.
+    ''' a rain sensor sets the weather's rain; info bar counts, light automatics, macros, schematic
+    ''' and diagram follow.
     ''' </summary>
     Friend Sub KontaktChanged(ByVal Sensor As clDalmeRex_Sensor)
         Try
@@ -412,11 +414,14 @@ Partial Public Module modTools
                 public_frmMain.BeginInvoke(Sub() KontaktChanged(Sensor))
                 Exit Sub
             End If
+            Dim isWindow As Boolean = False
             For Each fp As clFensterParameter In FensterPar
-                If fp.hasSensor AndAlso String.Equals(fp.Sensor, Sensor.Name, StringComparison.OrdinalIgnoreCase) Then fp.Closed = Sensor.State
+                If fp.hasSensor AndAlso String.Equals(fp.Sensor, Sensor.Name, StringComparison.OrdinalIgnoreCase) Then fp.Closed = Sensor.State : isWindow = True
             Next
+            If isWindow AndAlso Not SystemBoot AndAlso public_frmInfo IsNot Nothing Then public_frmInfo.updInfoLichtFensterStatus()
             If Sensor.Funktion = eSensorFunktion.Rain Then cWetter.Rain = Sensor.State
             LichtAutomatic(Sensor.Name, ePortTyp.PortIn, Sensor.State)
+            Input2Macro(Sensor.Name, Sensor.State)
             If public_frmSchaltplan IsNot Nothing Then public_frmSchaltplan.csSchaltplanEditor.SensorChanged(Sensor.Name, Sensor.State)
             If public_frmDiagramm IsNot Nothing Then public_frmDiagramm.csDiagramm.GraphDataAddNow(Sensor)
             If public_frmHaus IsNot Nothing Then public_frmHaus.csHausEditor.Refresh()
@@ -428,8 +433,8 @@ Partial Public Module modTools
     ''' <summary>
     ''' An actor changed its state. Heating actors go through class_Heizung's state setters (which
     ''' update their displays, diagram and schematic); for the others schematic and diagram are
-    ''' updated here. Lights switched by the actor take the state and log it; light automatics
-    ''' follow.
+    ''' updated here. Lights switched by the actor take the state and log it, and the info bar
+    ''' counts follow; then light automatics and macros.
     ''' </summary>
     Friend Sub AktorChanged(ByVal Aktor As clDalmeRex_Aktor, ByVal State As Boolean)
         Try
@@ -454,17 +459,40 @@ Partial Public Module modTools
                     End If
                     If public_frmDiagramm IsNot Nothing Then public_frmDiagramm.csDiagramm.GraphDataAddNow(Aktor)
             End Select
+            Dim isLight As Boolean = False
             For Each lp As clLichtParameter In LichtPar
                 If String.Equals(lp.Aktor, Aktor.Name, StringComparison.OrdinalIgnoreCase) AndAlso lp.OnOff <> State Then
                     lp.OnOff = State
                     lp.EventLog.Add(New clLichtEventLog With {.Time = Now, .State = State, .Trigger = lp.Trigger})
+                    isLight = True
                 End If
             Next
+            If isLight AndAlso Not SystemBoot AndAlso public_frmInfo IsNot Nothing Then public_frmInfo.updInfoLichtFensterStatus()
             LichtAutomatic(Aktor.Name, ePortTyp.PortOut, State)
+            Input2Macro(Aktor.Name, State)
             If public_frmHaus IsNot Nothing Then public_frmHaus.csHausEditor.Refresh()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Last state of each contact and actor passed to the macros (a name not seen yet is off).
+    ''' </summary>
+    Private ReadOnly m_MacroInputState As New Dictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
+
+    ''' <summary>
+    ''' Boards report all their ports with every report, so a macro runs only when the state
+    ''' differs from the last one passed on, and, as for X10 keys, while all macros are on.
+    ''' </summary>
+    Private Sub Input2Macro(Name As String, State As Boolean)
+        SyncLock m_MacroInputState
+            Dim last As Boolean = False
+            m_MacroInputState.TryGetValue(Name, last)
+            If last = State Then Exit Sub
+            m_MacroInputState(Name) = State
+        End SyncLock
+        If public_frmMultimedia IsNot Nothing AndAlso public_frmMultimedia.csOnOff_MasterMacro.Value Then Event2Macro(Name, State)
     End Sub
 #End Region
 

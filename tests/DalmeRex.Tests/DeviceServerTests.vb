@@ -51,7 +51,7 @@ Public Class DeviceServerTests
     End Function
 
     ''' <summary>Test control of the stand-in: GET /sim/...; "state" gives its status and settings.</summary>
-    Private Shared Function Sim(b As BoardStub.Board, cmd As String) As JObject
+    Friend Shared Function Sim(b As BoardStub.Board, cmd As String) As JObject
         Using wc As New WebClient
             Return JObject.Parse(wc.DownloadString($"http://{b.IP}:{b.Port}/sim/{cmd}"))
         End Using

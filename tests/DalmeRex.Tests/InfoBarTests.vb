@@ -63,6 +63,67 @@ Public Class InfoBarTests
               End Sub)
     End Sub
 
+    ' Issue 25, job 1: a board's reports (stubs/board through the device server) of a window
+    ' contact opening and of a light switched on change the counts of their floors, no click.
+    <Fact>
+    Public Sub Board_reports_of_a_window_and_a_light_change_the_floor_counts()
+        RaumPar.Add(New clRaumParameter("Küche") With {.Etage = 1})
+        RaumPar.Add(New clRaumParameter("Keller") With {.Etage = 2})
+        LichtPar.Add(New clLichtParameter With {.Name = "Deckenlicht", .Raum = "Küche", .Aktor = "KüchenLicht"})
+        FensterPar.Add(New clFensterParameter With {.Name = "Kellerfenster", .Raum = "Keller", .hasSensor = True, .Sensor = "KellerKontakt", .Closed = True})
+        WithBoardReports(Sub(b, c)
+                             c.Sensor.Add(New clDalmeRex_Sensor With {.Name = "KellerKontakt", .Port = 0, .Controller = c})
+                             c.Aktor.Add(New clDalmeRex_Aktor With {.Name = "KüchenLicht", .Port = 1, .Funktion = eAktorFunktion.OnOff, .Controller = c})
+                             RunUi(Sub()
+                                       public_frmHaus = mainForms.OfType(Of frmHaus).Single
+                                       Using f As New frmInfo With {.Opacity = 0}
+                                           f.Show()
+                                           Dim counts = Function() String.Join(" ", f.lab_eingeschalteteLichter.Concat(f.lab_offeneFenster).Select(Function(l) l.Text))
+                                           Dim report = Task.Run(Sub() DeviceServerTests.Sim(b, "input?port=0&state=0"))
+                                           Assert.True(WaitFor(Function() counts() = "0 0 0 0 0 1", 10000), "window: " & counts())
+                                           report = Task.Run(Sub()
+                                                                 Using cli As New Http.HttpClient
+                                                                     cli.PostAsync($"http://{b.IP}:{b.Port}/OutPortState", New Http.StringContent("{""port"":1,""State"":true}")).Wait()
+                                                                 End Using
+                                                                 DeviceServerTests.Sim(b, "push")
+                                                             End Sub)
+                                           Assert.True(WaitFor(Function() counts() = "0 1 0 0 0 1", 10000), "light: " & counts())
+                                           Assert.True(f.btn_LichtAllesAus.Enabled)
+                                       End Using
+                                   End Sub)
+                         End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs body with a board (stubs/board) on 127.0.0.2 that reports to this process's device
+    ''' server as the controller c; frmMain passes the handlers to the UI thread, as in the program.
+    ''' </summary>
+    Friend Shared Sub WithBoardReports(body As Action(Of BoardStub.Board, clSMController))
+        Dim wifiPort = CommonTools.modGlobal.WifiPort
+        Dim main = public_frmMain
+        CommonTools.modGlobal.WifiPort = CoreTests.freePort()
+        Dim b As New BoardStub.Board With {.Name = "Haus25", .IP = "127.0.0.2", .Port = CoreTests.freePort(), .ServerUrl = $"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/"}
+        b.Setup(8, 8, 0, 0, 0, 1)
+        b.Start()
+        Dim c As New clSMController(b.Name, b.IP, b.Port, True) With {.Device = b.Device}
+        SMController.Clear()
+        SMController.Add(c)
+        Try
+            RunUi(Sub()
+                      public_frmMain = DalmeRex.My.MyProject.Forms.frmMain
+                      Dim handle = public_frmMain.Handle
+                  End Sub)
+            Task.Run(AddressOf WifiServerStart).Wait()
+            body(b, c)
+        Finally
+            b.Stop()
+            WifiServerStop()
+            SMController.Clear()
+            public_frmMain = main
+            CommonTools.modGlobal.WifiPort = wifiPort
+        End Try
+    End Sub
+
     ' Job 5: "all lights off" sends the off command to the actor of every lit light (behind the
     ' licence check; the board is an HttpListener on 127.0.0.2).
     <Fact>

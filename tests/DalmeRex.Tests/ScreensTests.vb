@@ -86,6 +86,37 @@ Public Class ScreensTests
                                     End Sub)
     End Sub
 
+    ' Issue 25, job 2: a board's report (stubs/board through the device server) of a contact
+    ' runs the macro that has it as its "on" trigger, once: the next report still shows it on.
+    <Fact>
+    Public Sub Board_report_of_a_contact_runs_the_macro_triggered_by_it()
+        InfoBarTests.WithBoardReports(Sub(b, c)
+                                          c.Sensor.Add(New clDalmeRex_Sensor With {.Name = "Haustür", .Port = 2, .Controller = c})
+                                          OptionsTests.WithX10Screens(Sub(mm, info, sch)
+                                                                          Dim macros = Macro.ToList
+                                                                          Try
+                                                                              mm.csOnOff_MasterMacro.Value = True
+                                                                              Macro.Clear()
+                                                                              Dim m As New clMacro With {.Name = "MakroTür"}
+                                                                              m.macSensor.Add(New clMacro.clMacSensor("Haustür") With {.Type = mmIcon.Kontakt, .OnEvent = True})
+                                                                              m.macAktor.Add(New clMacro.clMacAktor("---") With {.Type = mmIcon.Licht})
+                                                                              Macro.Add(m)
+                                                                              Dim log = mm.ctlMacroSettings.csLstMacAction
+                                                                              Dim runs = Function() Split(log.Text, "Starte Macro MakroTür").Length - 1
+                                                                              Dim report = Task.Run(Sub() DeviceServerTests.Sim(b, "input?port=2&state=1"))
+                                                                              Assert.True(WaitFor(Function() runs() = 1, 10000), "the macro did not run: " & log.Text)
+                                                                              report = Task.Run(Sub() DeviceServerTests.Sim(b, "input?port=3&state=1"))
+                                                                              Assert.True(WaitFor(Function() report.IsCompleted, 10000))
+                                                                              Pump(500)
+                                                                              Assert.Equal(1, runs())
+                                                                          Finally
+                                                                              Macro.Clear()
+                                                                              Macro.AddRange(macros)
+                                                                          End Try
+                                                                      End Sub)
+                                      End Sub)
+    End Sub
+
     ' Issue 11, job 1: the scanner button of the camera dialog opens the network scanner (on the
     ' loopback range; cancelled as soon as it shows).
     <Fact>
