@@ -96,7 +96,7 @@ Public Class InfoBarTests
 
     ''' <summary>
     ''' Runs body with a board (stubs/board) on 127.0.0.2 that reports to this process's device
-    ''' server as the controller c; frmMain passes the handlers to the UI thread, as in the program.
+    ''' server as the controller c; a main form passes the handlers to the UI thread, as in the program.
     ''' </summary>
     Friend Shared Sub WithBoardReports(body As Action(Of BoardStub.Board, clSMController))
         Dim wifiPort = CommonTools.modGlobal.WifiPort
@@ -108,10 +108,13 @@ Public Class InfoBarTests
         Dim c As New clSMController(b.Name, b.IP, b.Port, True) With {.Device = b.Device}
         SMController.Clear()
         SMController.Add(c)
+        Dim ui As frmMain = Nothing
         Try
+            ' a main form of its own: a handle on the program's one would send other tests' calls to the UI thread
             RunUi(Sub()
-                      public_frmMain = DalmeRex.My.MyProject.Forms.frmMain
-                      Dim handle = public_frmMain.Handle
+                      ui = New frmMain
+                      public_frmMain = ui
+                      Dim handle = ui.Handle
                   End Sub)
             Task.Run(AddressOf WifiServerStart).Wait()
             body(b, c)
@@ -119,6 +122,7 @@ Public Class InfoBarTests
             b.Stop()
             WifiServerStop()
             SMController.Clear()
+            RunUi(Sub() ui?.Dispose())
             public_frmMain = main
             CommonTools.modGlobal.WifiPort = wifiPort
         End Try
