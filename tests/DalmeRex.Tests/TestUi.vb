@@ -58,7 +58,8 @@ Friend Module TestUi
     Public Sub RunUi(body As Action)
         EnsureStarted()
         Dim err As Exception = Nothing
-        s_Form.Invoke(New MethodInvoker(Sub()
+        Dim done As New ManualResetEventSlim
+        s_Form.BeginInvoke(New MethodInvoker(Sub()
                                             Dim culture = Thread.CurrentThread.CurrentCulture
                                             Dim uiCulture = Thread.CurrentThread.CurrentUICulture
                                             Try
@@ -69,8 +70,11 @@ Friend Module TestUi
                                             Finally
                                                 Thread.CurrentThread.CurrentCulture = culture
                                                 Thread.CurrentThread.CurrentUICulture = uiCulture
+                                                done.Set()
                                             End Try
                                         End Sub))
+        ' a dialog nobody answers or a blocking call must not hold the run for ever
+        If Not done.Wait(180000) Then Throw New TimeoutException("the test body did not end on the UI thread within 180 s; shown forms: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).Select(Function(f) f.Text)))
         If err IsNot Nothing Then Throw New Exception(err.Message, err)
     End Sub
 

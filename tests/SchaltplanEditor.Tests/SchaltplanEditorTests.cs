@@ -37,9 +37,12 @@ namespace SchaltplanEditor.Tests
                     err = ex;
                 }
             });
+            t.IsBackground = true;
             t.SetApartmentState(ApartmentState.STA);
             t.Start();
-            t.Join();
+            // a dialog nobody answers or a blocking call must not hold the run for ever
+            if (!t.Join(120000))
+                throw new TimeoutException("the test body did not end within 120 s");
             if (err != null)
                 throw new Exception(err.Message, err);
         }

@@ -58,13 +58,14 @@ Public Class SpeechServerTests
                         Return Process.Start(psi)
                     End Function
         Dim first = start("hide=true smserver=127.0.0.1")
+        Dim second As Process = Nothing
         Try
             ' its sound-file server answers on modGlobal's default HTTPPort (8083) once Load has run
             Dim up = False
             For i = 1 To 60
                 Try
-                    Using c As New WebClient()
-                        up = c.DownloadString("http://127.0.0.1:8083/") = "{}"
+                    Using c As New Net.Http.HttpClient With {.Timeout = TimeSpan.FromSeconds(2)}
+                        up = c.GetStringAsync("http://127.0.0.1:8083/").Result = "{}"
                     End Using
                 Catch
                 End Try
@@ -72,11 +73,14 @@ Public Class SpeechServerTests
                 Thread.Sleep(500)
             Next
             Assert.True(up, "SpeechServer did not come up")
-            Dim second = start("wakewords=hallo")
+            second = start("wakewords=hallo")
             Assert.True(second.WaitForExit(30000), "second start did not end")
             Assert.False(first.HasExited, "first instance ended")
         Finally
-            If Not first.HasExited Then first.Kill()
+            ' a process left running keeps the test host's output open, and the run waits for it
+            For Each p In {first, second}
+                If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill()
+            Next
         End Try
     End Sub
 

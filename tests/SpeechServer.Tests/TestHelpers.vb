@@ -17,28 +17,39 @@ Friend NotInheritable Class Ui
         SyncLock gate
             If ctx Is Nothing Then
                 Dim ready As New ManualResetEventSlim()
+                Dim startError As Exception = Nothing
                 Dim t As New Thread(Sub()
-                                        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                                        ctx = SynchronizationContext.Current
-                                        ' the form's handle lives on this thread
-                                        Dim h = Global.SpeechServer.My.MyProject.Forms.frmSpeechMain.Handle
+                                        Try
+                                            SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                            ' the form's handle lives on this thread
+                                            Dim h = Global.SpeechServer.My.MyProject.Forms.frmSpeechMain.Handle
+                                            ctx = SynchronizationContext.Current
+                                        Catch ex As Exception
+                                            startError = ex
+                                        End Try
                                         ready.Set()
-                                        Application.Run()
+                                        If startError Is Nothing Then Application.Run()
                                     End Sub)
                 t.IsBackground = True
                 t.SetApartmentState(ApartmentState.STA)
                 t.Start()
-                ready.Wait()
+                ' the thread may die before it is ready (DalmeRex.Tests' TestUi met that under Mono)
+                If Not ready.Wait(60000) OrElse startError IsNot Nothing Then ctx = Nothing : Throw New Exception("the UI thread did not make frmSpeechMain within 60 s", startError)
             End If
         End SyncLock
         Dim err As Exception = Nothing
-        ctx.Send(Sub()
+        Dim done As New ManualResetEventSlim()
+        ctx.Post(Sub()
                      Try
                          body()
                      Catch ex As Exception
                          err = ex
+                     Finally
+                         done.Set()
                      End Try
                  End Sub, Nothing)
+        ' a dialog or a blocking call on the UI thread must not hold the run for ever
+        If Not done.Wait(120000) Then Throw New TimeoutException("the test body did not end on the UI thread within 120 s; open forms: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Text)))
         If err IsNot Nothing Then Throw New Exception(err.Message, err)
     End Sub
 
