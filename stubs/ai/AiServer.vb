@@ -29,6 +29,7 @@ Public Class AiServer
     ''' </summary>
     Public ReadOnly Property Requests As New List(Of String)
 
+    ' The models each provider lists; a chat is answered for whatever model its caller names.
     Public Shared ReadOnly OpenAIModels As String() = {"gpt-4o-mini", "gpt-4o"}
     Public Shared ReadOnly GeminiModels As String() = {"gemini-2.0-flash", "gemini-2.5-pro"}
     Public Shared ReadOnly ClaudeModels As String() = {"claude-sonnet-4-5", "claude-haiku-4-5"}
@@ -106,7 +107,7 @@ Public Class AiServer
                 answer(ctx, 200, New JObject From {{"object", "list"}, {"data", data}})
             Case "/v1/chat/completions"
                 Dim model As String = If(body("model")?.ToString, "")
-                If Not OpenAIModels.Contains(model) Then
+                If model = "" Then
                     answer(ctx, 404, New JObject From {{"error", New JObject From {{"message", $"The model `{model}` does not exist or you do not have access to it."}, {"type", "invalid_request_error"}, {"param", Nothing}, {"code", "model_not_found"}}}})
                     Exit Sub
                 End If
@@ -147,10 +148,6 @@ Public Class AiServer
             Exit Sub
         End If
         Dim model As String = m2.Groups(1).Value
-        If Not GeminiModels.Contains(model) Then
-            answer(ctx, 404, googleError(404, $"models/{model} is not found for API version v1beta, or is not supported for generateContent.", "NOT_FOUND"))
-            Exit Sub
-        End If
         ' contents: [{role, parts: [{text}]}]; the instructions travel in front of the first user text.
         Dim msgs As New List(Of KeyValuePair(Of String, String))
         For Each c In If(body("contents"), New JArray)
@@ -189,7 +186,7 @@ Public Class AiServer
                 Dim model As String = If(body("model")?.ToString, "")
                 If body("max_tokens") Is Nothing Then
                     answer(ctx, 400, claudeError("invalid_request_error", "max_tokens: Field required"))
-                ElseIf Not ClaudeModels.Contains(model) Then
+                ElseIf model = "" Then
                     answer(ctx, 404, claudeError("not_found_error", $"model: {model}"))
                 Else
                     Dim msgs = messagesOf(body("messages"))
@@ -226,7 +223,7 @@ Public Class AiServer
             Exit Sub
         End If
         Dim model As String = If(body("model")?.ToString, "")
-        If Not OllamaModels.Contains(model) Then
+        If model = "" Then
             answer(ctx, 404, New JObject From {{"error", $"model ""{model}"" not found, try pulling it first"}})
             Exit Sub
         End If

@@ -25,6 +25,19 @@ Public Class SpeechServerTests
                                   End Function))
     End Function
 
+    ''' <summary>A service-account file as Google's console hands it out, its RSA key made by openssl.</summary>
+    Private Shared Function ServiceAccountFile() As String
+        Dim psi As New ProcessStartInfo("openssl", "genpkey -algorithm RSA -pkeyopt rsa_keygen_bits:2048") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim pem As String
+        Using p = Process.Start(psi)
+            pem = p.StandardOutput.ReadToEnd()
+            Assert.True(p.WaitForExit(30000), "openssl did not end")
+        End Using
+        Dim file = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(file, JsonConvert.SerializeObject(New With {.type = "service_account", .client_email = "speechserver@test.iam.gserviceaccount.com", .private_key = pem, .token_uri = "https://127.0.0.1:9/token"}))
+        Return file
+    End Function
+
     Private Shared Function Messages(l As LoopbackListener) As List(Of clsSpeechServerMessage)
         Return l.Requests.Where(Function(r) r.StartsWith("POST ")).Select(Function(r) JsonConvert.DeserializeObject(Of clsSpeechServerMessage)(r.Split({" "c}, 3)(2))).ToList()
     End Function
@@ -86,6 +99,8 @@ Public Class SpeechServerTests
     <Fact>
     Public Sub Job2to4_WakeWordQuestionAnswerAndStopWord()
         Dim roomKey = RegPath & "\RaumParameter\SpeechServerTest"
+        Dim heardFile = IO.Path.GetTempFileName()
+        Dim authFile = ServiceAccountFile()
         Using dalmeRex As New LoopbackListener(), speaker As New LoopbackListener()
             dalmeRex.Reply = Function(b) If(b.Contains("""evtName"":0"), JsonConvert.SerializeObject(New clsSpeechTextPhrase With {.isLocalCmd = True, .response = "Das Licht ist an."}), "{}")
             speaker.Reply = Function(b) "Ok"
@@ -96,22 +111,21 @@ Public Class SpeechServerTests
                                k.SetValue("Microphone", micHost)
                                k.SetValue("Speaker", "127.0.0.1:" & speaker.Port)
                            End Using
+                           ' the answer voice is Google's (GPTSpeaker is unset): its stand-in needs a service-account file
+                           modSpeechRecognizer.GoogleAuthFile = authFile
                            InitRecognizer()
+                           ' the ring tones ship beside the exe; in process the exe is the test host
+                           modSpeechRecognizer.RingToneMediaPath = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Media")
                            modUDPInit.readRegRooms()
-                           ' nothing in 006 sets the answer voice; without one the code asks for a Google voice
-                           modSpeechRecognizer.GPTSpeaker = modAudioTools.VoiceSpeaker.First(Function(v) v.isLocal)
                            WifiPort = dalmeRex.Port
                            UDPPort = Ui.FreePort()
                            HTTPPort = Ui.FreePort()
                            modSpeechRecognizer.SMServer = "127.0.0.1"
                            modSpeechRecognizer.WakeWords = New List(Of String) From {"computer"}
                            modSpeechRecognizer.BrakeWords = New List(Of String) From {"stop"}
-                           Dim s As String = Nothing
-                           While Vosk.VoskRecognizer.Heard.TryDequeue(s) : End While
-                           For Each t In {"guten morgen", "hallo computer", "stop"}
-                               Vosk.VoskRecognizer.Heard.Enqueue(t)
-                           Next
-                           Google.Cloud.Speech.V1.SpeechClient.Heard.Enqueue("mach das Licht an")
+                           ' what the microphone says, one utterance a line, for the recogniser stand-ins
+                           IO.File.WriteAllLines(heardFile, {"guten morgen", "hallo computer", "mach das Licht an", "stop"})
+                           Environment.SetEnvironmentVariable("SPEECH_HEARD_FILE", heardFile)
                            modUDPServer.startUDPserver()
                            modHTTPServer.startHTTPServer()
                            Try
@@ -132,17 +146,18 @@ Public Class SpeechServerTests
                                    Assert.True(Ui.PumpUntil(Function() Messages(dalmeRex).Any(Function(m) m.evtName = eSpeechServerEvent.WakeWordDetect AndAlso m.evtState)), Ui.EventLog())
                                    Assert.Equal(eMicStatus.StartSTT, rec.MicStatus)
                                    speak()
-                                   Assert.True(Ui.PumpUntil(Function() speaker.Requests.Count > 0 AndAlso rec.MicStatus = eMicStatus.StartSpeaker), Ui.EventLog())
+                                   Assert.True(Ui.PumpUntil(Function() speaker.Requests.Any(Function(r) r.Contains("/audioMessage")) AndAlso rec.MicStatus = eMicStatus.StartSpeaker), Ui.EventLog())
                                    Dim ask = Messages(dalmeRex).Single(Function(m) m.evtName = eSpeechServerEvent.AnalyseText)
                                    Assert.Equal("mach das Licht an", ask.evtText)
-                                   Dim play = speaker.Requests.First()
+                                   Assert.Contains(speaker.Requests, Function(r) r.Contains("/Speech%20On.mp3&"))
+                                   Dim play = speaker.Requests.First(Function(r) r.Contains("/audioMessage"))
                                    Assert.Contains("/?Voiceurl=http://", play)
                                    Dim file = play.Substring(play.IndexOf(":" & HTTPPort & "/") + 1).Split("&"c)(0).Split("/"c)(1)
                                    Dim mp3 = Fetch("http://127.0.0.1:" & HTTPPort & "/" & file)
                                    Assert.True(mp3.Length > 1000 AndAlso (mp3(0) = &HFF OrElse Text.Encoding.ASCII.GetString(mp3, 0, 3) = "ID3"), "no MP3 served: " & file & " " & mp3.Length & " " & Ui.EventLog())
                                    speak()
                                    Assert.True(Ui.PumpUntil(Function() speaker.Requests.Any(Function(r) r.StartsWith("GET /stopaudio"))), Ui.EventLog())
-                                   Assert.Empty(Vosk.VoskRecognizer.Heard)
+                                   Assert.Empty(IO.File.ReadAllLines(heardFile))
                                    Assert.Equal(eMicStatus.Idle, rec.MicStatus)
                                End Using
                            Finally
@@ -151,6 +166,10 @@ Public Class SpeechServerTests
                            End Try
                        End Sub)
             Finally
+                Environment.SetEnvironmentVariable("SPEECH_HEARD_FILE", Nothing)
+                modSpeechRecognizer.GoogleAuthFile = ""
+                IO.File.Delete(heardFile)
+                IO.File.Delete(authFile)
                 Dim hkcu = Microsoft.Win32.Registry.CurrentUser
                 hkcu.DeleteSubKeyTree(roomKey, False)
                 For Each k In {RegPath & "\RaumParameter", RegPath}   ' keys this test made, if left empty

@@ -1,14 +1,11 @@
 ' Stand-in for Google.Cloud.Speech.V1 (Google's cloud speech-to-text client, not served here; the
 ' cloud service cannot be reached). Only the members the SpeechServer (006) calls. RecognizeAsync
-' answers each request with the next text queued in SpeechClient.Heard, or with no result.
-Imports System.Collections.Concurrent
+' answers each request with audio with the next line of the file SPEECH_HEARD_FILE names
+' (stubs/lib/HeardText), or with no result when it has none.
 
 Namespace Google.Cloud.Speech.V1
 
     Public Class SpeechClient
-        ''' <summary>What the stand-in "hears": one queued text answers one RecognizeAsync.</summary>
-        Public Shared ReadOnly Property Heard As New ConcurrentQueue(Of String)
-
         Public Shared Function Create() As SpeechClient
             Return New SpeechClient()
         End Function
@@ -16,7 +13,8 @@ Namespace Google.Cloud.Speech.V1
         Public Function RecognizeAsync(request As RecognizeRequest) As Task(Of RecognizeResponse)
             Dim response As New RecognizeResponse()
             Dim text As String = ""
-            If request IsNot Nothing AndAlso request.Audio IsNot Nothing AndAlso request.Audio.Content.Length > 0 AndAlso Heard.TryDequeue(text) Then
+            If request IsNot Nothing AndAlso request.Audio IsNot Nothing AndAlso request.Audio.Content.Length > 0 Then text = HeardText.NextUtterance()
+            If text <> "" Then
                 Dim result As New SpeechRecognitionResult()
                 result.Alternatives.Add(New SpeechRecognitionAlternative With {.Transcript = text})
                 response.Results.Add(result)

@@ -1,9 +1,13 @@
 ' Stand-in for Google.Cloud.TextToSpeech.V1 (Google's cloud text-to-speech client, not served here;
 ' the cloud service cannot be reached). Only the members DalmeRex (005) and the SpeechServer (006)
-' call. The stand-in offers no cloud voices, and a synthesis request fails as an unreachable
-' service does (RpcException, StatusCode.Unavailable).
+' call. The voices are espeak-ng's German and English voices under Google-shaped names
+' ("de-espeak-German"); SynthesizeSpeechAsync speaks through Debian's `espeak-ng`
+' (stubs/lib/espeak-ng) into the encoding asked for: Linear16 as a WAV file, Mp3 through Debian's
+' `lame` (stubs/lib/NAudio.Lame).
 Imports Google.Protobuf
 Imports Grpc.Core
+Imports NAudio.Lame
+Imports NAudio.Wave
 
 Namespace Google.Cloud.TextToSpeech.V1
 
@@ -30,17 +34,58 @@ Namespace Google.Cloud.TextToSpeech.V1
 
     Public Class TextToSpeechClient
         Public Function ListVoices(request As ListVoicesRequest) As ListVoicesResponse
-            Return New ListVoicesResponse()
+            Dim response As New ListVoicesResponse()
+            For Each v In EspeakNg.Voices()
+                If Not SpeaksLanguage(v, request?.LanguageCode) Then Continue For
+                Dim voice As New Voice With {.Name = VoiceName(v), .NaturalSampleRateHertz = 22050,
+                                             .SsmlGender = If(v.Gender = "F", SsmlVoiceGender.Female, SsmlVoiceGender.Male)}
+                voice.LanguageCodes.Add(v.Language)
+                response.Voices.Add(voice)
+            Next
+            Return response
         End Function
 
         Public Function ListVoicesAsync(request As ListVoicesRequest) As Task(Of ListVoicesResponse)
             Return Task.FromResult(ListVoices(request))
         End Function
 
+        ''' <summary>The voice named, else the first of the language code; an unknown name fails as at the service.</summary>
         Public Function SynthesizeSpeechAsync(request As SynthesizeSpeechRequest) As Task(Of SynthesizeSpeechResponse)
-            Dim failed As New TaskCompletionSource(Of SynthesizeSpeechResponse)()
-            failed.SetException(New RpcException(New Status(StatusCode.Unavailable, "Google Text-to-Speech is not reachable from here.")))
-            Return failed.Task
+            Return Task.Run(Function() SynthesizeSpeech(request))
+        End Function
+
+        Private Shared Function VoiceName(v As EspeakNg.EspeakVoice) As String
+            Return v.Language & "-espeak-" & v.Name
+        End Function
+
+        ''' <summary>As at the service, "de-DE" finds the "de" voices; an empty code finds all.</summary>
+        Private Shared Function SpeaksLanguage(v As EspeakNg.EspeakVoice, languageCode As String) As Boolean
+            Dim lang As String = If(languageCode, "").Split("-"c)(0).ToLowerInvariant()
+            Return lang = "" OrElse v.Language.Split("-"c)(0) = lang
+        End Function
+
+        Private Function SynthesizeSpeech(request As SynthesizeSpeechRequest) As SynthesizeSpeechResponse
+            Dim sel = If(request.Voice, New VoiceSelectionParams())
+            Dim voice = EspeakNg.Voices().FirstOrDefault(Function(v) If(sel.Name = "", SpeaksLanguage(v, sel.LanguageCode), VoiceName(v) = sel.Name))
+            If voice Is Nothing Then Throw New RpcException(New Status(StatusCode.InvalidArgument, $"Voice '{sel.Name}' ({sel.LanguageCode}) does not exist."))
+            Dim conf = If(request.AudioConfig, New AudioConfig())
+            ' Google's rate 1 and pitch 0 (semitones) are espeak-ng's 175 words a minute and pitch 50 (0..99)
+            Dim options As String = $"-s {CInt(175 * If(conf.SpeakingRate = 0, 1, conf.SpeakingRate))} -p {CInt(Math.Max(0, Math.Min(99, 50 + conf.Pitch * 2.5)))}"
+            Dim ssml As Boolean = request.Input.Ssml <> ""
+            Dim wav As String = IO.Path.GetTempFileName()
+            Try
+                EspeakNg.SpeakToWave(If(ssml, request.Input.Ssml, request.Input.Text), voice.File, wav, ssml, options)
+                If conf.AudioEncoding = AudioEncoding.Mp3 Then
+                    Using reader As New WaveFileReader(wav), writer As New LameMP3FileWriter(wav & ".mp3", reader.WaveFormat, LAMEPreset.V1)
+                        reader.CopyTo(writer)
+                    End Using
+                    Return New SynthesizeSpeechResponse With {.AudioContent = ByteString.CopyFrom(IO.File.ReadAllBytes(wav & ".mp3"))}
+                End If
+                Return New SynthesizeSpeechResponse With {.AudioContent = ByteString.CopyFrom(IO.File.ReadAllBytes(wav))}
+            Finally
+                IO.File.Delete(wav)
+                IO.File.Delete(wav & ".mp3")
+            End Try
         End Function
     End Class
 

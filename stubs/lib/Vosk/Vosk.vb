@@ -1,8 +1,7 @@
 ' Stand-in for the Vosk offline speech recognition library (NuGet "Vosk", not served here; its
 ' native libvosk and German models cannot be had). Only the members the SpeechServer (006) calls.
 ' The recognizer hears nothing of the audio itself: each utterance it is given ends with the next
-' text queued in VoskRecognizer.Heard (or with no text), so the code behind it can run and be tested.
-Imports System.Collections.Concurrent
+' line of the file SPEECH_HEARD_FILE names (stubs/lib/HeardText), or with no text.
 Imports Newtonsoft.Json
 
 Namespace Vosk
@@ -33,12 +32,6 @@ Namespace Vosk
 
     Public Class VoskRecognizer
         Implements IDisposable
-
-        ''' <summary>
-        ''' What the stand-in "hears": FinalResult ends each utterance with the next text of this
-        ''' queue, or with "" when it is empty.
-        ''' </summary>
-        Public Shared ReadOnly Property Heard As New ConcurrentQueue(Of String)
 
         Private ReadOnly m_Model As Model
         Private ReadOnly m_SampleRate As Single
@@ -80,7 +73,7 @@ Namespace Vosk
 
         Public Function FinalResult() As String
             Dim text As String = ""
-            If m_Bytes = 0 OrElse Not Heard.TryDequeue(text) Then text = ""
+            If m_Bytes > 0 Then text = HeardText.NextUtterance()
             m_Bytes = 0
             Return JsonConvert.SerializeObject(New With {.text = text})
         End Function

@@ -1,5 +1,6 @@
-' Helper of the text-to-speech stand-in for System.Speech (stubs/lib/System.Speech): runs Debian's
-' `espeak-ng` program (apt-get install espeak-ng) to list voices and to speak.
+' Helper of the text-to-speech stand-ins for System.Speech and Google.Cloud.TextToSpeech.V1
+' (stubs/lib/System.Speech, stubs/lib/Google.Cloud.TextToSpeech.V1): runs Debian's `espeak-ng`
+' program (apt-get install espeak-ng) to list voices and to speak.
 Imports System.Diagnostics
 Imports System.Globalization
 
@@ -11,6 +12,8 @@ Friend Module EspeakNg
         Friend Culture As CultureInfo
         ''' <summary>The voice file (e.g. "gmw/de") given to `espeak-ng -v`.</summary>
         Friend File As String
+        ''' <summary>"M" or "F" (from the Age/Gender column).</summary>
+        Friend Gender As String
     End Class
 
     ''' <summary>espeak-ng's German, then English voices (mbrola voices need data not installed here).</summary>
@@ -33,15 +36,15 @@ Friend Module EspeakNg
                 Catch
                     culture = CultureInfo.InvariantCulture
                 End Try
-                list.Add(New EspeakVoice With {.Name = cols(3), .Language = cols(1), .Culture = culture, .File = cols(4)})
+                list.Add(New EspeakVoice With {.Name = cols(3), .Language = cols(1), .Culture = culture, .File = cols(4), .Gender = cols(2).Substring(cols(2).Length - 1)})
             Next
         Next
         Return list
     End Function
 
-    ''' <summary>Speaks text (SSML when ssml) with the voice file into a WAV file.</summary>
-    Friend Sub SpeakToWave(text As String, voiceFile As String, waveFile As String, Optional ssml As Boolean = False)
-        Dim args As String = "--stdin"
+    ''' <summary>Speaks text (SSML when ssml) with the voice file into a WAV file; options: more espeak-ng options (e.g. "-s 190 -p 50").</summary>
+    Friend Sub SpeakToWave(text As String, voiceFile As String, waveFile As String, Optional ssml As Boolean = False, Optional options As String = "")
+        Dim args As String = "--stdin " & options
         If ssml Then args &= " -m"
         If voiceFile IsNot Nothing AndAlso voiceFile <> "" Then args &= " -v """ & voiceFile & """"
         If waveFile IsNot Nothing AndAlso waveFile <> "" Then args &= " -w """ & waveFile & """"
