@@ -34,7 +34,7 @@ Friend NotInheritable Class Ui
                 t.SetApartmentState(ApartmentState.STA)
                 t.Start()
                 ' the thread may die before it is ready (DalmeRex.Tests' TestUi met that under Mono)
-                If Not ready.Wait(60000) OrElse startError IsNot Nothing Then ctx = Nothing : Throw New Exception("the UI thread did not make frmSpeechMain within 60 s", startError)
+                If Not ready.Wait(60000) OrElse startError IsNot Nothing Then ctx = Nothing : Throw New Exception("the test UI thread did not make frmSpeechMain (waited 60 s at most)", startError)
             End If
         End SyncLock
         Dim err As Exception = Nothing
