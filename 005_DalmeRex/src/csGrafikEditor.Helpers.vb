@@ -582,8 +582,8 @@ Partial Public Class csGrafikEditor
 
     ''' <summary>
     ''' Brings the parameter lists in line with the plan: every room, window and light object has
-    ''' its parameter (floor and sun angle updated), parameters without an object are dropped, and
-    ''' GrafikPar lists the graphic objects that show a sensor or actor.
+    ''' its parameter (name in the plan's case, floor and sun angle updated), parameters without an
+    ''' object are dropped, and GrafikPar lists the graphic objects that show a sensor or actor.
     ''' </summary>
     Public Sub TidyParameter()
         Try
@@ -596,18 +596,18 @@ Partial Public Class csGrafikEditor
                         Case eHausObjType.Raum
                             Dim rp As clRaumParameter = getRaumPar4Name(go.Name)
                             If rp Is Nothing Then rp = New clRaumParameter(go.Name) : RaumPar.Add(rp)
-                            rp.Etage = e
+                            rp.Name = go.Name : rp.Etage = e
                             names(0).Add(go.Name)
                         Case eHausObjType.Fenster
                             Dim fp As clFensterParameter = getFensterPar4Name(go.Name)
                             If fp Is Nothing Then fp = New clFensterParameter With {.Name = go.Name} : FensterPar.Add(fp)
-                            fp.Etage = e
+                            fp.Name = go.Name : fp.Etage = e
                             fp.WindowSunAngle = go.FensterWinkel
                             names(1).Add(go.Name)
                         Case eHausObjType.Licht
                             Dim lp As clLichtParameter = getLichtPar4Name(go.Name)
                             If lp Is Nothing Then lp = New clLichtParameter With {.Name = go.Name} : LichtPar.Add(lp)
-                            lp.Etage = e
+                            lp.Name = go.Name : lp.Etage = e
                             names(2).Add(go.Name)
                         Case Else
                             If go.AktorName <> "---" OrElse go.SensorName <> "---" Then

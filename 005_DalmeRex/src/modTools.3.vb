@@ -352,8 +352,9 @@ Partial Public Module modTools
     Friend Function getRaumPar4Name(ByVal Name As String) As clRaumParameter
         Dim query As clRaumParameter
         Try
-            ' Exact, case-sensitive match. The first room with that name is returned.
-            query = RaumPar.Find(Function(p) p.Name = Name)
+            ' Case-insensitive, as a name read back from a registry key name may differ in case.
+            ' The first room with that name is returned.
+            query = RaumPar.Find(Function(p) String.Equals(p.Name, Name, StringComparison.OrdinalIgnoreCase))
             If query IsNot Nothing Then
                 Return query
             End If

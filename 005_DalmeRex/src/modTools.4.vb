@@ -122,7 +122,7 @@ Partial Public Module modTools
 
     Friend Function getFensterPar4Name(Name As String) As clFensterParameter
         Try
-            Dim _retval As clFensterParameter = FensterPar.Find(Function(r) r.Name = Name)
+            Dim _retval As clFensterParameter = FensterPar.Find(Function(r) String.Equals(r.Name, Name, StringComparison.OrdinalIgnoreCase))
             If Not IsNothing(_retval) Then
                 Return _retval
             End If
@@ -366,7 +366,7 @@ Partial Public Module modTools
 
     Friend Function getLichtPar4Name(Name As String) As clLichtParameter
         Try
-            Dim _retval As clLichtParameter = LichtPar.Find(Function(q) q.Name = Name)
+            Dim _retval As clLichtParameter = LichtPar.Find(Function(q) String.Equals(q.Name, Name, StringComparison.OrdinalIgnoreCase))
             If Not IsNothing(_retval) Then
                 Return _retval
             End If

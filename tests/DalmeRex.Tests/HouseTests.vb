@@ -367,4 +367,38 @@ Public Class HouseTests
               End Sub)
     End Sub
 
+    ' Issue 24: rooms, windows and lights with capital letters keep their bindings through the
+    ' program's save and its start-up load (Mono's registry gives the key names in lower case).
+    <Fact>
+    Public Sub Parameters_WithMixedCaseNames_SurviveSaveAndLoad()
+        RunUi(Sub()
+                  ResetGlobals()
+                  StartTests.UseMainForms()
+                  Dim ed = public_frmHaus.csHausEditor
+                  Try
+                      For Each l In ed.GrafikObjects : l.Clear() : Next
+                      AddObject(ed, 0, eHausObjType.Raum, "WohnZimmer", New Rectangle(20, 20, 200, 150))
+                      AddObject(ed, 0, eHausObjType.Fenster, "FensterSued", New Rectangle(50, 160, 40, 10))
+                      AddObject(ed, 0, eHausObjType.Licht, "Deckenlicht", New Rectangle(100, 80, 20, 20))
+                      ed.TidyParameter()
+                      RaumPar(0).TempSensor = "TempWohnen"
+                      With FensterPar(0) : .Motor = "Rollo1" : .Sensor = "Kontakt1" : .Raum = "WohnZimmer" : End With
+                      LichtPar(0).Aktor = "Licht1"
+                      modSecurity.License.Mode = eLicenseMode.Full
+                      writeReg(False, True)
+
+                      ResetGlobals()
+                      ed.loadObjectsFromReg()
+                      readRegMainParameter()
+                      Assert.Equal("WohnZimmer|TempWohnen", String.Join(";", RaumPar.Select(Function(p) p.Name & "|" & p.TempSensor)))
+                      Assert.Equal("FensterSued|Rollo1|Kontakt1|WohnZimmer", String.Join(";", FensterPar.Select(Function(p) p.Name & "|" & p.Motor & "|" & p.Sensor & "|" & p.Raum)))
+                      Assert.Equal("Deckenlicht|Licht1", String.Join(";", LichtPar.Select(Function(p) p.Name & "|" & p.Aktor)))
+                  Finally
+                      modSecurity.License.Mode = eLicenseMode.Demo
+                      For Each l In ed.GrafikObjects : l.Clear() : Next
+                      ResetGlobals()
+                  End Try
+              End Sub)
+    End Sub
+
 End Class
