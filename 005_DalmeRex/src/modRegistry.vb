@@ -338,8 +338,9 @@ Public Module modRegistry
             For Each Name In A
                 setStartUpList(String.Format("Lade Macro {0}", Name), 0.1)
                 ' Each subkey of Macro is one macro. Its Aktor and Sensor subkeys hold one key per
-                ' actor or sensor, and the key name is passed to the constructor.
-                Dim newMacro As New clMacro With {.Name = Name}
+                ' actor or sensor. Names come from the Name values, which keep their case; the key
+                ' name stands in where none is stored.
+                Dim newMacro As New clMacro With {.Name = readRegistryValue(Of String)(String.Format("Macro\{0}", Name), "Name", Name)}
 
                 A1 = readRegistrySubKeys(String.Format("Macro\{0}\Aktor", Name))
                 If Not A1 Is Nothing Then
@@ -347,7 +348,7 @@ Public Module modRegistry
                         Dim mAktSect As String = String.Format("Macro\{0}\Aktor\{1}", Name, aktName)
                         ' Missing values fall back to radio volume 20, delay 10 and sun value 100,
                         ' and Type defaults to mmIcon.Kontakt.
-                        Dim mAkt As New clMacro.clMacAktor(aktName) With {.RadioUrl = readRegistryValue(Of String)(mAktSect, "RadioUrl", ""),
+                        Dim mAkt As New clMacro.clMacAktor(readRegistryValue(Of String)(mAktSect, "Name", aktName)) With {.RadioUrl = readRegistryValue(Of String)(mAktSect, "RadioUrl", ""),
                                                                           .RadioDevice = readRegistryValue(Of String)(mAktSect, "RadioDevice", ""),
                                                                           .RadioVolume = readRegistryValue(Of Integer)(mAktSect, "RadioVolume", 20),
                                                                           .DelayOnOff = readRegistryValue(Of Boolean)(mAktSect, "DelayOnOff", False),
@@ -368,7 +369,7 @@ Public Module modRegistry
                 If Not A2 Is Nothing Then
                     For Each sensName In A2
                         Dim sensSect As String = String.Format("Macro\{0}\Sensor\{1}", Name, sensName)
-                        Dim sens As New clMacro.clMacSensor(sensName) With {.OnEvent = readRegistryValue(Of Boolean)(sensSect, "OnEvent", False),
+                        Dim sens As New clMacro.clMacSensor(readRegistryValue(Of String)(sensSect, "Name", sensName)) With {.OnEvent = readRegistryValue(Of Boolean)(sensSect, "OnEvent", False),
                                                                             .OffEvent = readRegistryValue(Of Boolean)(sensSect, "OffEvent", False),
                                                                             .Type = readRegistryValue(Of mmIcon)(sensSect, "Type", mmIcon.Kontakt)}
                         newMacro.macSensor.Add(sens)
@@ -679,10 +680,11 @@ Public Module modRegistry
         Try
             ' Sect is built from the raw name before spaces are replaced. Values are therefore
             ' read from the key as stored, while the sensor gets the underscored name: a key "Temp
-            ' Keller" loads as sensor "Temp_Keller".
+            ' Keller" loads as sensor "Temp_Keller". The Name value keeps the name's case where the
+            ' registry gives key names in lower case.
             Dim Sect As String = Section & Name
             If Name = "" Then Return Nothing
-            Name = Replace(Name, " ", "_")
+            Name = Replace(readRegistryValue(Of String)(Sect, "Name", Name), " ", "_")
             Dim IrCode As String = readRegistryValue(Of String)(Sect, "IRcode", "")
             Dim Us As ULong = 0
             ' IRcode is kept as hex text. An empty or unparsable string leaves Us at 0, and "1A"
@@ -734,7 +736,7 @@ Public Module modRegistry
                                         .Protocol = readRegistryValue(Of String)(Sect, "IRprotocol", ""),
                                         .Bits = readRegistryValue(Of Integer)(Sect, "IRbits", 0),
                                         .Repeat = readRegistryValue(Of Integer)(Sect, "IRrepeat", 0)}
-            Dim ret As New clDalmeRex_Aktor With {.Name = Name,
+            Dim ret As New clDalmeRex_Aktor With {.Name = readRegistryValue(Of String)(Sect, "Name", Name),
                                                  .Funktion = getAktorFunktion(readRegistryValue(Of String)(Sect, "Funktion", "")),
                                                  .Port = readRegistryValue(Of Integer)(Sect, "Port", 0),
                                                  .ScriptPath = readRegistryValue(Of String)(Sect, "Script", ""),
@@ -818,7 +820,7 @@ Public Module modRegistry
     Public Sub readRegKennlinien()
         Try
             ' The dictionary is replaced, so curves from an earlier call are dropped.
-            SensorKennLinie = New Dictionary(Of String, clSensorKennLinienListe)
+            SensorKennLinie = New Dictionary(Of String, clSensorKennLinienListe)(StringComparer.OrdinalIgnoreCase)
             Dim A As String() = readRegistrySubKeys("System\KennLinien")
             If Not A Is Nothing Then
                 For Each KL In A
@@ -1208,6 +1210,7 @@ Public Module modRegistry
         Try
             If IsNothing(sensor) Then Return
             If ShowIt Then setStartUpList(String.Format("Sichere Sensor {0}", sensor.Name), 0.15)
+            writeRegistryValue(Sect, "Name", sensor.Name)
             writeRegistryValue(Sect, "Port", sensor.Port.ToString)
             writeRegistryValue(Sect, "Script", sensor.ScriptPath)
             writeRegistryValue(Sect, "ScriptPar", sensor.ScriptParameter)
@@ -1230,6 +1233,7 @@ Public Module modRegistry
         Try
             If IsNothing(aktor) Then Return
             If ShowIt Then setStartUpList(String.Format("Sichere Aktor {0}", aktor.Name), 0.15)
+            writeRegistryValue(Sect, "Name", aktor.Name)
             writeRegistryValue(Sect, "Funktion", aktor.Funktion.ToString)
             writeRegistryValue(Sect, "Port", aktor.Port.ToString)
             writeRegistryValue(Sect, "Script", aktor.ScriptPath)
@@ -1561,10 +1565,12 @@ Public Module modRegistry
             If ShowIt Then setStartUpList("Sichere Macros...", 1)
             For Each m In Macro
                 If ShowIt Then setStartUpList(String.Format("Sichere Macro {0}", m.Name), 0.2)
+                writeRegistryValue(String.Format("Macro\{0}", m.Name), "Name", m.Name)
                 For Each akt In m.macAktor
-                    ' Actor and sensor keys are named after the actor and sensor. readRegMacros
-                    ' passes these names back to the constructors.
+                    ' Actor and sensor keys are named after the actor and sensor, and their Name values
+                    ' keep the case. readRegMacros passes these names back to the constructors.
                     Dim sectA As String = String.Format("Macro\{0}\Aktor\{1}", m.Name, akt.Aktor)
+                    writeRegistryValue(sectA, "Name", akt.Aktor)
                     writeRegistryValue(sectA, "RadioUrl", akt.RadioUrl)
                     writeRegistryValue(sectA, "RadioDevice", akt.RadioDevice)
                     writeRegistryValue(sectA, "RadioVolume", CStr(akt.RadioVolume))
@@ -1580,6 +1586,7 @@ Public Module modRegistry
                 Next
                 For Each sens In m.macSensor
                     Dim sectS As String = String.Format("Macro\{0}\Sensor\{1}", m.Name, sens.Sensor)
+                    writeRegistryValue(sectS, "Name", sens.Sensor)
                     writeRegistryValue(sectS, "OnEvent", CStr(sens.OnEvent))
                     writeRegistryValue(sectS, "OffEvent", CStr(sens.OffEvent))
                     writeRegistryValue(sectS, "Type", CStr(CInt(sens.Type)))
