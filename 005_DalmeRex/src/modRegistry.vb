@@ -1567,7 +1567,7 @@ Public Module modRegistry
                 If ShowIt Then setStartUpList(String.Format("Sichere Macro {0}", m.Name), 0.2)
                 writeRegistryValue(String.Format("Macro\{0}", m.Name), "Name", m.Name)
                 For Each akt In m.macAktor
-                    ' Actor and sensor keys are named after the actor and sensor, and their Name values
+                    ' Actor and sensor keys are named after the actor and sensor; their Name values
                     ' keep the case. readRegMacros passes these names back to the constructors.
                     Dim sectA As String = String.Format("Macro\{0}\Aktor\{1}", m.Name, akt.Aktor)
                     writeRegistryValue(sectA, "Name", akt.Aktor)
