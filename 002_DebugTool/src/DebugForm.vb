@@ -71,10 +71,18 @@ Public Class DebugForm
 
         SystemBoot = False
         DebugMode = True
+        ' the system settings the host registration rests on (isProductivSystem), as 005's boot
+        readRegSystem()
         WifiServerStart()
+        AddHandler ControllerReport, AddressOf DeviceServer_ControllerReport
+        ' the host entered at the last start
+        m_smCtrl.IP = readRegistryValue(Of String)("Debug", "Host", "")
+        If m_smCtrl.IP <> "" Then txt_Host.Text = m_smCtrl.IP
 
         Dim List As String() = readRegistrySubKeys("System\Controller")
         SMController.AddRange(List.Select(Function(ctrName) New clSMController(ctrName) With {.IP = readRegistryValue(Of String)("System\Controller\" & ctrName, "IP", "")}))
+        ' the device server finds a reporting board in the program's list, which only 005 fills
+        If modGlobals.SMController.Count = 0 Then modGlobals.SMController.AddRange(SMController)
 
         GoTo ende
 Err:
@@ -84,6 +92,7 @@ ende:
     Private Sub DebugForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Stops the server started in DebugForm_Load.
         WifiServerStop()
+        RemoveHandler ControllerReport, AddressOf DeviceServer_ControllerReport
     End Sub
 
     Private Sub cmdRollPos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRollPos.Click
@@ -156,15 +165,28 @@ ende:
 
 
     Private Sub WifiControl_DalmeRexPostResponse(smCtrl As clSMController, Data As clSMControllerDevice) Handles WifiControl.DalmeRexPostResponse
-        ' The board's answer reports its boot and, with an AVR part, its EEPROM cell.
+        ' The board's answer or own report: its boot, its in and out states from port 0 on, its
+        ' motors as position/angle and, with an AVR part, its EEPROM cell.
         DalmeRex_InfoController(smCtrl, If(Data.ESP?.boot, False))
+        CsListBox3.Add(Format(Now, "HH:mm:ss") & " Host=" & smCtrl.Host & "  In=" & String.Concat(If(Data.InPort?.Port, {}).Select(Function(p) If(p.State, "1", "0"))) &
+                       "  Out=" & String.Concat(If(Data.OutPort?.Port, {}).Select(Function(p) If(p.State, "1", "0"))) &
+                       "  Motor=" & String.Join(" ", If(Data.Motor?.Port, {}).Select(Function(m) m.Position & "/" & m.Angle)))
         If Data.AVR IsNot Nothing Then CsDalmeRex1_InfoEEProm(smCtrl, Data.AVR.EEPromAddr, Data.AVR.EEPromData)
+    End Sub
+
+    Private Sub DeviceServer_ControllerReport(smCtrl As clSMController, Data As clSMControllerDevice)
+        ' a board's own report reaches the device server on its thread
+        If IsHandleCreated Then BeginInvoke(Sub() WifiControl_DalmeRexPostResponse(smCtrl, Data))
+    End Sub
+
+    Private Sub WifiControl_SendFailMessage(WifiReq As sWifiRequest) Handles WifiControl.SendFailMessage
+        CsListBox3.Add(Format(Now, "HH:mm:ss") & " Host=" & WifiReq.Host & "  keine Antwort")
     End Sub
 
     Private Sub DalmeRex_InfoController(ByRef smCtrl As clSMController, ByVal ControllerBoot As Boolean)
         On Error GoTo Err
         If ControllerBoot Then
-            ' Only boot reports are logged, and the time has no seconds, unlike the send log.
+            ' Only boot reports get this line, and its time has no seconds, unlike the send log.
             CsListBox3.Add(Format(Now, "HH:mm") & " Host=" & smCtrl.Host & "  Booting...")
         End If
 

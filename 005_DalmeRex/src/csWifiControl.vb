@@ -275,7 +275,7 @@ Public Class csWifiControl
             End If
         Catch ex As Exception
             modTools.storeException(ex, "Host: " & Host)
-
+            RaiseEvent SendFailMessage(New sWifiRequest With {.Host = Host})
         End Try
     End Sub
 
@@ -518,6 +518,7 @@ Public Class csWifiControl
             End Using
         Catch ex As Exception
             modTools.storeException(ex, "Host: " & smCtrl.Host)
+            RaiseEvent SendFailMessage(New sWifiRequest With {.Host = smCtrl.Host})
         End Try
     End Sub
 

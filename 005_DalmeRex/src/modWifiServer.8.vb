@@ -9,6 +9,11 @@ Partial Public Module modWifiServer
 
 #Region "  Antwort Befehle"
     ''' <summary>
+    ''' Each controller report the server applies (DebugForm shows it in its log).
+    ''' </summary>
+    Public Event ControllerReport(smCtrl As clSMController, Data As clSMControllerDevice)
+
+    ''' <summary>
     ''' Applies each section present in a controller report; absent sections leave the stored state
     ''' unchanged. Returns True only when every step completes; an exception is stored and False is
     ''' returned.
@@ -18,6 +23,7 @@ Partial Public Module modWifiServer
 
         Try
             If Data Is Nothing Then Return False
+            RaiseEvent ControllerReport(smCtrl, Data)
             ' After loading Web Page or reload an overloaded controller
             If Data.InPort IsNot Nothing AndAlso Data.InPort.Count > 0 Then
                 smCtrl.CounterPort = Data.InPort.CounterPort

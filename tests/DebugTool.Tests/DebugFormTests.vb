@@ -87,10 +87,10 @@ Public Class DebugFormTests
         End Try
     End Sub
 
-    ' Job 2: the host entry registers this PC with the board and is remembered.
+    ' Job 2: the host entry registers this PC with the board (the start reads the system settings
+    ' it rests on) and is shown again at the next start.
     <Fact>
     Public Sub Host_entry_registers_server_and_is_stored()
-        isProductivSystem = True
         writeRegistryValue("Debug", "Host", "")
         TestUi.RunUi(Sub()
                          Using f As New DebugForm
@@ -105,6 +105,12 @@ Public Class DebugFormTests
             Assert.Equal($"http://{Environment.MachineName}:{CommonTools.modGlobal.WifiPort}/", CStr(state("ServerUrl")))
         End Using
         Assert.Equal("127.0.0.9", readRegistryValue(Of String)("Debug", "Host", ""))
+        TestUi.RunUi(Sub()
+                         Using f As New DebugForm
+                             f.Show()
+                             Assert.Equal("127.0.0.9", f.txt_Host.Text)
+                         End Using
+                     End Sub)
     End Sub
 
     ' Job 3: each command button sends its command as GET /?ID=1&CMD1&CMD2&VALUE (each character
@@ -143,12 +149,17 @@ Public Class DebugFormTests
                                                 Return expected.All(Function(s) log.Contains(s))
                                             End Function, 10000)
                              Assert.Empty(expected.Except(log))
+                             ' the board acts on them: output 2 on, motor 0 at 50/50
+                             Dim state = JObject.Parse(New WebClient().DownloadString("http://127.0.0.9/sim/state"))("Status")
+                             Assert.True(CBool(state("OutPort")("Port")(2)("State")))
+                             Assert.Equal({50, 50}, {CInt(state("Motor")("Port")(0)("Position")), CInt(state("Motor")("Port")(0)("Angle"))})
                          End Using
                      End Sub)
     End Sub
 
-    ' Job 3: a command button's send lands in the send log, the board's answer (here its boot
-    ' report) in the board log, the board found in the form's own controller list.
+    ' Job 3: a command button's send lands in the send log, the board's answer (its boot report)
+    ' and its own report of an input change in the board log; a host that does not answer gives
+    ' a line there too.
     <Fact>
     Public Sub Command_send_and_board_answer_land_in_the_logs()
         writeRegistryValue("System\Controller\dbgctrl", "IP", "127.0.0.9")
@@ -157,11 +168,17 @@ Public Class DebugFormTests
                              Using f As New DebugForm
                                  f.Show()
                                  modSecurity.License.Mode = eLicenseMode.Full
+                                 m_Board.ServerUrl = $"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/"
                                  EnterHost(f, "127.0.0.9")
                                  f.txt_Motor.Text = "0"
                                  Click(f.cmdRollReset)
                                  Assert.Contains("127.0.0.9  A  1  0000", f.CsListBox2.Text)
                                  Assert.True(TestUi.WaitFor(Function() f.CsListBox3.Text.Contains("Host=127.0.0.9  Booting..."), 10000), "board answer not logged")
+                                 Call New WebClient().DownloadString("http://127.0.0.9/sim/input?port=1&state=1")
+                                 Assert.True(TestUi.WaitFor(Function() f.CsListBox3.Text.Contains("Host=127.0.0.9  In=01000000"), 10000), "board report not logged: " & f.CsListBox3.Text)
+                                 EnterHost(f, "127.0.0.8")
+                                 Click(f.cmdRollReset)
+                                 Assert.True(TestUi.WaitFor(Function() f.CsListBox3.Text.Contains("Host=127.0.0.8  keine Antwort"), 10000), "failed send not logged")
                              End Using
                          End Sub)
         Finally
