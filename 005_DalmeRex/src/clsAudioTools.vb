@@ -485,10 +485,10 @@ Public Module clsAudioTools
     Public Function getAudioDuration(file As String) As Double
         Try
             If System.IO.File.Exists(file) Then
-                Using reader = New AudioFileReader(file)
+                Using reader = TagLib.File.Create(file)
                     ' Rounded up to whole seconds, so 3.2 s becomes 4. The result is 0 when the
                     ' file is missing or cannot be read.
-                    Return Math.Ceiling(reader.TotalTime.TotalSeconds)
+                    Return Math.Ceiling(reader.Properties.Duration.TotalSeconds)
                 End Using
             End If
         Catch ex As Exception

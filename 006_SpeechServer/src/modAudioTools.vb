@@ -368,9 +368,9 @@ Module modAudioTools
     Public Function getAudioDuration(file As String) As Integer
         Try
             If System.IO.File.Exists(file) Then
-                Using existingReader As AudioFileReader = New AudioFileReader(file)
+                Using existingReader As TagLib.File = TagLib.File.Create(file)
                     ' Rounds up, so 2.1 s gives 3. A missing or unreadable file gives 0.
-                    Return Math.Ceiling(existingReader.TotalTime.TotalSeconds)
+                    Return Math.Ceiling(existingReader.Properties.Duration.TotalSeconds)
                 End Using
             End If
         Catch ex As Exception

@@ -115,6 +115,8 @@ Public Class AssistantTests
         Dim file As String = Run(Function() clsAudioTools.TTS_Speak(msg))
         Assert.True(IO.File.Exists(file), "no mp3 written")
         Assert.True(New FileInfo(file).Length > 1000)
+        ' "Hallo Welt" lasts about 1 s; the length comes back rounded up.
+        Assert.InRange(clsAudioTools.getAudioDuration(file), 1.0, 2.0)
     End Sub
 
     ' Job 7: a delayed action is persisted to SmartHomeScheduler.json, reloaded by a new scheduler,

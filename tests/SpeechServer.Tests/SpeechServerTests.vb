@@ -214,6 +214,29 @@ Public Class SpeechServerTests
         End Using
     End Sub
 
+    ' Job 4: a spoken answer's length (espeak-ng, lame) comes back in whole seconds, rounded up, for
+    ' the reset after the answer; lame's decode measures the MP3 apart from the program.
+    <Fact>
+    Public Sub Job4_SpokenAnswerGivesItsLength()
+        Using speaker As New LoopbackListener()
+            Ui.Run(Sub()
+                       InitRecognizer()
+                       Dim x As New clAudioMessage With {.AudioDevice = "127.0.0.1:" & speaker.Port, .Speaker = getSpeakerObj4Name("default", False),
+                           .Message = "Heute bleibt es trocken, am Nachmittag scheint die Sonne, und am Abend wird es kühl."}
+                       Dim seconds = Ui.Await_(ExecuteAudioMessage(x))
+                       Dim wav = x.OutputFile & ".wav"
+                       Using p = Process.Start(New ProcessStartInfo("lame", "--quiet --decode """ & x.OutputFile & """ """ & wav & """") With {.UseShellExecute = False})
+                           Assert.True(p.WaitForExit(30000), "lame did not end")
+                       End Using
+                       Dim b = IO.File.ReadAllBytes(wav)
+                       IO.File.Delete(wav)
+                       Dim real = (b.Length - 44) / BitConverter.ToInt32(b, 28)
+                       Assert.True(real > 3, "answer too short: " & real)
+                       Assert.InRange(seconds, real, real + 1)
+                   End Sub)
+        End Using
+    End Sub
+
     ' Job 4: the HTTP server serves GET /<name>.wav from the temp folder, answers "{}" for GET / after
     ' it (no stale buffer), and nothing outside the temp folder.
     <Fact>
