@@ -217,7 +217,7 @@ Partial Friend Class frmSpeech
 
     End Sub
 
-    Private Sub cbo_AssistantModel_TextChanged(sender As Object, e As EventArgs) Handles cbo_AssistantModel.TextChanged
+    Private Sub cbo_AssistantModel_TextChanged(sender As Object, e As EventArgs) Handles cbo_AssistantModel.TextChanged, cbo_AssistantModel.SelectedIndexChanged
         Try
             ' An empty combo text is ignored, so clearing the box never overwrites the stored
             ' model.

@@ -58,9 +58,10 @@ Partial Friend Class frmSpeech
 
     ''' <summary>
     ''' Fires on every text change, so typing a name that matches no provider leaves
-    ''' CurrentAssistant as Nothing and the exception goes to storeException.
+    ''' CurrentAssistant as Nothing and the exception goes to storeException. Mono's DropDownList
+    ''' raises no TextChanged, only SelectedIndexChanged.
     ''' </summary>
-    Private Async Sub cbo_Assistant_TextChanged(sender As Object, e As EventArgs) Handles cbo_Assistant.TextChanged
+    Private Async Sub cbo_Assistant_TextChanged(sender As Object, e As EventArgs) Handles cbo_Assistant.TextChanged, cbo_Assistant.SelectedIndexChanged
         Try
             If cbo_Assistant.Text = "" Then Exit Sub
             CurrentAssistant = AssistantProviders.FirstOrDefault(Function(p) p.Name.ToLower = cbo_Assistant.Text.ToLower)

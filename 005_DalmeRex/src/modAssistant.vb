@@ -607,10 +607,9 @@ Module modAssistant
             ClaudeApiUrl = readRegistryValue("System\Assistant", "ClaudeServer", "https://api.anthropic.com") & "/v1/messages"
             ClaudeModelsUrl = readRegistryValue("System\Assistant", "ClaudeServer", "https://api.anthropic.com") & "/v1/models"
 
-            ' The registry value is compared against the lower-cased provider Name, so it must be
-            ' stored in lower case, e.g. "claude". If nothing matches, CurrentAssistant is Nothing
-            ' and every request answers with the "Unbekannte KI" text.
-            CurrentAssistant = AssistantProviders.FirstOrDefault(Function(p) p.Name.ToLower() = readRegistryValue("System\Assistant", "Assistant", ""))
+            ' The registry value is compared with the provider Name regardless of case. If nothing
+            ' matches, CurrentAssistant is Nothing and every request answers with the "Unbekannte KI" text.
+            CurrentAssistant = AssistantProviders.FirstOrDefault(Function(p) p.Name.Equals(readRegistryValue("System\Assistant", "Assistant", ""), StringComparison.OrdinalIgnoreCase))
 
             ' Set the file path for chat history storage
             ChatHistoryStorage = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "ChatHistory.json")
