@@ -6,7 +6,8 @@
 ' No language model: the answer is built from the request. When the last user text names a light or a
 ' room and asks for on/off, it is the JSON command of the schema BuildSmartHomeInstructions asks for
 ' (room and light names taken from the smart-home state in the instructions when they carry it);
-' else a short text (as a "general" JSON answer where the request asks for JSON).
+' else a short text (as a "general" JSON answer where the request asks for JSON). A delay or clock
+' time in the question ("in 1 Minute", "um 18:30 Uhr") goes into the command's reminder.
 Imports System.Net
 Imports System.Text
 Imports System.Text.RegularExpressions
@@ -339,8 +340,30 @@ Public Class AiServer
 
         Dim where As String = If(room = "none", target, room)
         Dim response As String = $"Das Licht in {where} wird {If(action = "on", "eingeschaltet", "ausgeschaltet")}."
-        Return commandShape("command", "light", floor, room, action, target, response)
+        Dim cmd As JObject = commandShape("command", "light", floor, room, action, target, response)
+        setDelay(query, cmd("reminder"))
+        Return cmd
     End Function
+
+    ''' <summary>
+    ''' The time the query asks for: "in N Sekunden/Minuten/Stunden" as reminder.duration (seconds),
+    ''' "um HH[:MM] Uhr" as reminder.datetime (ISO 8601, the next such time).
+    ''' </summary>
+    Private Shared Sub setDelay(query As String, reminder As JToken)
+        Dim d = Regex.Match(query, "\bin (\d+|einer|einem|eine) (sekunde|minute|stunde)", RegexOptions.IgnoreCase)
+        Dim t = Regex.Match(query, "\bum (\d{1,2})(?:[:.](\d{2}))?(?: uhr)?\b", RegexOptions.IgnoreCase)
+        If d.Success Then
+            Dim n As Integer = If(Char.IsDigit(d.Groups(1).Value(0)), CInt(d.Groups(1).Value), 1)
+            Dim unit As Integer = If(d.Groups(2).Value.ToLower = "sekunde", 1, If(d.Groups(2).Value.ToLower = "minute", 60, 3600))
+            reminder("type") = "timer"
+            reminder("duration") = (n * unit).ToString
+        ElseIf t.Success AndAlso CInt(t.Groups(1).Value) < 24 Then
+            Dim at As Date = Today.AddHours(CInt(t.Groups(1).Value)).AddMinutes(If(t.Groups(2).Success, CInt(t.Groups(2).Value), 0))
+            If at <= Now Then at = at.AddDays(1)
+            reminder("type") = "alarm"
+            reminder("datetime") = at.ToString("s")
+        End If
+    End Sub
 
     ''' <summary>
     ''' The smart-home state the instructions carry between "=== SmartHome-Statusdaten ===" and the
