@@ -247,7 +247,9 @@ Partial Friend Class frmSpeech
                 .VoiceMessage = r.VoiceMessage,
                 .SourceName = r.SourceName,
                 .isAktor = r.isAktor,
+                .AktorName = r.AktorName,
                 .isMacro = r.isMacro,
+                .MacroName = r.MacroName,
                 .isVoiceMessage = r.isVoiceMessage,
                 .AktorState = r.AktorState
                 }
