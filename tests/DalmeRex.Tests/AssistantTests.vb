@@ -147,14 +147,8 @@ Public Class AssistantTests
     ' (stubs/ai); a wrong key fails the check. Ollama is reached on its fixed port 11434.
     <Fact>
     Public Sub Each_provider_checks_its_key_lists_models_and_answers_against_the_stand_in()
-        Dim rnd As New Random
-        Dim ip As String = $"127.0.{rnd.Next(20, 250)}.{rnd.Next(2, 250)}"
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Parse(ip), 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
-        Dim stub As New AiStub.AiServer With {.IP = ip, .Port = port, .OllamaPort = 11434}
-        stub.Start()
+        Dim stub = StartAiStub()
+        Dim ip As String = stub.IP, port As Integer = stub.Port
         Dim hosts As New Dictionary(Of String, String) From {{"OpenAIServer", "https://api.openai.com"}, {"GeminiServer", "https://generativelanguage.googleapis.com"},
                                                              {"ClaudeServer", "https://api.anthropic.com"}, {"OllamaServer", "localhost"}}
         Dim firstModel As New Dictionary(Of String, String) From {{"ChatGPT", "gpt-4o"}, {"Gemini", "gemini-2.0-flash"}, {"Claude", "claude-sonnet-4-5"}, {"Ollama", "llama3.2:latest"}}
@@ -189,6 +183,106 @@ Public Class AssistantTests
         End Try
     End Sub
 
+    ''' <summary>The AI stand-in (stubs/ai) on a free loopback address; Ollama on its fixed port 11434.</summary>
+    Private Shared Function StartAiStub() As AiStub.AiServer
+        Dim rnd As New Random
+        Dim ip As String = $"127.0.{rnd.Next(20, 250)}.{rnd.Next(2, 250)}"
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Parse(ip), 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim stub As New AiStub.AiServer With {.IP = ip, .Port = port, .OllamaPort = 11434}
+        stub.Start()
+        Return stub
+    End Function
+
+    ''' <summary>Calls an event handler of the Speech screen, as its control would.</summary>
+    Private Shared Sub CallHandler(frm As frmSpeech, name As String, sender As Object, e As EventArgs)
+        frm.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {sender, e})
+    End Sub
+
+    ' Job 2: the provider and its model chosen in the Speech screen's lists (DropDownList: under
+    ' Mono only SelectedIndexChanged arrives) are taken, stored and found again at the next start.
+    <Fact>
+    Public Sub Provider_and_model_chosen_on_the_Speech_screen_are_kept_for_the_next_start()
+        Dim stub = StartAiStub()
+        Dim saved = (readRegistryValue("System\Assistant", "Assistant", ""), readRegistryValue("System\Assistant", "GeminiServer", "https://generativelanguage.googleapis.com"))
+        Dim frm = mainForms.OfType(Of frmSpeech).Single
+        Try
+            writeRegistryValue("System\Assistant", "GeminiServer", $"http://{stub.IP}:{stub.Port}")
+            InitAssistantModule()
+            GeminiApiKey = "g-test"
+            TestUi.RunUi(Sub()
+                             frm.Show()
+                             frm.cbo_Assistant.SelectedIndex = frm.cbo_Assistant.Items.IndexOf("Gemini")
+                             Assert.True(WaitFor(Function() frm.cbo_AssistantModel.Items.Contains("gemini-2.5-pro")), "no models listed")
+                             frm.cbo_AssistantModel.SelectedIndex = frm.cbo_AssistantModel.Items.IndexOf("gemini-2.5-pro")
+                         End Sub)
+            Assert.Equal("gemini-2.5-pro", CurrentAssistant.Model)
+            Assert.Equal("gemini-2.5-pro", readRegistryValue("System\Assistant", "GeminiModel", ""))
+            CurrentAssistant = Nothing
+            InitAssistantModule()
+            Assert.Equal("Gemini", CurrentAssistant?.Name)
+        Finally
+            TestUi.RunUi(Sub() frm.Hide())
+            stub.Stop()
+            writeRegistryValue("System\Assistant", "Assistant", saved.Item1)
+            writeRegistryValue("System\Assistant", "GeminiServer", saved.Item2)
+            InitAssistantModule()
+            GeminiApiKey = ""
+        End Try
+    End Sub
+
+    ' Job 7: "in N Sekunden" in a typed question reaches the provider (stubs/ai), whose answer
+    ' carries the delay; the command is queued, stored, and carried out after the delay.
+    <Fact>
+    Public Sub Delayed_light_command_from_the_provider_is_queued_and_carried_out_later()
+        Dim stub = StartAiStub()
+        Dim saved = readRegistryValue("System\Assistant", "OpenAIServer", "https://api.openai.com")
+        Dim gpt = AssistantProviders.First(Function(p) p.Name = "ChatGPT")
+        Try
+            writeRegistryValue("System\Assistant", "OpenAIServer", $"http://{stub.IP}:{stub.Port}")
+            InitAssistantModule()
+            CurrentAssistant = gpt
+            gpt.Model = "gpt-4o"
+            ChatGPTApiKey = "sk-test"
+            SpeechUseLocalIntent = False
+
+            Ask("Schalte das Licht in der Küche in 2 Sekunden an")
+
+            Assert.False(m_Aktor.State)
+            Dim queued = SmartHomeScheduler.GetScheduledTasks().Single(Function(t) t.Aktors IsNot Nothing AndAlso t.Aktors.Any(Function(a) a.Name = "LichtKueche"))
+            Assert.InRange(queued.ExecutionDelay, 1, 2)
+            Assert.Contains(queued.Id.ToString, File.ReadAllText(SmartHomeSchedulerStorage))
+            Assert.True(WaitFor(Function() m_Aktor.State), "the delayed light command did not run")
+        Finally
+            stub.Stop()
+            writeRegistryValue("System\Assistant", "OpenAIServer", saved)
+            InitAssistantModule()
+            ChatGPTApiKey = ""
+            gpt.Model = ""
+        End Try
+    End Sub
+
+    ' Job 3: a rule copied on the Speech screen switches its original's actor.
+    <Fact>
+    Public Sub Copied_rule_switches_its_actor()
+        SpeechUserRules = True
+        Dim rule As New clsSpeechAssiRule With {.Name = "Lampe", .UserQuery = {"Lampe an"}, .SourceName = "alle", .isAktor = True, .AktorName = "LichtKueche", .AktorState = True}
+        SpeechAssiRules.Add(rule)
+        Dim frm = mainForms.OfType(Of frmSpeech).Single
+        TestUi.RunUi(Sub()
+                         CallHandler(frm, "TV_Rules_NodeMouseClick", frm.TV_Rules, New TreeNodeMouseClickEventArgs(New TreeNode(rule.Name), MouseButtons.Left, 1, 0, 0))
+                         CallHandler(frm, "btnCopyRule_Click", Nothing, EventArgs.Empty)
+                         frm.TV_Rules.Nodes.RemoveByKey("Lampe_Kopie")
+                     End Sub)
+        SpeechAssiRules.Remove(rule)
+
+        Ask("Lampe an")
+
+        Assert.True(m_Aktor.State, "the copied rule did not switch its actor")
+    End Sub
+
     ''' <summary>A service-account file as Google's console hands it out, with a fresh RSA key.</summary>
     Private Shared Function WriteGoogleAuthFile(tokenUri As String, Optional email As String = "dalmerex@test.iam.gserviceaccount.com") As String
         Dim gen As New Org.BouncyCastle.Crypto.Generators.RsaKeyPairGenerator
@@ -220,7 +314,7 @@ Public Class AssistantTests
             Dim shown As String = Nothing
             TestUi.RunUi(Sub()
                              Dim frm = mainForms.OfType(Of frmSpeech).Single
-                             Dim click = Sub(name As String) frm.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {Nothing, EventArgs.Empty})
+                             Dim click = Sub(name As String) CallHandler(frm, name, Nothing, EventArgs.Empty)
                              Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
                              AddHandler t.Tick, Sub()
                                                     Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
