@@ -151,11 +151,10 @@ Public Class AssistantTests
     Public Sub Each_provider_checks_its_key_lists_models_and_answers_against_the_stand_in()
         Dim stub = StartAiStub()
         Dim ip As String = stub.IP, port As Integer = stub.Port
-        Dim hosts As New Dictionary(Of String, String) From {{"OpenAIServer", "https://api.openai.com"}, {"GeminiServer", "https://generativelanguage.googleapis.com"},
-                                                             {"ClaudeServer", "https://api.anthropic.com"}, {"OllamaServer", "localhost"}}
+        Dim hosts As String() = {"OpenAIServer", "GeminiServer", "ClaudeServer", "OllamaServer"}
         Dim firstModel As New Dictionary(Of String, String) From {{"ChatGPT", "gpt-4o"}, {"Gemini", "gemini-2.0-flash"}, {"Claude", "claude-sonnet-4-5"}, {"Ollama", "llama3.2:latest"}}
         Try
-            For Each h In hosts.Keys
+            For Each h In hosts
                 writeRegistryValue("System\Assistant", h, If(h = "OllamaServer", ip, $"http://{ip}:{port}"))
             Next
             InitAssistantModule()
@@ -174,9 +173,7 @@ Public Class AssistantTests
             Assert.Contains("POST /api/chat", stub.Requests)
         Finally
             stub.Stop()
-            For Each h In hosts
-                writeRegistryValue("System\Assistant", h.Key, h.Value)
-            Next
+            TestUi.AssistantHostsOnLoopback()
             InitAssistantModule()
             For Each p In AssistantProviders
                 p.Model = ""
@@ -208,7 +205,7 @@ Public Class AssistantTests
     <Fact>
     Public Sub Provider_and_model_chosen_on_the_Speech_screen_are_kept_for_the_next_start()
         Dim stub = StartAiStub()
-        Dim saved = (readRegistryValue("System\Assistant", "Assistant", ""), readRegistryValue("System\Assistant", "GeminiServer", "https://generativelanguage.googleapis.com"))
+        Dim saved = readRegistryValue("System\Assistant", "Assistant", "")
         Dim frm = mainForms.OfType(Of frmSpeech).Single
         Try
             writeRegistryValue("System\Assistant", "GeminiServer", $"http://{stub.IP}:{stub.Port}")
@@ -228,8 +225,8 @@ Public Class AssistantTests
         Finally
             TestUi.RunUi(Sub() frm.Hide())
             stub.Stop()
-            writeRegistryValue("System\Assistant", "Assistant", saved.Item1)
-            writeRegistryValue("System\Assistant", "GeminiServer", saved.Item2)
+            writeRegistryValue("System\Assistant", "Assistant", saved)
+            TestUi.AssistantHostsOnLoopback()
             InitAssistantModule()
             GeminiApiKey = ""
         End Try
@@ -240,7 +237,6 @@ Public Class AssistantTests
     <Fact>
     Public Sub Delayed_light_command_from_the_provider_is_queued_and_carried_out_later()
         Dim stub = StartAiStub()
-        Dim saved = readRegistryValue("System\Assistant", "OpenAIServer", "https://api.openai.com")
         Dim gpt = AssistantProviders.First(Function(p) p.Name = "ChatGPT")
         Try
             writeRegistryValue("System\Assistant", "OpenAIServer", $"http://{stub.IP}:{stub.Port}")
@@ -259,7 +255,7 @@ Public Class AssistantTests
             Assert.True(WaitFor(Function() m_Aktor.State), "the delayed light command did not run")
         Finally
             stub.Stop()
-            writeRegistryValue("System\Assistant", "OpenAIServer", saved)
+            TestUi.AssistantHostsOnLoopback()
             InitAssistantModule()
             ChatGPTApiKey = ""
             gpt.Model = ""

@@ -238,7 +238,7 @@ Public Class InfoBarTests
                       End Using
                   End Sub)
         Finally
-            writeRegistryValue("System", "UpdateHost", "http://updates.example")
+            writeRegistryValue("System", "UpdateHost", "http://127.0.0.1:9")
             writeRegistryValue("System", "HolidayHost", oldHoliday)
             modInit.TimerDayTakt.Stop()
             public_frmOption = opt

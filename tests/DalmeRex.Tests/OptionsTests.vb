@@ -151,7 +151,7 @@ Public Class OptionsTests
             Assert.True(served.Join(5000))
         Finally
             server.Close()
-            writeRegistryValue("System", "UpdateHost", "http://updates.example")
+            writeRegistryValue("System", "UpdateHost", "http://127.0.0.1:9")
         End Try
     End Sub
 

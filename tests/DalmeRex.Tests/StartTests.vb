@@ -36,6 +36,7 @@ Public Class StartTests
         For Each k As String In {"UpdateHost", "WetterHost", "HolidayHost", "GeoCodingHost", "RadioHost"}
             writeRegistryValue("System", k, "http://127.0.0.1:9")
         Next
+        AssistantHostsOnLoopback()
         writeRegistryValue("System\Controller\starttestctr", "IP", "127.0.0.2")
         writeRegistryValue("System\Controller\starttestctr", "Port", "80")
         writeRegistryValue("System\Controller\starttestctr\Aktor\lichtstarttest", "Port", "1")

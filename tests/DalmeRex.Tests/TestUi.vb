@@ -48,8 +48,25 @@ Friend Module TestUi
                 ' seen once under Mono: the thread ended before it was ready, and the run waited for ever
                 If Not ready.Wait(60000) OrElse startError IsNot Nothing Then Throw New Exception("the test UI thread did not start", startError)
                 s_Thread = t
+                AssistantHostsOnLoopback()
             End Using
         End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Points the AI providers' hosts of the tests' settings at a closed port on this machine: the
+    ''' Speech screen lists the chosen provider's models when it loads, and no test calls an
+    ''' internet host.
+    ''' </summary>
+    Public Sub AssistantHostsOnLoopback()
+        ' qualified: this file is linked into DebugTool.Tests too
+        Dim save As Boolean = Global.DalmeRex.modPublic.SaveSettingsEnabled
+        Global.DalmeRex.modPublic.SaveSettingsEnabled = True
+        For Each h In {"OpenAIServer", "GeminiServer", "ClaudeServer"}
+            Global.DalmeRex.modRegistry.writeRegistryValue("System\Assistant", h, "http://127.0.0.1:9", True)
+        Next
+        Global.DalmeRex.modRegistry.writeRegistryValue("System\Assistant", "OllamaServer", "127.0.0.1", True)
+        Global.DalmeRex.modPublic.SaveSettingsEnabled = save
     End Sub
 
     ''' <summary>
