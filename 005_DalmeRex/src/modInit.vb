@@ -564,6 +564,8 @@ Module modInit
             public_frmHaus.csHausSimulator.initSimulator()
             setStartUpLabel("Lade Benutzereinstellungen...", 1)
             readRegMainParameter()
+            ' The media paths are read now: the libraries load in the background.
+            readAllMediaLibraries()
             If checkFireWallPorts() Then
                 setStartUpLabel("Starte WebServer...", 2)
                 Dim s As String = WifiServerStart()

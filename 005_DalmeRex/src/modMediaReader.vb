@@ -208,6 +208,8 @@ Module modMediaReader
         ' GetFiles runs eagerly, so directory errors are caught here. The Where filter is deferred
         ' and runs later, outside this Try.
         Try
+            ' A folder that is not there (e.g. the default one at the start) holds no files.
+            If Not Directory.Exists(rootPath) Then Return Enumerable.Empty(Of String)()
 
             ' Recursively search the directory and filter by extensions
             Return Directory.GetFiles(rootPath, "*.*", SearchOption.AllDirectories).

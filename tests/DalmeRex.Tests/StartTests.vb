@@ -24,9 +24,9 @@ Public Class StartTests
     ''' Writes the keys a headless start needs (jobs.md §0b): no firewall question, no Chromecast
     ''' search, no controller probing, the update/weather/holiday/geocoding/radio hosts on a closed
     ''' loopback port, and one controller with one actor and one sensor (names in lower case,
-    ''' as Mono's registry returns key names). Returns the new HOME.
+    ''' as Mono's registry returns key names), and the music folder. Returns the new HOME.
     ''' </summary>
-    Private Shared Function MakeHome() As String
+    Private Shared Function MakeHome(music As String) As String
         SystemBoot = False
         SaveSettingsEnabled = True
         writeRegistryValue("", "InstallPath", ExePath)
@@ -41,12 +41,16 @@ Public Class StartTests
         writeRegistryValue("System\Controller\starttestctr\Aktor\lichtstarttest", "Port", "1")
         writeRegistryValue("System\Controller\starttestctr\Sensor\tempstarttest", "Port", "1")
         writeRegistryValue("System\Controller\starttestctr\Sensor\tempstarttest", "Tarif", "none")
+        writeRegistryValue("Multimedia", "MusikPath", music)
+        writeRegistryValue("Multimedia", "MusikFilter", "*.wav")
 
         Dim home As String = Path.Combine(Path.GetTempPath(), "dalmerex-start-" & Guid.NewGuid().ToString("N"))
         Dim src As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".mono", "registry", "CurrentUser", "software", "dalmerex")
         CopyDir(src, Path.Combine(home, ".mono", "registry", "CurrentUser", "software", "dalmerex"))
         ' the test controller stays out of the other tests' settings
         deleteRegistryKey("System\Controller\starttestctr")
+        deleteRegistryValue("Multimedia", "MusikPath")
+        deleteRegistryValue("Multimedia", "MusikFilter")
         Return home
     End Function
 
@@ -100,7 +104,13 @@ Public Class StartTests
         Assert.True(PortFree(webPort), $"port {webPort} is taken by another program")
         Assert.True(PortFree(wifiPort), $"port {wifiPort} is taken by another program")
 
-        Dim home As String = MakeHome()
+        ' A saved music folder: the start reads its library (issue 26), which leaves its cache there.
+        Dim music As String = Path.Combine(Path.GetTempPath(), "dalmerex-startmusic-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(music)
+        Using w As New NAudio.Wave.WaveFileWriter(Path.Combine(music, "01.wav"), New NAudio.Wave.WaveFormat(8000, 16, 1))
+            w.Write(New Byte(7999) {}, 0, 8000)
+        End Using
+        Dim home As String = MakeHome(music)
         Dim output As New StringBuilder
         Dim prog As Process = StartExe(home, "")
         AddHandler prog.OutputDataReceived, Sub(s, e)
@@ -121,6 +131,7 @@ Public Class StartTests
             Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{webPort}/"), 120000),
                         "the web server did not come up: MainInit or the boot timers did not run")
             Assert.False(prog.HasExited, "the program ended during the start: " & output.ToString)
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(music, ".cache.json")), 30000), "the start did not read the music library")
 
             ' Without a licence MainInit leaves the device server off (modInternet.checkFireWallPorts
             ' returns False in Demo mode), so /status is not served.
@@ -150,6 +161,7 @@ Public Class StartTests
             prog.Dispose()
             Try
                 Directory.Delete(home, True)
+                Directory.Delete(music, True)
             Catch
             End Try
         End Try
