@@ -77,6 +77,13 @@ Public Class clsAudioPlayer
     End Property
 
 
+    ''' <summary>The file or stream the player was last started with; empty once it is stopped.</summary>
+    ReadOnly Property CurrentFile As String
+        Get
+            Return m_currentFile
+        End Get
+    End Property
+
     ReadOnly Property isPlaying As Boolean
         Get
             If m_outputAdapter IsNot Nothing Then

@@ -376,7 +376,6 @@ Public Class csListView
 
             ' Wert des Mausrades (positiv für nach oben, negativ für nach unten)
             Dim wheelValue As Integer = CInt(m.WParam.ToInt64() >> 16 And &HFFFF)
-            Dim currentVerticalScrollPos As Integer = NativeMethods.GetScrollPos(Me.Handle, 1) ' Vertikaler Scroll
 
             ' Prüfen, ob wir das Ende des Items erreicht haben
             Dim topVisibleItemIndex As Integer = Me.TopItem.Index
@@ -394,6 +393,8 @@ Public Class csListView
                 ' Unlike scroll-bar messages, a wheel message reports whenever the delta is
                 ' non-zero, even if the position did not change, for example at the top of the
                 ' list.
+                ' Read after the end check: Mono has no user32, and its exception ends the handler.
+                Dim currentVerticalScrollPos As Integer = NativeMethods.GetScrollPos(Me.Handle, 1) ' Vertikaler Scroll
                 RaiseEvent ScrollPositionChanged(Me, New csListViewScrollEventArgs(ScrollType.Vertical, currentVerticalScrollPos, lastVerticalScrollPos))
                 lastVerticalScrollPos = currentVerticalScrollPos
             End If

@@ -627,6 +627,8 @@ Partial Class frmMultimedia
     Private Sub audio_player_TrackChanged(SongInfo As clSongInfo)
         If InvokeRequired Then BeginInvoke(Sub() audio_player_TrackChanged(SongInfo)) : Exit Sub
         Try
+            ' The player started a title (also from the tray, a macro or the web): the flags follow it.
+            mmIsPlay(mmCurType) = True : mmIsPause(mmCurType) = False
             If mmCurType = mmType.Radio Then Exit Sub
             currentSongInfo = SongInfo
             mmFileName(mmType.Musik) = SongInfo.FilePath
@@ -639,6 +641,8 @@ Partial Class frmMultimedia
     Private Sub audio_player_PositionChanged(currentPosition As Double, totalDuration As Double, CurrentTime As String, TotalTime As String)
         If InvokeRequired Then BeginInvoke(Sub() audio_player_PositionChanged(currentPosition, totalDuration, CurrentTime, TotalTime)) : Exit Sub
         If mmCurType = mmType.Musik Then setPlayPosition(PlayerCtrlMusic, currentPosition, totalDuration)
+        ' A stop from elsewhere (tray, macro, web) leaves the player without a file: the flags follow it.
+        If String.IsNullOrEmpty(audio_player.CurrentFile) Then mmIsPlay(mmCurType) = False : mmIsPause(mmCurType) = False
     End Sub
 
     Private Sub audio_player_PlaybackFinished()

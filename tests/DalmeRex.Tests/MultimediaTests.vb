@@ -48,6 +48,20 @@ Public Class MultimediaTests
         End Using
     End Sub
 
+    ''' <summary>A silent MP3 of the given length and sample rate, encoded by Debian's lame.</summary>
+    Private Shared Sub MakeMp3(file As String, seconds As Integer, rate As Integer)
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Dim wav As String = Path.ChangeExtension(file, ".pcm.wav")
+        Using w As New NAudio.Wave.WaveFileWriter(wav, New NAudio.Wave.WaveFormat(rate, 16, 1))
+            Dim buf(rate * 2 * seconds - 1) As Byte
+            w.Write(buf, 0, buf.Length)
+        End Using
+        Using p As Process = Process.Start(New ProcessStartInfo("lame", $"--quiet ""{wav}"" ""{file}""") With {.UseShellExecute = False})
+            Assert.True(p.WaitForExit(60000), "lame did not end")
+        End Using
+        IO.File.Delete(wav)
+    End Sub
+
     ''' <summary>
     ''' A JPEG with camera model, GPS position and date in its EXIF data.
     ''' </summary>
@@ -298,11 +312,15 @@ Public Class MultimediaTests
                           Dim eins = RadioStations.Single(Function(st) st.name = "Testradio Eins")
                           Assert.Equal(128, eins.bitrate)
 
-                          ' paging: the end of the list appends the next stations
-                          Dim scrolled = GetType(frmMultimedia).GetMethod("LV_RadioStation_ScrolledToEnd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                          scrolled.Invoke(f, New Object() {f.LV_RadioStation})
+                          ' paging: the mouse wheel at the end of the list appends the next stations
+                          Dim wndProc = GetType(csListView).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                          Dim wheelAtEnd = Sub()
+                                               f.LV_RadioStation.EnsureVisible(f.LV_RadioStation.Items.Count - 1)
+                                               wndProc.Invoke(f.LV_RadioStation, New Object() {Message.Create(f.LV_RadioStation.Handle, &H20A, New IntPtr(-120 << 16), IntPtr.Zero)})
+                                           End Sub
+                          wheelAtEnd()
                           Assert.Equal(199, f.LV_RadioStation.Items.Count)
-                          scrolled.Invoke(f, New Object() {f.LV_RadioStation})
+                          wheelAtEnd()
                           Assert.Equal(254, f.LV_RadioStation.Items.Count)
                           Assert.Equal("254 von 255", f.lab_mmFileCount(mmType.Radio).Text)
 
@@ -441,15 +459,77 @@ Public Class MultimediaTests
     End Sub
 
     ''' <summary>
-    ''' A Chromecast chosen in the screen's device box (Sharpcaster stand-in) is sent the song's
+    ''' A 20 s MP3 at 22.05 kHz (MPEG-2) plays on past half its length: a seek to 75 % lands at 15 s.
+    ''' </summary>
+    <Fact>
+    Public Sub Player_SeeksInA22kHzMp3()
+        MakeMp3(Path.Combine(m_Root, "Musik", "Album Z", "01.mp3"), 20, 22050)
+        RunUi(Sub()
+                  Dim f = OpenMusicScreen(m_Root)
+                  mmInitPath(mmType.Musik).Filter = "*.mp3"
+                  Try
+                      readMusicLibrary(True)
+                      Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 1))
+                      f.TVMusic.SelectedNode = SongNodes(f.TVMusic.Nodes)(0)
+                      CallPrivate(f.PlayerCtrlMusic, "csCmd_Play_Click", f.PlayerCtrlMusic.csCmd_Play, EventArgs.Empty)
+                      Assert.True(WaitFor(Function() audio_player.isPlaying))
+                      f.webSetPlayPos(15)
+                      Assert.InRange(audio_player.currentPosition, 14.5, 16.0)
+                      Pump(500)
+                      Assert.True(audio_player.isPlaying, $"stopped at {audio_player.currentPosition} s, errors: {String.Join(" | ", ExceptionList)}")
+                  Finally
+                      audio_player.StopPlayback(False)
+                      f.Dispose()
+                  End Try
+              End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The tray's Start/Stop icon toggles the player that the screen started: stop, start, stop.
+    ''' </summary>
+    <Fact>
+    Public Sub TrayStartStop_TogglesThePlayer()
+        MakeMp3(Path.Combine(m_Root, "Musik", "Album Z", "01.mp3"), 20, 44100)
+        RunUi(Sub()
+                  Dim f = OpenMusicScreen(m_Root)
+                  mmInitPath(mmType.Musik).Filter = "*.mp3"
+                  SystemBoot = True
+                  Dim tb As New frmTaskBar
+                  SystemBoot = False
+                  Try
+                      CallPrivate(tb, "frmTaskBar_Load", tb, EventArgs.Empty)
+                      readMusicLibrary(True)
+                      Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 1))
+                      f.playMusic(SongNodes(f.TVMusic.Nodes)(0))
+                      Assert.True(WaitFor(Function() audio_player.isPlaying))
+                      For Each playing As Boolean In {False, True, False}
+                          CallPrivate(tb, "mmCtrlNotiStartStop_Click", tb.mmCtrlNotifyIcon(frmTaskBar.eNotifyItems.StartStop), EventArgs.Empty)
+                          Assert.True(WaitFor(Function() audio_player.isPlaying = playing))
+                          Assert.True(WaitFor(Function() mmIsPlay(mmType.Musik) = playing), $"mmIsPlay stays {mmIsPlay(mmType.Musik)}")
+                      Next
+                  Finally
+                      audio_player.StopPlayback(False)
+                      For Each icon In tb.mmCtrlNotifyIcon
+                          If icon IsNot Nothing Then icon.Dispose()
+                      Next
+                      f.Dispose()
+                  End Try
+              End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A Chromecast that the search finds (the stand-in's locator reads System\ChromecastReceivers),
+    ''' chosen in the screen's device box, is sent the song's
     ''' stream URL, and the stop button stops it there. (On TestUi's thread: the player's awaits
     ''' continue on the caller's context, and off it nobody pumps them.)
     ''' </summary>
     <Fact>
     Public Sub Player_PlaysOnAChromecastAndStops()
         MakeMusicFolder()
-        Dim cast As New clSMController("Fernseher") With {.SMType = eESPType.GoogleChromeCast,
-            .ChromeCastReceiver = New Sharpcaster.Models.ChromecastReceiver With {.Name = "Fernseher", .Address = "127.0.0.2"}}
+        writeRegistryValue("System", "ChromecastReceivers", "Fernseher=127.0.0.2")
+        Dim found = clsGoogleChromeCastPlayer.getChromecastReceiversAsync.Result
+        deleteRegistryValue("System", "ChromecastReceivers")
+        Dim cast As New clSMController("Fernseher") With {.SMType = eESPType.GoogleChromeCast, .ChromeCastReceiver = found.Single(Function(r) r.Address = "127.0.0.2")}
         Dim received = Sharpcaster.Channels.MediaChannel.Received
         modGlobals.SMController.Add(cast)
         RunUi(Sub()

@@ -1,5 +1,6 @@
 ' Stand-in for Sharpcaster (Google Chromecast client library, not served here). A Chromecast is a
-' device: this plain stand-in lets the code run. ChromecastLocator finds no receivers; a
+' device: this plain stand-in lets the code run. ChromecastLocator finds the receivers that the
+' setting HKCU\Software\DalmeRex\System\ChromecastReceivers names ("Name=127.0.0.x;..."); a
 ' ChromecastClient connected to a receiver answers as an idle receiver would (volume 1.0, not
 ' muted, no running application) and accepts launch, load, play, pause, stop and volume commands
 ' without sending anything; MediaChannel.Received lists the loads and stops it was given.
@@ -15,7 +16,16 @@ Namespace Sharpcaster
         End Sub
 
         Public Function FindReceiversAsync(scanTime As TimeSpan, timeout As TimeSpan, maxTime As TimeSpan) As Task(Of IEnumerable(Of ChromecastReceiver))
-            Return Task.FromResult(Of IEnumerable(Of ChromecastReceiver))(New List(Of ChromecastReceiver))
+            Dim found As New List(Of ChromecastReceiver)
+            Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\DalmeRex\System")
+                For Each entry As String In CStr(key?.GetValue("ChromecastReceivers", "")).Split(";"c)
+                    Dim nameIp As String() = entry.Split("="c)
+                    If nameIp.Length <> 2 Then Continue For
+                    found.Add(New ChromecastReceiver With {.Name = nameIp(0).Trim, .Id = nameIp(0).Trim, .Address = nameIp(1).Trim, .Model = "Chromecast (Stand-in)",
+                              .DeviceUri = New Uri($"https://{nameIp(1).Trim}:8009"), .ExtraInformation = New Dictionary(Of String, String) From {{"fn", nameIp(0).Trim}, {"st", "0"}, {"ve", "05"}}})
+                Next
+            End Using
+            Return Task.FromResult(Of IEnumerable(Of ChromecastReceiver))(found)
         End Function
     End Class
 
