@@ -34,6 +34,8 @@ Public Class DebugFormTests
         modSecurity.License.Mode = eLicenseMode.Demo
         isProductivSystem = False
         DebugMode = False
+        ' each form starts, as DebugTool.exe does, with the device server's list empty
+        modGlobals.SMController.Clear()
         CommonTools.modGlobal.WifiPort = m_WifiPort
     End Sub
 
