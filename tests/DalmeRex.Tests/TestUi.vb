@@ -76,7 +76,7 @@ Friend Module TestUi
         EnsureStarted()
         Dim err As Exception = Nothing
         Dim done As New ManualResetEventSlim
-        s_Form.BeginInvoke(New MethodInvoker(Sub()
+        Dim run As New MethodInvoker(Sub()
                                             Dim culture = Thread.CurrentThread.CurrentCulture
                                             Dim uiCulture = Thread.CurrentThread.CurrentUICulture
                                             Try
@@ -89,7 +89,9 @@ Friend Module TestUi
                                                 Thread.CurrentThread.CurrentUICulture = uiCulture
                                                 done.Set()
                                             End Try
-                                        End Sub))
+                                        End Sub)
+        ' called from a body already on the UI thread, it runs at once (as Invoke did)
+        If Thread.CurrentThread Is s_Thread Then run() Else s_Form.BeginInvoke(run)
         ' a dialog nobody answers or a blocking call must not hold the run for ever
         If Not done.Wait(180000) Then Throw New TimeoutException("the test body did not end on the UI thread within 180 s; shown forms: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).Select(Function(f) f.Text)))
         If err IsNot Nothing Then Throw New Exception(err.Message, err)

@@ -11,6 +11,7 @@ Imports System.Threading
 ''' </summary>
 Friend NotInheritable Class Ui
     Private Shared ctx As SynchronizationContext
+    Private Shared uiThread As Thread
     Private Shared ReadOnly gate As New Object
 
     Friend Shared Sub Run(body As Action)
@@ -24,6 +25,7 @@ Friend NotInheritable Class Ui
                                             ' the form's handle lives on this thread
                                             Dim h = Global.SpeechServer.My.MyProject.Forms.frmSpeechMain.Handle
                                             ctx = SynchronizationContext.Current
+                                            uiThread = Thread.CurrentThread
                                         Catch ex As Exception
                                             startError = ex
                                         End Try
@@ -39,15 +41,17 @@ Friend NotInheritable Class Ui
         End SyncLock
         Dim err As Exception = Nothing
         Dim done As New ManualResetEventSlim()
-        ctx.Post(Sub()
-                     Try
-                         body()
-                     Catch ex As Exception
-                         err = ex
-                     Finally
-                         done.Set()
-                     End Try
-                 End Sub, Nothing)
+        Dim run As SendOrPostCallback = Sub(state)
+                                            Try
+                                                body()
+                                            Catch ex As Exception
+                                                err = ex
+                                            Finally
+                                                done.Set()
+                                            End Try
+                                        End Sub
+        ' called from a body already on the UI thread, it runs at once (as Send did)
+        If Thread.CurrentThread Is uiThread Then run(Nothing) Else ctx.Post(run, Nothing)
         ' a dialog or a blocking call on the UI thread must not hold the run for ever
         If Not done.Wait(120000) Then Throw New TimeoutException("the test body did not end on the UI thread within 120 s; open forms: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Text)))
         If err IsNot Nothing Then Throw New Exception(err.Message, err)
