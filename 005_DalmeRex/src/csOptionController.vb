@@ -48,6 +48,7 @@ Public Class csOptionController
 
     Private Property m_Controller As clSMController = Nothing
     Private Property m_FillList As Boolean = False
+    Private Property m_MapSelect As Boolean = False ' a list selection made by a port-map click leaves the map's own selection
     Private Property LV_ControllerSorter As New ListViewColumnSorter With {.SortColumn = eLVControllerSubItems.Host, .Order = SortOrder.Ascending}
     Private Property LV_AktorSorter As New ListViewColumnSorter
     Private Property LV_SensorSorter As New ListViewColumnSorter
@@ -355,7 +356,7 @@ Public Class csOptionController
     Private Sub LV_Aktor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LV_Aktor.SelectedIndexChanged
         Try
             Dim aktor As clDalmeRex_Aktor = getSelectedAktor()
-            If aktor Is Nothing OrElse aktor.Port < 0 Then Exit Sub
+            If m_MapSelect OrElse aktor Is Nothing OrElse aktor.Port < 0 Then Exit Sub
             If MotorAktors.Contains(aktor.Funktion) Then
                 RaiseEvent showActivMotor(aktor.Port)
             Else
@@ -458,7 +459,7 @@ Public Class csOptionController
     Private Sub LV_Sensor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LV_Sensor.SelectedIndexChanged
         Try
             Dim sensor As clDalmeRex_Sensor = getSelectedSensor()
-            If sensor Is Nothing OrElse sensor.Port < 0 Then Exit Sub
+            If m_MapSelect OrElse sensor Is Nothing OrElse sensor.Port < 0 Then Exit Sub
             If DigitalSensors.Contains(sensor.Funktion) OrElse sensor.Funktion = eSensorFunktion.Counter Then
                 RaiseEvent showActivInport(sensor.Port)
             End If
@@ -569,7 +570,9 @@ Public Class csOptionController
         If tag Is Nothing Then Exit Sub
         For Each itm As ListViewItem In LV.Items
             If itm.Tag Is tag Then
+                m_MapSelect = True
                 itm.Selected = True
+                m_MapSelect = False
                 itm.EnsureVisible()
                 Exit For
             End If

@@ -150,6 +150,60 @@ Public Class DeviceJobsTests
         End Try
     End Sub
 
+    ''' <summary>Calls a protected On&lt;name&gt; of a control, as Windows would raise it.</summary>
+    Private Shared Sub Raise(c As Control, name As String, e As EventArgs)
+        c.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>A private property (WithEvents fields are ones) of the port map or of a port's graphics.</summary>
+    Private Shared Function Member(o As Object, name As String) As Object
+        Return o.GetType.GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(o)
+    End Function
+
+    ' Issue 37: on the controller page a motor relay and an output clicked in the port map stay
+    ' selected while their actor is selected in the list, so a drive time and a port mode chosen
+    ' for them reach the board; an actor clicked in the list shows its ports in the map.
+    <Fact>
+    Public Sub Port_map_click_on_a_port_with_an_actor_sends_drive_time_and_port_mode()
+        Dim c = StartBoard("Ctrl37", "127.0.0.37")
+        m_Boards(0).Setup(8, 8, 1, 0, 0, 0)
+        c.Aktor.Add(New clDalmeRex_Aktor With {.Name = "Rollo37", .Port = 0, .Funktion = eAktorFunktion.Motor, .Controller = c})
+        c.Aktor.Add(New clDalmeRex_Aktor With {.Name = "Licht37", .Port = 3, .Funktion = eAktorFunktion.OnOff, .Controller = c})
+        TestUi.RunUi(Sub()
+                         Using f As New frmOption With {.ShowInTaskbar = False}
+                             f.Show()
+                             modSecurity.License.Mode = eLicenseMode.Full ' the screen reads the (missing) licence as it opens
+                             Dim page = f.ctrOptionController, map = f.ctrlDalmeRex
+                             page.refresh_LV_Controller()
+                             page.LV_Controller.Items(0).Selected = True
+                             Dim ports = CType(Member(map, "m_GraphikOutPort"), IList)
+                             Assert.True(TestUi.WaitFor(Function() c.OutPort.Count = 8 AndAlso ports.Count = 8), "the page did not read the board")
+                             Dim clickRelay = Sub(i As Integer)
+                                                  Dim r = CType(Member(ports(i), "Relais"), Drawing2D.GraphicsPath).GetBounds
+                                                  Dim e As New MouseEventArgs(MouseButtons.Left, 1, CInt(r.X + r.Width / 2), CInt(r.Y + r.Height / 2), 0)
+                                                  Raise(map.PicBox, "OnMouseMove", e)
+                                                  Raise(map.PicBox, "OnMouseDown", e)
+                                              End Sub
+                             clickRelay(0)
+                             Assert.Equal("Rollo37", page.LV_Aktor.SelectedItems(0).Text)
+                             Dim drive = CType(Member(map, "cbo_DriveTime"), ComboBox)
+                             drive.SelectedItem = 45
+                             Raise(drive, "OnDropDownClosed", EventArgs.Empty)
+                             Assert.True(TestUi.WaitFor(Function() CInt(Board(c)("Status")("Motor")("Port")(0)("DriveTime")) = 45), "no /MotorTime")
+
+                             clickRelay(3)
+                             Assert.Equal("Licht37", page.LV_Aktor.SelectedItems(0).Text)
+                             Dim mode = CType(Member(map, "cbo_OutPortMode"), ComboBox)
+                             mode.SelectedIndex = 1
+                             Raise(mode, "OnDropDownClosed", EventArgs.Empty)
+                             Assert.True(TestUi.WaitFor(Function() CInt(Board(c)("Status")("OutPort")("Port")(3)("Mode")) = eOutPortMode.Schalter), "no /OutPortProperties")
+
+                             page.LV_Aktor.Items.Cast(Of ListViewItem).Single(Function(x) x.Text = "Rollo37").Selected = True
+                             Assert.Equal({True, True, False}, {0, 1, 3}.Select(Function(i) CBool(Member(ports(i), "Selected"))))
+                         End Using
+                     End Sub)
+    End Sub
+
     ''' <summary>A one-second WAV file.</summary>
     Private Shared Function MakeSong() As String
         Dim file = Path.Combine(Path.GetTempPath, $"devjobs-{Guid.NewGuid:N}.wav")
