@@ -159,6 +159,31 @@ Public Class DeviceJobsTests
         Return file
     End Function
 
+    ' Issue 33, gap 3: the master blinds' "Verschatten" drives a window whose motor is the cover
+    ' of a Shelly Plus 2PM; the Shelly's answer counts as done, so the window shows the position
+    ' and its controller stays alive.
+    <Fact>
+    Public Sub Master_blinds_drive_a_shelly_cover_and_the_window_follows()
+        Dim c = StartBoard("shellyplus2pm-33", "127.0.0.13", "plus2pm")
+        c.Aktor.Add(New clDalmeRex_Aktor With {.Name = "Rollo33", .Port = 0, .Funktion = eAktorFunktion.Motor, .Controller = c})
+        Dim fp As New clFensterParameter With {.Name = "Fenster33", .hasMotor = True, .Motor = "Rollo33"}
+        fp.Sun.DownOnOff = True : fp.Sun.PosDown = 30 : fp.Sun.AngleDown = 0
+        FensterPar.Add(fp)
+        modSecurity.License.Mode = eLicenseMode.Full
+        TestUi.RunUi(Sub()
+                         Using f As New Form With {.ShowInTaskbar = False}
+                             Dim m As New csHausMaster
+                             f.Controls.Add(m)
+                             f.Show()
+                             m.rbManHaus.Checked = True
+                             m.btn_ManVerschatten.PerformClick()
+                             Assert.True(TestUi.WaitFor(Function() fp.CurPos = 30, 10000), $"window at {fp.CurPos}, Shelly cover at {Board(c)("CoverPos")}")
+                         End Using
+                     End Sub)
+        Assert.Equal(70, CInt(Board(c)("CoverPos")))
+        Assert.True(c.Alive, "the Shelly was marked not alive")
+    End Sub
+
     ' Issue 9, job 3: the player set to a network speaker sends it the program's stream URL, which
     ' the speaker fetches from the device server.
     <Fact>
