@@ -188,4 +188,28 @@ Public Class DebugFormTests
         End Try
     End Sub
 
+    ' Issue 33, gap 5: a board reports its boot once: of two command answers only the first
+    ' gives "Booting..." in the board log.
+    <Fact>
+    Public Sub Board_boot_is_logged_once()
+        writeRegistryValue("System\Controller\dbgctrl", "IP", "127.0.0.9")
+        Try
+            TestUi.RunUi(Sub()
+                             Using f As New DebugForm
+                                 f.Show()
+                                 modSecurity.License.Mode = eLicenseMode.Full
+                                 EnterHost(f, "127.0.0.9")
+                                 f.txt_Motor.Text = "0"
+                                 Click(f.cmdRollReset)
+                                 Click(f.cmdRollReset)
+                                 Dim lines = Function(part As String) f.CsListBox3.Lines.Count(Function(l) l.Contains("Host=127.0.0.9  " & part))
+                                 Assert.True(TestUi.WaitFor(Function() lines("In=") = 2, 10000), "two answers not logged: " & f.CsListBox3.Text)
+                                 Assert.Equal(1, lines("Booting..."))
+                             End Using
+                         End Sub)
+        Finally
+            My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\DalmeRex\System\Controller\dbgctrl", False)
+        End Try
+    End Sub
+
 End Class
