@@ -379,8 +379,8 @@ Public Module clsAudioTools
             End If
 
             ' 1. Öffne beide MP3-Dateien als MP3FileReader und lese sie ein
-            Using reader1 As New Mp3FileReader(mp3File1)
-                Using reader2 As New Mp3FileReader(mp3File2)
+            Using reader1 As New Mp3FileReader(mp3File1, Function(f) New Msacm32.Mp3FrameDecompressor(f))
+                Using reader2 As New Mp3FileReader(mp3File2, Function(f) New Msacm32.Mp3FrameDecompressor(f))
 
                     ' Mp3FileReader yields decoded PCM, so Length and Read deal in PCM bytes, not
                     ' MP3 bytes. Both inputs are decoded here and written as raw PCM into a single
@@ -444,7 +444,7 @@ Public Module clsAudioTools
     Private Function ConvertMp3ToWav(mp3File As String) As Byte()
         Try
             Dim ms As New MemoryStream()
-            Using reader As New Mp3FileReader(mp3File)
+            Using reader As New Mp3FileReader(mp3File, Function(f) New Msacm32.Mp3FrameDecompressor(f))
                 Dim writer As New WaveFileWriter(ms, New WaveFormat(reader.Mp3WaveFormat.SampleRate, 16, reader.Mp3WaveFormat.Channels))
 
                 Dim fileLength As Integer = CInt(reader.Length)

@@ -232,8 +232,8 @@ Module modAudioTools
                 System.IO.File.Copy(mp3File1, mp3OutFile)
                 Exit Sub
             End If
-            Using reader = New Mp3FileReader(mp3File1)
-                Using reader2 = New Mp3FileReader(mp3File2)
+            Using reader = New Mp3FileReader(mp3File1, Function(f) New Msacm32.Mp3FrameDecompressor(f))
+                Using reader2 = New Mp3FileReader(mp3File2, Function(f) New Msacm32.Mp3FrameDecompressor(f))
                     Dim ln = CInt(reader.Length)
                     Dim reader1Bytes As Byte() = New Byte(ln) {}
                     reader.Read(reader1Bytes, 0, ln)
@@ -285,7 +285,7 @@ Module modAudioTools
     Friend Function ConvertMp3ToWav(mp3File As String) As Byte()
         Try
             Dim ms = New System.IO.MemoryStream()
-            Using reader = New Mp3FileReader(mp3File)
+            Using reader = New Mp3FileReader(mp3File, Function(f) New Msacm32.Mp3FrameDecompressor(f))
                 Dim waveFileWriter = New WaveFileWriter(ms, New NAudio.Wave.WaveFormat(reader.Mp3WaveFormat.SampleRate, 16, reader.Mp3WaveFormat.Channels))
                 Dim ln = CInt(reader.Length)
                 Dim readerBytes As Byte() = New Byte(ln) {}

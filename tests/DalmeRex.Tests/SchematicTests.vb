@@ -218,4 +218,52 @@ Public Class SchematicTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The sheet of the schematic screen: the X10 key "TV" drives its remote contact, wired to a
+    ''' message component that speaks "Guten Tag" (after ringTone, "" for none) when its input goes on.
+    ''' Saved and loaded as the program does. Returns the player of the spoken messages.
+    ''' </summary>
+    Private Shared Function SpeakingSheet(sch As frmSchaltplan, mm As frmMultimedia, ringTone As String) As Func(Of clsAudioPlayer)
+        ' the voices and the ring tones as the program's start loads them; without Media beside the
+        ' exe (the test host) it lists those of the working folder's Media (the test's output)
+        Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+        clsAudioTools.initVoiceAudio()
+        Assert.True(WaitFor(Function() clsAudioTools.VoiceSpeaker.Count > 0, 30000), "no voices")
+        ' the ring tones ship beside the exe; in process the exe is the test host
+        modGlobals.RingToneMediaPath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Media")
+        mm.ctlMediaSettings.onoff_RemoteControl.Value = True
+        modX10.stopX10Receifer()
+        Dim ed = sch.csSchaltplanEditor
+        Dim contact As New clComponentObject(eCompType.Kontakt, New PointF(100, 100), False) With {.ID = 901, .SensorName = "TV"}
+        Dim pin = contact.Outport : pin.NetID = 1 : contact(contact.PinCount - 1) = pin
+        Dim msg As New clComponentObject(eCompType.Meldung, New PointF(200, 100), False) With {.ID = 902, .Message = "Guten Tag", .VoiceActive = True, .VoiceActionEventOn = True, .VoiceAlarmMedia = ringTone}
+        pin = msg(0) : pin.NetID = 1 : msg(0) = pin
+        ed.Sheets(0).Component.Add(contact)
+        ed.Sheets(0).Component.Add(msg)
+        ed.Sheets(0).Wire.Add(New clWireObject(New PointF(150, 100), New PointF(200, 100)) With {.NetID = 1})
+        ed.saveObjectsToReg()
+        ed.loadObjectsFromReg()
+        SystemReady = True
+        Dim prop = GetType(clsAudioTools).GetProperty("m_Player", BindingFlags.NonPublic Or BindingFlags.Static)
+        Return Function() CType(prop.GetValue(Nothing), clsAudioPlayer)
+    End Function
+
+    ' Issue 35, gap 1: the X10 key speaks the message with the ring tone before it: the file played
+    ' holds the gong and the spoken message (both MP3s decoded and mixed without Windows' ACM).
+    <Fact>
+    Public Sub X10_key_speaks_the_message_after_its_ring_tone()
+        OptionsTests.WithX10Screens(Sub(mm, info, sch)
+                                        Dim player = SpeakingSheet(sch, mm, "Gong.mp3")
+                                        Dim played = Path.Combine(Path.GetTempPath(), "audioRingAndMessage902.mp3")
+                                        File.Delete(played)
+                                        X10_Event("MTTV", X10KeyState.X10KEY_ON, 1)
+                                        Assert.True(WaitFor(Function() player().isPlaying, 30000), $"nothing played: {String.Join(" | ", ExceptionList)}")
+                                        Assert.Equal(played, player().CurrentFile)
+                                        Dim seconds = Function(f As String) TagLib.File.Create(f).Properties.Duration.TotalSeconds
+                                        Dim both = seconds(Path.Combine(modGlobals.RingToneMediaPath, "Gong.mp3")) + seconds(Path.Combine(Path.GetTempPath(), "audioMessage902.mp3"))
+                                        Assert.InRange(seconds(played), both - 0.2, both + 0.2)
+                                        Assert.True(WaitFor(Function() Not player().isPlaying, 15000), "the message did not end")
+                                    End Sub)
+    End Sub
+
 End Class

@@ -22,7 +22,7 @@ Namespace CSCore.Codecs
                 Case ".aif", ".aiff", ".aifc"
                     Return New SampleToIeeeFloat32(New NAudioSampleSource(New NAudio.Wave.AiffFileReader(filename)))
                 Case ".mp3", ".mp2", ".mp1", ".mpga", ".mpeg"
-                    ' NLayer decodes MPEG-2/2.5 (below 32 kHz) to half the frames and noise: lame decodes those.
+                    ' MPEG-2/2.5 (below 32 kHz) are decoded by lame.
                     Using probe As New NLayer.MpegFile(filename)
                         If probe.SampleRate < 32000 Then Return New SampleToIeeeFloat32(New NAudioSampleSource(New NAudio.Wave.WaveFileReader(LameDecode(filename))))
                     End Using
