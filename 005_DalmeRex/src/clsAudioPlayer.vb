@@ -589,6 +589,8 @@ Public Class clsAudioPlayer
             m_manualStop = True
 
             If m_outputAdapter IsNot Nothing Then
+                RemoveHandler m_outputAdapter.PlaybackFinished, AddressOf OnAdapterPlaybackFinished
+                RemoveHandler m_outputAdapter.MediaInfoChanged, AddressOf OnAdapterMediaInfoChanged
                 m_outputAdapter.Dispose()
                 m_outputAdapter = Nothing
 

@@ -266,4 +266,25 @@ Public Class SchematicTests
                                     End Sub)
     End Sub
 
+    ' Issue 35, gap 2: a spoken message that ends (its player is disposed as it ends) throws
+    ' nothing on the playback thread, which would end the program, and the key speaks it again.
+    ' The test host outlives such an exception, so the test sees it as the sound output does: the
+    ' end of the message, told by the adapter, reaches a handler added after the player's.
+    <Fact>
+    Public Sub X10_key_speaks_the_message_twice_in_a_row()
+        OptionsTests.WithX10Screens(Sub(mm, info, sch)
+                                        Dim player = SpeakingSheet(sch, mm, "")
+                                        Dim adapter = GetType(clsAudioPlayer).GetProperty("m_outputAdapter", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                        Dim told = 0
+                                        For i = 1 To 2
+                                            X10_Event("MTTV", X10KeyState.X10KEY_ON, 1)
+                                            Assert.True(WaitFor(Function() player().isPlaying, 30000), $"message {i} not played: {String.Join(" | ", ExceptionList)}")
+                                            AddHandler CType(adapter.GetValue(player()), LocalAudioAdapter).MediaInfoChanged, Sub(s, e) Threading.Interlocked.Increment(told)
+                                            Assert.True(WaitFor(Function() Not player().isPlaying, 15000), $"message {i} did not end")
+                                            Assert.True(WaitFor(Function() told = i, 5000), $"the end of message {i} threw on the playback thread")
+                                            X10_Event("MTTV", X10KeyState.X10KEY_OFF, 1)
+                                        Next
+                                    End Sub)
+    End Sub
+
 End Class
