@@ -97,6 +97,30 @@ Public Class SpeechServerTests
         End Try
     End Sub
 
+    ' Issue 35, gap 3: the stop words a second start hands over are listed in the window, as the
+    ' wake words are.
+    <Fact>
+    Public Sub Job1_SecondStartListsItsStopWords()
+        Ui.Run(Sub()
+                   Dim saved = (modSpeechRecognizer.BrakeWords, modSpeechRecognizer.hideForm)
+                   Dim frm = Global.SpeechServer.My.MyProject.Forms.frmSpeechMain
+                   Try
+                       ' running hidden (as DalmeRex starts it), its window lists the stop words of its start
+                       modSpeechRecognizer.hideForm = True
+                       modSpeechRecognizer.BrakeWords = New List(Of String) From {"stop", "halt", "Abbruch"}
+                       frm.showBrakeWords()
+                       Dim app As New Global.SpeechServer.My.MyApplication()
+                       Dim nextInstance = GetType(Global.SpeechServer.My.MyApplication).GetMethod("MyApplication_StartupNextInstance", BindingFlags.NonPublic Or BindingFlags.Instance)
+                       Dim args As New ApplicationServices.StartupNextInstanceEventArgs(New ObjectModel.ReadOnlyCollection(Of String)({"brakewords=ende"}), False)
+                       nextInstance.Invoke(app, New Object() {app, args})
+                       Assert.Equal(New String() {"ende"}, frm.LstBrakeWords.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToArray())
+                   Finally
+                       modSpeechRecognizer.BrakeWords = saved.Item1
+                       modSpeechRecognizer.hideForm = saved.Item2
+                   End Try
+               End Sub)
+    End Sub
+
     ' Jobs 2-4 in one pass: UDP audio from a loopback microphone is cut into utterances, a wake word
     ' tells DalmeRex, the next utterance is transcribed and sent to DalmeRex (AnalyseText), its answer
     ' is spoken to a file the speaker from the room settings fetches over HTTP, and a stop word stops it.

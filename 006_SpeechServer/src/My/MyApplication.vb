@@ -5,6 +5,7 @@ Partial Friend Class MyApplication
         ' Only keys on the new command line change; omitted settings keep their earlier values.
         Call init(e.CommandLine.ToArray())
         Call frmSpeechMain.showWakeWords()
+        Call frmSpeechMain.showBrakeWords()
     End Sub
 
     Private Sub MyApplication_Startup(sender As Object, e As ApplicationServices.StartupEventArgs) Handles Me.Startup
