@@ -267,8 +267,9 @@ Partial Module modJavaScripte
             For ne As Integer = 0 To RaumPar.Count - 1
                 With RaumPar(ne)
                     ' The tariff comes from the sensor registered under the room name, and it
-                    ' selects the kWh price for all cost figures of this room.
-                    Dim tarif As Integer = getSensor(.Name).Tarif
+                    ' selects the kWh price for all cost figures of this room. Without such a
+                    ' sensor the tariff is none, and none has no price (KiloWattHourPrice).
+                    Dim tarif As Integer = If(getSensor(.Name)?.Tarif, ePowerTarif.none)
                     ' Graph holds the index of the first diagram graph fed by the room's power
                     ' sensor, or -1 when none is. It is the same index used for GraphData and
                     ' GraphProp.
@@ -288,10 +289,10 @@ Partial Module modJavaScripte
                                    ",HeizIsOn:" & .HeatingIsOn.ToString.ToLower &
                                    ",isL:" & (.Power.Sensor <> "---").ToString.ToLower &
                                   ",Lw:'" & Format(.Power.Wert, "0.0W") & " / Tarif " & tarif.ToString &
-                                  "',Lzt:'" & Format(.Power.ZählerTag, "0.0kWh / ") & Format(.Power.ZählerTag * KiloWattStundenPreis(tarif), "0.00") &
-                                  "',Lzw:'" & Format(.Power.ZählerWoche, "0.0kWh / ") & Format(.Power.ZählerWoche * KiloWattStundenPreis(tarif), "0.00") &
-                                  "',Lzm:'" & Format(.Power.ZählerMonat, "0.0kWh / ") & Format(.Power.ZählerMonat * KiloWattStundenPreis(tarif), "0.00") &
-                                  "',Lzj:'" & Format(.Power.ZählerJahr, "0.0kWh / ") & Format(.Power.ZählerJahr * KiloWattStundenPreis(tarif), "0.00") &
+                                  "',Lzt:'" & Format(.Power.ZählerTag, "0.0kWh / ") & Format(.Power.ZählerTag * KiloWattHourPrice(tarif).HT, "0.00") &
+                                  "',Lzw:'" & Format(.Power.ZählerWoche, "0.0kWh / ") & Format(.Power.ZählerWoche * KiloWattHourPrice(tarif).HT, "0.00") &
+                                  "',Lzm:'" & Format(.Power.ZählerMonat, "0.0kWh / ") & Format(.Power.ZählerMonat * KiloWattHourPrice(tarif).HT, "0.00") &
+                                  "',Lzj:'" & Format(.Power.ZählerJahr, "0.0kWh / ") & Format(.Power.ZählerJahr * KiloWattHourPrice(tarif).HT, "0.00") &
                                   "',TcOn:" & .TimeControlOnOff.ToString.ToLower &
                                   ",Tcl:'" & .getTimeProgsAsString &
                                    "',Graph:" & CStr(ix) & "}" & vbCrLf
@@ -301,16 +302,17 @@ Partial Module modJavaScripte
             htmlString &= "var FensterPar = new Array();" & vbCrLf
             For ne As Integer = 0 To FensterPar.Count - 1
                 With FensterPar(ne)
-                    ' The newest event log entry feeds Alz. An empty log throws here. The Catch
-                    ' then returns only the script built so far, without this and all later
-                    ' windows and without the whole LichtPar list.
-                    Dim lr As clFensterEventLog = .EventLog(.EventLog.Count - 1)
-                    Dim lZeit As Date = lr.Time
+                    ' The newest event log entry feeds Alz. A window that never moved has an
+                    ' empty log and an empty Alz.
+                    Dim lr As clFensterEventLog = .EventLog.LastOrDefault
+                    Dim lZeit As Date = If(lr?.Time, Date.MinValue)
                     Dim sAngle As Single = public_frmHaus.csHausEditor.SonnenWinkelHaus
                     Dim lString As String
                     ' Entries from today show 'Heute' with the time. Older ones show the weekday
                     ' abbreviation with the time.
-                    If lZeit.Date = Now.Date Then
+                    If lr Is Nothing Then
+                        lString = ""
+                    ElseIf lZeit.Date = Now.Date Then
                         lString = "Heute " & Format(lZeit, "HH:mm")
                     Else
                         lString = Format(lZeit, "ddd HH:mm")
@@ -384,7 +386,7 @@ Partial Module modJavaScripte
                 With LichtPar(ne)
                     ' Tariff and Graph index are found as for rooms: by the light's name, and by
                     ' the first graph fed by its power sensor, with -1 when there is none.
-                    Dim tarif As Integer = getSensor(.Name).Tarif
+                    Dim tarif As Integer = If(getSensor(.Name)?.Tarif, ePowerTarif.none)
                     Dim ix As Integer = -1
                     For px As Integer = 0 To Diagr.GraphCount - 1
                         If Diagr.GraphSource(px) = .Power.Sensor Then
@@ -403,10 +405,10 @@ Partial Module modJavaScripte
                                                               & ",LuxOn:" & .fx.CopyLuxOnOff.ToString.ToLower _
                                                               & ",isL:" & (.Power.Sensor <> "---").ToString.ToLower _
                                                               & ",Lw:'" & Format(.Power.Wert, "0.0W") & " / Tarif " & tarif.ToString _
-                                                              & "',Lzt:'" & Format(.Power.ZählerTag, "0.0kWh / ") & Format(.Power.ZählerTag * KiloWattStundenPreis(tarif), "0.00") _
-                                                              & "',Lzw:'" & Format(.Power.ZählerWoche, "0.0kWh / ") & Format(.Power.ZählerWoche * KiloWattStundenPreis(tarif), "0.00") _
-                                                              & "',Lzm:'" & Format(.Power.ZählerMonat, "0.0kWh / ") & Format(.Power.ZählerMonat * KiloWattStundenPreis(tarif), "0.00") _
-                                                              & "',Lzj:'" & Format(.Power.ZählerJahr, "0.0kWh / ") & Format(.Power.ZählerJahr * KiloWattStundenPreis(tarif), "0.00") _
+                                                              & "',Lzt:'" & Format(.Power.ZählerTag, "0.0kWh / ") & Format(.Power.ZählerTag * KiloWattHourPrice(tarif).HT, "0.00") _
+                                                              & "',Lzw:'" & Format(.Power.ZählerWoche, "0.0kWh / ") & Format(.Power.ZählerWoche * KiloWattHourPrice(tarif).HT, "0.00") _
+                                                              & "',Lzm:'" & Format(.Power.ZählerMonat, "0.0kWh / ") & Format(.Power.ZählerMonat * KiloWattHourPrice(tarif).HT, "0.00") _
+                                                              & "',Lzj:'" & Format(.Power.ZählerJahr, "0.0kWh / ") & Format(.Power.ZählerJahr * KiloWattHourPrice(tarif).HT, "0.00") _
                                                               & "',TcOn:" & .TimeControlOnOff.ToString.ToLower _
                                                               & ",Tcl:'" & .getTimeProgsAsString _
                                                               & "',Elog:'" & .getEventLogAsString _

@@ -150,6 +150,39 @@ Public Class WebServerTests
         End Using
     End Sub
 
+    ' Issue 34: the house page's data script holds every room, window and light of a house whose
+    ' room has no sensor of its name (the power sensor has a name of its own) and whose light's
+    ' sensor of its name has no tariff; a window that never moved has an empty event log.
+    <Fact>
+    Public Sub HouseScriptHoldsRoomsWindowsLights_WithOtherSensorNames()
+        Dim oldHaus As frmHaus = public_frmHaus, oldDiagramm As frmDiagramm = public_frmDiagramm
+        RunUi(Sub()
+                  public_frmHaus = mainForms.OfType(Of frmHaus).Single
+                  public_frmDiagramm = mainForms.OfType(Of frmDiagramm).Single
+              End Sub)
+        Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", 80, True)
+        ctrl.Sensor.Add(New clDalmeRex_Sensor With {.Name = "Strom WZ", .Funktion = eSensorFunktion.Power, .Tarif = ePowerTarif.Tarif2, .Controller = ctrl})
+        ctrl.Sensor.Add(New clDalmeRex_Sensor With {.Name = "Stehlampe", .Funktion = eSensorFunktion.Power, .Controller = ctrl})
+        SMController.Add(ctrl)
+        RaumPar.Clear()
+        Dim room As New clRaumParameter("Wohnzimmer")
+        room.Power.Sensor = "Strom WZ"
+        RaumPar.Add(room)
+        FensterPar.Add(New clFensterParameter With {.Name = "Fenster WZ", .Raum = "Wohnzimmer"})
+        LichtPar.Add(New clLichtParameter With {.Name = "Stehlampe", .Raum = "Wohnzimmer", .Aktor = "L1"})
+        Try
+            Assert.Equal(HttpStatusCode.OK, Login("anna", "geheim").StatusCode)
+            Dim script As String = GetText("ScriptHausParameter.js")
+            Assert.Contains("RaumPar[0] = {Name:'Wohnzimmer'", script)
+            Assert.Contains("FensterPar[0] = {Name:'Fenster WZ',Raum:'Wohnzimmer'", script)
+            Assert.Contains("LichtPar[0] = {Name:'Stehlampe',Raum:'Wohnzimmer',LiOn:false", script)
+        Finally
+            RaumPar.Clear()
+            public_frmHaus = oldHaus
+            public_frmDiagramm = oldDiagramm
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SetValueSwitchesTheRoomTimeProgram()
         RaumPar.Clear()
