@@ -128,8 +128,8 @@ Public Class WebServerTests
         Next
     End Sub
 
-    ' Behind the licence: the switch, banner and icon images of the pages come back, and a click
-    ' on a light's switch (the request switchOnOff sends) reaches its board.
+    ' Behind the licence: the switch (off and on), banner, icon, tool and light images of the pages
+    ' come back, and a click on a light's switch (the request switchOnOff sends) reaches its board.
     <Fact>
     Public Sub PageImagesComeBack_LightSwitchReachesBoard()
         modSecurity.License.Mode = eLicenseMode.Full
@@ -140,7 +140,7 @@ Public Class WebServerTests
             LichtPar.Add(New clLichtParameter With {.Name = "Stehlampe", .Aktor = "L1"})
             Dim page As String = Login("anna", "geheim").Content.ReadAsStringAsync().Result
             Assert.Contains("panorama2.jpg", page)
-            For Each image In {"OnOff1.png", "panorama2.jpg", "icon.png"}
+            For Each image In {"OnOff1.png", "OnOff2.png", "panorama2.jpg", "icon.png", "Werkzeug.png", "LichtOn.png", "LichtOff.png"}
                 Dim response As HttpResponseMessage = m_client.GetAsync(image).Result
                 Assert.Equal(HttpStatusCode.OK, response.StatusCode)
                 Assert.StartsWith("image/", response.Content.Headers.ContentType.MediaType)
