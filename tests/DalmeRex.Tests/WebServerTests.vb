@@ -128,8 +128,8 @@ Public Class WebServerTests
         Next
     End Sub
 
-    ' Behind the licence: the switch, banner and icon images of the pages come back, and a click
-    ' on a light's switch (the request switchOnOff sends) reaches its board.
+    ' Behind the licence: the switch (off and on), banner, icon, tool and light images of the pages
+    ' come back, and a click on a light's switch (the request switchOnOff sends) reaches its board.
     <Fact>
     Public Sub PageImagesComeBack_LightSwitchReachesBoard()
         modSecurity.License.Mode = eLicenseMode.Full
@@ -140,7 +140,7 @@ Public Class WebServerTests
             LichtPar.Add(New clLichtParameter With {.Name = "Stehlampe", .Aktor = "L1"})
             Dim page As String = Login("anna", "geheim").Content.ReadAsStringAsync().Result
             Assert.Contains("panorama2.jpg", page)
-            For Each image In {"OnOff1.png", "panorama2.jpg", "icon.png"}
+            For Each image In {"OnOff1.png", "OnOff2.png", "panorama2.jpg", "icon.png", "Werkzeug.png", "LichtOn.png", "LichtOff.png"}
                 Dim response As HttpResponseMessage = m_client.GetAsync(image).Result
                 Assert.Equal(HttpStatusCode.OK, response.StatusCode)
                 Assert.StartsWith("image/", response.Content.Headers.ContentType.MediaType)
@@ -148,6 +148,39 @@ Public Class WebServerTests
             GetText("setValue_Licht_0_LiOn_true")
             Assert.True(board.Saw("/OutPortState", """State"":true"))
         End Using
+    End Sub
+
+    ' Issue 34: the house page's data script holds every room, window and light of a house whose
+    ' room has no sensor of its name (the power sensor has a name of its own) and whose light's
+    ' sensor of its name has no tariff; a window that never moved has an empty event log.
+    <Fact>
+    Public Sub HouseScriptHoldsRoomsWindowsLights_WithOtherSensorNames()
+        Dim oldHaus As frmHaus = public_frmHaus, oldDiagramm As frmDiagramm = public_frmDiagramm
+        RunUi(Sub()
+                  public_frmHaus = mainForms.OfType(Of frmHaus).Single
+                  public_frmDiagramm = mainForms.OfType(Of frmDiagramm).Single
+              End Sub)
+        Dim ctrl As New clSMController("Ctrl1", "127.0.0.2", 80, True)
+        ctrl.Sensor.Add(New clDalmeRex_Sensor With {.Name = "Strom WZ", .Funktion = eSensorFunktion.Power, .Tarif = ePowerTarif.Tarif2, .Controller = ctrl})
+        ctrl.Sensor.Add(New clDalmeRex_Sensor With {.Name = "Stehlampe", .Funktion = eSensorFunktion.Power, .Controller = ctrl})
+        SMController.Add(ctrl)
+        RaumPar.Clear()
+        Dim room As New clRaumParameter("Wohnzimmer")
+        room.Power.Sensor = "Strom WZ"
+        RaumPar.Add(room)
+        FensterPar.Add(New clFensterParameter With {.Name = "Fenster WZ", .Raum = "Wohnzimmer"})
+        LichtPar.Add(New clLichtParameter With {.Name = "Stehlampe", .Raum = "Wohnzimmer", .Aktor = "L1"})
+        Try
+            Assert.Equal(HttpStatusCode.OK, Login("anna", "geheim").StatusCode)
+            Dim script As String = GetText("ScriptHausParameter.js")
+            Assert.Contains("RaumPar[0] = {Name:'Wohnzimmer'", script)
+            Assert.Contains("FensterPar[0] = {Name:'Fenster WZ',Raum:'Wohnzimmer'", script)
+            Assert.Contains("LichtPar[0] = {Name:'Stehlampe',Raum:'Wohnzimmer',LiOn:false", script)
+        Finally
+            RaumPar.Clear()
+            public_frmHaus = oldHaus
+            public_frmDiagramm = oldDiagramm
+        End Try
     End Sub
 
     <Fact>
