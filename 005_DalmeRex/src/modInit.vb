@@ -592,11 +592,14 @@ Module modInit
             startTimers()
             setStartUpLabel("Initialisiere Schaltplan...", 2)
             public_frmSchaltplan.csSchaltplanEditor.initSchematic()
-            ' Exceptions collected during boot are moved to the IO report and then cleared.
-            For Each b As String In ExceptionList
-                public_frmOption.ctrOptionIOReport.addErrorCmd(b)
-            Next
-            ExceptionList.Clear()
+            ' Exceptions collected during boot are moved to the IO report and then cleared, under the
+            ' list's lock and from a copy: other threads and addErrorCmd still add to it meanwhile.
+            SyncLock ExceptionList
+                For Each b As String In ExceptionList.ToArray
+                    public_frmOption.ctrOptionIOReport.addErrorCmd(b)
+                Next
+                ExceptionList.Clear()
+            End SyncLock
             setDefaultWinSettings()
             check4NewVersion()
 
