@@ -239,7 +239,7 @@ Partial Public Module modPublic
         ''' warm enough and sun on the window.
         ''' </summary>
         Private Function isSchwelleTief() As Boolean
-            Return cWetter(Sys.MWG) >= Sun.LightnessDown AndAlso
+            Return cWetter(Sys.MWG) >= Sun.LightnessDown * 1000 AndAlso
                    cHeizung.TempIstAussen >= Sun.TempGrenzAussenTief AndAlso
                    cHeizung.TempIstInnen >= Sun.TempGrenzInnenTief AndAlso
                    isSonnenEinstrahlung()
@@ -249,7 +249,7 @@ Partial Public Module modPublic
         ''' Conditions to raise the cover again: dark enough, or outside or inside cool enough.
         ''' </summary>
         Private Function isSchwelleHoch() As Boolean
-            Return cWetter(Sys.MWG) <= Sun.LightnessUp OrElse
+            Return cWetter(Sys.MWG) <= Sun.LightnessUp * 1000 OrElse
                    cHeizung.TempIstAussen < Sun.TempGrenzAussenHoch OrElse
                    cHeizung.TempIstInnen < Sun.TempGrenzInnenHoch
         End Function

@@ -70,8 +70,8 @@ Public Class AutomationTests
     End Function
 
     ''' <summary>
-    ''' Sun protection of a window on the south side (plan angle 0): down to 60 % from 70 lux and
-    ''' 15 °C inside and out, up again at 40 lux or below 10 °C, both without delay.
+    ''' Sun protection of a window on the south side (plan angle 0): down to 60 % from 70 kLx and
+    ''' 15 °C inside and out, up again at 40 kLx or below 10 °C, both without delay.
     ''' </summary>
     Private Shared Sub SunRule(fp As clFensterParameter)
         With fp.Sun
@@ -134,7 +134,7 @@ Public Class AutomationTests
                       nord.WindowSunAngle = 180
                       süd.Sun.DelayDown = 1
                       süd.Sun.TimerCnt = 58
-                      Lux(eHimmelsrichtung.Süd, 90)
+                      Lux(eHimmelsrichtung.Süd, 90000)
 
                       Tick(süd)
                       Assert.Equal(0, süd.CurPos)
@@ -153,12 +153,36 @@ Public Class AutomationTests
                       süd.Sun.DelayDown = 0
                       Tick(süd)
                       Assert.Equal(60, süd.CurPos)
-                      Lux(eHimmelsrichtung.Süd, 30)
+                      Lux(eHimmelsrichtung.Süd, 30000)
                       Tick(süd)
                       Assert.Equal(0, süd.CurPos)
 
-                      Lux(eHimmelsrichtung.Süd, 90)
+                      Lux(eHimmelsrichtung.Süd, 90000)
                       süd.Sun.TempGrenzAussenTief = 25
+                      Tick(süd)
+                      Assert.Equal(0, süd.CurPos)
+                  End Using
+              End Sub)
+    End Sub
+
+    ' Issue 33 gap 1: the page's limits are kLx, the sensor gives lux: 28,027 lux stay under a
+    ' Tief limit of 100 kLx, 4,980 lux fall under a Hoch limit of 10 kLx.
+    <Fact>
+    Public Sub Sun_limits_in_kLx_compare_with_the_lux_reading()
+        RunUi(Sub()
+                  Using board As New TestBoard
+                      Setup(board)
+                      SunInTheSouth()
+                      Dim süd = Window("Süd", "M0")
+                      SunRule(süd)
+                      süd.Sun.LightnessDown = 100 : süd.Sun.LightnessUp = 10
+                      Lux(eHimmelsrichtung.Süd, 28027)
+                      Tick(süd)
+                      Assert.Equal(0, süd.CurPos)
+                      Lux(eHimmelsrichtung.Süd, 100000)
+                      Tick(süd)
+                      Assert.Equal(60, süd.CurPos)
+                      Lux(eHimmelsrichtung.Süd, 4980)
                       Tick(süd)
                       Assert.Equal(0, süd.CurPos)
                   End Using
