@@ -371,6 +371,22 @@ Partial Class frmMultimedia
         End Try
     End Sub
 
+    Private Sub TVMacro_AfterLabelEdit(sender As Object, e As NodeLabelEditEventArgs) Handles TVMacro.AfterLabelEdit
+        Try
+            ' Label Nothing: the name was left as it was. An empty name, or one another macro has
+            ' (without case, as getFreeName compares for new macros), is refused.
+            If e.Label Is Nothing OrElse e.Node.Level <> 0 Then Exit Sub
+            If Trim(e.Label) = "" OrElse Macro.Any(Function(m) m IsNot Macro(e.Node.Index) AndAlso m.Name.ToLower = e.Label.ToLower) Then
+                e.CancelEdit = True
+                Exit Sub
+            End If
+            Macro(e.Node.Index).Name = e.Label
+            updMacroCombos()
+        Catch ex As Exception
+            storeException(ex, Nothing)
+        End Try
+    End Sub
+
     Private Sub csOnOff_MasterMacro_Change(sender As Object, e As EventArgs) Handles csOnOff_MasterMacro.Change
         Try
             writeRegistryValue("Macro", "MasterOnOff", CStr(csOnOff_MasterMacro.Value), False)

@@ -670,6 +670,45 @@ Public Class MultimediaTests
     End Sub
 
     ''' <summary>
+    ''' Issue 33 gap 2: F2 on a macro and a name typed into its label rename the macro, which is
+    ''' saved and read back under the new name; an empty name or another macro's (any case) is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub Macros_RenamedInTheTreeAndSaved()
+        RunUi(Sub()
+                  mmInit()
+                  Macro.Clear()
+                  Dim f As New frmMultimedia
+                  Try
+                      f.Show()
+                      f.rbMacroSettings.Value = True
+                      f.btn_NewMacro.PerformClick()
+                      f.btn_NewMacro.PerformClick()
+                      Dim rename = Sub(name As String)
+                                       f.TVMacro.SelectedNode = f.TVMacro.Nodes(0)
+                                       CallPrivate(f, "TVMacro_KeyDown", f.TVMacro, New KeyEventArgs(Keys.F2))
+                                       f.TVMacro.Controls.OfType(Of TextBox).Single.Text = name
+                                       f.TVMacro.Nodes(0).EndEdit(False)
+                                   End Sub
+                      rename("")
+                      rename("macro 2")
+                      Assert.Equal("Macro 1", Macro(0).Name)
+                      Assert.Equal("Macro 1", f.TVMacro.Nodes(0).Text)
+                      rename("AbendLicht")
+                      Assert.Equal("AbendLicht", Macro(0).Name)
+
+                      writeRegMacro()
+                      Macro.Clear()
+                      readRegMacros()
+                      Assert.Equal({"AbendLicht", "Macro 2"}, Macro.Select(Function(m) m.Name).OrderBy(Function(n) n))
+                  Finally
+                      Macro.Clear()
+                      f.Dispose()
+                  End Try
+              End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Photos: the slide show of a folder shows each photo with its EXIF info; the slider picks a
     ''' photo. (The city lookup goes to a closed loopback port.)
     ''' </summary>
