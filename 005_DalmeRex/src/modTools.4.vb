@@ -316,8 +316,8 @@ Partial Public Module modTools
     End Function
 
     ''' <summary>
-    ''' Picks only lights that must change: those whose OnOff differs from newState. Switching off
-    ''' takes every such light; switching on takes only the main lights.
+    ''' Picks the room's lights whatever their state now, so a delayed command switches them as
+    ''' they are when it runs. Switching off takes every light; switching on only the main lights.
     ''' </summary>
     Friend Function getLichtAktors4Room(RaumName As String, newState As Boolean) As List(Of clDalmeRex_Aktor)
         Dim _retval As New List(Of clDalmeRex_Aktor)
@@ -326,16 +326,14 @@ Partial Public Module modTools
 
             For Each r In LichtPar
                 If _raumnames.Any(Function(n) r.Beschreibung.ToLower.Contains(n.ToLower)) Then
-                    If newState = Not r.OnOff Then
-                        Dim _aktor = getAktor(r.Aktor)
-                        If _aktor IsNot Nothing Then
-                            If Not newState Then
-                                'add all
-                                _retval.Add(_aktor)
-                            Else
-                                'add only main switches
-                                If newState AndAlso r.isMainLight Then _retval.Add(_aktor)
-                            End If
+                    Dim _aktor = getAktor(r.Aktor)
+                    If _aktor IsNot Nothing Then
+                        If Not newState Then
+                            'add all
+                            _retval.Add(_aktor)
+                        Else
+                            'add only main switches
+                            If newState AndAlso r.isMainLight Then _retval.Add(_aktor)
                         End If
                     End If
                 End If
@@ -347,8 +345,8 @@ Partial Public Module modTools
     End Function
 
     ''' <summary>
-    ''' onlyMainLight is passed on as newState. True selects lights that are off and are main
-    ''' lights; False selects every light that is on.
+    ''' onlyMainLight is passed on as newState. True selects the main lights; False selects every
+    ''' light.
     ''' </summary>
     Friend Function getLichtAktors4Etage(Etage As String, onlyMainLight As Boolean) As List(Of clDalmeRex_Aktor)
         Dim _retval As New List(Of clDalmeRex_Aktor)

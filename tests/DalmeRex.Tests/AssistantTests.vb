@@ -262,6 +262,35 @@ Public Class AssistantTests
         End Try
     End Sub
 
+    ' Issue 33 gap 4: with the kitchen light off, a room command "on in 2 s" and then "off in 4 s":
+    ' both are queued and run, the second on the light as it is then (on), not as it was asked.
+    <Fact>
+    Public Sub Two_delayed_room_light_commands_both_run()
+        Dim stub = StartAiStub()
+        Dim gpt = AssistantProviders.First(Function(p) p.Name = "ChatGPT")
+        Try
+            writeRegistryValue("System\Assistant", "OpenAIServer", $"http://{stub.IP}:{stub.Port}")
+            InitAssistantModule()
+            CurrentAssistant = gpt
+            gpt.Model = "gpt-4o"
+            ChatGPTApiKey = "sk-test"
+            SpeechUseLocalIntent = False
+
+            Ask("Schalte das Licht in der Küche in 2 Sekunden an")
+            Ask("Schalte das Licht in der Küche in 4 Sekunden aus")
+
+            Assert.Equal(2, SmartHomeScheduler.GetScheduledTasks().Where(Function(t) t.Aktors IsNot Nothing AndAlso t.Aktors.Contains(m_Aktor)).Count)
+            Assert.True(WaitFor(Function() m_Aktor.State), "the delayed on command did not run")
+            Assert.True(WaitFor(Function() Not m_Aktor.State), "the delayed off command did not run")
+        Finally
+            stub.Stop()
+            TestUi.AssistantHostsOnLoopback()
+            InitAssistantModule()
+            ChatGPTApiKey = ""
+            gpt.Model = ""
+        End Try
+    End Sub
+
     ' Job 3: a rule copied on the Speech screen switches its original's actor.
     <Fact>
     Public Sub Copied_rule_switches_its_actor()
