@@ -245,7 +245,7 @@ Public Class AutomationTests
                       SunRule(fp)
                       fp.CurPos = 50
                       fp.Wind.OnOff = True : fp.Wind.Value = 15 : fp.Wind.DelayDown = 1
-                      Lux(eHimmelsrichtung.Süd, 90)
+                      Lux(eHimmelsrichtung.Süd, 90000)
 
                       cWetter.WindIstWert = 20
                       Tick(fp)
