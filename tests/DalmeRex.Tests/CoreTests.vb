@@ -122,17 +122,19 @@ Public Class CoreTests
             ctx.Response.StatusCode = 500
             ctx.Response.Close()
 
-            ' An unknown command shows the help box.
+            ' An unknown command shows the help box: on the UI thread, whose timer answers it (the
+            ' box's modal loop runs that thread's timers).
             Dim helpShown As Boolean = False
-            Dim closer As New Windows.Forms.Timer With {.Interval = 300}
-            AddHandler closer.Tick, Sub()
-                                        For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
-                                            If f.Text = "Schnittstellen-Info" Then helpShown = True : f.Close() : Exit For
-                                        Next
-                                    End Sub
-            closer.Start()
-            CommandLineEvent("hilfe")
-            closer.Stop()
+            RunUi(Sub()
+                      Dim ok As New Windows.Forms.Timer With {.Interval = 200}
+                      AddHandler ok.Tick, Sub()
+                                              helpShown = helpShown OrElse Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Any(Function(f) f.Visible AndAlso f.Text = "Schnittstellen-Info")
+                                              Answer("OK")
+                                          End Sub
+                      ok.Start()
+                      CommandLineEvent("hilfe")
+                      ok.Dispose()
+                  End Sub)
             Assert.True(helpShown)
         Finally
             board.Stop()
