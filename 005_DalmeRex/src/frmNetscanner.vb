@@ -326,7 +326,8 @@ Friend Class frmNetScanner
                 lvi.ForeColor = Color.Silver
             End If
 
-            Hosts.Add(lvi)
+            ' The ping threads hand their rows to the UI thread, which alone reads and clears Hosts.
+            Me.BeginInvoke(Sub() Hosts.Add(lvi))
 
             If e.Hostname.ToLower.Contains(HostFilter.ToLower) Then
                 LV_Network.BeginInvoke(Sub()

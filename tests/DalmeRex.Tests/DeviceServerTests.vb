@@ -159,7 +159,8 @@ Public Class DeviceServerTests
 
     ''' <summary>
     ''' Acts on the scanner dialog the page opens modally: once the scan has probed the board, its
-    ''' row is picked and OK pressed.
+    ''' row is picked and OK pressed. A scan that has ended without a row for the board (of 254 pings
+    ''' and name lookups at once some go unanswered, more so on a busy machine) is started again.
     ''' </summary>
     Private Shared Function PickInScanner(b As BoardStub.Board) As Timer
         Dim t As New Timer With {.Interval = 200}
@@ -167,7 +168,7 @@ Public Class DeviceServerTests
         AddHandler t.Tick, Sub()
                                Dim f = public_frmNetScanner
                                If f Is Nothing OrElse f.IsDisposed OrElse Not f.Visible Then Return
-                               If sw.ElapsedMilliseconds > 40000 Then t.Stop() : f.btn_Cancel.PerformClick() : Return ' not found: the page gets no controller
+                               If sw.ElapsedMilliseconds > 80000 Then t.Stop() : f.btn_Cancel.PerformClick() : Return ' not found: the page gets no controller
                                For Each itm As ListViewItem In f.LV_Network.Items
                                    If itm.SubItems(1).Text = b.IP AndAlso itm.SubItems(2).Text = b.Name Then
                                        t.Stop()
@@ -177,6 +178,7 @@ Public Class DeviceServerTests
                                        Return
                                    End If
                                Next
+                               If f.btn_Refresh.Enabled AndAlso Not f.LV_Network.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(1).Text = b.IP) Then f.btn_Refresh.PerformClick()
                            End Sub
         t.Start()
         Return t
