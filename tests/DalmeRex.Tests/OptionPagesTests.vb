@@ -263,7 +263,8 @@ Public Class OptionPagesTests
                             Dim closer = DialogCloser(f, startup)
                             Try
                                 Handler(f, "btn_RunUpdate_Click")
-                                Assert.True(WaitFor(Function() File.Exists(bat), 30000), String.Join(" | ", ExceptionList))
+                                ' the update alert's bar runs 100 ticks of 100 ms first, slower on a busy machine
+                                Assert.True(WaitFor(Function() File.Exists(bat), 120000), String.Join(" | ", ExceptionList))
                             Finally
                                 closer.Dispose()
                             End Try

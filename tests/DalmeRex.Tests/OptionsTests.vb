@@ -220,9 +220,12 @@ Public Class OptionsTests
                            sch.csSchaltplanEditor.Sheets(0).Component.Add(comp)
                            Dim outValue = Function() sch.csSchaltplanEditor.Sheets(0).Component.Single(Function(c) c.ID = 901).Outport.Value
 
+                           ' the remote icon shows for half a second: seen as it is shown
+                           Dim iconShown = False
+                           AddHandler info.Img_Activity2.VisibleChanged, Sub() iconShown = iconShown OrElse info.Img_Activity2.Visible
                            X10_Event("MTTV", X10KeyState.X10KEY_ON, 1)
                            Assert.True(WaitFor(Function() outValue() = 1, 5000), $"contact not switched on: {String.Join(" | ", ExceptionList)}")
-                           Assert.True(info.Img_Activity2.Visible)
+                           Assert.True(iconShown)
                            X10_Event("MTTV", X10KeyState.X10KEY_OFF, 1)
                            Assert.True(WaitFor(Function() outValue() = 0, 5000), "contact not switched off")
                        End Sub)
