@@ -160,11 +160,14 @@ Public Class DeviceServerTests
     ''' <summary>
     ''' Acts on the scanner dialog the page opens modally: once the scan has probed the board, its
     ''' row is picked and OK pressed. A scan that has ended without a row for the board (of 254 pings
-    ''' and name lookups at once some go unanswered, more so on a busy machine) is started again.
+    ''' and name lookups at once some go unanswered, more so on a busy machine) is started again: once
+    ''' its Refresh button is back and the scanner's own 10 s have passed (an earlier scan that ends
+    ''' late gives the button back too).
     ''' </summary>
     Private Shared Function PickInScanner(b As BoardStub.Board) As Timer
         Dim t As New Timer With {.Interval = 200}
         Dim sw = Stopwatch.StartNew()
+        Dim scanStart As Long = 0
         AddHandler t.Tick, Sub()
                                Dim f = public_frmNetScanner
                                If f Is Nothing OrElse f.IsDisposed OrElse Not f.Visible Then Return
@@ -178,7 +181,10 @@ Public Class DeviceServerTests
                                        Return
                                    End If
                                Next
-                               If f.btn_Refresh.Enabled AndAlso Not f.LV_Network.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(1).Text = b.IP) Then f.btn_Refresh.PerformClick()
+                               If f.btn_Refresh.Enabled AndAlso sw.ElapsedMilliseconds - scanStart > 10000 AndAlso Not f.LV_Network.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(1).Text = b.IP) Then
+                                   scanStart = sw.ElapsedMilliseconds
+                                   f.btn_Refresh.PerformClick()
+                               End If
                            End Sub
         t.Start()
         Return t
