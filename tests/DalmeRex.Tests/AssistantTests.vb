@@ -252,35 +252,10 @@ Public Class AssistantTests
             Dim queued = SmartHomeScheduler.GetScheduledTasks().Single(Function(t) t.Aktors IsNot Nothing AndAlso t.Aktors.Any(Function(a) a.Name = "LichtKueche"))
             Assert.InRange(queued.ExecutionDelay, 1, 2)
             Assert.Contains(queued.Id.ToString, File.ReadAllText(SmartHomeSchedulerStorage))
-            Assert.True(WaitFor(Function() m_Aktor.State), "the delayed light command did not run")
-        Finally
-            stub.Stop()
-            TestUi.AssistantHostsOnLoopback()
-            InitAssistantModule()
-            ChatGPTApiKey = ""
-            gpt.Model = ""
-        End Try
-    End Sub
-
-    ' Issue 33 gap 4: with the kitchen light off, a room command "on in 2 s" and then "off in 4 s":
-    ' both are queued and run, the second on the light as it is then (on), not as it was asked.
-    <Fact>
-    Public Sub Two_delayed_room_light_commands_both_run()
-        Dim stub = StartAiStub()
-        Dim gpt = AssistantProviders.First(Function(p) p.Name = "ChatGPT")
-        Try
-            writeRegistryValue("System\Assistant", "OpenAIServer", $"http://{stub.IP}:{stub.Port}")
-            InitAssistantModule()
-            CurrentAssistant = gpt
-            gpt.Model = "gpt-4o"
-            ChatGPTApiKey = "sk-test"
-            SpeechUseLocalIntent = False
-
-            Ask("Schalte das Licht in der Küche in 2 Sekunden an")
+            ' A second delayed room command acts on the light as it is when it runs (on), not as asked.
             Ask("Schalte das Licht in der Küche in 4 Sekunden aus")
-
-            Assert.Equal(2, SmartHomeScheduler.GetScheduledTasks().Where(Function(t) t.Aktors IsNot Nothing AndAlso t.Aktors.Contains(m_Aktor)).Count)
-            Assert.True(WaitFor(Function() m_Aktor.State), "the delayed on command did not run")
+            Assert.Contains(SmartHomeScheduler.GetScheduledTasks(), Function(t) Not t.AktorState AndAlso t.Aktors IsNot Nothing AndAlso t.Aktors.Contains(m_Aktor))
+            Assert.True(WaitFor(Function() m_Aktor.State), "the delayed light command did not run")
             Assert.True(WaitFor(Function() Not m_Aktor.State), "the delayed off command did not run")
         Finally
             stub.Stop()

@@ -159,7 +159,7 @@ Public Class DebugFormTests
                      End Sub)
     End Sub
 
-    ' Job 3: a command button's send lands in the send log, the board's answer (its boot report)
+    ' Job 3: a command button's send lands in the send log, the board's answers (the first with its boot)
     ' and its own report of an input change in the board log; a host that does not answer gives
     ' a line there too.
     <Fact>
@@ -175,36 +175,16 @@ Public Class DebugFormTests
                                  f.txt_Motor.Text = "0"
                                  Click(f.cmdRollReset)
                                  Assert.Contains("127.0.0.9  A  1  0000", f.CsListBox2.Text)
-                                 Assert.True(TestUi.WaitFor(Function() f.CsListBox3.Text.Contains("Host=127.0.0.9  Booting..."), 10000), "board answer not logged")
+                                 Click(f.cmdRollReset)
+                                 ' The board reports its boot once: of two answers only the first says so.
+                                 Dim lines = Function(part As String) f.CsListBox3.Lines.Count(Function(l) l.Contains("Host=127.0.0.9  " & part))
+                                 Assert.True(TestUi.WaitFor(Function() lines("In=") = 2, 10000), "two answers not logged: " & f.CsListBox3.Text)
+                                 Assert.Equal(1, lines("Booting..."))
                                  Call New WebClient().DownloadString("http://127.0.0.9/sim/input?port=1&state=1")
                                  Assert.True(TestUi.WaitFor(Function() f.CsListBox3.Text.Contains("Host=127.0.0.9  In=01000000"), 10000), "board report not logged: " & f.CsListBox3.Text)
                                  EnterHost(f, "127.0.0.8")
                                  Click(f.cmdRollReset)
                                  Assert.True(TestUi.WaitFor(Function() f.CsListBox3.Text.Contains("Host=127.0.0.8  keine Antwort"), 10000), "failed send not logged")
-                             End Using
-                         End Sub)
-        Finally
-            My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\DalmeRex\System\Controller\dbgctrl", False)
-        End Try
-    End Sub
-
-    ' Issue 33, gap 5: a board reports its boot once: of two command answers only the first
-    ' gives "Booting..." in the board log.
-    <Fact>
-    Public Sub Board_boot_is_logged_once()
-        writeRegistryValue("System\Controller\dbgctrl", "IP", "127.0.0.9")
-        Try
-            TestUi.RunUi(Sub()
-                             Using f As New DebugForm
-                                 f.Show()
-                                 modSecurity.License.Mode = eLicenseMode.Full
-                                 EnterHost(f, "127.0.0.9")
-                                 f.txt_Motor.Text = "0"
-                                 Click(f.cmdRollReset)
-                                 Click(f.cmdRollReset)
-                                 Dim lines = Function(part As String) f.CsListBox3.Lines.Count(Function(l) l.Contains("Host=127.0.0.9  " & part))
-                                 Assert.True(TestUi.WaitFor(Function() lines("In=") = 2, 10000), "two answers not logged: " & f.CsListBox3.Text)
-                                 Assert.Equal(1, lines("Booting..."))
                              End Using
                          End Sub)
         Finally
