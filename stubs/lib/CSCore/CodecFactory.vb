@@ -1,7 +1,6 @@
 ' Stand-in for CSCore.Codecs.CodecFactory (not served here). Decodes for real: WAV and AIFF through
 ' the served NAudio 1.10.0 (managed readers), MPEG audio (MP3/MP2) through the served managed NLayer
-' decoder, from a file or from an http(s) stream; MPEG-2/2.5 files (below 32 kHz) through Debian's
-' `lame --decode`. Other formats (AAC, WMA, ...) need Windows Media
+' decoder, from a file or from an http(s) stream. Other formats (AAC, WMA, ...) need Windows Media
 ' Foundation in CSCore and are not supported here.
 Imports System.IO
 Imports System.Net
@@ -22,28 +21,10 @@ Namespace CSCore.Codecs
                 Case ".aif", ".aiff", ".aifc"
                     Return New SampleToIeeeFloat32(New NAudioSampleSource(New NAudio.Wave.AiffFileReader(filename)))
                 Case ".mp3", ".mp2", ".mp1", ".mpga", ".mpeg"
-                    ' MPEG-2/2.5 (below 32 kHz) are decoded by lame.
-                    Using probe As New NLayer.MpegFile(filename)
-                        If probe.SampleRate < 32000 Then Return New SampleToIeeeFloat32(New NAudioSampleSource(New NAudio.Wave.WaveFileReader(LameDecode(filename))))
-                    End Using
                     Return New SampleToIeeeFloat32(New MpegSampleSource(Function() New NLayer.MpegFile(filename)))
                 Case Else
                     Throw New NotSupportedException($"CodecFactory: no decoder for ""{Path.GetExtension(filename)}"" here.")
             End Select
-        End Function
-
-        ''' <summary>The file decoded by Debian's `lame --decode` to a WAV, read into memory.</summary>
-        Private Shared Function LameDecode(filename As String) As MemoryStream
-            Dim wav As String = Path.GetTempFileName()
-            Try
-                Using p As Process = Process.Start(New ProcessStartInfo("lame", $"--quiet --decode ""{filename}"" ""{wav}""") With {.UseShellExecute = False, .CreateNoWindow = True})
-                    p.WaitForExit()
-                    If p.ExitCode <> 0 Then Throw New InvalidDataException("lame could not decode " & filename)
-                End Using
-                Return New MemoryStream(File.ReadAllBytes(wav))
-            Finally
-                File.Delete(wav)
-            End Try
         End Function
 
         Public Function GetCodec(uri As Uri) As IWaveSource
