@@ -109,19 +109,24 @@ Public Class OptionsTests
 
     ' Issue 14: the Option screen opens with its pages; the other/network page is csOptionNetwork.
     ' Job 7: the version check reads Version.txt from the host the setting System\UpdateHost names.
+    ' Issue 32: the page shows a plain version (the build gave "1.0.0+<commit>", which Version.TryParse
+    ' refused, so the check compared strings and offered "1.0.0.0"); only a newer version is offered.
     <Fact>
     Public Sub Option_screen_opens_its_pages_and_shows_a_newer_version()
         Dim port As Integer = CoreTests.freePort()
         Dim server As New HttpListener
         server.Prefixes.Add($"http://127.0.0.1:{port}/")
         server.Start()
+        Dim newest As String = ""
         Dim served As New Thread(Sub()
                                      Try
-                                         Dim ctx = server.GetContext()
-                                         Dim body = Text.Encoding.UTF8.GetBytes("999.0.0.0")
-                                         ctx.Response.ContentLength64 = body.Length
-                                         ctx.Response.OutputStream.Write(body, 0, body.Length)
-                                         ctx.Response.Close()
+                                         Do
+                                             Dim ctx = server.GetContext()
+                                             Dim body = Text.Encoding.UTF8.GetBytes(newest)
+                                             ctx.Response.ContentLength64 = body.Length
+                                             ctx.Response.OutputStream.Write(body, 0, body.Length)
+                                             ctx.Response.Close()
+                                         Loop
                                      Catch
                                      End Try
                                  End Sub) With {.IsBackground = True}
@@ -143,12 +148,16 @@ Public Class OptionsTests
                           f.rbOther_Click(Nothing, EventArgs.Empty)
                           Assert.Equal(0, f.OptionPanelSystem.Controls.GetChildIndex(f.ctrOptionOther))
 
-                          check4NewVersion()
-                          Assert.True(WaitFor(Function() f.Lab_NewVersion.Visible, 15000), $"the newer version is not shown: {String.Join(" | ", ExceptionList)}")
-                          Assert.Contains("999.0.0.0", f.Lab_NewVersion.Text)
+                          Dim shown As Version = Nothing
+                          Assert.True(Version.TryParse(f.Lab_Version.Text, shown), "the Options page shows " & f.Lab_Version.Text)
+                          For Each v As String In {"1.0.0.0", "999.0.0.0"}
+                              newest = v
+                              check4NewVersion()
+                              Assert.True(WaitFor(Function() f.Lab_NewVersion.Text.Contains(v), 15000), $"the update check did not read {v}: {String.Join(" | ", ExceptionList)}")
+                              Assert.Equal(v = "999.0.0.0", f.Lab_NewVersion.Visible)
+                          Next
                       End Using
                   End Sub)
-            Assert.True(served.Join(5000))
         Finally
             server.Close()
             writeRegistryValue("System", "UpdateHost", "http://127.0.0.1:9")

@@ -264,49 +264,4 @@ Public Class StartTests
         End Try
     End Sub
 
-    ' Issue 32: the Options page shows the program's version as a plain version (the build gave
-    ' "1.0.0+<commit>", which Version.TryParse refused, so check4NewVersion compared strings and
-    ' offered "1.0.0.0"); the update check offers a newer Version.txt and not the same version.
-    <Fact>
-    Public Sub Options_page_shows_a_plain_version_and_the_update_check_offers_only_a_newer_one()
-        Dim port As Integer = CoreTests.freePort()
-        Dim server As New HttpListener
-        server.Prefixes.Add($"http://127.0.0.1:{port}/")
-        server.Start()
-        Dim newest As String = ""
-        Task.Run(Sub()
-                     Try
-                         Do
-                             Dim ctx = server.GetContext()
-                             Dim body = Encoding.UTF8.GetBytes(newest)
-                             ctx.Response.OutputStream.Write(body, 0, body.Length)
-                             ctx.Response.Close()
-                         Loop
-                     Catch
-                     End Try
-                 End Sub)
-        Try
-            RunUi(Sub()
-                      SystemBoot = False
-                      SaveSettingsEnabled = True
-                      writeRegistryValue("System", "UpdateHost", $"http://127.0.0.1:{port}")
-                      Using f As New frmOption
-                          f.Show()
-                          Application.DoEvents()
-                          Dim shown As Version = Nothing
-                          Assert.True(Version.TryParse(f.Lab_Version.Text, shown), "the Options page shows " & f.Lab_Version.Text)
-                          For Each v As String In {"1.0.0.0", "1.0.1"}
-                              newest = v
-                              check4NewVersion()
-                              Assert.True(WaitFor(Function() f.Lab_NewVersion.Text.Contains(v), 15000), $"the update check did not read {v}: {String.Join(" | ", ExceptionList)}")
-                              Assert.Equal(v = "1.0.1", f.Lab_NewVersion.Visible)
-                          Next
-                      End Using
-                  End Sub)
-        Finally
-            server.Close()
-            writeRegistryValue("System", "UpdateHost", "http://127.0.0.1:9")
-        End Try
-    End Sub
-
 End Class
