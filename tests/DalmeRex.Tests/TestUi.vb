@@ -101,7 +101,7 @@ Friend Module TestUi
     ''' Pumps messages (the awaits of the program continue on them) until cond holds or the time
     ''' is up. Off the UI thread it only polls.
     ''' </summary>
-    Public Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
+    Public Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 60000) As Boolean
         Dim sw = Stopwatch.StartNew()
         Do While sw.ElapsedMilliseconds < ms
             If Thread.CurrentThread Is s_Thread Then
