@@ -136,9 +136,7 @@ Partial Public Class csDalmeRex
         Catch ex As Exception
             storeException(ex)
         End Try
-        ' When no in-port maps to OutPort, the out-port number itself is returned rather than -1,
-        ' so a non-negative result does not by itself mean a mapping exists.
-        Return OutPort
+        Return -1
     End Function
 
     Private Function getFreeOutPort() As Integer

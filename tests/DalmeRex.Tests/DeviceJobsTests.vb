@@ -163,10 +163,14 @@ Public Class DeviceJobsTests
     ' Issue 37: on the controller page a motor relay and an output clicked in the port map stay
     ' selected while their actor is selected in the list, so a drive time and a port mode chosen
     ' for them reach the board; an actor clicked in the list shows its ports in the map.
+    ' Issue 41: an in-port without mapping set to Taster is wired to its own output when no input
+    ' maps to that (in-port 6), else to the first output no input maps to (in-port 2, whose output
+    ' in-port 1 takes), the map draws the wire, and a mapped relay clicked selects its input.
     <Fact>
     Public Sub Port_map_click_on_a_port_with_an_actor_sends_drive_time_and_port_mode()
         Dim c = StartBoard("Ctrl37", "127.0.0.37")
         m_Boards(0).Setup(8, 8, 1, 0, 0, 0)
+        Using wc As New WebClient : wc.UploadString($"http://{c.IP}:{c.Port}/InPortMode", "{""port"":1,""Mode"":1,""IOMap"":2,""DelayTime"":0}") : End Using
         c.Aktor.Add(New clDalmeRex_Aktor With {.Name = "Rollo37", .Port = 0, .Funktion = eAktorFunktion.Motor, .Controller = c})
         c.Aktor.Add(New clDalmeRex_Aktor With {.Name = "Licht37", .Port = 3, .Funktion = eAktorFunktion.OnOff, .Controller = c})
         TestUi.RunUi(Sub()
@@ -178,12 +182,13 @@ Public Class DeviceJobsTests
                              page.LV_Controller.Items(0).Selected = True
                              Dim ports = CType(Member(map, "m_GraphikOutPort"), IList)
                              Assert.True(TestUi.WaitFor(Function() c.OutPort.Count = 8 AndAlso ports.Count = 8), "the page did not read the board")
-                             Dim clickRelay = Sub(i As Integer)
-                                                  Dim r = CType(Member(ports(i), "Relais"), Drawing2D.GraphicsPath).GetBounds
-                                                  Dim e As New MouseEventArgs(MouseButtons.Left, 1, CInt(r.X + r.Width / 2), CInt(r.Y + r.Height / 2), 0)
-                                                  Raise(map.PicBox, "OnMouseMove", e)
-                                                  Raise(map.PicBox, "OnMouseDown", e)
-                                              End Sub
+                             Dim click = Sub(path As Drawing2D.GraphicsPath)
+                                             Dim r = path.GetBounds
+                                             Dim e As New MouseEventArgs(MouseButtons.Left, 1, CInt(r.X + r.Width / 2), CInt(r.Y + r.Height / 2), 0)
+                                             Raise(map.PicBox, "OnMouseMove", e)
+                                             Raise(map.PicBox, "OnMouseDown", e)
+                                         End Sub
+                             Dim clickRelay = Sub(i As Integer) click(CType(Member(ports(i), "Relais"), Drawing2D.GraphicsPath))
                              clickRelay(0)
                              Assert.Equal("Rollo37", page.LV_Aktor.SelectedItems(0).Text)
                              Dim drive = CType(Member(map, "cbo_DriveTime"), ComboBox)
@@ -200,6 +205,22 @@ Public Class DeviceJobsTests
 
                              page.LV_Aktor.Items.Cast(Of ListViewItem).Single(Function(x) x.Text = "Rollo37").Selected = True
                              Assert.Equal({True, True, False}, {0, 1, 3}.Select(Function(i) CBool(Member(ports(i), "Selected"))))
+
+                             Dim inPorts = CType(Member(map, "m_GraphikInPort"), IList), inMode = CType(Member(map, "cbo_InPortMode"), ComboBox)
+                             Dim inPath = Function(i As Integer, part As String) CType(inPorts(i).GetType.GetField(part).GetValue(inPorts(i)), Drawing2D.GraphicsPath) ' fields, not properties
+                             For Each i In {6, 2}
+                                 click(inPath(i, "Clamp"))
+                                 inMode.SelectedIndex = eInPortMode.Taster
+                                 Raise(inMode, "OnDropDownClosed", EventArgs.Empty)
+                             Next
+                             Assert.True(TestUi.WaitFor(Function() Board(c)("Status")("InPort")("Port").Select(Function(p) CInt(p("IOMap"))).SequenceEqual({-1, 2, 0, -1, -1, -1, 6, -1})), "in-ports 6 and 2 not wired to outputs 6 and 0")
+                             Using bmp As New Bitmap(map.PicBox.Width, map.PicBox.Height)
+                                 map.PicBox.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
+                                 Dim top = CType(Member(ports(6), "MapPlug"), Drawing2D.GraphicsPath).GetBounds, bottom = inPath(6, "MapPlug").GetBounds
+                                 Assert.True({-1, 0, 1}.Any(Function(dx) bmp.GetPixel(CInt((top.Left + top.Right) / 2) + dx, CInt((top.Bottom + bottom.Top) / 2)).ToArgb = Color.Silver.ToArgb), "no wire from output 6 to in-port 6")
+                             End Using
+                             clickRelay(2)
+                             Assert.Equal(1, Member(map, "m_CurInPort"))
                          End Using
                      End Sub)
     End Sub
