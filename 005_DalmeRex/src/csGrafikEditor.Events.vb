@@ -681,6 +681,8 @@ Partial Public Class csGrafikEditor
             Dim cnt As Integer = getSelectedObjectCount()
             TabObjectType.Enabled = cnt = 1
             btn_ObjectDel.Enabled = cnt > 0
+            btn_ObjektlistUp.Enabled = cnt = 1 : btn_ObjektlistDown.Enabled = cnt = 1
+            Panel_GrafikType.Enabled = go IsNot Nothing AndAlso go.isText
             If go Is Nothing Then
                 txt_ObjName.Text = ""
                 Exit Try

@@ -168,6 +168,32 @@ Public Class HouseTests
               End Sub)
     End Sub
 
+    ' Issue 45: while a text object is selected its settings panel can be used, and while one
+    ' object is selected the list's up/down buttons, which move it in the list.
+    <Fact>
+    Public Sub Editor_TextPanelAndListOrderButtonsFollowSelection()
+        RunUi(Sub()
+                  ResetGlobals()
+                  OnEditor(Sub(ed, pb)
+                               AddObject(ed, 0, eHausObjType.Raum, "Wohnen", New Rectangle(20, 20, 200, 150))
+                               ed.TidyParameter()
+                               ed.EditMode = True
+                               Raise(Find(Of Button)(ed, "btn_AddText"), "OnClick", EventArgs.Empty)
+                               Dim panel = Find(Of Panel)(ed, "Panel_GrafikType")
+                               Dim up = Find(Of Button)(ed, "btn_ObjektlistUp")
+                               Assert.True(panel.Enabled)
+                               Assert.True(up.Enabled AndAlso Find(Of Button)(ed, "btn_ObjektlistDown").Enabled)
+                               Find(Of TextBox)(ed, "txt_GrafikTextString").Text = "Hallo"
+                               Assert.Equal("Hallo", ed.GrafikObjects(0)(1).GrafikText.Text)
+                               Mouse(up, "OnMouseDown", 5, 5)
+                               Mouse(up, "OnMouseUp", 5, 5)
+                               Assert.Equal("Text1", ed.GrafikObjects(0)(0).Name)
+                               ed.setActivObject(1)
+                               Assert.False(panel.Enabled)
+                           End Sub)
+              End Sub)
+    End Sub
+
     ' Job 11: the master switch sets the global automation flag and every window's timer.
     <Fact>
     Public Sub Master_AutomatikSwitchSetsGlobalFlag()
