@@ -455,7 +455,7 @@ Partial Public Class csGrafikEditor
     End Sub
 
     Private Sub lst_GrafikObject_MouseDown(sender As Object, e As MouseEventArgs) Handles lst_GrafikObject.MouseDown
-        txt_Dummy.Focus()
+        lst_GrafikObject.Focus()
     End Sub
 
     ''' <summary>
@@ -474,6 +474,8 @@ Partial Public Class csGrafikEditor
                 RefreshPropertyPanel()
                 If m_PicBox IsNot Nothing Then m_PicBox.Invalidate()
             End If
+            ' Mono's TabControl takes the focus when its page turns; the list keeps the keys.
+            If TabObjectType.Focused Then lst_GrafikObject.Focus()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try

@@ -194,6 +194,48 @@ Public Class HouseTests
               End Sub)
     End Sub
 
+    ' Issue 45: after a click on a row of the object list the keys go to the list: Down selects
+    ' the next row (the plan's object stays where it is), Delete removes it after asking.
+    <Fact>
+    Public Sub Editor_ListKeysSelectNextRowAndDelete()
+        RunUi(Sub()
+                  ResetGlobals()
+                  OnEditor(Sub(ed, pb)
+                               Dim room = AddObject(ed, 0, eHausObjType.Raum, "Wohnen", New Rectangle(20, 20, 200, 150))
+                               AddObject(ed, 0, eHausObjType.Fenster, "Fenster1", New Rectangle(50, 165, 40, 10))
+                               ed.TidyParameter()
+                               ed.EditMode = True
+                               Dim lst = Find(Of ListBox)(ed, "lst_GrafikObject")
+                               ' A key as the keyboard sends it: WM_KEYDOWN and WM_KEYUP to the focused control.
+                               Dim press = Sub(k As Keys)
+                                               Dim focused = AllControls(ed).First(Function(c) c.Focused)
+                                               For Each msg As Integer In {&H100, &H101}
+                                                   GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(focused, New Object() {Message.Create(focused.Handle, msg, New IntPtr(k), IntPtr.Zero)})
+                                               Next
+                                           End Sub
+                               Dim row = lst.GetItemRectangle(0)
+                               Mouse(lst, "OnMouseDown", row.X + 5, row.Y + 5)
+                               Mouse(lst, "OnMouseUp", row.X + 5, row.Y + 5)
+                               Assert.True(room.Selected)
+                               press(Keys.Down)
+                               Assert.True(ed.GrafikObjects(0)(1).Selected)
+                               Assert.Equal(New PointF(20, 20), room.Path.PathPoints(0))
+
+                               Dim asked As Boolean = False
+                               Dim ok As New Windows.Forms.Timer With {.Interval = 200}
+                               AddHandler ok.Tick, Sub()
+                                                       asked = asked OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f.Visible AndAlso f.Text = "Löschen")
+                                                       Answer("OK")
+                                                   End Sub
+                               ok.Start()
+                               press(Keys.Delete)
+                               ok.Dispose()
+                               Assert.True(asked)
+                               Assert.Equal({"Wohnen"}, ed.GrafikObjects(0).Select(Function(o) o.Name).ToArray)
+                           End Sub)
+              End Sub)
+    End Sub
+
     ' Job 11: the master switch sets the global automation flag and every window's timer.
     <Fact>
     Public Sub Master_AutomatikSwitchSetsGlobalFlag()
