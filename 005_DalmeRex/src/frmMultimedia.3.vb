@@ -380,6 +380,8 @@ Partial Class frmMultimedia
                 e.CancelEdit = True
                 Exit Sub
             End If
+            ' Schematic parts and assistant rules on the old name follow it (Cancel keeps the old name).
+            If Not editMacroName(Macro(e.Node.Index).Name, e.Label) Then e.CancelEdit = True : Exit Sub
             Macro(e.Node.Index).Name = e.Label
             updMacroCombos()
         Catch ex As Exception

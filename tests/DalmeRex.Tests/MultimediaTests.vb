@@ -672,13 +672,31 @@ Public Class MultimediaTests
     ''' <summary>
     ''' Issue 33 gap 2: F2 on a macro and a name typed into its label rename the macro, which is
     ''' saved and read back under the new name; an empty name or another macro's (any case) is refused.
+    ''' Issue 40 gap 1: a schematic macro part and an assistant rule on the old name bring the
+    ''' question up: Cancel keeps the macro's old name, Yes renames both with it, No leaves them.
     ''' </summary>
     <Fact>
     Public Sub Macros_RenamedInTheTreeAndSaved()
+        Dim sheet As New modSchaltplan.clSheet("Umbenennen")
+        Dim part As New modSchaltplan.clComponentObject(modSchaltplan.eCompType.Macro, New PointF(100, 100)) With {.MacroName = "Macro 1"}
+        sheet.Component.Add(part)
+        Dim rule As New clsSpeechAssiRule With {.Name = "Flur", .UserQuery = {"Flur an"}, .isMacro = True, .MacroName = "Macro 1"}
+        Dim oldSchaltplan = public_frmSchaltplan, oldSpeech = public_frmSpeech
         RunUi(Sub()
                   mmInit()
                   Macro.Clear()
+                  public_frmSchaltplan = mainForms.OfType(Of frmSchaltplan).Single
+                  public_frmSpeech = mainForms.OfType(Of frmSpeech).Single
+                  public_frmSchaltplan.csSchaltplanEditor.Sheets.Add(sheet)
+                  SpeechAssiRules.Add(rule)
                   Dim f As New frmMultimedia
+                  ' answers the question while its box is shown (the box's modal loop runs this thread's timers)
+                  Dim reply As String = "", asked As Boolean
+                  Dim answerer As New Windows.Forms.Timer With {.Interval = 200}
+                  AddHandler answerer.Tick, Sub()
+                                                asked = asked OrElse Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Achtung")
+                                                Answer(reply)
+                                            End Sub
                   Try
                       f.Show()
                       f.rbMacroSettings.Value = True
@@ -694,15 +712,33 @@ Public Class MultimediaTests
                       rename("macro 2")
                       Assert.Equal("Macro 1", Macro(0).Name)
                       Assert.Equal("Macro 1", f.TVMacro.Nodes(0).Text)
-                      rename("AbendLicht")
-                      Assert.Equal("AbendLicht", Macro(0).Name)
+
+                      answerer.Start()
+                      Dim names As New List(Of String)
+                      For Each button In {"Cancel", "Yes", "No"}
+                          reply = button : asked = False
+                          rename(If(button = "No", "AbendLicht", "Flurlicht"))
+                          Assert.True(asked, $"no question for {button}")
+                          names.Add(Macro(0).Name & "/" & f.TVMacro.Nodes(0).Text)
+                      Next
+                      answerer.Stop()
+                      ' Yes took part and rule along to "Flurlicht", No left them there
+                      Assert.Equal({"Macro 1/Macro 1", "Flurlicht/Flurlicht", "AbendLicht/AbendLicht"}, names)
+                      Assert.Equal("Flurlicht", part.MacroName)
+                      Assert.Equal("Flurlicht", rule.MacroName)
 
                       writeRegMacro()
                       Macro.Clear()
                       readRegMacros()
                       Assert.Equal({"AbendLicht", "Macro 2"}, Macro.Select(Function(m) m.Name).OrderBy(Function(n) n))
                   Finally
+                      answerer.Dispose()
                       Macro.Clear()
+                      public_frmSchaltplan.csSchaltplanEditor.Sheets.Remove(sheet)
+                      SpeechAssiRules.Remove(rule)
+                      SaveSpeechAssiRules()
+                      public_frmSchaltplan = oldSchaltplan
+                      public_frmSpeech = oldSpeech
                       f.Dispose()
                   End Try
               End Sub)
