@@ -242,8 +242,9 @@ Public Class clsAudioPlayer
                 ' 0 unless something was actually playing.
                 Dim pausedReplayFilename As String = m_currentFile
                 Dim pausedPosition As Double = 0
+                Dim wasPlaying As Boolean = m_outputAdapter IsNot Nothing AndAlso m_outputAdapter.IsPlaying
                 ' Falls gerade gespielt wird: sauber stoppen und Position merken
-                If m_outputAdapter IsNot Nothing AndAlso m_outputAdapter.IsPlaying Then
+                If wasPlaying Then
                     pausedPosition = m_outputAdapter.currentPosition
                     m_outputAdapter.StopPlayback(fade)
                 End If
@@ -269,7 +270,7 @@ Public Class clsAudioPlayer
 
                 ' Song fortsetzen (wenn vorher gespielt)
 
-                If m_outputAdapter IsNot Nothing AndAlso m_outputAdapter.IsPlaying AndAlso Not String.IsNullOrEmpty(pausedReplayFilename) Then
+                If m_outputAdapter IsNot Nothing AndAlso wasPlaying AndAlso Not String.IsNullOrEmpty(pausedReplayFilename) Then
                     m_outputAdapter.Volume = m_Volume
                     ' Duration -1 with the saved position restarts the same file where it was
                     ' stopped on the new output.

@@ -460,28 +460,45 @@ Public Class MultimediaTests
 
     ''' <summary>
     ''' A 20 s MP3 at 22.05 kHz (MPEG-2) plays on past half its length: a seek to 75 % lands at 15 s.
+    ''' Issue 40 gap 2: the device box, filled (as at boot stage 3) and then set to a network
+    ''' speaker while the song plays, leaves it playing: the speaker is sent it from where it was.
     ''' </summary>
     <Fact>
-    Public Sub Player_SeeksInA22kHzMp3()
+    Public Sub Player_SeeksInA22kHzMp3AndPlaysOnWhenTheDeviceChanges()
         MakeMp3(Path.Combine(m_Root, "Musik", "Album Z", "01.mp3"), 20, 22050)
-        RunUi(Sub()
-                  Dim f = OpenMusicScreen(m_Root)
-                  mmInitPath(mmType.Musik).Filter = "*.mp3"
-                  Try
-                      readMusicLibrary(True)
-                      Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 1))
-                      f.TVMusic.SelectedNode = SongNodes(f.TVMusic.Nodes)(0)
-                      CallPrivate(f.PlayerCtrlMusic, "csCmd_Play_Click", f.PlayerCtrlMusic.csCmd_Play, EventArgs.Empty)
-                      Assert.True(WaitFor(Function() audio_player.isPlaying))
-                      f.webSetPlayPos(15)
-                      Assert.InRange(audio_player.currentPosition, 14.5, 16.0)
-                      Pump(500)
-                      Assert.True(audio_player.isPlaying, $"stopped at {audio_player.currentPosition} s, errors: {String.Join(" | ", ExceptionList)}")
-                  Finally
-                      audio_player.StopPlayback(False)
-                      f.Dispose()
-                  End Try
-              End Sub)
+        Using board As New TestBoard
+            Dim speaker As New clSMController("Küche", "127.0.0.2", board.Port, True) With {.SMType = eESPType.SMAudio}
+            RunUi(Sub()
+                      Dim f = OpenMusicScreen(m_Root)
+                      mmInitPath(mmType.Musik).Filter = "*.mp3"
+                      Try
+                          readMusicLibrary(True)
+                          Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 1))
+                          f.TVMusic.SelectedNode = SongNodes(f.TVMusic.Nodes)(0)
+                          CallPrivate(f.PlayerCtrlMusic, "csCmd_Play_Click", f.PlayerCtrlMusic.csCmd_Play, EventArgs.Empty)
+                          Assert.True(WaitFor(Function() audio_player.isPlaying))
+                          f.webSetPlayPos(15)
+                          Assert.InRange(audio_player.currentPosition, 14.5, 16.0)
+                          Pump(500)
+                          Assert.True(audio_player.isPlaying, $"stopped at {audio_player.currentPosition} s, errors: {String.Join(" | ", ExceptionList)}")
+
+                          modGlobals.SMController.Add(speaker)
+                          f.updateAudioDeviceList()
+                          Assert.True(WaitFor(Function() audio_player.isPlaying), "the song stopped when the device box was filled")
+                          f.cboAudioDevice1.SelectedItem = "Küche"
+                          Assert.True(WaitFor(Function() board.Requests.ToArray.Any(Function(r) r.StartsWith("/stream/play "))), $"the speaker was sent no song, errors: {String.Join(" | ", ExceptionList)}")
+                          Dim play = Newtonsoft.Json.Linq.JObject.Parse(board.Requests.ToArray.First(Function(r) r.StartsWith("/stream/play ")).Substring(13))
+                          Assert.EndsWith(Uri.EscapeDataString(mmFileName(mmType.Musik)), CStr(play("Url")))
+                          Assert.InRange(CDbl(play("Position")), 15.0, 17.0)
+                      Finally
+                          audio_player.StopPlayback(False)
+                          modGlobals.SMController.Remove(speaker)
+                          deleteRegistryValue("Multimedia", "AudioDevice")
+                          audio_player.setAudioDevice(clsAudioPlayer.getDefaultAudioDevice.FriendlyName)
+                          f.Dispose()
+                      End Try
+                  End Sub)
+        End Using
     End Sub
 
     ''' <summary>
