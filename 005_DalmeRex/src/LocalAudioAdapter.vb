@@ -431,8 +431,9 @@ Public Class LocalAudioAdapter
     End Sub
 
     Private Sub OnPlaybackStopped(sender As Object, e As CSCore.SoundOut.PlaybackStoppedEventArgs)
-        RaiseEvent PlaybackFinished(Me, EventArgs.Empty)
+        ' The ended song's info goes out before PlaybackFinished starts the next song, not after its title.
         RaiseEvent MediaInfoChanged(Me, EventArgs.Empty)
+        RaiseEvent PlaybackFinished(Me, EventArgs.Empty)
     End Sub
 
 

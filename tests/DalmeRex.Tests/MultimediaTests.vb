@@ -410,6 +410,12 @@ Public Class MultimediaTests
                   Try
                       readMusicLibrary(True)
                       Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 3), $"songs: {SongNodes(f.TVMusic.Nodes).Count}, errors: {String.Join(" | ", ExceptionList)}")
+                      ' the folder plays through by itself: each song's title is shown once, in turn
+                      Dim shown As New List(Of String)
+                      AddHandler f.txt_SongInfoTitel.TextChanged, Sub() If shown.LastOrDefault <> f.txt_SongInfoTitel.Text Then shown.Add(f.txt_SongInfoTitel.Text)
+                      f.playMusic(f.TVMusic.Nodes(0))
+                      Assert.True(WaitFor(Function() Not mmIsPlay(mmType.Musik)), "the folder did not play to its end")
+                      Assert.Equal(getMusicPlaylist(f.TVMusic.Nodes(0)).Select(Function(s) s.Title), shown)
                       Dim first As TreeNode = SongNodes(f.TVMusic.Nodes).First(Function(n) CType(n.Tag, clSongInfo).Title = "Erster Titel")
                       f.TVMusic.SelectedNode = first
                       f.PlayerCtrlMusic.chk_Loop.Checked = True
