@@ -410,6 +410,12 @@ Public Class MultimediaTests
                   Try
                       readMusicLibrary(True)
                       Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 3), $"songs: {SongNodes(f.TVMusic.Nodes).Count}, errors: {String.Join(" | ", ExceptionList)}")
+                      ' the folder plays through by itself: each song's title is shown once, in turn
+                      Dim shown As New List(Of String)
+                      AddHandler f.txt_SongInfoTitel.TextChanged, Sub() If shown.LastOrDefault <> f.txt_SongInfoTitel.Text Then shown.Add(f.txt_SongInfoTitel.Text)
+                      f.playMusic(f.TVMusic.Nodes(0))
+                      Assert.True(WaitFor(Function() Not mmIsPlay(mmType.Musik)), "the folder did not play to its end")
+                      Assert.Equal(getMusicPlaylist(f.TVMusic.Nodes(0)).Select(Function(s) s.Title), shown)
                       Dim first As TreeNode = SongNodes(f.TVMusic.Nodes).First(Function(n) CType(n.Tag, clSongInfo).Title = "Erster Titel")
                       f.TVMusic.SelectedNode = first
                       f.PlayerCtrlMusic.chk_Loop.Checked = True
@@ -460,28 +466,45 @@ Public Class MultimediaTests
 
     ''' <summary>
     ''' A 20 s MP3 at 22.05 kHz (MPEG-2) plays on past half its length: a seek to 75 % lands at 15 s.
+    ''' Issue 40 gap 2: the device box, filled (as at boot stage 3) and then set to a network
+    ''' speaker while the song plays, leaves it playing: the speaker is sent it from where it was.
     ''' </summary>
     <Fact>
-    Public Sub Player_SeeksInA22kHzMp3()
+    Public Sub Player_SeeksInA22kHzMp3AndPlaysOnWhenTheDeviceChanges()
         MakeMp3(Path.Combine(m_Root, "Musik", "Album Z", "01.mp3"), 20, 22050)
-        RunUi(Sub()
-                  Dim f = OpenMusicScreen(m_Root)
-                  mmInitPath(mmType.Musik).Filter = "*.mp3"
-                  Try
-                      readMusicLibrary(True)
-                      Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 1))
-                      f.TVMusic.SelectedNode = SongNodes(f.TVMusic.Nodes)(0)
-                      CallPrivate(f.PlayerCtrlMusic, "csCmd_Play_Click", f.PlayerCtrlMusic.csCmd_Play, EventArgs.Empty)
-                      Assert.True(WaitFor(Function() audio_player.isPlaying))
-                      f.webSetPlayPos(15)
-                      Assert.InRange(audio_player.currentPosition, 14.5, 16.0)
-                      Pump(500)
-                      Assert.True(audio_player.isPlaying, $"stopped at {audio_player.currentPosition} s, errors: {String.Join(" | ", ExceptionList)}")
-                  Finally
-                      audio_player.StopPlayback(False)
-                      f.Dispose()
-                  End Try
-              End Sub)
+        Using board As New TestBoard
+            Dim speaker As New clSMController("Küche", "127.0.0.2", board.Port, True) With {.SMType = eESPType.SMAudio}
+            RunUi(Sub()
+                      Dim f = OpenMusicScreen(m_Root)
+                      mmInitPath(mmType.Musik).Filter = "*.mp3"
+                      Try
+                          readMusicLibrary(True)
+                          Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 1))
+                          f.TVMusic.SelectedNode = SongNodes(f.TVMusic.Nodes)(0)
+                          CallPrivate(f.PlayerCtrlMusic, "csCmd_Play_Click", f.PlayerCtrlMusic.csCmd_Play, EventArgs.Empty)
+                          Assert.True(WaitFor(Function() audio_player.isPlaying))
+                          f.webSetPlayPos(15)
+                          Assert.InRange(audio_player.currentPosition, 14.5, 16.0)
+                          Pump(500)
+                          Assert.True(audio_player.isPlaying, $"stopped at {audio_player.currentPosition} s, errors: {String.Join(" | ", ExceptionList)}")
+
+                          modGlobals.SMController.Add(speaker)
+                          f.updateAudioDeviceList()
+                          Assert.True(WaitFor(Function() audio_player.isPlaying), "the song stopped when the device box was filled")
+                          f.cboAudioDevice1.SelectedItem = "Küche"
+                          Assert.True(WaitFor(Function() board.Requests.ToArray.Any(Function(r) r.StartsWith("/stream/play "))), $"the speaker was sent no song, errors: {String.Join(" | ", ExceptionList)}")
+                          Dim play = Newtonsoft.Json.Linq.JObject.Parse(board.Requests.ToArray.First(Function(r) r.StartsWith("/stream/play ")).Substring(13))
+                          Assert.EndsWith(Uri.EscapeDataString(mmFileName(mmType.Musik)), CStr(play("Url")))
+                          Assert.InRange(CDbl(play("Position")), 15.0, 17.0)
+                      Finally
+                          audio_player.StopPlayback(False)
+                          modGlobals.SMController.Remove(speaker)
+                          deleteRegistryValue("Multimedia", "AudioDevice")
+                          audio_player.setAudioDevice(clsAudioPlayer.getDefaultAudioDevice.FriendlyName)
+                          f.Dispose()
+                      End Try
+                  End Sub)
+        End Using
     End Sub
 
     ''' <summary>
@@ -672,13 +695,31 @@ Public Class MultimediaTests
     ''' <summary>
     ''' Issue 33 gap 2: F2 on a macro and a name typed into its label rename the macro, which is
     ''' saved and read back under the new name; an empty name or another macro's (any case) is refused.
+    ''' Issue 40 gap 1: a schematic macro part and an assistant rule on the old name bring the
+    ''' question up: Cancel keeps the macro's old name, Yes renames both with it, No leaves them.
     ''' </summary>
     <Fact>
     Public Sub Macros_RenamedInTheTreeAndSaved()
+        Dim sheet As New modSchaltplan.clSheet("Umbenennen")
+        Dim part As New modSchaltplan.clComponentObject(modSchaltplan.eCompType.Macro, New PointF(100, 100)) With {.MacroName = "Macro 1"}
+        sheet.Component.Add(part)
+        Dim rule As New clsSpeechAssiRule With {.Name = "Flur", .UserQuery = {"Flur an"}, .isMacro = True, .MacroName = "Macro 1"}
+        Dim oldSchaltplan = public_frmSchaltplan, oldSpeech = public_frmSpeech
         RunUi(Sub()
                   mmInit()
                   Macro.Clear()
+                  public_frmSchaltplan = mainForms.OfType(Of frmSchaltplan).Single
+                  public_frmSpeech = mainForms.OfType(Of frmSpeech).Single
+                  public_frmSchaltplan.csSchaltplanEditor.Sheets.Add(sheet)
+                  SpeechAssiRules.Add(rule)
                   Dim f As New frmMultimedia
+                  ' answers the question while its box is shown (the box's modal loop runs this thread's timers)
+                  Dim reply As String = "", asked As Boolean
+                  Dim answerer As New Windows.Forms.Timer With {.Interval = 200}
+                  AddHandler answerer.Tick, Sub()
+                                                asked = asked OrElse Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Achtung")
+                                                Answer(reply)
+                                            End Sub
                   Try
                       f.Show()
                       f.rbMacroSettings.Value = True
@@ -694,15 +735,33 @@ Public Class MultimediaTests
                       rename("macro 2")
                       Assert.Equal("Macro 1", Macro(0).Name)
                       Assert.Equal("Macro 1", f.TVMacro.Nodes(0).Text)
-                      rename("AbendLicht")
-                      Assert.Equal("AbendLicht", Macro(0).Name)
+
+                      answerer.Start()
+                      Dim names As New List(Of String)
+                      For Each button In {"Cancel", "Yes", "No"}
+                          reply = button : asked = False
+                          rename(If(button = "No", "AbendLicht", "Flurlicht"))
+                          Assert.True(asked, $"no question for {button}")
+                          names.Add(Macro(0).Name & "/" & f.TVMacro.Nodes(0).Text)
+                      Next
+                      answerer.Stop()
+                      ' Yes took part and rule along to "Flurlicht", No left them there
+                      Assert.Equal({"Macro 1/Macro 1", "Flurlicht/Flurlicht", "AbendLicht/AbendLicht"}, names)
+                      Assert.Equal("Flurlicht", part.MacroName)
+                      Assert.Equal("Flurlicht", rule.MacroName)
 
                       writeRegMacro()
                       Macro.Clear()
                       readRegMacros()
                       Assert.Equal({"AbendLicht", "Macro 2"}, Macro.Select(Function(m) m.Name).OrderBy(Function(n) n))
                   Finally
+                      answerer.Dispose()
                       Macro.Clear()
+                      public_frmSchaltplan.csSchaltplanEditor.Sheets.Remove(sheet)
+                      SpeechAssiRules.Remove(rule)
+                      SaveSpeechAssiRules()
+                      public_frmSchaltplan = oldSchaltplan
+                      public_frmSpeech = oldSpeech
                       f.Dispose()
                   End Try
               End Sub)
