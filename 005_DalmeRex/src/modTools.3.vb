@@ -381,8 +381,8 @@ Partial Public Module modTools
     ''' <summary>
     ''' A sensor reported a new value (set by setFeedBack before the call). Heating, ventilation
     ''' and weather take the sensors of their functions, power sensors update the rooms and lights
-    ''' that use them, then schematic and diagram follow. Calls from the device server's threads
-    ''' are passed to the UI thread.
+    ''' that use them, then schematic, house plan and diagram follow. Calls from the device server's
+    ''' threads are passed to the UI thread.
     ''' </summary>
     Friend Sub SensorChanged(ByVal Sensor As clDalmeRex_Sensor)
         Try
@@ -397,6 +397,7 @@ Partial Public Module modTools
             If PowerSensors.Contains(Sensor.Funktion) Then updateRaumLichtPower(Sensor.Name, Sensor.Value)
             If Sensor.Funktion = eSensorFunktion.IRcmd Then Input2Macro(Sensor.Name, Sensor.State)
             If public_frmSchaltplan IsNot Nothing Then public_frmSchaltplan.csSchaltplanEditor.SensorChanged(Sensor.Name, Sensor.Value)
+            If public_frmHaus IsNot Nothing Then public_frmHaus.csHausEditor.SensorChanged(Sensor.Name, Sensor.Value)
             If public_frmDiagramm IsNot Nothing Then public_frmDiagramm.csDiagramm.GraphDataAddNow(Sensor)
         Catch ex As Exception
             storeException(ex, Nothing)
@@ -405,8 +406,8 @@ Partial Public Module modTools
 
     ''' <summary>
     ''' A digital input changed (State set before the call). A window contact reads True as closed,
-    ''' a rain sensor sets the weather's rain; info bar counts, light automatics, macros, schematic
-    ''' and diagram follow.
+    ''' a rain sensor sets the weather's rain; info bar counts, light automatics, macros, schematic,
+    ''' house plan and diagram follow.
     ''' </summary>
     Friend Sub KontaktChanged(ByVal Sensor As clDalmeRex_Sensor)
         Try
@@ -424,6 +425,7 @@ Partial Public Module modTools
             LichtAutomatic(Sensor.Name, ePortTyp.PortIn, Sensor.State)
             Input2Macro(Sensor.Name, Sensor.State)
             If public_frmSchaltplan IsNot Nothing Then public_frmSchaltplan.csSchaltplanEditor.SensorChanged(Sensor.Name, Sensor.State)
+            If public_frmHaus IsNot Nothing Then public_frmHaus.csHausEditor.SensorChanged(Sensor)
             If public_frmDiagramm IsNot Nothing Then public_frmDiagramm.csDiagramm.GraphDataAddNow(Sensor)
             If public_frmHaus IsNot Nothing Then public_frmHaus.csHausEditor.Refresh()
         Catch ex As Exception

@@ -397,6 +397,35 @@ Public Class HouseTests
               End Sub)
     End Sub
 
+    ' Job 19/71: a text of the plan bound to a sensor shows what the board reports, in the text's
+    ' format: an analog value through SensorChanged, a contact through KontaktChanged.
+    <Fact>
+    Public Sub Plan_TextBoundToSensorShowsItsValue()
+        RunUi(Sub()
+                  ResetGlobals()
+                  StartTests.UseMainForms()
+                  Dim ed = public_frmHaus.csHausEditor
+                  Dim analog As New clDalmeRex_Sensor With {.Name = "analog1", .Funktion = eSensorFunktion.Analog}
+                  Dim kontakt As New clDalmeRex_Sensor With {.Name = "Kontakt1", .Funktion = eSensorFunktion.Digital}
+                  Try
+                      Dim texts = {analog, kontakt}.Select(Function(sensor)
+                                                               Dim go As New csGrafikEditor.tGrafikObject With {.Name = "Text" & sensor.Name, .isText = True, .SensorName = sensor.Name}
+                                                               go.GrafikText.strFormat = "0.0"
+                                                               ed.GrafikObjects(0).Add(go)
+                                                               Return go.GrafikText
+                                                           End Function).ToList
+                      analog.setFeedBack(512.0F)
+                      SensorChanged(analog)
+                      Assert.Equal(512.0F.ToString("0.0"), texts(0).Text)
+                      kontakt.setFeedBack(True)
+                      KontaktChanged(kontakt)
+                      Assert.Equal("Ein", texts(1).Text)
+                  Finally
+                      For Each l In ed.GrafikObjects : l.Clear() : Next
+                  End Try
+              End Sub)
+    End Sub
+
     ' Job 82: the sun position is computed from date and place: high at a summer noon, below the
     ' horizon at a winter midnight.
     <Fact>
