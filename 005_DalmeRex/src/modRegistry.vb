@@ -165,7 +165,7 @@ Public Module modRegistry
                     FP.Raum = readRegistryValue(Of String)(Sect, "Raum", "")
                     FP.NickNames = Split(readRegistryValue(Of String)(Sect, "SpeechName", ""), ";").ToList
                     FP.Sys.DriveTime = readRegistryValue(Of Integer)(Sect, "SysFahrZeitHo", 30)
-                    FP.Sys.AngleTime = readRegistryValue(Of Integer)(Sect, "SysWinkelZeit", 1)
+                    FP.Sys.AngleTime = readRegistryValue(Of Single)(Sect, "SysWinkelZeit", 1)
                     FP.Sys.MWG = CType(readRegistryValue(Of Integer)(Sect, "SysMWG", 1), eHimmelsrichtung)
                     FP.hasMotor = readRegistryValue(Of Boolean)(Sect, "SysIsRoll", True)
                     FP.hasSensor = readRegistryValue(Of Boolean)(Sect, "SysIsKontakt", True)

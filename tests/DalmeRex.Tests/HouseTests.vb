@@ -466,6 +466,7 @@ Public Class HouseTests
 
     ' Issue 24: rooms, windows and lights with capital letters keep their bindings through the
     ' program's save and its start-up load (Mono's registry gives the key names in lower case).
+    ' Issue 45: a blind's angle time keeps its decimals.
     <Fact>
     Public Sub Parameters_WithMixedCaseNames_SurviveSaveAndLoad()
         RunUi(Sub()
@@ -479,7 +480,7 @@ Public Class HouseTests
                       AddObject(ed, 0, eHausObjType.Licht, "Deckenlicht", New Rectangle(100, 80, 20, 20))
                       ed.TidyParameter()
                       RaumPar(0).TempSensor = "TempWohnen"
-                      With FensterPar(0) : .Motor = "Rollo1" : .Sensor = "Kontakt1" : .Raum = "WohnZimmer" : End With
+                      With FensterPar(0) : .Motor = "Rollo1" : .Sensor = "Kontakt1" : .Raum = "WohnZimmer" : .Sys.AngleTime = 4.3F : End With
                       LichtPar(0).Aktor = "Licht1"
                       modSecurity.License.Mode = eLicenseMode.Full
                       writeReg(False, True)
@@ -490,6 +491,7 @@ Public Class HouseTests
                       Assert.Equal("WohnZimmer|TempWohnen", String.Join(";", RaumPar.Select(Function(p) p.Name & "|" & p.TempSensor)))
                       Assert.Equal("FensterSued|Rollo1|Kontakt1|WohnZimmer", String.Join(";", FensterPar.Select(Function(p) p.Name & "|" & p.Motor & "|" & p.Sensor & "|" & p.Raum)))
                       Assert.Equal("Deckenlicht|Licht1", String.Join(";", LichtPar.Select(Function(p) p.Name & "|" & p.Aktor)))
+                      Assert.Equal(4.3F, FensterPar(0).Sys.AngleTime)
                   Finally
                       modSecurity.License.Mode = eLicenseMode.Demo
                       For Each l In ed.GrafikObjects : l.Clear() : Next
