@@ -719,8 +719,8 @@ Partial Public Class csGrafikEditor
                         cbo_VentilTyp.Text = rp.VentilTyp
                         cbo_RaumSensor.Text = If(rp.TempSensor = "", "---", rp.TempSensor)
                         cbo_RaumLeistung.Text = If(rp.Power.Sensor = "", "---", rp.Power.Sensor)
-                        cbo_Microphone.Text = rp.Microphone
-                        cbo_Speaker.Text = rp.Speaker
+                        cbo_Audio_Click(cbo_Microphone, Nothing) : cbo_Microphone.Text = rp.Microphone
+                        cbo_Audio_Click(cbo_Speaker, Nothing) : cbo_Speaker.Text = rp.Speaker
                         txt_NickNamesRaum.Text = String.Join(";", rp.Nicknames)
                         chk_Public.Checked = rp.isPublic
                     End If
@@ -876,13 +876,15 @@ Partial Public Class csGrafikEditor
 
     Private Sub cbo_Audio_Click(sender As Object, e As EventArgs) Handles cbo_Microphone.Click, cbo_Speaker.Click
         Dim cbo As ComboBox = CType(sender, ComboBox)
-        Dim txt As String = cbo.Text
+        Dim txt As String = cbo.Text, init As Boolean = m_CtrlInitializing
+        m_CtrlInitializing = True
         cbo.Items.Clear()
         cbo.Items.Add("")
         For Each s As String In getAudioDeviceList()
             cbo.Items.Add(s)
         Next
         cbo.Text = txt
+        m_CtrlInitializing = init
     End Sub
 
     Private Sub cbo_Microphone_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbo_Microphone.SelectedIndexChanged

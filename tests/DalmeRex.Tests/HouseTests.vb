@@ -466,7 +466,8 @@ Public Class HouseTests
 
     ' Issue 24: rooms, windows and lights with capital letters keep their bindings through the
     ' program's save and its start-up load (Mono's registry gives the key names in lower case).
-    ' Issue 45: a blind's angle time keeps its decimals.
+    ' Issue 45: a blind's angle time keeps its decimals; the room's panel shows the stored
+    ' microphone, and opening the boxes keeps it and a speaker that is no longer listed.
     <Fact>
     Public Sub Parameters_WithMixedCaseNames_SurviveSaveAndLoad()
         RunUi(Sub()
@@ -479,7 +480,7 @@ Public Class HouseTests
                       AddObject(ed, 0, eHausObjType.Fenster, "FensterSued", New Rectangle(50, 160, 40, 10))
                       AddObject(ed, 0, eHausObjType.Licht, "Deckenlicht", New Rectangle(100, 80, 20, 20))
                       ed.TidyParameter()
-                      RaumPar(0).TempSensor = "TempWohnen"
+                      With RaumPar(0) : .TempSensor = "TempWohnen" : .Microphone = "Lautsprecher (Stand-in)" : .Speaker = "Weg" : End With
                       With FensterPar(0) : .Motor = "Rollo1" : .Sensor = "Kontakt1" : .Raum = "WohnZimmer" : .Sys.AngleTime = 4.3F : End With
                       LichtPar(0).Aktor = "Licht1"
                       modSecurity.License.Mode = eLicenseMode.Full
@@ -492,6 +493,17 @@ Public Class HouseTests
                       Assert.Equal("FensterSued|Rollo1|Kontakt1|WohnZimmer", String.Join(";", FensterPar.Select(Function(p) p.Name & "|" & p.Motor & "|" & p.Sensor & "|" & p.Raum)))
                       Assert.Equal("Deckenlicht|Licht1", String.Join(";", LichtPar.Select(Function(p) p.Name & "|" & p.Aktor)))
                       Assert.Equal(4.3F, FensterPar(0).Sys.AngleTime)
+
+                      OnEditor(Sub(ed2, pb2)
+                                   ed2.loadObjectsFromReg()
+                                   ed2.EditMode = True
+                                   ed2.setActivObject(0)
+                                   Dim mic = Find(Of ComboBox)(ed2, "cbo_Microphone")
+                                   Assert.Equal("Lautsprecher (Stand-in)", mic.Text)
+                                   Raise(mic, "OnClick", EventArgs.Empty)
+                                   Raise(Find(Of ComboBox)(ed2, "cbo_Speaker"), "OnClick", EventArgs.Empty)
+                                   Assert.Equal("Lautsprecher (Stand-in)|Weg", RaumPar(0).Microphone & "|" & RaumPar(0).Speaker)
+                               End Sub)
                   Finally
                       modSecurity.License.Mode = eLicenseMode.Demo
                       For Each l In ed.GrafikObjects : l.Clear() : Next
