@@ -397,6 +397,35 @@ Public Class HouseTests
               End Sub)
     End Sub
 
+    ' Job 19/71: a text of the plan bound to a sensor shows what the board reports, in the text's
+    ' format: an analog value through SensorChanged, a contact through KontaktChanged.
+    <Fact>
+    Public Sub Plan_TextBoundToSensorShowsItsValue()
+        RunUi(Sub()
+                  ResetGlobals()
+                  StartTests.UseMainForms()
+                  Dim ed = public_frmHaus.csHausEditor
+                  Dim analog As New clDalmeRex_Sensor With {.Name = "analog1", .Funktion = eSensorFunktion.Analog}
+                  Dim kontakt As New clDalmeRex_Sensor With {.Name = "Kontakt1", .Funktion = eSensorFunktion.Digital}
+                  Try
+                      Dim texts = {analog, kontakt}.Select(Function(sensor)
+                                                               Dim go As New csGrafikEditor.tGrafikObject With {.Name = "Text" & sensor.Name, .isText = True, .SensorName = sensor.Name}
+                                                               go.GrafikText.strFormat = "0.0"
+                                                               ed.GrafikObjects(0).Add(go)
+                                                               Return go.GrafikText
+                                                           End Function).ToList
+                      analog.setFeedBack(512.0F)
+                      SensorChanged(analog)
+                      Assert.Equal(512.0F.ToString("0.0"), texts(0).Text)
+                      kontakt.setFeedBack(True)
+                      KontaktChanged(kontakt)
+                      Assert.Equal("Ein", texts(1).Text)
+                  Finally
+                      For Each l In ed.GrafikObjects : l.Clear() : Next
+                  End Try
+              End Sub)
+    End Sub
+
     ' Job 82: the sun position is computed from date and place: high at a summer noon, below the
     ' horizon at a winter midnight.
     <Fact>
@@ -437,6 +466,8 @@ Public Class HouseTests
 
     ' Issue 24: rooms, windows and lights with capital letters keep their bindings through the
     ' program's save and its start-up load (Mono's registry gives the key names in lower case).
+    ' Issue 45: a blind's angle time keeps its decimals; the room's panel shows the stored
+    ' microphone, and opening the boxes keeps it and a speaker that is no longer listed.
     <Fact>
     Public Sub Parameters_WithMixedCaseNames_SurviveSaveAndLoad()
         RunUi(Sub()
@@ -449,8 +480,8 @@ Public Class HouseTests
                       AddObject(ed, 0, eHausObjType.Fenster, "FensterSued", New Rectangle(50, 160, 40, 10))
                       AddObject(ed, 0, eHausObjType.Licht, "Deckenlicht", New Rectangle(100, 80, 20, 20))
                       ed.TidyParameter()
-                      RaumPar(0).TempSensor = "TempWohnen"
-                      With FensterPar(0) : .Motor = "Rollo1" : .Sensor = "Kontakt1" : .Raum = "WohnZimmer" : End With
+                      With RaumPar(0) : .TempSensor = "TempWohnen" : .Microphone = "Lautsprecher (Stand-in)" : .Speaker = "Weg" : End With
+                      With FensterPar(0) : .Motor = "Rollo1" : .Sensor = "Kontakt1" : .Raum = "WohnZimmer" : .Sys.AngleTime = 4.3F : End With
                       LichtPar(0).Aktor = "Licht1"
                       modSecurity.License.Mode = eLicenseMode.Full
                       writeReg(False, True)
@@ -461,6 +492,18 @@ Public Class HouseTests
                       Assert.Equal("WohnZimmer|TempWohnen", String.Join(";", RaumPar.Select(Function(p) p.Name & "|" & p.TempSensor)))
                       Assert.Equal("FensterSued|Rollo1|Kontakt1|WohnZimmer", String.Join(";", FensterPar.Select(Function(p) p.Name & "|" & p.Motor & "|" & p.Sensor & "|" & p.Raum)))
                       Assert.Equal("Deckenlicht|Licht1", String.Join(";", LichtPar.Select(Function(p) p.Name & "|" & p.Aktor)))
+                      Assert.Equal(4.3F, FensterPar(0).Sys.AngleTime)
+
+                      OnEditor(Sub(ed2, pb2)
+                                   ed2.loadObjectsFromReg()
+                                   ed2.EditMode = True
+                                   ed2.setActivObject(0)
+                                   Dim mic = Find(Of ComboBox)(ed2, "cbo_Microphone")
+                                   Assert.Equal("Lautsprecher (Stand-in)", mic.Text)
+                                   Raise(mic, "OnClick", EventArgs.Empty)
+                                   Raise(Find(Of ComboBox)(ed2, "cbo_Speaker"), "OnClick", EventArgs.Empty)
+                                   Assert.Equal("Lautsprecher (Stand-in)|Weg", RaumPar(0).Microphone & "|" & RaumPar(0).Speaker)
+                               End Sub)
                   Finally
                       modSecurity.License.Mode = eLicenseMode.Demo
                       For Each l In ed.GrafikObjects : l.Clear() : Next
