@@ -295,7 +295,12 @@ Module modInit
             setStartUpList("Beende Programm...", 0)
             writeReg(True, False)
             stopSensorScripts()
-            resetHeizung(True)
+            ' The reset's requests go on after its Awaits on this message loop, which
+            ' Application.Exit ends, so the loop is run here until the last one is out.
+            Dim HeizungReset As Task = resetHeizung(True)
+            Do Until HeizungReset.Wait(10)
+                Application.DoEvents()
+            Loop
 
             ' With ShutDown the app exits right after the heating reset. Taskbar icons, web
             ' and wifi server, webcams and X10 are not stopped one by one.
@@ -630,10 +635,10 @@ Module modInit
     End Function
 
     ''' <summary>
-    ''' As an Async Sub this cannot be awaited. Callers get control back at the first Await,
-    ''' while the switch-off requests continue. It does nothing unless isProductivSystem is set.
+    ''' Callers get control back at the first Await, while the switch-off requests continue;
+    ''' the Task ends after the last one. It does nothing unless isProductivSystem is set.
     ''' </summary>
-    Friend Async Sub resetHeizung(ShowIt As Boolean)
+    Friend Async Function resetHeizung(ShowIt As Boolean) As Task
         Try
             If ShowIt Then setStartUpList("Heizung stop...")
             If isProductivSystem Then
@@ -659,7 +664,7 @@ Module modInit
         Catch ex As Exception
             storeException(ex)
         End Try
-    End Sub
+    End Function
 
 
     Public Async Sub check4NewVersion()

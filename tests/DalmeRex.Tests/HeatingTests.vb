@@ -219,20 +219,46 @@ Public Class HeatingTests
     End Sub
 
     ' Job 24: the safety reset switches heat pump, hot water, circulation, ventilation and the
-    ' room valves off.
+    ' room valve off on the board at a Windows shutdown (clsShutDown, SystemStop(True)) before
+    ' the program exits.
     <Fact>
-    Public Sub ResetHeizung_switches_the_heating_actors_off()
+    Public Sub ResetHeizung_switches_the_heating_actors_off_at_shutdown()
         RunUi(Sub()
+                  ' the start form has loaded (and read the licence) at the program's start
+                  Dim startForm As frmStartup = DalmeRex.My.MyProject.Forms.frmStartup
+                  startForm.Show()
+                  Assert.True(WaitFor(Function() startForm.LabVersion.Text.StartsWith("Version:")), "the start form did not load")
                   Using board As New TestBoard
-                      Dim c = AddController(board)
-                      For Each a In c.Aktor
-                          a.State = True
-                      Next
-                      modSecurity.License.Mode = eLicenseMode.Full
+                      AddController(board)
                       isProductivSystem = True
-                      resetHeizung(False)
-                      Assert.True(WaitFor(Function() Not c.Aktor.Any(Function(a) a.State AndAlso a.Funktion <> eAktorFunktion.E_Heating AndAlso a.Funktion <> eAktorFunktion.HeatingPump)))
-                      Assert.True(board.Saw("/OutPortState", """port"":4", """State"":false"))
+                      Dim offs = {"""WP1"",""State"":false", """WP2"",""State"":false", """CirculationPump"",""State"":false", "/AirCondition {""State"":false", """port"":4,""State"":false"}
+                      Dim allOff = Function()
+                                       SyncLock board.Requests
+                                           Return offs.All(Function(p) board.Requests.Any(Function(r) r.Contains(p)))
+                                       End SyncLock
+                                   End Function
+
+                      ' the timers MainInit has started
+                      modInit.TimerSekundenTakt = New DalmeRex.Timer()
+                      modInit.TimerMinuten2Takt = New DalmeRex.Timer()
+                      modInit.TimerDayTakt = New DalmeRex.Timer()
+                      modSecurity.License.Mode = eLicenseMode.Full
+                      ' the test's forms cancel the closing Application.Exit asks for, and look at the board then
+                      Dim atExit As New List(Of Boolean)
+                      Dim keep As FormClosingEventHandler = Sub(s, e)
+                                                                If e.CloseReason <> CloseReason.ApplicationExitCall Then Return
+                                                                e.Cancel = True
+                                                                atExit.Add(allOff())
+                                                            End Sub
+                      Dim open = Application.OpenForms.Cast(Of Form).ToList
+                      For Each f In open : AddHandler f.FormClosing, keep : Next
+                      Try
+                          clsShutDown.OnShuttingdown(Nothing, New Microsoft.Win32.SessionEndingEventArgs(Microsoft.Win32.SessionEndReasons.SystemShutdown))
+                      Finally
+                          For Each f In open : RemoveHandler f.FormClosing, keep : Next
+                          startForm.Hide()
+                      End Try
+                      Assert.True(atExit.First, "the program exited before every actor was off")
                   End Using
               End Sub)
     End Sub
