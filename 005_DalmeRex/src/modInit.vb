@@ -364,14 +364,15 @@ Module modInit
         End Try
     End Sub
 
-    Private Sub checkLicense()
+    Private Async Sub checkLicense()
         Try
             ' The license is re-read only in Evaluate mode. If it falls back to Demo, the
-            ' heating is switched off.
+            ' heating is switched off while the old mode still lets the commands out.
             If License.Mode = eLicenseMode.Evaluate Then
-                License = getLicense()
+                Dim NewLicense As tLicense = getLicense()
+                If NewLicense.Mode = eLicenseMode.Demo Then Await resetHeizung(False)
+                License = NewLicense
                 If License.Mode = eLicenseMode.Demo Then
-                    resetHeizung(False)
                     public_frmOption.showLicenseMode()
 
                 End If

@@ -137,6 +137,8 @@ Public Module modSecurity
     ''' <returns>tLicense</returns>
     ''' <remarks></remarks>
     Public Function getLicense() As tLicense
+        ' Read into a copy: the licence in force changes where the caller stores the result.
+        Dim License As tLicense = modSecurity.License
         Try
             Dim ln As String = Nothing
 

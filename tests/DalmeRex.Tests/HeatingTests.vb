@@ -219,10 +219,11 @@ Public Class HeatingTests
     End Sub
 
     ' Job 24: the safety reset switches heat pump, hot water, circulation, ventilation and the
-    ' room valve off on the board at a Windows shutdown (clsShutDown, SystemStop(True)) before
-    ' the program exits.
+    ' room valve off on the board: on licence loss (the day tick's check falls back from Evaluate
+    ' to Demo, no licence file here) before the fallback takes effect, and at a Windows shutdown
+    ' (clsShutDown, SystemStop(True)) before the program exits.
     <Fact>
-    Public Sub ResetHeizung_switches_the_heating_actors_off_at_shutdown()
+    Public Sub ResetHeizung_switches_the_heating_actors_off_on_licence_loss_and_at_shutdown()
         RunUi(Sub()
                   ' the start form has loaded (and read the licence) at the program's start
                   Dim startForm As frmStartup = DalmeRex.My.MyProject.Forms.frmStartup
@@ -238,6 +239,14 @@ Public Class HeatingTests
                                        End SyncLock
                                    End Function
 
+                      modSecurity.License.Mode = eLicenseMode.Evaluate
+                      GetType(modInit).GetMethod("checkLicense", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+                      Assert.True(WaitFor(Function() modSecurity.License.Mode = eLicenseMode.Demo), "the licence did not fall back to Demo")
+                      Assert.True(allOff(), "the licence fell back before every actor was off")
+
+                      SyncLock board.Requests
+                          board.Requests.Clear()
+                      End SyncLock
                       ' the timers MainInit has started
                       modInit.TimerSekundenTakt = New DalmeRex.Timer()
                       modInit.TimerMinuten2Takt = New DalmeRex.Timer()
