@@ -226,8 +226,9 @@ Public Class csHausSimulator
     Private Sub LV_Devices_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles LV_Devices.ItemChecked
         Try
             ' Names are joined with ";", so an actor name containing ";" would split when read
-            ' back.
-            Dim tmpDevices As List(Of String) = LV_Devices.CheckedItems.Cast(Of ListViewItem).Select(Function(x) x.Name).ToList
+            ' back. The items' own marks count: CheckedItems stays empty until the page's Load has
+            ' switched the check boxes on, and the start marks the saved choice before that.
+            Dim tmpDevices As List(Of String) = LV_Devices.Items.Cast(Of ListViewItem).Where(Function(x) x.Checked).Select(Function(x) x.Name).ToList
 
             ' Set while refreshSimulationDevices checks items, so restoring the selection does not
             ' write back to the registry.

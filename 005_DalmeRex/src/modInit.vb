@@ -566,10 +566,11 @@ Module modInit
             mmInit()
             setStartUpLabel("Initialisiere Internetradio...", 1)
             RadioInit()
-            setStartUpLabel("Initialisiere Simulator...", 2)
-            public_frmHaus.csHausSimulator.initSimulator()
             setStartUpLabel("Lade Benutzereinstellungen...", 1)
             readRegMainParameter()
+            ' The simulator lists the lights readRegMainParameter has loaded.
+            setStartUpLabel("Initialisiere Simulator...", 2)
+            public_frmHaus.csHausSimulator.initSimulator()
             ' The media paths are read now: the libraries load in the background.
             readAllMediaLibraries()
             If checkFireWallPorts() Then

@@ -42,6 +42,29 @@ Public Class StartTests
         writeRegistryValue("System\Controller\starttestctr\Aktor\lichtstarttest", "Port", "1")
         writeRegistryValue("System\Controller\starttestctr\Sensor\tempstarttest", "Port", "1")
         writeRegistryValue("System\Controller\starttestctr\Sensor\tempstarttest", "Tarif", "none")
+        ' A light of the plan on an outside actor (its script leaves a file in the music folder),
+        ' chosen for the presence simulator (active all week), switched on at every minute from now
+        ' on, in a house where the sun is down now (30° N, the longitude of midnight).
+        writeRegistryValue("System\Controller\starttestctr\Aktor\simstarttest", "Funktion", "External")
+        writeRegistryValue("System\Controller\starttestctr\Aktor\simstarttest", "Script", "/bin/touch")
+        writeRegistryValue("System\Controller\starttestctr\Aktor\simstarttest", "ScriptPar", Path.Combine(music, "simulator-switched"))
+        writeRegistryValue("GraphikObjekte\Etage0", "Count", "1")
+        writeRegistryValue("GraphikObjekte\Etage0\0", "Name", "Simlicht")
+        writeRegistryValue("GraphikObjekte\Etage0\0", "Typ", CInt(eHausObjType.Licht).ToString)
+        writeRegistryValue("GraphikObjekte\Etage0\0", "Points", "10;10|30;10|30;30|10;30")
+        writeRegistryValue("LichtParameter\Simlicht", "Aktor", "simstarttest")
+        writeRegistryValue("LichtParameter\Simlicht\EventLog", "Count", "10")
+        For i As Integer = 0 To 9
+            writeRegistryValue("LichtParameter\Simlicht\EventLog", i.ToString, $"{Now.AddMinutes(i)};True;0")
+        Next
+        writeRegistryValue("Simulator", "Devices", "simstarttest")
+        writeRegistryValue("Simulator", "TimeDif", "30")
+        writeRegistryValue("Simulator", "TimeProgList", "0;1439;0;6|")
+        writeRegistryValue("System", "MasterAutomatik", "True")
+        writeRegistryValue("System", "MasterSimulator", "True")
+        writeRegistryValue("Optionen", "BreitenGrad", "30")
+        Dim midnight As Integer = CInt((CInt(Now.ToString("zzzz").Substring(0, 3)) - Now.Hour - Now.Minute / 60) * 15)
+        writeRegistryValue("Optionen", "LängenGrad", CStr((midnight + 540) Mod 360 - 180))
         writeRegistryValue("Multimedia", "MusikPath", music)
         writeRegistryValue("Multimedia", "MusikFilter", "*.wav")
 
@@ -50,6 +73,11 @@ Public Class StartTests
         CopyDir(src, Path.Combine(home, ".mono", "registry", "CurrentUser", "software", "dalmerex"))
         ' the test controller stays out of the other tests' settings
         deleteRegistryKey("System\Controller\starttestctr")
+        deleteRegistryKey("GraphikObjekte\Etage0")
+        deleteRegistryKey("LichtParameter\Simlicht")
+        deleteRegistryKey("Simulator")
+        deleteRegistryValue("Optionen", "BreitenGrad")
+        deleteRegistryValue("Optionen", "LängenGrad")
         deleteRegistryValue("Multimedia", "MusikPath")
         deleteRegistryValue("Multimedia", "MusikFilter")
         Return home
@@ -152,6 +180,11 @@ Public Class StartTests
                                                lines.Any(Function(l) l.StartsWith("tempstarttest="))
                                     End SyncLock
                                 End Function, 20000), "the running program did not print the lists and the sensor: " & output.ToString)
+
+            ' Issue 42 gap 1: the presence simulator lists the lights loaded at the start, so the
+            ' chosen one is switched (its script runs) on the simulator's first ticks.
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(music, "simulator-switched")), 90000),
+                        "the presence simulator switched no light: its list was empty after the start")
 
             Using second As Process = StartExe(home, "stop")
                 Assert.True(second.WaitForExit(60000), "second start with stop did not end")
