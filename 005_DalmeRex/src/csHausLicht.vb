@@ -32,6 +32,8 @@ Public Class csHausLicht
                 csOnOff_LichtAutoMaster.Value = m_LichtPar.fx.MasterOnOff
                 csOnOff_LichtAutoZeit.Value = m_LichtPar.fx.ZeitOnOff
                 csUpDown_LichtAutoZeit.Value = m_LichtPar.fx.ZeitVal
+                ' The slider keeps to its range (1-120 min): the light counts the minutes it shows.
+                m_LichtPar.fx.ZeitVal = CInt(csUpDown_LichtAutoZeit.Value)
                 ' Value 1 selects "Und"; any other value falls back to "Oder".
                 If m_LichtPar.fx.CopyMode = 1 Then
                     rb_LichtLuxAnd.Checked = True

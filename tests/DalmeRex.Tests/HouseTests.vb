@@ -308,7 +308,8 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 16: the timer switch of csHausLicht (auto-off after a time) is stored in the light's fx.
+    ' Job 16: the timer switch of csHausLicht (auto-off after a time) is stored in the light's fx,
+    ' with the minutes the page shows (a new light's 0 shows as the slider's 1 min).
     <Fact>
     Public Sub Licht_AutoZeitSwitchStoresFx()
         RunUi(Sub()
@@ -323,6 +324,8 @@ Public Class HouseTests
                       Dim before As Boolean = l.csOnOff_LichtAutoZeit.Value
                       Mouse(l.csOnOff_LichtAutoZeit.PicBox, "OnMouseDown", 5, 5)
                       Assert.Equal(Not before, LichtPar(0).fx.ZeitOnOff)
+                      Assert.Equal(1.0F, l.csUpDown_LichtAutoZeit.Value)
+                      Assert.Equal(1, LichtPar(0).fx.ZeitVal)
                   End Using
               End Sub)
     End Sub
