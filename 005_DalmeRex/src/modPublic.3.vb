@@ -86,7 +86,7 @@ Partial Public Module modPublic
             Return result
         End Function
 
-        Private Async Sub ViewProtection()
+        Private Async Function ViewProtection() As Task
             Try
                 If Not SystemBoot And cMasterAutomatik.Fenster Then
                     ' Any hour from 13:00 on counts as evening.
@@ -107,7 +107,7 @@ Partial Public Module modPublic
             Catch ex As Exception
                 Call modTools.storeException(ex, Nothing)
             End Try
-        End Sub
+        End Function
 
         Private Async Sub m_Timer_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
             ' Skips overlapping ticks while an awaited command from the previous tick is still
@@ -133,7 +133,9 @@ Partial Public Module modPublic
                 End If
 
                 If OnOff Then
-                    ' Licht on,
+                    ' Licht on: in the evening the room's windows with the privacy screen go down (awaited,
+                    ' so a slow move is not sent again by the next tick),
+                    Await ViewProtection()
                     ' check if OnTime specified
                     If fx.MasterOnOff Then
                         Dim mutted As Boolean

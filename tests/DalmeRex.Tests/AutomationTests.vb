@@ -326,6 +326,33 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
+    ' Issue 42 gap 3: a lit room's window with the privacy screen goes down in the evening (from
+    ' 13:00) when the north light is below the window's limit; above it, or before 13:00, it stays.
+    <Fact>
+    Public Sub Privacy_screen_lowers_the_lit_rooms_window_in_the_evening_below_its_limit()
+        RunUi(Sub()
+                  Using board As New TestBoard
+                      Setup(board)
+                      ' without the licence the move is recorded at once, with no command (as in
+                      ' the demo), so the light's tick has decided when it returns
+                      modSecurity.License.Mode = eLicenseMode.Demo
+                      Dim fp = Window("Wohnen", "M0")
+                      fp.Raum = "Wohnen"
+                      fp.ViewProtect.OnOff = True : fp.ViewProtect.Lightness = 500
+                      Dim lp As New clLichtParameter With {.Name = "Decke", .Raum = "Wohnen", .Aktor = "L1", .OnOff = True}
+                      lp.TimerEnabled = False
+                      LichtPar.Add(lp)
+
+                      Lux(eHimmelsrichtung.Nord, 600)
+                      Tick(lp)
+                      Assert.Equal(0, fp.CurPos)
+                      Lux(eHimmelsrichtung.Nord, 0)
+                      Tick(lp)
+                      Assert.Equal(If(Now.Hour > 12, 100, 0), fp.CurPos)
+                  End Using
+              End Sub)
+    End Sub
+
     ' Job 18: the simulator, switched on with a light chosen in its list, replays yesterday's
     ' switching of that light at this time, but only when it is dark enough; the choice is kept
     ' across a restart.
