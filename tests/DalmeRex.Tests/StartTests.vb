@@ -201,6 +201,63 @@ Public Class StartTests
         End Try
     End Sub
 
+    ''' <summary>Runs xdotool on the tests' X display and gives its output.</summary>
+    Private Shared Function XdoTool(args As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim o As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return o
+        End Using
+    End Function
+
+    ' Issue 42 gap 4: a first start (no InstallPath) asks whether to load the demo project shipped
+    ' beside the program; Yes imports its house (a floor with a room, a window and a light) before
+    ' the boot reads the settings.
+    <Fact>
+    Public Sub First_start_offers_the_demo_project_and_Yes_imports_its_house()
+        ' only the settings of a headless start (System): no InstallPath, no house
+        Dim seeded As String = MakeHome(Path.GetTempPath())
+        Dim home As String = Path.Combine(Path.GetTempPath(), "dalmerex-first-" & Guid.NewGuid().ToString("N"))
+        Dim reg As String = Path.Combine(home, ".mono", "registry", "CurrentUser", "software", "dalmerex")
+        CopyDir(Path.Combine(seeded, ".mono", "registry", "CurrentUser", "software", "dalmerex", "system"), Path.Combine(reg, "system"))
+        Directory.Delete(seeded, True)
+        Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(ExePath), "Demo.reg")), "no Demo.reg beside the program")
+        ' the windows titled DalmeRex that are not the started program's (this test host's forms)
+        Dim others As String() = XdoTool("search --name ^DalmeRex$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim windows = Function() XdoTool("search --name ^DalmeRex$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Except(others).ToArray
+        Dim prog As Process = StartExe(home, "")
+        Try
+            ' the question is the program's second window titled DalmeRex (the start form is the
+            ' first); Enter answers Yes, sent until the import has begun
+            Assert.True(WaitFor(Function() prog.HasExited OrElse windows().Length >= 2, 60000), "no question for the demo project on a first start")
+            Assert.True(WaitFor(Function()
+                                    If Directory.Exists(Path.Combine(reg, "lichtparameter")) Then Return True
+                                    For Each w As String In windows().Take(1)
+                                        XdoTool($"key --window {w} Return")
+                                    Next
+                                    Return False
+                                End Function, 30000), "Yes to the question imported no demo project")
+            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WebPort}/"), 120000),
+                        "the program did not boot after the question")
+            Assert.False(prog.HasExited, "the program ended after the question")
+            For Each k As String In {"raumparameter/wohnzimmer", "fensterparameter/fenster", "lichtparameter/deckenlicht", "graphikobjekte/etage0/2"}
+                Assert.True(Directory.Exists(Path.Combine(reg, k)), $"the demo project's {k} was not imported")
+            Next
+            Assert.Contains("InstallPath", File.ReadAllText(Path.Combine(reg, "values.xml")))
+            Using second As Process = StartExe(home, "stop")
+                Assert.True(second.WaitForExit(60000), "second start with stop did not end")
+            End Using
+            Assert.True(prog.WaitForExit(60000), "stop did not end the running program")
+        Finally
+            If Not prog.HasExited Then prog.Kill()
+            prog.Dispose()
+            Try
+                Directory.Delete(home, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Puts the program's forms where their Load handlers put them (public_frm*) without showing
     ''' them, and switches "save settings" on, as writeReg needs.
