@@ -42,6 +42,29 @@ Public Class StartTests
         writeRegistryValue("System\Controller\starttestctr\Aktor\lichtstarttest", "Port", "1")
         writeRegistryValue("System\Controller\starttestctr\Sensor\tempstarttest", "Port", "1")
         writeRegistryValue("System\Controller\starttestctr\Sensor\tempstarttest", "Tarif", "none")
+        ' A light of the plan on an outside actor (its script leaves a file in the music folder),
+        ' chosen for the presence simulator (active all week), switched on at every minute from now
+        ' on, in a house where the sun is down now (30° N, the longitude of midnight).
+        writeRegistryValue("System\Controller\starttestctr\Aktor\simstarttest", "Funktion", "External")
+        writeRegistryValue("System\Controller\starttestctr\Aktor\simstarttest", "Script", "/bin/touch")
+        writeRegistryValue("System\Controller\starttestctr\Aktor\simstarttest", "ScriptPar", Path.Combine(music, "simulator-switched"))
+        writeRegistryValue("GraphikObjekte\Etage0", "Count", "1")
+        writeRegistryValue("GraphikObjekte\Etage0\0", "Name", "Simlicht")
+        writeRegistryValue("GraphikObjekte\Etage0\0", "Typ", CInt(eHausObjType.Licht).ToString)
+        writeRegistryValue("GraphikObjekte\Etage0\0", "Points", "10;10|30;10|30;30|10;30")
+        writeRegistryValue("LichtParameter\Simlicht", "Aktor", "simstarttest")
+        writeRegistryValue("LichtParameter\Simlicht\EventLog", "Count", "10")
+        For i As Integer = 0 To 9
+            writeRegistryValue("LichtParameter\Simlicht\EventLog", i.ToString, $"{Now.AddMinutes(i)};True;0")
+        Next
+        writeRegistryValue("Simulator", "Devices", "simstarttest")
+        writeRegistryValue("Simulator", "TimeDif", "30")
+        writeRegistryValue("Simulator", "TimeProgList", "0;1439;0;6|")
+        writeRegistryValue("System", "MasterAutomatik", "True")
+        writeRegistryValue("System", "MasterSimulator", "True")
+        writeRegistryValue("Optionen", "BreitenGrad", "30")
+        Dim midnight As Integer = CInt((CInt(Now.ToString("zzzz").Substring(0, 3)) - Now.Hour - Now.Minute / 60) * 15)
+        writeRegistryValue("Optionen", "LängenGrad", CStr((midnight + 540) Mod 360 - 180))
         writeRegistryValue("Multimedia", "MusikPath", music)
         writeRegistryValue("Multimedia", "MusikFilter", "*.wav")
 
@@ -50,6 +73,11 @@ Public Class StartTests
         CopyDir(src, Path.Combine(home, ".mono", "registry", "CurrentUser", "software", "dalmerex"))
         ' the test controller stays out of the other tests' settings
         deleteRegistryKey("System\Controller\starttestctr")
+        deleteRegistryKey("GraphikObjekte\Etage0")
+        deleteRegistryKey("LichtParameter\Simlicht")
+        deleteRegistryKey("Simulator")
+        deleteRegistryValue("Optionen", "BreitenGrad")
+        deleteRegistryValue("Optionen", "LängenGrad")
         deleteRegistryValue("Multimedia", "MusikPath")
         deleteRegistryValue("Multimedia", "MusikFilter")
         Return home
@@ -153,6 +181,11 @@ Public Class StartTests
                                     End SyncLock
                                 End Function, 20000), "the running program did not print the lists and the sensor: " & output.ToString)
 
+            ' Issue 42 gap 1: the presence simulator lists the lights loaded at the start, so the
+            ' chosen one is switched (its script runs) on the simulator's first ticks.
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(music, "simulator-switched")), 90000),
+                        "the presence simulator switched no light: its list was empty after the start")
+
             Using second As Process = StartExe(home, "stop")
                 Assert.True(second.WaitForExit(60000), "second start with stop did not end")
             End Using
@@ -163,6 +196,63 @@ Public Class StartTests
             Try
                 Directory.Delete(home, True)
                 Directory.Delete(music, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
+    ''' <summary>Runs xdotool on the tests' X display and gives its output.</summary>
+    Private Shared Function XdoTool(args As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim o As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return o
+        End Using
+    End Function
+
+    ' Issue 42 gap 4: a first start (no InstallPath) asks whether to load the demo project shipped
+    ' beside the program; Yes imports its house (a floor with a room, a window and a light) before
+    ' the boot reads the settings.
+    <Fact>
+    Public Sub First_start_offers_the_demo_project_and_Yes_imports_its_house()
+        ' only the settings of a headless start (System): no InstallPath, no house
+        Dim seeded As String = MakeHome(Path.GetTempPath())
+        Dim home As String = Path.Combine(Path.GetTempPath(), "dalmerex-first-" & Guid.NewGuid().ToString("N"))
+        Dim reg As String = Path.Combine(home, ".mono", "registry", "CurrentUser", "software", "dalmerex")
+        CopyDir(Path.Combine(seeded, ".mono", "registry", "CurrentUser", "software", "dalmerex", "system"), Path.Combine(reg, "system"))
+        Directory.Delete(seeded, True)
+        Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(ExePath), "Demo.reg")), "no Demo.reg beside the program")
+        ' the windows titled DalmeRex that are not the started program's (this test host's forms)
+        Dim others As String() = XdoTool("search --name ^DalmeRex$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim windows = Function() XdoTool("search --name ^DalmeRex$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Except(others).ToArray
+        Dim prog As Process = StartExe(home, "")
+        Try
+            ' the question is the program's second window titled DalmeRex (the start form is the
+            ' first); Enter answers Yes, sent until the import has begun
+            Assert.True(WaitFor(Function() prog.HasExited OrElse windows().Length >= 2, 60000), "no question for the demo project on a first start")
+            Assert.True(WaitFor(Function()
+                                    If Directory.Exists(Path.Combine(reg, "lichtparameter")) Then Return True
+                                    For Each w As String In windows().Take(1)
+                                        XdoTool($"key --window {w} Return")
+                                    Next
+                                    Return False
+                                End Function, 30000), "Yes to the question imported no demo project")
+            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WebPort}/"), 120000),
+                        "the program did not boot after the question")
+            Assert.False(prog.HasExited, "the program ended after the question")
+            For Each k As String In {"raumparameter/wohnzimmer", "fensterparameter/fenster", "lichtparameter/deckenlicht", "graphikobjekte/etage0/2"}
+                Assert.True(Directory.Exists(Path.Combine(reg, k)), $"the demo project's {k} was not imported")
+            Next
+            Assert.Contains("InstallPath", File.ReadAllText(Path.Combine(reg, "values.xml")))
+            Using second As Process = StartExe(home, "stop")
+                Assert.True(second.WaitForExit(60000), "second start with stop did not end")
+            End Using
+            Assert.True(prog.WaitForExit(60000), "stop did not end the running program")
+        Finally
+            If Not prog.HasExited Then prog.Kill()
+            prog.Dispose()
+            Try
+                Directory.Delete(home, True)
             Catch
             End Try
         End Try
