@@ -149,9 +149,16 @@ Public Class LocalAudioAdapter
                      continueConversation As Boolean,
                      isVoiceBreak As Boolean) Implements IOutputAdapter.Play
 
+        ' The tasks of Play, PlayStream and StopPlayback take m_lock in any order: each call
+        ' cancels the token of the one before, whose task then does nothing.
+        Dim localCts As CancellationTokenSource = Interlocked.Exchange(m_playbackCts, New CancellationTokenSource())
+        localCts?.Cancel()
+        Dim token = m_playbackCts.Token
+
         Task.Run(Sub()
                      Try
                          SyncLock m_lock
+                             If token.IsCancellationRequested Then Return
                              ' Cleanup runs before the path checks, so an empty or missing path
                              ' still stops the current playback.
                              CleanupInternal()
@@ -246,6 +253,7 @@ Public Class LocalAudioAdapter
         Task.Run(Sub()
                      Try
                          SyncLock m_lock
+                             If token.IsCancellationRequested Then Return
                              CleanupInternal()
 
                              Dim uri = New Uri(url)
@@ -385,10 +393,12 @@ Public Class LocalAudioAdapter
     Public Sub StopPlayback(fadeOut As Boolean) Implements IOutputAdapter.StopPlayback
         Dim localCts As CancellationTokenSource = Interlocked.Exchange(m_playbackCts, New CancellationTokenSource())
         localCts?.Cancel()
+        Dim token = m_playbackCts.Token
 
         Task.Run(Sub()
                      Try
                          SyncLock m_lock
+                             If token.IsCancellationRequested Then Return
 
 
                              If m_soundOut Is Nothing Then Return
