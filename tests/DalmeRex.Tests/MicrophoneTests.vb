@@ -17,8 +17,8 @@ Public Class MicrophoneTests
         CommonTools.modGlobal.WifiPort = CoreTests.freePort()
         CommonTools.modGlobal.Prefix = "127.0.0.1"
         WifiServerStart()
-        ' the server's task opens the port a moment later
-        WaitFor(Function() StartTests.PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/status"), 10000)
+        ' the server's task opens the port a moment later (asked twice a second, as StartTests does)
+        WaitFor(Function() StartTests.PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/status"), 10000, 500)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

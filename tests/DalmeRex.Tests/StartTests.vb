@@ -156,8 +156,9 @@ Public Class StartTests
         prog.BeginErrorReadLine()
         Try
             ' The web server is switched on by the third boot stage (modInit.TimerBoot3_Tick),
-            ' 15 s after MainInit has started the timers near its end.
-            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{webPort}/"), 120000),
+            ' 15 s after MainInit has started the timers near its end. Asked twice a second, as a
+            ' browser would: Mono's listener fails on a connection in the instant it starts.
+            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{webPort}/"), 120000, 500),
                         "the web server did not come up: MainInit or the boot timers did not run")
             Assert.False(prog.HasExited, "the program ended during the start: " & output.ToString)
             Assert.True(WaitFor(Function() File.Exists(Path.Combine(music, ".cache.json")), 30000), "the start did not read the music library")

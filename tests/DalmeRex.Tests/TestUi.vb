@@ -99,9 +99,9 @@ Friend Module TestUi
 
     ''' <summary>
     ''' Pumps messages (the awaits of the program continue on them) until cond holds or the time
-    ''' is up. Off the UI thread it only polls.
+    ''' is up, looking every pause milliseconds. Off the UI thread it only polls.
     ''' </summary>
-    Public Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 60000) As Boolean
+    Public Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 60000, Optional pause As Integer = 10) As Boolean
         Dim sw = Stopwatch.StartNew()
         Do While sw.ElapsedMilliseconds < ms
             If Thread.CurrentThread Is s_Thread Then
@@ -109,7 +109,7 @@ Friend Module TestUi
                 If SynchronizationContext.Current IsNot s_Context Then SynchronizationContext.SetSynchronizationContext(s_Context)
             End If
             If cond() Then Return True
-            Thread.Sleep(10)
+            Thread.Sleep(pause)
         Loop
         Return cond()
     End Function
