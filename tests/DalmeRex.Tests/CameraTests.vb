@@ -38,7 +38,7 @@ Public Class CameraTests
         LichtPar.Clear()
         FensterPar.Clear()
         deleteRegistryKey("System\WebCam")
-        public_frmOption?.Dispose()
+        RunUi(Sub() public_frmOption?.Dispose())
         public_frmOption = Nothing
         public_frmWeb = Nothing
         Try : Directory.Delete(m_Dir, True) : Catch : End Try

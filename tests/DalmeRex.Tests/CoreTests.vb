@@ -42,7 +42,8 @@ Public Class CoreTests
         writeRegistryValue("System\Controller\" & ctrl.Name, "Port", ctrl.Port.ToString)
         writeRegistryValue("System", "SkipControllerInit", "True")
         SMController.Clear()
-        readRegControllers().Wait()
+        ' it reports each controller on the start form, a form of the thread that reads
+        RunUi(Sub() readRegControllers().Wait())
     End Sub
 
     <Fact>

@@ -3,15 +3,20 @@
 <Assembly: TestFramework("DalmeRex.Tests.UiTestFramework", "DalmeRex.Tests")>
 
 ''' <summary>
-''' Before any test: no control puts Mono's WinForms context on the thread that makes it. A test
-''' class that touches the program's globals off the UI thread makes forms there; with that context
-''' on an xunit thread, xunit's own awaits posted to a thread that never pumps, and the run stopped.
+''' Before the first test class is made, the test UI thread starts (TestUi): it switches Mono's
+''' WinForms context off (a control put it on the thread that made it; on an xunit thread, xunit's
+''' own awaits posted to a thread that never pumps, and the run stopped) and makes the program's
+''' modules and the forms they hold, which test classes touch in their constructors, off that thread.
 ''' </summary>
 Public Class UiTestFramework
     Inherits Xunit.Sdk.XunitTestFramework
 
     Public Sub New(sink As Xunit.Abstractions.IMessageSink)
         MyBase.New(sink)
-        WindowsFormsSynchronizationContext.AutoInstall = False
     End Sub
+
+    Protected Overrides Function CreateExecutor(assemblyName As Reflection.AssemblyName) As Xunit.Abstractions.ITestFrameworkExecutor
+        EnsureStarted()
+        Return MyBase.CreateExecutor(assemblyName)
+    End Function
 End Class

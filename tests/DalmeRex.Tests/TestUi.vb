@@ -14,7 +14,7 @@ Friend Module TestUi
     Private s_Thread As Thread
     Private s_Context As UiContext
 
-    Private Sub EnsureStarted()
+    Friend Sub EnsureStarted()
         SyncLock s_Lock
             If s_Thread IsNot Nothing Then Return
             Using ready As New ManualResetEventSlim
@@ -33,6 +33,12 @@ Friend Module TestUi
                                             Dim h As IntPtr = s_Form.Handle
                                             s_Context = New UiContext(s_Form)
                                             SynchronizationContext.SetSynchronizationContext(s_Context)
+                                            ' The program's modules make forms, timers and drawing objects when first
+                                            ' touched (modGlobals its ten main screens): here, not on an xunit thread.
+                                            For Each m In GetType(Global.DalmeRex.modGlobals).Assembly.GetTypes.Where(Function(x) x.IsDefined(GetType(CompilerServices.StandardModuleAttribute), False))
+                                                Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(m.TypeHandle)
+                                            Next
+                                            AssistantHostsOnLoopback()
                                         Catch ex As Exception
                                             startError = ex
                                             ready.Set()
@@ -48,9 +54,27 @@ Friend Module TestUi
                 ' seen once under Mono: the thread ended before it was ready, and the run waited for ever
                 If Not ready.Wait(60000) OrElse startError IsNot Nothing Then Throw New Exception("the test UI thread did not start", startError)
                 s_Thread = t
-                AssistantHostsOnLoopback()
+                AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopUi
             End Using
         End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' At the end of the run, as xunit unloads the test domain: the UI thread disposes the forms it
+    ''' has shown and ends its loop, before the unload aborts the domain's threads and hands their
+    ''' objects to the finalizer.
+    ''' </summary>
+    Private Sub StopUi(sender As Object, e As EventArgs)
+        s_Form.BeginInvoke(New MethodInvoker(Sub()
+                                                 For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot s_Form).ToList
+                                                     Try
+                                                         f.Dispose()
+                                                     Catch
+                                                     End Try
+                                                 Next
+                                                 Application.ExitThread()
+                                             End Sub))
+        If Not s_Thread.Join(30000) Then Console.Error.WriteLine("the test UI thread did not end within 30 s")
     End Sub
 
     ''' <summary>

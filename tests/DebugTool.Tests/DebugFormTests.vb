@@ -17,8 +17,11 @@ Public Class DebugFormTests
     Private ReadOnly m_WifiPort As Integer = CommonTools.modGlobal.WifiPort
 
     Public Sub New()
-        SystemBoot = False
-        SaveSettingsEnabled = True
+        ' the program's modules (and the forms they make) are made on the test UI thread
+        RunUi(Sub()
+                  SystemBoot = False
+                  SaveSettingsEnabled = True
+              End Sub)
         Dim l As New TcpListener(IPAddress.Loopback, 0)
         l.Start()
         CommonTools.modGlobal.WifiPort = CType(l.LocalEndpoint, IPEndPoint).Port
