@@ -368,22 +368,23 @@ Friend Class frmNetScanner
             ChromeCastReceivers = Await clsGoogleChromeCastPlayer.getChromecastReceiversAsync
 
             ' Receivers only update rows that the ping scan already added. A receiver whose IP did
-            ' not answer a ping gets no row.
+            ' not answer a ping gets no row. The scan ends on a pool thread: the form is changed
+            ' and repainted on its own thread.
             Me.BeginInvoke(Sub()
                                For Each crr As Sharpcaster.Models.ChromecastReceiver In ChromeCastReceivers
                                    setListViewCheckbox(crr.DeviceUri.Host, crr.Name, crr.Model, crr.Version, crr)
                                Next
                                LV_Network.Invalidate()
+
+                               btn_Refresh.Enabled = True
+                               btn_Stop.Enabled = False
+                               Lab_NetScanning.Visible = False
+                               LV_Network.Enabled = True
+                               txt_Filter.Enabled = True
+
+                               UseWaitCursor = False
+                               Refresh()
                            End Sub)
-
-            btn_Refresh.Enabled = True
-            btn_Stop.Enabled = False
-            Lab_NetScanning.Visible = False
-            LV_Network.Enabled = True
-            txt_Filter.Enabled = True
-
-            UseWaitCursor = False
-            Refresh()
         Catch ex As System.Exception
             storeException(ex, Nothing)
         End Try

@@ -118,7 +118,8 @@ Public Class ScreensTests
     End Sub
 
     ' Issue 11, job 1: the scanner button of the camera dialog opens the network scanner (on the
-    ' loopback range; cancelled as soon as it shows).
+    ' loopback range; cancelled when a second scan, pressed with Refresh, has ended, which gives
+    ' Refresh back on the scanner's own thread: the last ping's thread ends the scan).
     <Fact>
     Public Sub Camera_dialog_scan_button_opens_the_network_scanner()
         Dim base = LocalBaseIP
@@ -126,11 +127,17 @@ Public Class ScreensTests
         Try
             RunUi(Sub()
                       public_frmNetScanner = Nothing
-                      Dim seen = False
+                      Dim seen = False, offThread = False, watched As frmNetScanner = Nothing
                       Using dlg As New frmEditCamProperties With {.ShowInTaskbar = False}, t As New System.Windows.Forms.Timer With {.Interval = 100}
                           AddHandler t.Tick, Sub()
                                                  Dim f = public_frmNetScanner
-                                                 If f Is Nothing OrElse f.IsDisposed OrElse Not f.Visible Then Return
+                                                 If f Is Nothing OrElse f.IsDisposed OrElse Not f.Visible OrElse Not f.btn_Refresh.Enabled Then Return
+                                                 If watched Is Nothing Then
+                                                     watched = f
+                                                     AddHandler f.btn_Refresh.EnabledChanged, Sub() offThread = offThread OrElse f.InvokeRequired
+                                                     f.btn_Refresh.PerformClick()
+                                                     Return
+                                                 End If
                                                  t.Stop()
                                                  seen = f.LinkLabelIP.Text = "127.0.0.1-254"
                                                  f.btn_Cancel.PerformClick()
@@ -140,6 +147,7 @@ Public Class ScreensTests
                           t.Start()
                           dlg.btn_ScanNetwork.PerformClick()
                           Assert.True(seen, "the scanner did not show the loopback range")
+                          Assert.False(offThread, "the scan's end changed the scanner off its thread")
                           Assert.True(public_frmNetScanner.IsDisposed)
                           Assert.Equal("", dlg.txt_WebCamHost.Text)
                           dlg.Cam = Nothing
