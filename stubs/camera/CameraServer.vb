@@ -100,8 +100,9 @@ Public Class CameraServer
     End Sub
 
     ''' <summary>
-    ''' A frame with a block that jumps across the picture and the frame number; while Moving is
-    ''' off the last moving frame is repeated.
+    ''' A frame with a block that jumps across the picture; while Moving is off the last moving
+    ''' frame is repeated. No text: the tests run this server in their own process, and text drawn
+    ''' on its threads while the UI thread draws text corrupts libgdiplus's (pango's) memory.
     ''' </summary>
     Private Function DrawFrame() As Byte()
         Dim n As Integer
@@ -118,7 +119,6 @@ Public Class CameraServer
                 Dim x As Integer = (n * 40) Mod 280
                 Dim y As Integer = ((n \ 7) * 30) Mod 200
                 g.FillRectangle(If(n Mod 2 = 0, Brushes.Yellow, Brushes.OrangeRed), x, y, 80, 80)
-                g.DrawString($"CameraStub {n}", SystemFonts.DefaultFont, Brushes.White, 5, 220)
             End Using
             Using ms As New MemoryStream
                 bmp.Save(ms, ImageFormat.Jpeg)
