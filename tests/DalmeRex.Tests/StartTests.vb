@@ -238,7 +238,7 @@ Public Class StartTests
                                     Next
                                     Return False
                                 End Function, 30000), "Yes to the question imported no demo project")
-            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WebPort}/"), 120000),
+            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WebPort}/"), 120000, 500),
                         "the program did not boot after the question")
             Assert.False(prog.HasExited, "the program ended after the question")
             For Each k As String In {"raumparameter/wohnzimmer", "fensterparameter/fenster", "lichtparameter/deckenlicht", "graphikobjekte/etage0/2"}
