@@ -156,8 +156,9 @@ Public Class StartTests
         prog.BeginErrorReadLine()
         Try
             ' The web server is switched on by the third boot stage (modInit.TimerBoot3_Tick),
-            ' 15 s after MainInit has started the timers near its end.
-            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{webPort}/"), 120000),
+            ' 15 s after MainInit has started the timers near its end. Asked twice a second, as a
+            ' browser would: Mono's listener fails on a connection in the instant it starts.
+            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{webPort}/"), 120000, 500),
                         "the web server did not come up: MainInit or the boot timers did not run")
             Assert.False(prog.HasExited, "the program ended during the start: " & output.ToString)
             Assert.True(WaitFor(Function() File.Exists(Path.Combine(music, ".cache.json")), 30000), "the start did not read the music library")
@@ -237,7 +238,7 @@ Public Class StartTests
                                     Next
                                     Return False
                                 End Function, 30000), "Yes to the question imported no demo project")
-            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WebPort}/"), 120000),
+            Assert.True(WaitFor(Function() prog.HasExited OrElse PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WebPort}/"), 120000, 500),
                         "the program did not boot after the question")
             Assert.False(prog.HasExited, "the program ended after the question")
             For Each k As String In {"raumparameter/wohnzimmer", "fensterparameter/fenster", "lichtparameter/deckenlicht", "graphikobjekte/etage0/2"}
