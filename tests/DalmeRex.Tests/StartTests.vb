@@ -187,10 +187,7 @@ Public Class StartTests
             Assert.True(WaitFor(Function() File.Exists(Path.Combine(music, "simulator-switched")), 90000),
                         "the presence simulator switched no light: its list was empty after the start")
 
-            Using second As Process = StartExe(home, "stop")
-                Assert.True(second.WaitForExit(60000), "second start with stop did not end")
-            End Using
-            Assert.True(prog.WaitForExit(60000), "stop did not end the running program")
+            StopExe(home, prog)
         Finally
             If Not prog.HasExited Then prog.Kill()
             prog.Dispose()
@@ -200,6 +197,14 @@ Public Class StartTests
             Catch
             End Try
         End Try
+    End Sub
+
+    ''' <summary>A second start with "stop" hands it to the running program, which ends.</summary>
+    Private Shared Sub StopExe(home As String, prog As Process)
+        Using second As Process = StartExe(home, "stop")
+            Assert.True(second.WaitForExit(60000), "second start with stop did not end")
+        End Using
+        Assert.True(prog.WaitForExit(60000), "stop did not end the running program")
     End Sub
 
     ''' <summary>Runs xdotool on the tests' X display and gives its output.</summary>
@@ -245,10 +250,7 @@ Public Class StartTests
                 Assert.True(Directory.Exists(Path.Combine(reg, k)), $"the demo project's {k} was not imported")
             Next
             Assert.Contains("InstallPath", File.ReadAllText(Path.Combine(reg, "values.xml")))
-            Using second As Process = StartExe(home, "stop")
-                Assert.True(second.WaitForExit(60000), "second start with stop did not end")
-            End Using
-            Assert.True(prog.WaitForExit(60000), "stop did not end the running program")
+            StopExe(home, prog)
         Finally
             If Not prog.HasExited Then prog.Kill()
             prog.Dispose()
