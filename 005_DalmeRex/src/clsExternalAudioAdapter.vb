@@ -55,9 +55,9 @@ Public Class ExternalAudioAdapter
         SyncLock Me.m_lock
             Me.m_isPaused = False
             Me.m_isPlaying = True
-            ' The counter starts at 0 even when positionSeconds is not 0. The requested offset
-            ' only reaches non-Chromecast devices through playCommand.
-            Me.m_position = 0
+            ' The counter starts at the requested offset, which reaches non-Chromecast devices
+            ' through playCommand.
+            Me.m_position = positionSeconds
         End SyncLock
 
         Try
@@ -224,8 +224,8 @@ Public Class ExternalAudioAdapter
     Public Property currentPosition As Double Implements IOutputAdapter.currentPosition
         Get
             ' Every read adds 0.5 seconds to the stored value, so the position counts reads
-            ' rather than time reported by a device. Four reads after Play give 2.0. Play and
-            ' StopPlayback reset it to 0.
+            ' rather than time reported by a device. Four reads after Play from 0 give 2.0. Play
+            ' starts it at the requested offset, and StopPlayback resets it to 0.
             Me.m_position += 0.5
             Return Me.m_position
         End Get

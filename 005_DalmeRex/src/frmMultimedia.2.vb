@@ -214,13 +214,15 @@ Partial Friend Class frmMultimedia
                 End If
             End If
 
-            ' Each rule that uses the old name prompts separately.
-            For Each sRule In SpeechAssiRules
+            ' Each rule that uses the old name prompts separately. The rules are copied with
+            ' ToArray, because a rename writes the list.
+            For Each sRule In SpeechAssiRules.ToArray()
                 If sRule.MacroName = oldName Then
+                    result = DialogResult.None
                     queryChangeDialog(result, "Assistent-Regel: " & sRule.Name)
                     If result = DialogResult.Cancel Then Return False
                     If result = DialogResult.Yes Then
-                        public_frmSpeech.editRuleMacroName(oldName, newName)
+                        public_frmSpeech.editRuleMacroName(sRule, newName)
                     End If
                 End If
             Next

@@ -389,15 +389,14 @@ Partial Friend Class frmSpeech
 
 #Region "Institute functions for updating the speech assi data model"
 
-    ' edit rule macro name in data model and in the tree view node
-    Public Sub editRuleMacroName(oldMacName As String, newMacName As String)
+    ' edit the given rule's macro name in data model and in the tree view node
+    Public Sub editRuleMacroName(editRule As clsSpeechAssiRule, newMacName As String)
         Try
             'edit data model
             For i As Integer = 0 To SpeechAssiRules.Count - 1
                 Dim rule As clsSpeechAssiRule = SpeechAssiRules.Item(i)
-                ' Only the first rule using oldMacName is renamed, because the loop leaves after
-                ' it. The rules are saved only when such a rule is found.
-                If rule.MacroName = oldMacName Then
+                ' Only the given rule is renamed. The rules are saved only when it is found.
+                If rule Is editRule Then
                     rule.MacroName = newMacName
                     ' Tree index i is taken to be the same rule as list index i. Add, copy and
                     ' delete always change the list and the top-level nodes together, appending at

@@ -468,6 +468,8 @@ Public Class MultimediaTests
     ''' A 20 s MP3 at 22.05 kHz (MPEG-2) plays on past half its length: a seek to 75 % lands at 15 s.
     ''' Issue 40 gap 2: the device box, filled (as at boot stage 3) and then set to a network
     ''' speaker while the song plays, leaves it playing: the speaker is sent it from where it was.
+    ''' Issue 49 gap 2: the position shown goes on from there, and back on the local output the
+    ''' song plays on from where the speaker was.
     ''' </summary>
     <Fact>
     Public Sub Player_SeeksInA22kHzMp3AndPlaysOnWhenTheDeviceChanges()
@@ -496,6 +498,10 @@ Public Class MultimediaTests
                           Dim play = Newtonsoft.Json.Linq.JObject.Parse(board.Requests.ToArray.First(Function(r) r.StartsWith("/stream/play ")).Substring(13))
                           Assert.EndsWith(Uri.EscapeDataString(mmFileName(mmType.Musik)), CStr(play("Url")))
                           Assert.InRange(CDbl(play("Position")), 15.0, 17.0)
+                          Assert.InRange(audio_player.currentPosition, 15.0, 18.0)
+                          f.cboAudioDevice1.SelectedItem = clsAudioPlayer.getDefaultAudioDevice.FriendlyName
+                          Assert.True(WaitFor(Function() audio_player.isPlaying))
+                          Assert.InRange(audio_player.currentPosition, 15.0, 19.5)
                       Finally
                           audio_player.StopPlayback(False)
                           modGlobals.SMController.Remove(speaker)
@@ -697,6 +703,7 @@ Public Class MultimediaTests
     ''' saved and read back under the new name; an empty name or another macro's (any case) is refused.
     ''' Issue 40 gap 1: a schematic macro part and an assistant rule on the old name bring the
     ''' question up: Cancel keeps the macro's old name, Yes renames both with it, No leaves them.
+    ''' Issue 49 gap 1: each of two rules is asked on its own and follows its own answer.
     ''' </summary>
     <Fact>
     Public Sub Macros_RenamedInTheTreeAndSaved()
@@ -704,6 +711,7 @@ Public Class MultimediaTests
         Dim part As New modSchaltplan.clComponentObject(modSchaltplan.eCompType.Macro, New PointF(100, 100)) With {.MacroName = "Macro 1"}
         sheet.Component.Add(part)
         Dim rule As New clsSpeechAssiRule With {.Name = "Flur", .UserQuery = {"Flur an"}, .isMacro = True, .MacroName = "Macro 1"}
+        Dim rule2 As New clsSpeechAssiRule With {.Name = "Flur2", .UserQuery = {"Flur aus"}, .isMacro = True, .MacroName = "Macro 1"}
         Dim oldSchaltplan = public_frmSchaltplan, oldSpeech = public_frmSpeech
         RunUi(Sub()
                   mmInit()
@@ -712,13 +720,13 @@ Public Class MultimediaTests
                   public_frmSpeech = mainForms.OfType(Of frmSpeech).Single
                   public_frmSchaltplan.csSchaltplanEditor.Sheets.Add(sheet)
                   SpeechAssiRules.Add(rule)
+                  SpeechAssiRules.Add(rule2)
                   Dim f As New frmMultimedia
-                  ' answers the question while its box is shown (the box's modal loop runs this thread's timers)
-                  Dim reply As String = "", asked As Boolean
+                  ' answers each question in turn while its box is shown (the box's modal loop runs this thread's timers)
+                  Dim replies As New Queue(Of String)
                   Dim answerer As New Windows.Forms.Timer With {.Interval = 200}
                   AddHandler answerer.Tick, Sub()
-                                                asked = asked OrElse Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Achtung")
-                                                Answer(reply)
+                                                If replies.Count > 0 AndAlso Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Achtung") Then Answer(replies.Dequeue())
                                             End Sub
                   Try
                       f.Show()
@@ -738,17 +746,19 @@ Public Class MultimediaTests
 
                       answerer.Start()
                       Dim names As New List(Of String)
-                      For Each button In {"Cancel", "Yes", "No"}
-                          reply = button : asked = False
-                          rename(If(button = "No", "AbendLicht", "Flurlicht"))
-                          Assert.True(asked, $"no question for {button}")
+                      ' part, Flur, Flur2: Cancel at the first question; Yes to all; No, No, Yes
+                      For Each buttons In {({"Cancel"}), ({"Yes", "Yes", "Yes"}), ({"No", "No", "Yes"})}
+                          Array.ForEach(buttons, AddressOf replies.Enqueue)
+                          rename(If(buttons(0) = "No", "AbendLicht", "Flurlicht"))
+                          Assert.True(replies.Count = 0, $"{replies.Count} question(s) fewer than {String.Join(",", buttons)}")
                           names.Add(Macro(0).Name & "/" & f.TVMacro.Nodes(0).Text)
                       Next
                       answerer.Stop()
-                      ' Yes took part and rule along to "Flurlicht", No left them there
+                      ' Yes took part and rules along to "Flurlicht", then only Flur2 followed to "AbendLicht"
                       Assert.Equal({"Macro 1/Macro 1", "Flurlicht/Flurlicht", "AbendLicht/AbendLicht"}, names)
                       Assert.Equal("Flurlicht", part.MacroName)
-                      Assert.Equal("Flurlicht", rule.MacroName)
+                      LoadSpeechAssiRules()
+                      Assert.Equal({"Flurlicht", "AbendLicht"}, {"Flur", "Flur2"}.Select(Function(n) SpeechAssiRules.Single(Function(r) r.Name = n).MacroName))
 
                       writeRegMacro()
                       Macro.Clear()
@@ -758,7 +768,7 @@ Public Class MultimediaTests
                       answerer.Dispose()
                       Macro.Clear()
                       public_frmSchaltplan.csSchaltplanEditor.Sheets.Remove(sheet)
-                      SpeechAssiRules.Remove(rule)
+                      SpeechAssiRules.RemoveAll(Function(r) r.Name.StartsWith("Flur"))
                       SaveSpeechAssiRules()
                       public_frmSchaltplan = oldSchaltplan
                       public_frmSpeech = oldSpeech
