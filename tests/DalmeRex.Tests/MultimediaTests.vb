@@ -494,11 +494,11 @@ Public Class MultimediaTests
                           f.updateAudioDeviceList()
                           Assert.True(WaitFor(Function() audio_player.isPlaying), "the song stopped when the device box was filled")
                           f.cboAudioDevice1.SelectedItem = "Küche"
+                          Assert.InRange(audio_player.currentPosition, 15.0, 18.0)
                           Assert.True(WaitFor(Function() board.Requests.ToArray.Any(Function(r) r.StartsWith("/stream/play "))), $"the speaker was sent no song, errors: {String.Join(" | ", ExceptionList)}")
                           Dim play = Newtonsoft.Json.Linq.JObject.Parse(board.Requests.ToArray.First(Function(r) r.StartsWith("/stream/play ")).Substring(13))
                           Assert.EndsWith(Uri.EscapeDataString(mmFileName(mmType.Musik)), CStr(play("Url")))
                           Assert.InRange(CDbl(play("Position")), 15.0, 17.0)
-                          Assert.InRange(audio_player.currentPosition, 15.0, 18.0)
                           f.cboAudioDevice1.SelectedItem = clsAudioPlayer.getDefaultAudioDevice.FriendlyName
                           Assert.True(WaitFor(Function() audio_player.isPlaying))
                           Assert.InRange(audio_player.currentPosition, 15.0, 19.5)
