@@ -272,6 +272,11 @@ namespace SchaltplanEditor
                         case System.Windows.Forms.DialogResult.Yes:
                             {
                                 csSchaltplanEditor.saveObjectsToReg(false);
+                                if (csSchaltplanEditor.SaveRequired)
+                                {
+                                    MessageBox.Show("Die Änderungen konnten nicht gespeichert werden.", "Achtung");
+                                    e.Cancel = true;
+                                }
                                 break;
                             }
 

@@ -16,6 +16,7 @@ Partial Public Class csSchaltplanEditor
             ' The whole tree is deleted first so that sheets, components or wires removed since
             ' the last save leave no stale numbered subkeys behind. Indices restart at 0 for every
             ' list.
+            RegistryWriteFailed = False
             deleteRegistryKey("Schematics\Sheets")
             Dim i As Integer
             For Each sheet As clSheet In Sheets
@@ -161,9 +162,9 @@ Partial Public Class csSchaltplanEditor
             ' This is written after the loop. The key was deleted at the start, so the flag is
             ' recreated on every save.
             writeRegistryValue("Schematics\Sheets", "ShowSheetGrid", m_ShowSheetGrid.ToString, False)
-            ' This is cleared only when every write succeeded. After an exception the sheets still
-            ' count as unsaved.
-            SaveRequired = False
+            ' This is cleared only when every write succeeded. After an exception or a failed write
+            ' the sheets still count as unsaved.
+            If Not RegistryWriteFailed Then SaveRequired = False
         Catch ex As Exception : storeException(ex)
         End Try
     End Sub

@@ -5,6 +5,12 @@ Public Module modRegistry
     'siehe auch http://www.codeproject.com/Tips/468350/VB-NET-Registry-Helper?msg=4392203#xx4392203xx
 
     ''' <summary>
+    ''' Set when writeRegistryValue fails; a caller that must know whether its writes got through
+    ''' clears it before writing.
+    ''' </summary>
+    Public RegistryWriteFailed As Boolean
+
+    ''' <summary>
     ''' Reads a value from the registry
     ''' </summary>
     Public Function readRegistryValue(Of T)(ByVal RegSection As String, ByVal RegKey As String, ByVal DefaultValue As T) As T
@@ -1336,6 +1342,7 @@ Public Module modRegistry
             If Not IsNothing(RegValue) Then RegSubKey.SetValue(RegKey, RegValue)
             RegSubKey.Close()
         Catch ex As Exception
+            RegistryWriteFailed = True
             storeException(ex)
         End Try
     End Sub

@@ -1,5 +1,7 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
+using System.IO;
 using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
@@ -235,6 +237,40 @@ namespace SchaltplanEditor.Tests
                     Assert.NotSame(f, f2);
                     Assert.True(f2.csSchaltplanEditor.isUsedSensor("temp2").Item1);
                     Assert.False(f2.csSchaltplanEditor.isUsedSensor("temp1").Item1);
+
+                    // closing with "save" while the settings can't be written: the editor says so
+                    // and stays open with the change unsaved (a file in place of the sheets' key)
+                    f2.csSchaltplanEditor.renameSensor("temp2", "temp3");
+                    f2.csSchaltplanEditor.SaveRequired = true;
+                    string sheets = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal),
+                        ".mono", "registry", "CurrentUser", "software", "dalmerex", "schematics", "sheets");
+                    Directory.Delete(sheets, true);
+                    File.WriteAllText(sheets, "");
+                    var replies = new Queue<string>(new[] { "Yes", "OK" });
+                    var answerer = new System.Windows.Forms.Timer { Interval = 200 };
+                    answerer.Tick += (s, e) =>
+                    {
+                        var box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.Visible && x.Text == "Achtung");
+                        var button = box?.Controls.OfType<Button>().FirstOrDefault(b => replies.Count > 0 && b.Text.Replace("&", "") == replies.Peek());
+                        if (button != null)
+                        {
+                            replies.Dequeue();
+                            button.PerformClick();
+                        }
+                    };
+                    answerer.Start();
+                    try
+                    {
+                        f2.Close();
+                    }
+                    finally
+                    {
+                        answerer.Stop();
+                        File.Delete(sheets);
+                    }
+                    Assert.Empty(replies);
+                    Assert.True(f2.Visible);
+                    Assert.True(f2.csSchaltplanEditor.SaveRequired);
                 }
                 finally
                 {
