@@ -1,5 +1,5 @@
 ''' <summary>
-''' One curve of the web diagram as the Diagramm page script lists it (modJavaScripte.6): name,
+''' One curve of the web diagram as the Diagramm page script lists it (writeScriptDiag): name,
 ''' axis range and grid count, visibility, sensor type, tariff and colour as #hex.
 ''' </summary>
 Public Class clJSGraph

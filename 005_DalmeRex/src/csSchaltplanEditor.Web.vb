@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The sheets of the editor as JavaScript object literals for the Schaltplan web page
-''' (modJavaScripte.7 writes them into ScriptSchaltplanParameter.js; modJavaScripte.10 initParts
-''' reads them). The fields are those compToString, wireToString, textStrToString and
-''' textBoxToString of the page send back.
+''' (writeScriptSchaltplanParameter writes them into ScriptSchaltplanParameter.js; initParts of
+''' writeScriptSchaltplanMain reads them). The fields are those compToString, wireToString,
+''' textStrToString and textBoxToString of the page send back.
 ''' </summary>
 Partial Public Class csSchaltplanEditor
 
