@@ -1,7 +1,7 @@
 Imports System.Drawing.Drawing2D
 
 ''' <summary>
-''' The private helpers that csGrafikEditor.5 to .8 call: selection, coordinates, paths,
+''' The private helpers that the other pieces of csGrafikEditor call: selection, coordinates, paths,
 ''' parameters and the timer handlers that New() wires.
 ''' </summary>
 Partial Public Class csGrafikEditor
