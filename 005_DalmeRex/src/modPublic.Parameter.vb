@@ -334,7 +334,8 @@ Partial Public Module modPublic
     End Class
 
     ''' <summary>
-    ''' Settings and state of one light and its automatics (fx); the logic is in modPublic.3.vb.
+    ''' Settings and state of one light and its automatics (fx); the logic is in
+    ''' modPublic.LichtAndEventLogs.vb.
     ''' </summary>
     Partial Public Class clLichtParameter
 
