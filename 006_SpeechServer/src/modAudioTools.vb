@@ -416,7 +416,7 @@ Module modAudioTools
         Array.Copy(BitConverter.GetBytes(channelCount), 0, header, 22, 2)
         Array.Copy(BitConverter.GetBytes(sampleRate), 0, header, 24, 4)
         Array.Copy(BitConverter.GetBytes(sampleRate * channelCount * bytesPerSample), 0, header, 28, 4)
-        Array.Copy(BitConverter.GetBytes(CShort(channelCount * bytesPerSample)), 0, header, 32, 2)
+        Array.Copy(BitConverter.GetBytes(channelCount * bytesPerSample), 0, header, 32, 2)
         Array.Copy(BitConverter.GetBytes(bitsPerSample), 0, header, 34, 2)
         Array.Copy(utf8.GetBytes("data"), 0, header, 36, 4)
         Array.Copy(BitConverter.GetBytes(dataLength), 0, header, 40, 4)
