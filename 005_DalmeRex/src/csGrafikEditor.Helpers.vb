@@ -520,7 +520,7 @@ Partial Public Class csGrafikEditor
                 If pts.Length < 2 Then Exit Sub
                 planAngle = getPointAngle(pts(0), pts(1)) + 90
             End If
-            go.FensterWinkel = CSng((planAngle + 90 - m_WindRoseRotation + 720) Mod 360)
+            go.FensterWinkel = (planAngle + 90 - m_WindRoseRotation + 720) Mod 360
             Dim id As Integer = getParameterIDbyName(eHausObjType.Fenster, go.Name)
             If id >= 0 Then FensterPar(id).WindowSunAngle = go.FensterWinkel
         Catch ex As Exception

@@ -305,7 +305,7 @@ Partial Public Class csGrafikEditor
             Dim pts As New List(Of PointF)
             For Each d As clGraphData In data
                 If d.TC < tStart Then Continue For
-                pts.Add(New PointF(CSng(r.X + (d.TC - tStart) / (tEnd - tStart) * r.Width), CSng(r.Bottom - (d.Value - minVal) / (maxVal - minVal) * r.Height)))
+                pts.Add(New PointF(CSng(r.X + (d.TC - tStart) / (tEnd - tStart) * r.Width), r.Bottom - (d.Value - minVal) / (maxVal - minVal) * r.Height))
             Next
             If pts.Count < 2 Then Exit Sub
             Using p As New Pen(col, 1.5F)

@@ -42,7 +42,7 @@ Partial Public Class csSchaltplanEditor
                     ' Dragging up 300 pixels doubles the zoom; dragging down 300 pixels would give
                     ' 0, so setLimit clamps the result into 0.1 to 10. Example: old zoom 1, drag
                     ' up 150 gives 1.5.
-                    m_Zoom = CSng(m_ZoomOld + (m_MouseDownPosNoZoom.Y - m_MouseMovePosNoZoom.Y) / 300 * m_ZoomOld)
+                    m_Zoom = m_ZoomOld + (m_MouseDownPosNoZoom.Y - m_MouseMovePosNoZoom.Y) / 300 * m_ZoomOld
                     ' The origin is recomputed and repainted only when setLimit returns True.
                     If setLimit(m_Zoom, m_MinZoom, m_MaxZoom) Then
                         ' Keeps (m_ZoomCenter + origin) * zoom unchanged, so the zoom centre stays
@@ -77,7 +77,7 @@ Partial Public Class csSchaltplanEditor
                         Dim bounds As RectangleF = newComp.BodyPath.GetBounds
                         ' Centres the body bounds on the pointer, then snaps. Example: a 40 x 20
                         ' body at pointer (100,100) gives (80,90) before snapping.
-                        Dim newLocation As PointF = Point2Grid(New PointF(CSng(m_MouseMovePos.X - bounds.Width / 2), CSng(m_MouseMovePos.Y - bounds.Height / 2)))
+                        Dim newLocation As PointF = Point2Grid(New PointF(m_MouseMovePos.X - bounds.Width / 2, m_MouseMovePos.Y - bounds.Height / 2))
                         ' None places freely, Walkaround lets VerifyComponentLocation adjust the
                         ' spot, and any other mode places the component and pushes others away.
                         Select Case m_PushCompMode
@@ -100,7 +100,7 @@ Partial Public Class csSchaltplanEditor
                 Case eWorkingMode.InsertTextBox
                     Dim newTextBox As clTextBoxObject = Sheets(curSheet).TextBox(Sheets(curSheet).TextBox.Count - 1)
                     Dim bounds As RectangleF = newTextBox.BodyPath.GetBounds
-                    newTextBox.Location = Point2Grid(New PointF(CSng(m_MouseMovePos.X - bounds.Width / 2), CSng(m_MouseMovePos.Y - bounds.Height / 2)))
+                    newTextBox.Location = Point2Grid(New PointF(m_MouseMovePos.X - bounds.Width / 2, m_MouseMovePos.Y - bounds.Height / 2))
                     newTextBox.PrevPos = newTextBox.Location
                     Sheets(curSheet).TextBox(Sheets(curSheet).TextBox.Count - 1) = newTextBox
                     m_TimerAutoMover.Start()
@@ -113,8 +113,8 @@ Partial Public Class csSchaltplanEditor
                             ' The offset is PrevPos plus the whole delta since mouse down, not the
                             ' step since the last move event, so PrevPos must still hold the
                             ' position the drag started from.
-                            Dim newLocation As PointF = Point2Grid(New PointF(CSng(cllComp.PrevPos.X + m_MouseMovePos.X - m_MouseDownPos.X),
-                                                                   CSng(cllComp.PrevPos.Y + m_MouseMovePos.Y - m_MouseDownPos.Y)))
+                            Dim newLocation As PointF = Point2Grid(New PointF(cllComp.PrevPos.X + m_MouseMovePos.X - m_MouseDownPos.X,
+                                                                   cllComp.PrevPos.Y + m_MouseMovePos.Y - m_MouseDownPos.Y))
 
                             ' Push and walkaround collision handling applies only when exactly one
                             ' component moves. Groups are moved without collision checks.
@@ -140,16 +140,16 @@ Partial Public Class csSchaltplanEditor
                         ' same delta. Text boxes are snapped to the grid, strings are not.
                         For j As Integer = 0 To Sheets(curSheet).TextBox.Count - 1
                             Dim TextBox As clTextBoxObject = Sheets(curSheet).TextBox(j)
-                            If TextBox.Selected Then TextBox.Location = Point2Grid(New PointF(CSng(TextBox.PrevPos.X + m_MouseMovePos.X - m_MouseDownPos.X),
-                                                             CSng(TextBox.PrevPos.Y + m_MouseMovePos.Y - m_MouseDownPos.Y)))
+                            If TextBox.Selected Then TextBox.Location = Point2Grid(New PointF(TextBox.PrevPos.X + m_MouseMovePos.X - m_MouseDownPos.X,
+                                                             TextBox.PrevPos.Y + m_MouseMovePos.Y - m_MouseDownPos.Y))
                             Sheets(curSheet).TextBox(j) = TextBox
                         Next
 
                         For j As Integer = 0 To Sheets(curSheet).TextString.Count - 1
                             Dim txtStr As clStringObject = Sheets(curSheet).TextString(j)
                             If txtStr.Selected Then
-                                txtStr.Location = New PointF(CSng(txtStr.PrevPos.X + m_MouseMovePos.X - m_MouseDownPos.X),
-                                                                 CSng(txtStr.PrevPos.Y + m_MouseMovePos.Y - m_MouseDownPos.Y))
+                                txtStr.Location = New PointF(txtStr.PrevPos.X + m_MouseMovePos.X - m_MouseDownPos.X,
+                                                                 txtStr.PrevPos.Y + m_MouseMovePos.Y - m_MouseDownPos.Y)
                                 Sheets(curSheet).TextString(j) = txtStr
                             End If
 
@@ -172,8 +172,8 @@ Partial Public Class csSchaltplanEditor
                         For j As Integer = 0 To Sheets(curSheet).TextBox.Count - 1
                             Dim TextBox As clTextBoxObject = Sheets(curSheet).TextBox(j)
                             If TextBox.Selected Then
-                                TextBox.Location = Point2Grid(New PointF(CSng(TextBox.PrevPos.X + m_MouseMovePos.X - m_MouseDownPos.X),
-                                                            CSng(TextBox.PrevPos.Y + m_MouseMovePos.Y - m_MouseDownPos.Y)))
+                                TextBox.Location = Point2Grid(New PointF(TextBox.PrevPos.X + m_MouseMovePos.X - m_MouseDownPos.X,
+                                                            TextBox.PrevPos.Y + m_MouseMovePos.Y - m_MouseDownPos.Y))
                                 ' With MoveCompsInside set, the other selected objects are moved
                                 ' by the same delta as the box.
                                 If TextBox.MoveCompsInside Then moveSelectedObjects(m_MouseMovePos.X - m_MouseDownPos.X, m_MouseMovePos.Y - m_MouseDownPos.Y, False)
@@ -198,8 +198,8 @@ Partial Public Class csSchaltplanEditor
                             If txt.Selected Then
                                 ' Strings move by the unsnapped delta and are never snapped,
                                 ' unlike components and text boxes.
-                                txt.Location = New PointF(CSng(txt.PrevPos.X + m_MouseMovePosNoGrid.X - m_MouseDownPosNoGrid.X),
-                                                           CSng(txt.PrevPos.Y + m_MouseMovePosNoGrid.Y - m_MouseDownPosNoGrid.Y))
+                                txt.Location = New PointF(txt.PrevPos.X + m_MouseMovePosNoGrid.X - m_MouseDownPosNoGrid.X,
+                                                           txt.PrevPos.Y + m_MouseMovePosNoGrid.Y - m_MouseDownPosNoGrid.Y)
                                 Sheets(curSheet).TextString(j) = txt
                             End If
                         Next
