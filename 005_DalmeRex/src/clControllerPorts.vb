@@ -66,7 +66,7 @@ Public Class clControllerOutPort
 
     Public Sub New(id As Integer, name As String, state As Boolean)
         Me.Id = id
-        Me.Name = If(name Is Nothing, "", CStr(name))
+        Me.Name = If(name Is Nothing, "", name)
         Me.State = state
         Me.Used = True
     End Sub

@@ -138,11 +138,11 @@ Public Module clsAudioTools
                 Dim formatString As String
 
                 Select Case True
-                    Case CBool(Math.Abs(value) = Math.Floor(Math.Abs(value)))
+                    Case Math.Abs(value) = Math.Floor(Math.Abs(value))
                         formatString = "0"
-                    Case CBool(Math.Abs(value) < 1)
+                    Case Math.Abs(value) < 1
                         formatString = "0.00"
-                    Case CBool(Math.Abs(value) < 10)
+                    Case Math.Abs(value) < 10
                         formatString = "0.0"
                     Case Else
                         formatString = "0"
@@ -246,7 +246,7 @@ Public Module clsAudioTools
     Private Sub replaceKey(ByRef txt As String, key As String, replacement As String)
         ' The text is changed in place through ByRef and left untouched when the key does not
         ' occur.
-        If CBool(txt.IndexOf(key, StringComparison.OrdinalIgnoreCase) >= 0) Then
+        If txt.IndexOf(key, StringComparison.OrdinalIgnoreCase) >= 0 Then
             txt = Replace(txt, key, replacement)
         End If
     End Sub

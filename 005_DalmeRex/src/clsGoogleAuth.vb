@@ -51,7 +51,7 @@ Public Class clsGoogleAuth
             Dim unsignedToken As String = $"{encodedHeader}.{encodedPayload}"
 
             ' Signieren mit RS256
-            Dim privateKeyPem = CStr(sa("private_key"))
+            Dim privateKeyPem = sa("private_key")
             Dim rsa As RSACryptoServiceProvider = LoadPrivateKey(privateKeyPem)
 
             ' SignData with a hash OID uses PKCS#1 v1.5 padding, which together with SHA-256 is

@@ -37,13 +37,13 @@ Partial Public Class csDalmeRex
                 ' The value is sent to the device only when it differs from the stored one, so
                 ' reselecting the same item causes no transfer.
                 If Not SMController.ADCPort(m_CurADCPort).Threshold = j Then
-                    SMController.ADCPort(m_CurADCPort).Threshold = CInt(j)
+                    SMController.ADCPort(m_CurADCPort).Threshold = j
                     m_GraphikCom(0).Activate()
                     Dim changed As Boolean = Await setADCPortPropertiesAsync(SMController, m_CurADCPort, SMController.ADCPort(m_CurADCPort))
                 End If
             ElseIf m_CurPowerPort >= 0 Then
                 If Not SMController.PowerPort(m_CurPowerPort).Threshold = j Then
-                    SMController.PowerPort(m_CurPowerPort).Threshold = CInt(j)
+                    SMController.PowerPort(m_CurPowerPort).Threshold = j
                     m_GraphikCom(0).Activate()
                     Dim changed As Boolean = Await setPowerPortPropertiesAsync(SMController, m_CurPowerPort, SMController.PowerPort(m_CurPowerPort))
                 End If
@@ -64,7 +64,7 @@ Partial Public Class csDalmeRex
 
             If m_CurPowerPort >= 0 Then
                 If Not SMController.PowerPort(m_CurPowerPort).Adjust = j Then
-                    SMController.PowerPort(m_CurPowerPort).Adjust = CSng(j)
+                    SMController.PowerPort(m_CurPowerPort).Adjust = j
                     m_GraphikCom(0).Activate()
                     Dim changed As Boolean = Await setPowerPortPropertiesAsync(SMController, m_CurPowerPort, SMController.PowerPort(m_CurPowerPort))
                 End If

@@ -566,7 +566,7 @@ Partial Public Class csDalmeRex
 
                 Call SMController.InPort.Clear()
                 Call SMController.InPort.AddRange(Data.InPort.Port)
-                Call EqualizePortCount(Of clControllerInPort)(Me.SMController.InPort, CInt(Data.InPort.Port.Count))
+                Call EqualizePortCount(Of clControllerInPort)(Me.SMController.InPort, Data.InPort.Port.Count)
             End If
 
             If Data.OutPort IsNot Nothing Then
@@ -574,7 +574,7 @@ Partial Public Class csDalmeRex
 
                 Call SMController.OutPort.Clear()
                 Call SMController.OutPort.AddRange(Data.OutPort.Port)
-                Call EqualizePortCount(Of clControllerOutPort)(Me.SMController.OutPort, CInt(Data.OutPort.Port.Count))
+                Call EqualizePortCount(Of clControllerOutPort)(Me.SMController.OutPort, Data.OutPort.Port.Count)
             End If
 
             If Data.Motor IsNot Nothing Then
@@ -599,7 +599,7 @@ Partial Public Class csDalmeRex
 
                 Call SMController.PowerPort.Clear()
                 Call SMController.PowerPort.AddRange(Data.PowerPort.Port)
-                Call EqualizePortCount(Of clControllerPowerPort)(Me.SMController.PowerPort, CInt(Data.PowerPort.Port.Count))
+                Call EqualizePortCount(Of clControllerPowerPort)(Me.SMController.PowerPort, Data.PowerPort.Port.Count)
             End If
 
             If Data.ADCPort IsNot Nothing Then
@@ -607,7 +607,7 @@ Partial Public Class csDalmeRex
 
                 Call SMController.ADCPort.Clear()
                 Call SMController.ADCPort.AddRange(Data.ADCPort.Port)
-                Call EqualizePortCount(Of clControllerADCPort)(Me.SMController.ADCPort, CInt(Data.ADCPort.Port.Count))
+                Call EqualizePortCount(Of clControllerADCPort)(Me.SMController.ADCPort, Data.ADCPort.Port.Count)
             End If
 
             If Data.TempSensor IsNot Nothing Then
@@ -623,7 +623,7 @@ Partial Public Class csDalmeRex
 
                 ' New Single entries start at 0, so any sensor not filled by the loop below reads
                 ' 0.
-                Call EqualizePortCount(Of Single)(Me.SMController.TempPort, CInt(Data.TempSensor.Port.Count))
+                Call EqualizePortCount(Of Single)(Me.SMController.TempPort, Data.TempSensor.Port.Count)
 
                 For t As Integer = 0 To Data.TempSensor.Count - 1
                     SMController.TempPort(t) = Data.TempSensor.Port(t).Value

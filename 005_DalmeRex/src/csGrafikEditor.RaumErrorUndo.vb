@@ -287,7 +287,7 @@ Partial Public Class csGrafikEditor
         Try
             For go As Integer = 0 To GrafikObjects.Count - 1
                 For i As Integer = 0 To GrafikObjects(go).Count - 1
-                    Dim g As tGrafikObject = CType(GrafikObjects(go)(i), tGrafikObject)
+                    Dim g As tGrafikObject = GrafikObjects(go)(i)
 
                     If g.HausObjectTyp = eHausObjType.Grafik Then
                         If g.SensorName = Sensor.Name Then
@@ -313,7 +313,7 @@ Partial Public Class csGrafikEditor
 
             For go As Integer = 0 To GrafikObjects.Count - 1
                 For i As Integer = 0 To GrafikObjects(go).Count - 1
-                    Dim g As tGrafikObject = CType(GrafikObjects(go)(i), tGrafikObject)
+                    Dim g As tGrafikObject = GrafikObjects(go)(i)
 
                     If g.HausObjectTyp = eHausObjType.Grafik Then
                         If g.AktorName = Aktor.Name Then

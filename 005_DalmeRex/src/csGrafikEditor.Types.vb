@@ -153,7 +153,7 @@ Partial Public Class csGrafikEditor
           .HausObjectTyp = Me.HausObjectTyp,
           .isImage = Me.isImage,
           .isText = Me.isText,
-          .GrafikText = CType(Me.GrafikText.Clone, clGrafikText),
+          .GrafikText = Me.GrafikText.Clone,
           .LightEffectID = Me.LightEffectID,
           .Name = Me.Name,
           .PenWidth = Me.PenWidth,

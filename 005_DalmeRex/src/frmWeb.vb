@@ -727,8 +727,8 @@ Friend Class frmWeb
             With DirectCast(sender, Panel)
                 ' e is relative to the panel, so the offset stored at MouseDown keeps the grab
                 ' point under the cursor.
-                Dim dX As Integer = CInt(.Left + e.X - MouseDownPos.X)
-                Dim dY As Integer = CInt(.Top + e.Y - MouseDownPos.Y)
+                Dim dX As Integer = .Left + e.X - MouseDownPos.X
+                Dim dY As Integer = .Top + e.Y - MouseDownPos.Y
 
                 ' The panel is clamped inside the form. For a 1280 px wide form and a 353 px
                 ' panel, Left stays within 0 to 927.

@@ -58,7 +58,7 @@ Module modInit
             ' 1) is applied.
             resetHeizung(False)
             cHeizung.SchaltPunktMittel = -2
-            cHeizung.setTimeProgHeiz(readRegistryValue("Heizung\Heizung", "TimeProgHeiz", CInt(1)))
+            cHeizung.setTimeProgHeiz(readRegistryValue("Heizung\Heizung", "TimeProgHeiz", 1))
             cHeizung.RaumTimeProgChanged()
             TimerSekundenTakt.Start()
             TimerOnce(5000, AddressOf TimerBoot3_Tick)
@@ -532,7 +532,7 @@ Module modInit
             PrevMainForm = public_frmOption
             Dim RaumNames As String() = readRegistrySubKeys("RaumParameter")
             ' With no stored room parameters, the configuration is treated as new.
-            If IsNothing(RaumNames) OrElse (CBool(RaumNames.Count = 0)) Then
+            If IsNothing(RaumNames) OrElse (RaumNames.Count = 0) Then
                 isNewConfig = True
             Else
                 isNewConfig = False

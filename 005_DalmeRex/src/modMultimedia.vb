@@ -143,7 +143,7 @@ Public Module modMultimedia
 
             ' mmFileSearchResult has upper bound 4, so five lists are created (0 to 4), which
             ' includes a slot for Search.
-            For iIndex = 0 To CType(mmFileSearchResult.Count - 1, Integer)
+            For iIndex = 0 To mmFileSearchResult.Count - 1
                 mmFileSearchResult(iIndex) = New List(Of String)
             Next
 
@@ -163,7 +163,7 @@ Public Module modMultimedia
             ' without ';' is added unchanged, even when it is empty.
             If InStr(1, mmInitPath(typ).Path, ";") Then
                 Dim readArray() As String = Split(mmInitPath(typ).Path, ";")
-                For Index = 0 To CType(readArray.Count - 1, Integer)
+                For Index = 0 To readArray.Count - 1
                     If Len(Trim(readArray(Index))) Then public_frmMultimedia.csMMSelector(typ).lstPath.Items.Add(Trim(readArray(Index)))
                 Next
             Else

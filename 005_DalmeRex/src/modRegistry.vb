@@ -1473,10 +1473,10 @@ Public Module modRegistry
 
         ' The three heating time programs are stored as TimeProgList0 to TimeProgList2.
         For v = 0 To 2
-            writeRegistryValue("Heizung\Heizung", String.Format("TimeProgList{0}", v), CStr(cHeizung.getHeizTimeProgsAsString(v)))
+            writeRegistryValue("Heizung\Heizung", String.Format("TimeProgList{0}", v), cHeizung.getHeizTimeProgsAsString(v))
         Next
-        writeRegistryValue("Heizung\BrauchWasser", "TimeProgList", CStr(cHeizung.getBrauchWasserTimeProgsAsString()))
-        writeRegistryValue("Heizung\Zirkulation", "TimeProgList", CStr(cHeizung.getZirkTimeProgsAsString()))
+        writeRegistryValue("Heizung\BrauchWasser", "TimeProgList", cHeizung.getBrauchWasserTimeProgsAsString())
+        writeRegistryValue("Heizung\Zirkulation", "TimeProgList", cHeizung.getZirkTimeProgsAsString())
         writeRegistryValue("Heizung", "HeizTakt", CStr(cHeizung.HeizTakt))
         writeRegistryValue("Heizung", "SonneAIFaktor", CStr(cHeizung.SonneAIFaktor))
         writeRegistryValue("Heizung", "TempAIFaktor", CStr(cHeizung.TempAIFaktor))
@@ -1515,7 +1515,7 @@ Public Module modRegistry
                     writeRegistryValue(Sect, "Color", Color2Str(.GraphColor(gc)))
                     writeRegistryValue(Sect, "OnOff", CStr(.GraphVisible(gc)))
                     writeRegistryValue(Sect, "ParName", .GraphSource(gc))
-                    writeRegistryValue(Sect, "Typ", CStr(CType(CInt(.GraphTyp(gc)), Integer)))
+                    writeRegistryValue(Sect, "Typ", CStr(CInt(.GraphTyp(gc))))
                     writeRegistryValue(Sect, "RecordTime", CStr(.RecordTime(gc)))
                 Next
                 writeRegistryValue("Diagramm", "GraphPosX", CStr(.GraphPosX))

@@ -407,7 +407,7 @@ Partial Public Module modTools
             setLimit(G(0), 0, 255)
             setLimit(B(0), 0, 255)
 
-            getSlideColor = Color.FromArgb(CInt(R(0)), CInt(G(0)), CInt(B(0)))
+            getSlideColor = Color.FromArgb(R(0), G(0), B(0))
         Catch ex As Exception
             storeException(ex, Nothing)
             Return Color.Transparent
