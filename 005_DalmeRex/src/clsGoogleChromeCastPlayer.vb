@@ -194,9 +194,7 @@ Public Class clsGoogleChromeCastPlayer
     ''' <returns>Task(Of ChromecastStatus)</returns>
     Public Async Function getDeviceStatusAsync() As Task(Of Models.ChromecastStatus.ChromecastStatus)
         Try
-            Dim Status As Models.ChromecastStatus.ChromecastStatus
-            Status = Await Me.m_client.ReceiverChannel.GetChromecastStatusAsync
-            Return Status
+            Return Await Me.m_client.ReceiverChannel.GetChromecastStatusAsync
         Catch ex As Exception
             RaiseEvent ErrorMsg(Me, ex)
         End Try
@@ -214,8 +212,7 @@ Public Class clsGoogleChromeCastPlayer
             dblVol = Status.Volume.Level
             ' The receiver reports a level from 0 to 1, scaled here to 0..100. For example, 0.35
             ' gives 35. CInt rounds halves to even, so 0.125 gives 12.
-            Dim intLevel As Integer = CInt(dblVol * 100)
-            Return intLevel
+            Return CInt(dblVol * 100)
         Catch ex As Exception
             RaiseEvent ErrorMsg(Me, ex)
         End Try

@@ -117,12 +117,10 @@ Partial Public Class csDalmeRex
     End Sub
 
     Private Function getRectCenterTop(ByVal rect As RectangleF) As PointF
-        Dim irtn As PointF = New PointF((rect.Left + rect.Right) / 2, rect.Top)
-        Return irtn
+        Return New PointF((rect.Left + rect.Right) / 2, rect.Top)
     End Function
     Private Function getRectCenterBottom(ByVal rect As RectangleF) As PointF
-        Dim irtn As PointF = New PointF((rect.Left + rect.Right) / 2, rect.Bottom)
-        Return irtn
+        Return New PointF((rect.Left + rect.Right) / 2, rect.Bottom)
     End Function
 
 

@@ -308,8 +308,7 @@ Public Class csListView
                 If Math.Abs(xpos - e.X) < 2 Then
                     ' The backslash makes the colon literal instead of the culture's time
                     ' separator. HH gives 24-hour time.
-                    Dim str As String = eventLogs(i).Time.ToString("HH\:mm")
-                    Return str
+                    Return eventLogs(i).Time.ToString("HH\:mm")
                 End If
             Next
         Catch ex As Exception
@@ -573,10 +572,9 @@ Public Class csListView
 
             ' InterpolationColors overrides the two end colours given here; the gradient runs
             ' horizontally from left to right across rec.
-            Dim lgbprop = New LinearGradientBrush(rec.Location, New PointF(rec.Right, rec.Y), Color.Red, Color.Lime) With {
+            Return New LinearGradientBrush(rec.Location, New PointF(rec.Right, rec.Y), Color.Red, Color.Lime) With {
                 .InterpolationColors = cb
             }
-            Return lgbprop
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try

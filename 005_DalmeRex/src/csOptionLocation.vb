@@ -176,9 +176,7 @@ Public Class csOptionLocation
                 response = Await client.GetStringAsync(url)
             End Using
 
-            Dim root = JsonConvert.DeserializeObject(Of clAddress)(response)
-
-            Return root
+            Return JsonConvert.DeserializeObject(Of clAddress)(response)
         Catch ex As Exception
             storeException(ex, "Option-ReverseGeocode")
             ' Any failure gives Nothing, and the caller then leaves the labels unchanged.

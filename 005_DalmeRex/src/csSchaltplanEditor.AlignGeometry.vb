@@ -453,8 +453,7 @@ Partial Public Class csSchaltplanEditor
             For i As Integer = 0 To Sheets(curSheet).Component(CompIndex).PinCount - 1
                 ' Requires an exact coordinate match, so pt should already be on the grid.
                 If Sheets(curSheet).Component(CompIndex)(i).Location = pt Then
-                    Dim n As New tNode(Sheets(curSheet).Component(CompIndex).ID, i)
-                    Return n
+                    Return New tNode(Sheets(curSheet).Component(CompIndex).ID, i)
                 End If
             Next i
         Catch ex As Exception
@@ -595,8 +594,7 @@ Partial Public Class csSchaltplanEditor
     Private Function getPointZoom(ByVal pt As PointF, ByVal Origin As PointF, ByVal Zoom As Single) As PointF
         ' Same inverse as getPathZoom, but rounded to whole units by CInt. For Origin (5,0) and
         ' Zoom 2, (34,20) becomes (12,10).
-        Dim Result As New PointF(CInt(pt.X / Zoom - Origin.X), CInt(pt.Y / Zoom - Origin.Y))
-        Return Result
+        Return New PointF(CInt(pt.X / Zoom - Origin.X), CInt(pt.Y / Zoom - Origin.Y))
     End Function
 
     Private Function getFreeCompID() As Integer

@@ -987,8 +987,7 @@ Module modAssistant
 
         Catch ex As Exception
             storeException(ex)
-            Dim cmd = New clSmartHomeCommand With {.response = ex.Message}
-            Return cmd
+            Return New clSmartHomeCommand With {.response = ex.Message}
         End Try
     End Function
 

@@ -336,10 +336,8 @@ Public Module modInternet
             End If
 
             ' Get the first IPv4 address
-            Dim ipAddr As IPAddress = Dns.GetHostAddresses(Host) _
+            Return Dns.GetHostAddresses(Host) _
                 .FirstOrDefault(Function(addr As IPAddress) addr.AddressFamily = AddressFamily.InterNetwork)
-
-            Return ipAddr
 
         Catch
         End Try

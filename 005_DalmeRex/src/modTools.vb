@@ -478,22 +478,19 @@ Partial Public Module modTools
 
     Friend Function Color2HashColor(col As Color) As String
         ' The output has the form "#RRGGBB", and alpha is dropped.
-        Dim hashColor = String.Format("#{0:X2}{1:X2}{2:X2}", col.R, col.G, col.B)
-        Return hashColor
+        Return String.Format("#{0:X2}{1:X2}{2:X2}", col.R, col.G, col.B)
     End Function
 
     Friend Function Color2HashColor(col As Color, alpha As Integer) As String
         Dim A0 As Single = CSng(alpha / 155)
         ' The alpha value is written with invariant culture and three decimals.
-        Dim hashColor = String.Format("rgba({0},{1},{2},{3})", col.R, col.G, col.B, A0.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture))
-        Return hashColor
+        Return String.Format("rgba({0},{1},{2},{3})", col.R, col.G, col.B, A0.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture))
     End Function
 
     Friend Function Color2Rgba(col As Color, Delimiter As String) As String
         ' The delimiter goes between all four parts. Alpha runs 0..1 with three decimals in
         ' invariant culture.
-        Dim hashColor = String.Format("rgba({0}{1}{2}{3}{4}{5}{6})", col.R, Delimiter, col.G, Delimiter, col.B, Delimiter, (col.A / 255).ToString("0.000", System.Globalization.CultureInfo.InvariantCulture))
-        Return hashColor
+        Return String.Format("rgba({0}{1}{2}{3}{4}{5}{6})", col.R, Delimiter, col.G, Delimiter, col.B, Delimiter, (col.A / 255).ToString("0.000", System.Globalization.CultureInfo.InvariantCulture))
     End Function
 
     Public Function getSMController(ByVal IP As System.Net.IPAddress) As clSMController

@@ -222,13 +222,11 @@ Partial Public Module modWifiServer
                 i += 1
             Next
 
-            Dim Device As New clSMControllerDevice With {
+            Return New clSMControllerDevice With {
                 .ESP = New ESP_ With {.Name = smCtrl.Name, .RSSI = -1, .SMType = eESPType.External, .Software = Application.ProductVersion},
                 .Device = "External",
                 .OutPort = New ESP_OutPorts_ With {.Count = Ports.Count, .Port = Ports.ToArray}
             }
-
-            Return Device
 
         Catch ex As Exception
             storeException(ex)
