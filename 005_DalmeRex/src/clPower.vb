@@ -177,7 +177,7 @@ Partial Public Class clPower
             Dim endTimeSaturday As New TimeSpan(13, 0, 0)
 
             ' Monday to friday, starting 6AM. end 10PM
-            If weekDay >= 1 AndAlso weekDay <= 5 Then
+            If weekDay >= DayOfWeek.Monday AndAlso weekDay <= DayOfWeek.Friday Then
                 ' End times are exclusive, so 22:00 itself is already NT.
                 If timeOfDay >= startTime AndAlso timeOfDay < endTimeWeekdays Then Return True
                 Return False

@@ -61,13 +61,13 @@ Public Module clsAudioTools
         Public Const m_PitchDef As Integer = 0
         Public Const m_PitchMax As Integer = 20
 
-        Private Property m_Pitch As Integer = 0
+        Private Property m_Pitch As Integer = m_PitchDef
 
         Public Const m_RateMin As Single = 0.25
         Public Const m_RateDef As Single = 1
         Public Const m_RateMax As Single = 4
 
-        Private Property m_Rate As Single = 1
+        Private Property m_Rate As Single = m_RateDef
 
         Private Property m_Speaker As String = "default"
 

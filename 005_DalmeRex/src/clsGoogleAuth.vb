@@ -212,7 +212,7 @@ Public Class clsGoogleAuth
 
                     Dim header = New With {.alg = "RS256", .typ = "JWT"}
                     Dim payload = New With {.iss = sa("client_email").ToString(), .scope = "https://www.googleapis.com/auth/cloud-platform",
-                                        .aud = tokenUri, .exp = now.ToUnixTimeSeconds + 3600, .iat = now.ToUnixTimeSeconds}
+                                        .aud = tokenUri, .exp = now.ToUnixTimeSeconds + GoogleTokenLifeTime, .iat = now.ToUnixTimeSeconds}
 
                     ' Base64-URL-Codierung
                     Dim encodedHeader As String = Base64UrlEncode(JsonConvert.SerializeObject(header))

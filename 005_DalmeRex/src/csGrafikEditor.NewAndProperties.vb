@@ -43,7 +43,7 @@ Partial Public Class csGrafikEditor
             ' Adds one entry per storey to each of three parallel lists. Etage and
             ' ActivParameterIDList index all of them by the same storey number, so they must stay
             ' the same length.
-            For Etage As eEtage = eEtage.OG To CType(2, eEtage)
+            For Etage As eEtage = eEtage.OG To eEtage.UG
                 GrafikObjects.Add(New List(Of tGrafikObject))
                 m_BackgroundImage.Add(New clBackgroundImage)
                 m_RaumErrorLines.Add(New List(Of tLine))

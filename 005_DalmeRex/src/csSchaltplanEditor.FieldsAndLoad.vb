@@ -329,7 +329,7 @@ Partial Public Class csSchaltplanEditor
             If (e.Data.GetDataPresent(DataFormats.Text)) Then
                 Select Case checkDropData(CType(e.Data.GetData(System.Windows.Forms.DataFormats.Text), String))
                     ' A check result of 0 refuses the drop; any recognised object type allows it.
-                    Case 0
+                    Case eObjectType.None
                         e.Effect = System.Windows.Forms.DragDropEffects.None
                     Case Else
                         e.Effect = System.Windows.Forms.DragDropEffects.All
