@@ -5,7 +5,7 @@ Imports DalmeRex.modPublic
 Imports DalmeRex.modSpeechAnalyser
 
 ''' <summary>
-''' Issue 13: the voice assistant — typed chat through AnalyseSpeechText, the user rules, text to
+''' The voice assistant — typed chat through AnalyseSpeechText, the user rules, text to
 ''' speech, the provider settings and the delayed actions of clSmartHomeScheduler — through the
 ''' program's own classes. The light actor is an external one (a script, here /bin/true), so it
 ''' switches without a board.
@@ -51,7 +51,7 @@ Public Class AssistantTests
         Return Run(Function() AnalyseSpeechText(New clChatMessage With {.query = text, .source = eSpeechMessageSource.KeyBoard, .ControllerName = "PC"}))
     End Function
 
-    ' Job 1: a typed light command is recognised locally and carried out; query and answer go into
+    ' A typed light command is recognised locally and carried out; query and answer go into
     ' the history, which is recalled and saved.
     <Fact>
     Public Sub Typed_light_command_is_carried_out_and_kept_in_the_history()
@@ -64,7 +64,7 @@ Public Class AssistantTests
         Assert.Contains("schalte das licht in der küche an", File.ReadAllText(ChatHistoryStorage))
     End Sub
 
-    ' Job 3: a matching phrase switches the rule's actor and answers with its message, the special
+    ' A matching phrase switches the rule's actor and answers with its message, the special
     ' strings filled in; the rules are stored in SpeechAssiRules.json and read back.
     <Fact>
     Public Sub User_rule_switches_its_actor_and_speaks_its_message()
@@ -87,7 +87,7 @@ Public Class AssistantTests
         Assert.Equal("LichtKueche", SpeechAssiRules.Single().AktorName)
     End Sub
 
-    ' Job 2: the provider host is a setting, and a request without key is answered as such.
+    ' The provider host is a setting, and a request without key is answered as such.
     <Fact>
     Public Sub Provider_without_key_is_reported()
         writeRegistryValue("System\Assistant", "GeminiServer", "http://127.0.0.1:9")
@@ -104,7 +104,7 @@ Public Class AssistantTests
         End Try
     End Sub
 
-    ' Job 5: the voices are listed and a text is spoken into an mp3 file.
+    ' The voices are listed and a text is spoken into an mp3 file.
     <Fact>
     Public Sub Voices_are_listed_and_a_text_is_spoken_into_a_file()
         Dim voices = Run(Function() clsAudioTools.initVoiceSpeaker())
@@ -119,7 +119,7 @@ Public Class AssistantTests
         Assert.InRange(clsAudioTools.getAudioDuration(file), 1.0, 2.0)
     End Sub
 
-    ' Job 7: a delayed action is persisted to SmartHomeScheduler.json, reloaded by a new scheduler,
+    ' A delayed action is persisted to SmartHomeScheduler.json, reloaded by a new scheduler,
     ' and one that is due is carried out on time.
     <Fact>
     Public Sub Delayed_action_is_persisted_reloaded_and_carried_out()
@@ -145,7 +145,7 @@ Public Class AssistantTests
         Assert.True(WaitFor(Function() executed AndAlso m_Aktor.State), "the delayed action did not run")
     End Sub
 
-    ' Job 2: each provider's test button (key check), model list and chat against the AI stand-in
+    ' Each provider's test button (key check), model list and chat against the AI stand-in
     ' (stubs/ai); a wrong key fails the check. Ollama is reached on its fixed port 11434.
     <Fact>
     Public Sub Each_provider_checks_its_key_lists_models_and_answers_against_the_stand_in()
@@ -200,7 +200,7 @@ Public Class AssistantTests
         frm.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {sender, e})
     End Sub
 
-    ' Job 2: the provider and its model chosen in the Speech screen's lists (DropDownList: under
+    ' The provider and its model chosen in the Speech screen's lists (DropDownList: under
     ' Mono only SelectedIndexChanged arrives) are taken, stored and found again at the next start.
     <Fact>
     Public Sub Provider_and_model_chosen_on_the_Speech_screen_are_kept_for_the_next_start()
@@ -232,7 +232,7 @@ Public Class AssistantTests
         End Try
     End Sub
 
-    ' Job 7: "in N Sekunden" in a typed question reaches the provider (stubs/ai), whose answer
+    ' "in N Sekunden" in a typed question reaches the provider (stubs/ai), whose answer
     ' carries the delay; the command is queued, stored, and carried out after the delay.
     <Fact>
     Public Sub Delayed_light_command_from_the_provider_is_queued_and_carried_out_later()
@@ -266,7 +266,7 @@ Public Class AssistantTests
         End Try
     End Sub
 
-    ' Job 3: a rule copied on the Speech screen switches its original's actor.
+    ' A rule copied on the Speech screen switches its original's actor.
     <Fact>
     Public Sub Copied_rule_switches_its_actor()
         SpeechUserRules = True
@@ -298,7 +298,7 @@ Public Class AssistantTests
         Return file
     End Function
 
-    ' Job 6: a service-account file whose token_uri is the token stand-in (stubs/googletoken: https
+    ' A service-account file whose token_uri is the token stand-in (stubs/googletoken: https
     ' with a certificate of its own) is chosen, tested and saved on the Speech screen;
     ' a device's GET /getgoogleaccesstoken then gets the token GenerateJWT fetched with its signed JWT.
     <Fact>
@@ -353,7 +353,7 @@ Public Class AssistantTests
         End Try
     End Sub
 
-    ' Job 6: the file check refuses a file with a key left empty and a token_uri that is not https.
+    ' The file check refuses a file with a key left empty and a token_uri that is not https.
     <Fact>
     Public Sub Google_service_account_file_with_empty_key_or_plain_http_token_uri_is_invalid()
         Dim file = WriteGoogleAuthFile("https://127.0.0.1:9/token", "")

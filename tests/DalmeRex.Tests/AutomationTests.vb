@@ -3,7 +3,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issue 6 jobs 7 and 6 (notes jobs 80-82, 18): the window and light automatics as their timers
+''' The window and light automatics as their timers
 ''' run them, and the presence simulator. Commands go to an in-test board on 127.0.0.2.
 ''' </summary>
 <Collection("HouseGlobals")>
@@ -118,7 +118,7 @@ Public Class AutomationTests
         KontaktChanged(New clDalmeRex_Sensor With {.Name = name, .Funktion = f, .State = state, .Controller = SMController(0)})
     End Sub
 
-    ' Job 80, check_Sun: with the sun on the south front and bright enough, the south window's
+    ' check_Sun: with the sun on the south front and bright enough, the south window's
     ' blind goes down after its delay, the north window's stays up; it rises when inside gets too
     ' cool and when it gets dark, and the outside limit keeps it up.
     <Fact>
@@ -165,7 +165,7 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
-    ' Issue 33 gap 1: the page's limits are kLx, the sensor gives lux: 28,027 lux stay under a
+    ' The page's limits are kLx, the sensor gives lux: 28,027 lux stay under a
     ' Tief limit of 100 kLx, 4,980 lux fall under a Hoch limit of 10 kLx.
     <Fact>
     Public Sub Sun_limits_in_kLx_compare_with_the_lux_reading()
@@ -189,7 +189,7 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
-    ' Job 80, check_Dusk/check_Rain/check_WindowOpen: dusk raises in the morning and lowers in the
+    ' check_Dusk/check_Rain/check_WindowOpen: dusk raises in the morning and lowers in the
     ' evening; with the window open, rain lowers the blind to its rain position and, once the rain
     ' has stopped, the open window raises it.
     <Fact>
@@ -232,7 +232,7 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
-    ' Job 80, check_Wind/check_Ice: a storm raises the blind and locks it (the sun may not lower
+    ' check_Wind/check_Ice: a storm raises the blind and locks it (the sun may not lower
     ' it) until the wind has stayed below the limit for the delay; frost between the ice limits
     ' raises and locks it, milder weather releases it.
     <Fact>
@@ -276,7 +276,7 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
-    ' Job 81: a light switches itself off after its time and above its lux level, and copies
+    ' A light switches itself off after its time and above its lux level, and copies
     ' another actor when it is dark enough.
     <Fact>
     Public Sub Light_auto_off_by_time_and_lux_and_copy_of_another_actor()
@@ -326,7 +326,7 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
-    ' Issue 42 gap 3: a lit room's window with the privacy screen goes down in the evening (from
+    ' A lit room's window with the privacy screen goes down in the evening (from
     ' 13:00) when the north light is below the window's limit; above it, or before 13:00, it stays.
     <Fact>
     Public Sub Privacy_screen_lowers_the_lit_rooms_window_in_the_evening_below_its_limit()
@@ -353,7 +353,7 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
-    ' Job 18: the simulator, switched on with a light chosen in its list, replays yesterday's
+    ' The simulator, switched on with a light chosen in its list, replays yesterday's
     ' switching of that light at this time, but only when it is dark enough; the choice is kept
     ' across a restart.
     <Fact>

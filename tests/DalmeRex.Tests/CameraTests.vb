@@ -4,7 +4,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issue 11: webcams on the Web screen (frmWeb, frmEditCamProperties, clsCamera, modCamera)
+''' Webcams on the Web screen (frmWeb, frmEditCamProperties, clsCamera, modCamera)
 ''' against the stand-in camera (stubs/camera, run in the test on a free loopback port).
 ''' </summary>
 Public Class CameraTests
@@ -76,7 +76,7 @@ Public Class CameraTests
         Return WebCam.Single
     End Function
 
-    ' Job 39: a webcam added, set up in its dialog (address, login, history, motion compare,
+    ' A webcam added, set up in its dialog (address, login, history, motion compare,
     ' window and light areas), edited and deleted on the Web screen; the settings keep it.
     <Fact>
     Public Sub Webcam_AddEditDelete_StoredAndReadBack()
@@ -142,7 +142,7 @@ Public Class CameraTests
               End Sub)
     End Sub
 
-    ' Job 39: Start shows the stand-in's stream (login checked), Stop ends it; stopped, the
+    ' Start shows the stand-in's stream (login checked), Stop ends it; stopped, the
     ' history tick fetches a snapshot instead.
     <Fact>
     Public Sub Camera_StartStop_FramesAndSnapshot()
@@ -165,7 +165,7 @@ Public Class CameraTests
               End Sub)
     End Sub
 
-    ' Job 40: within its time program the camera saves changing pictures to its history folder
+    ' Within its time program the camera saves changing pictures to its history folder
     ' and motion switches the sensor of its name on, a still picture off; outside it saves none.
     <Fact>
     Public Sub History_WithinTimeProgram_MotionSetsSensor()
@@ -191,7 +191,7 @@ Public Class CameraTests
               End Sub)
     End Sub
 
-    ' Job 41: outside edit mode a click in a light's area switches that light, a drag in a
+    ' Outside edit mode a click in a light's area switches that light, a drag in a
     ' window's area moves its blind to the dragged height.
     <Fact>
     Public Sub Click_InLightAndWindowArea_SwitchesAndMoves()

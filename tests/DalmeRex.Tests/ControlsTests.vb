@@ -3,7 +3,7 @@ Imports System.Threading
 Imports DalmeRex
 
 ''' <summary>
-''' Issue 4: the rules of the shared input controls, driven through their own mouse handling.
+''' The rules of the shared input controls, driven through their own mouse handling.
 ''' </summary>
 Public Class ControlsTests
 

@@ -5,7 +5,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issue 3: settings under HKCU\Software\DalmeRex, the licence decision and the command line,
+''' Settings under HKCU\Software\DalmeRex, the licence decision and the command line,
 ''' through the program's own modules.
 ''' </summary>
 Public Class CoreTests

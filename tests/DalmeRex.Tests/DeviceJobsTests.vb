@@ -7,9 +7,8 @@ Imports Newtonsoft.Json.Linq
 
 ''' <summary>
 ''' Jobs that join the device server and the board stand-in (stubs/board) with the program's other
-''' parts: the controller page's dialogs (issue 5, job 4), playing on a network speaker (issue 9,
-''' job 3) and a voice board's transcript answered on its room's speaker
-''' (issue 13, job 4).
+''' parts: the controller page's dialogs, playing on a network speaker and a voice board's
+''' transcript answered on its room's speaker.
 ''' </summary>
 <Collection("HouseGlobals")>
 Public Class DeviceJobsTests
@@ -92,7 +91,7 @@ Public Class DeviceJobsTests
         Return c.Controls.OfType(Of Button).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) AllButtons(x)))
     End Function
 
-    ' Issue 5, job 4: on the Options screen's controller page an actor and a sensor are edited in
+    ' On the Options screen's controller page an actor and a sensor are edited in
     ' their dialogs and stored in the settings; frmOptionComm sends the server setting to every
     ' board and the auto-send button the interval.
     <Fact>
@@ -160,10 +159,10 @@ Public Class DeviceJobsTests
         Return o.GetType.GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(o)
     End Function
 
-    ' Issue 37: on the controller page a motor relay and an output clicked in the port map stay
+    ' On the controller page a motor relay and an output clicked in the port map stay
     ' selected while their actor is selected in the list, so a drive time and a port mode chosen
     ' for them reach the board; an actor clicked in the list shows its ports in the map.
-    ' Issue 41: an in-port without mapping set to Taster is wired to its own output when no input
+    ' An in-port without mapping set to Taster is wired to its own output when no input
     ' maps to that (in-port 6), else to the first output no input maps to (in-port 2, whose output
     ' in-port 1 takes), the map draws the wire, and a mapped relay clicked selects its input.
     <Fact>
@@ -234,7 +233,7 @@ Public Class DeviceJobsTests
         Return file
     End Function
 
-    ' Issue 33, gap 3: the master blinds' "Verschatten" drives a window whose motor is the cover
+    ' The master blinds' "Verschatten" drives a window whose motor is the cover
     ' of a Shelly Plus 2PM; the Shelly's answer counts as done, so the window shows the position
     ' and its controller stays alive.
     <Fact>
@@ -259,7 +258,7 @@ Public Class DeviceJobsTests
         Assert.True(c.Alive, "the Shelly was marked not alive")
     End Sub
 
-    ' Issue 9, job 3: the player set to a network speaker sends it the program's stream URL, which
+    ' The player set to a network speaker sends it the program's stream URL, which
     ' the speaker fetches from the device server.
     <Fact>
     Public Sub Player_plays_on_a_network_speaker()
@@ -281,7 +280,7 @@ Public Class DeviceJobsTests
         End Try
     End Sub
 
-    ' Issue 13, job 4: a board posting Voice {State = Transcription, Transcript} gets the
+    ' A board posting Voice {State = Transcription, Transcript} gets the
     ' assistant's answer (a user rule) spoken on the speaker of the room its microphone is in.
     <Fact>
     Public Sub Voice_transcript_of_a_board_is_answered_on_its_rooms_speaker()

@@ -8,7 +8,7 @@ Imports DalmeRex.modPublic
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' Issue 5: the device server (modWifiServer), the board protocol, the controller page, the
+''' The device server (modWifiServer), the board protocol, the controller page, the
 ''' network scanner, the OTA update and the IO report, against the board stand-in (stubs/board)
 ''' run in this process on loopback addresses 127.0.0.x, and the uploader stand-in (stubs/espota).
 ''' </summary>
@@ -75,7 +75,7 @@ Public Class DeviceServerTests
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
-    ' Job 1: the server starts and stops; GET /status answers; a board's report changes input,
+    ' The server starts and stops; GET /status answers; a board's report changes input,
     ' output and temperature; POST /api sets an external sensor.
     <Fact>
     Public Sub Server_answers_status_and_takes_board_reports_and_api_posts()
@@ -120,7 +120,7 @@ Public Class DeviceServerTests
         End Using
     End Sub
 
-    ' Job 2: reading a controller registers this server with the board and fills its ports from /status.
+    ' Reading a controller registers this server with the board and fills its ports from /status.
     <Fact>
     Public Sub Read_controller_registers_server_and_fills_ports()
         isProductivSystem = True
@@ -134,7 +134,7 @@ Public Class DeviceServerTests
         Assert.Equal($"http://{LocalIPv4}:{CommonTools.modGlobal.WifiPort}/", CStr(Sim(b, "state")("ServerUrl")))
     End Sub
 
-    ' Job 3: switching an output and a motor on a board, a Shelly switch and cover; Demo sends nothing.
+    ' Switching an output and a motor on a board, a Shelly switch and cover; Demo sends nothing.
     <Fact>
     Public Sub Outputs_and_motors_are_switched_only_behind_the_licence()
         Dim b = StartBoard("Ctrl3", "127.0.0.2", motors:=1)
@@ -190,7 +190,7 @@ Public Class DeviceServerTests
         Return t
     End Function
 
-    ' Jobs 4 and 5: the controller page adds a controller the network scanner found on the
+    ' The controller page adds a controller the network scanner found on the
     ' loopback range, and edits it to another board.
     <Fact>
     Public Sub Controller_page_adds_and_edits_a_scanned_controller()
@@ -227,7 +227,7 @@ Public Class DeviceServerTests
         End Try
     End Sub
 
-    ' Job 6: the OTA update starts OTA on the board, runs the uploader and shows its progress.
+    ' The OTA update starts OTA on the board, runs the uploader and shows its progress.
     <Fact>
     Public Sub Ota_update_runs_the_uploader_and_reports_progress()
         Dim b = StartBoard("Ctrl7", "127.0.0.2")
@@ -261,7 +261,7 @@ Public Class DeviceServerTests
         End Try
     End Sub
 
-    ' Job 7: the IO report filters the send and receive logs by host; the error log shows all.
+    ' The IO report filters the send and receive logs by host; the error log shows all.
     <Fact>
     Public Sub Io_report_filters_send_and_receive_by_host()
         TestUi.RunUi(Sub()

@@ -4,7 +4,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issue 7: heating (frmHeiz, class_Heizung, modHeizung), ventilation (frmLuft, class_Lüftung),
+''' Heating (frmHeiz, class_Heizung, modHeizung), ventilation (frmLuft, class_Lüftung),
 ''' diagrams (frmDiagramm, csDiagramm) and the power counters, through the program's own classes.
 ''' Commands go to an in-test board on 127.0.0.2.
 ''' </summary>
@@ -138,7 +138,7 @@ Public Class HeatingTests
               End Sub)
     End Sub
 
-    ' Job 22: 3 K under the day set point, outside under the limit and the flow under its maximum:
+    ' 3 K under the day set point, outside under the limit and the flow under its maximum:
     ' the room valve opens, the heat pump starts after the delayed start, the heater rod follows
     ' below its outside limit, hot water starts below set point - delta and circulation runs in its
     ' program. The board gets each command; the display counts the run time and the open valves.
@@ -177,7 +177,7 @@ Public Class HeatingTests
                  End Sub)
     End Sub
 
-    ' Job 22: switches, set points and time programs changed on the form are stored and read back
+    ' Switches, set points and time programs changed on the form are stored and read back
     ' by the form of the next start.
     <Fact>
     Public Sub Settings_and_time_programs_are_stored_and_read_back()
@@ -207,7 +207,7 @@ Public Class HeatingTests
               End Sub)
     End Sub
 
-    ' Job 23: a click on the pump image asks the board for its state; the heating pump shows on.
+    ' A click on the pump image asks the board for its state; the heating pump shows on.
     <Fact>
     Public Sub Click_on_pump_image_refreshes_its_state()
         WithHeiz(Sub(board, f)
@@ -218,7 +218,7 @@ Public Class HeatingTests
                  End Sub)
     End Sub
 
-    ' Job 24: the safety reset switches heat pump, hot water, circulation, ventilation and the
+    ' The safety reset switches heat pump, hot water, circulation, ventilation and the
     ' room valve off on the board: on licence loss (the day tick's check falls back from Evaluate
     ' to Demo, no licence file here) before the fallback takes effect, and at a Windows shutdown
     ' (clsShutDown, SystemStop(True)) before the program exits.
@@ -272,7 +272,7 @@ Public Class HeatingTests
               End Sub)
     End Sub
 
-    ' Job 25: ventilation on at the day power of its time program, off, cut off at the number of
+    ' Ventilation on at the day power of its time program, off, cut off at the number of
     ' open windows, boost at full power until its boost time has run.
     <Fact>
     Public Sub Ventilation_onoff_windows_and_boost_go_to_the_board()
@@ -313,7 +313,7 @@ Public Class HeatingTests
               End Sub)
     End Sub
 
-    ' Job 26/27: a graph for a sensor is added through the properties dialog, hidden and shown by
+    ' A graph for a sensor is added through the properties dialog, hidden and shown by
     ' all off/on, records the values as they change, its data are saved to the settings and loaded by the next diagram form, and
     ' the diagram is saved as JPEG.
     <Fact>
@@ -401,7 +401,7 @@ Public Class HeatingTests
               End Sub)
     End Sub
 
-    ' Job 84: a room's power sensor on tarif 2 counts kWh and cost at that tarif's price; the
+    ' A room's power sensor on tarif 2 counts kWh and cost at that tarif's price; the
     ' midnight reset clears the day and, on their first day, week, month and year.
     <Fact>
     Public Sub Power_counters_count_per_tarif_and_reset_at_day_change()

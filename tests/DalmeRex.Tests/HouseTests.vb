@@ -5,7 +5,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issue 6: the Haus screen — plan view and plan editor (csGrafikEditor), the csHaus* panels and
+''' The Haus screen — plan view and plan editor (csGrafikEditor), the csHaus* panels and
 ''' the window/light parameters they edit — driven through the program's own classes.
 ''' </summary>
 <Collection("HouseGlobals")>
@@ -72,7 +72,7 @@ Public Class HouseTests
         Return go
     End Function
 
-    ' Job 10: a click in the plan selects the light (SelectedObjectChanged with its parameter),
+    ' A click in the plan selects the light (SelectedObjectChanged with its parameter),
     ' a double click asks to switch it, and another floor shows its own objects.
     <Fact>
     Public Sub PlanView_ClickSelectsLight_DoubleClickAsksToSwitch()
@@ -109,7 +109,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 19: in edit mode a figure is drawn with the mouse, renamed, saved to the settings and
+    ' In edit mode a figure is drawn with the mouse, renamed, saved to the settings and
     ' read back by a new editor (as after a restart).
     <Fact>
     Public Sub Editor_DrawRenameSaveAndLoad()
@@ -148,7 +148,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 19: objects are deleted with the delete button, their parameters with them.
+    ' Objects are deleted with the delete button, their parameters with them.
     <Fact>
     Public Sub Editor_DeleteRemovesObjectAndParameter()
         RunUi(Sub()
@@ -168,7 +168,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Issue 45: while a text object is selected its settings panel can be used, and while one
+    ' While a text object is selected its settings panel can be used, and while one
     ' object is selected the list's up/down buttons, which move it in the list.
     <Fact>
     Public Sub Editor_TextPanelAndListOrderButtonsFollowSelection()
@@ -194,7 +194,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Issue 45: after a click on a row of the object list the keys go to the list: Down selects
+    ' After a click on a row of the object list the keys go to the list: Down selects
     ' the next row (the plan's object stays where it is), Delete removes it after asking.
     <Fact>
     Public Sub Editor_ListKeysSelectNextRowAndDelete()
@@ -236,7 +236,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 11: the master switch sets the global automation flag and every window's timer.
+    ' The master switch sets the global automation flag and every window's timer.
     <Fact>
     Public Sub Master_AutomatikSwitchSetsGlobalFlag()
         RunUi(Sub()
@@ -252,7 +252,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 12: the time program switch of csHausZeit is stored in the window's parameters.
+    ' The time program switch of csHausZeit is stored in the window's parameters.
     <Fact>
     Public Sub Zeit_SwitchStoresTimeControlOfWindow()
         RunUi(Sub()
@@ -269,7 +269,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 13: a sun-protection slider of csHausSonne writes its value into the window's Sun.
+    ' A sun-protection slider of csHausSonne writes its value into the window's Sun.
     <Fact>
     Public Sub Sonne_SliderStoresLightnessUp()
         RunUi(Sub()
@@ -287,7 +287,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 15: the frost switch of csHausWindEis turns the window's ice lock rule on and off; off
+    ' The frost switch of csHausWindEis turns the window's ice lock rule on and off; off
     ' also releases a set lock.
     <Fact>
     Public Sub WindEis_IceSwitchStoresOnOff()
@@ -308,7 +308,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 16: the timer switch of csHausLicht (auto-off after a time) is stored in the light's fx,
+    ' The timer switch of csHausLicht (auto-off after a time) is stored in the light's fx,
     ' with the minutes the page shows (a new light's 0 shows as the slider's 1 min).
     <Fact>
     Public Sub Licht_AutoZeitSwitchStoresFx()
@@ -330,7 +330,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 20/21: the light's "Ins Steuergerät übertragen" sets its output port to on/off mode on
+    ' The light's "Ins Steuergerät übertragen" sets its output port to on/off mode on
     ' the actor's controller (setPortMode, which frmHaus sends to the device).
     <Fact>
     Public Sub Editor_TransferLightSetsPortMode()
@@ -353,7 +353,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Jobs 10/19: on the Haus screen the floor buttons switch the plan's floor and the last page
+    ' On the Haus screen the floor buttons switch the plan's floor and the last page
     ' button opens the plan editor (edit mode), the first one returns to the plan view.
     <Fact>
     Public Sub HausScreen_FloorAndPageButtons()
@@ -377,7 +377,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 20: "simulate object event" of the Haus screen toggles a light as if its actor had
+    ' "simulate object event" of the Haus screen toggles a light as if its actor had
     ' reported it (the handler Ctrl+double-click in the plan raises).
     <Fact>
     Public Sub HausScreen_SimulateLightEvent()
@@ -400,7 +400,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 19/71: a text of the plan bound to a sensor shows what the board reports, in the text's
+    ' A text of the plan bound to a sensor shows what the board reports, in the text's
     ' format: an analog value through SensorChanged, a contact through KontaktChanged.
     <Fact>
     Public Sub Plan_TextBoundToSensorShowsItsValue()
@@ -429,7 +429,7 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Job 82: the sun position is computed from date and place: high at a summer noon, below the
+    ' The sun position is computed from date and place: high at a summer noon, below the
     ' horizon at a winter midnight.
     <Fact>
     Public Sub SunPosition_DayAndNight()
@@ -439,7 +439,7 @@ Public Class HouseTests
         Assert.True(modGeografics.getSunPosition(New Date(2024, 12, 21, 0, 30, 0)).Height < 0)
     End Sub
 
-    ' Job 10/80: a window's sun angle follows its position on the plan: a window on the south wall
+    ' A window's sun angle follows its position on the plan: a window on the south wall
     ' of a room faces the light coming from the south (0° = north, into the room).
     <Fact>
     Public Sub Editor_WindowSunAngleFromPlan()
@@ -467,9 +467,9 @@ Public Class HouseTests
               End Sub)
     End Sub
 
-    ' Issue 24: rooms, windows and lights with capital letters keep their bindings through the
+    ' Rooms, windows and lights with capital letters keep their bindings through the
     ' program's save and its start-up load (Mono's registry gives the key names in lower case).
-    ' Issue 45: a blind's angle time keeps its decimals; the room's panel shows the stored
+    ' A blind's angle time keeps its decimals; the room's panel shows the stored
     ' microphone, and opening the boxes keeps it and a speaker that is no longer listed.
     <Fact>
     Public Sub Parameters_WithMixedCaseNames_SurviveSaveAndLoad()

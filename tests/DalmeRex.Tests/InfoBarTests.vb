@@ -5,7 +5,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issue 18, jobs 5 and 6: the info bar under the screens (frmInfo: clock, date, lights and open
+''' The info bar under the screens (frmInfo: clock, date, lights and open
 ''' windows per floor, all lights off), the message window (frmInfoMessage) and the day tick's
 ''' housekeeping (modInit.TimerDayTakt_Tick).
 ''' </summary>
@@ -31,7 +31,7 @@ Public Class InfoBarTests
         public_frmInfo = Nothing
     End Sub
 
-    ' Job 5: the bar shows the time (its clock timer runs) and the date, and counts the lit lights
+    ' The bar shows the time (its clock timer runs) and the date, and counts the lit lights
     ' and open windows (those with a sensor) of each floor by their room's floor; any lit light
     ' enables "all lights off".
     <Fact>
@@ -63,7 +63,7 @@ Public Class InfoBarTests
               End Sub)
     End Sub
 
-    ' Issue 25, job 1: a board's reports (stubs/board through the device server) of a window
+    ' A board's reports (stubs/board through the device server) of a window
     ' contact opening and of a light switched on change the counts of their floors, no click.
     <Fact>
     Public Sub Board_reports_of_a_window_and_a_light_change_the_floor_counts()
@@ -128,7 +128,7 @@ Public Class InfoBarTests
         End Try
     End Sub
 
-    ' Job 5: "all lights off" sends the off command to the actor of every lit light (behind the
+    ' "all lights off" sends the off command to the actor of every lit light (behind the
     ' licence check; the board is an HttpListener on 127.0.0.2).
     <Fact>
     Public Sub All_lights_off_switches_the_actor_of_every_lit_light()
@@ -160,7 +160,7 @@ Public Class InfoBarTests
         End Try
     End Sub
 
-    ' Job 5: a schematic message (frmSchaltplan's ExecuteMessage handler) opens the message window;
+    ' A schematic message (frmSchaltplan's ExecuteMessage handler) opens the message window;
     ' a second message of the same source replaces the first; the window's buttons clear the
     ' selected message and then all, and the empty window hides.
     <Fact>
@@ -193,7 +193,7 @@ Public Class InfoBarTests
               End Sub)
     End Sub
 
-    ' Job 6: the day tick schedules itself for just after midnight, shows the new date, asks the
+    ' The day tick schedules itself for just after midnight, shows the new date, asks the
     ' version host (a closed loopback port here) and, after the first tick, resets the day counters
     ' and saves the settings; an Evaluate licence is re-read (no licence file: Demo).
     <Fact>

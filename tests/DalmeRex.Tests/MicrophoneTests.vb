@@ -4,7 +4,7 @@ Imports DalmeRex
 Imports Newtonsoft.Json
 
 ''' <summary>
-''' Issue 17, the DalmeRex side: the SpeechServer posts its messages to the device server; a
+''' The DalmeRex side of the SpeechServer: the SpeechServer posts its messages to the device server; a
 ''' question (AnalyseText) is answered with the assistant's phrase.
 ''' </summary>
 Public Class MicrophoneTests

@@ -3,7 +3,7 @@ Imports System.Threading
 Imports DalmeRex
 
 ''' <summary>
-''' Issue 9: the media library of the Multimedia screen, run through the program's own classes on
+''' The media library of the Multimedia screen, run through the program's own classes on
 ''' media files the test makes in a folder of its own: WAV songs (NAudio's WaveFileWriter) with tags
 ''' written by TagLib, JPEG photos with EXIF written by TagLib, and video files.
 ''' </summary>
@@ -466,9 +466,9 @@ Public Class MultimediaTests
 
     ''' <summary>
     ''' A 20 s MP3 at 22.05 kHz (MPEG-2) plays on past half its length: a seek to 75 % lands at 15 s.
-    ''' Issue 40 gap 2: the device box, filled (as at boot stage 3) and then set to a network
+    ''' The device box, filled (as at boot stage 3) and then set to a network
     ''' speaker while the song plays, leaves it playing: the speaker is sent it from where it was.
-    ''' Issue 49 gap 2: the position shown goes on from there, and back on the local output the
+    ''' The position shown goes on from there, and back on the local output the
     ''' song plays on from where the speaker was.
     ''' </summary>
     <Fact>
@@ -699,11 +699,11 @@ Public Class MultimediaTests
     End Sub
 
     ''' <summary>
-    ''' Issue 33 gap 2: F2 on a macro and a name typed into its label rename the macro, which is
+    ''' F2 on a macro and a name typed into its label rename the macro, which is
     ''' saved and read back under the new name; an empty name or another macro's (any case) is refused.
-    ''' Issue 40 gap 1: a schematic macro part and an assistant rule on the old name bring the
+    ''' A schematic macro part and an assistant rule on the old name bring the
     ''' question up: Cancel keeps the macro's old name, Yes renames both with it, No leaves them.
-    ''' Issue 49 gap 1: each of two rules is asked on its own and follows its own answer.
+    ''' Each of two rules is asked on its own and follows its own answer.
     ''' </summary>
     <Fact>
     Public Sub Macros_RenamedInTheTreeAndSaved()
@@ -859,7 +859,7 @@ Public Class MultimediaTests
 End Class
 
 ''' <summary>
-''' Issue 9 with the web server: the player requests of the Multimedia web page drive the screen's
+''' The media library with the web server: the player requests of the Multimedia web page drive the screen's
 ''' player, and the media files and covers come from the screen's library.
 ''' </summary>
 <Collection("HouseGlobals")>

@@ -6,7 +6,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issue 14: the pages of the Option screen not covered by OptionsTests — display, colour
+''' The pages of the Option screen not covered by OptionsTests — display, colour
 ''' schemes, calendar, licence page, diagnostic ZIP and characteristic curves — through
 ''' frmOption's own handlers.
 ''' </summary>
@@ -55,7 +55,7 @@ Public Class OptionPagesTests
               End Sub)
     End Sub
 
-    ' Job 1: screen saver, monitor off, transparency and fade are taken and stored; the
+    ' Screen saver, monitor off, transparency and fade are taken and stored; the
     ' screen-cleaning switch locks the screen until its timer ends the lock.
     <Fact>
     Public Sub Display_switches_are_stored_and_screen_cleaning_locks_the_screen()
@@ -92,7 +92,7 @@ Public Class OptionPagesTests
                     End Sub)
     End Sub
 
-    ' Job 2: a predefined scheme is picked, saved under a name, applied to every main screen and
+    ' A predefined scheme is picked, saved under a name, applied to every main screen and
     ' stored.
     <Fact>
     Public Sub Colour_scheme_is_picked_applied_to_all_screens_and_stored()
@@ -144,7 +144,7 @@ Public Class OptionPagesTests
                     End Sub)
     End Sub
 
-    ' Job 3: holiday and school-holiday switches and the holiday weekday are taken and stored.
+    ' Holiday and school-holiday switches and the holiday weekday are taken and stored.
     <Fact>
     Public Sub Calendar_switches_and_holiday_weekday_are_stored()
         WithOptions(Sub(f)
@@ -162,7 +162,7 @@ Public Class OptionPagesTests
                     End Sub)
     End Sub
 
-    ' Job 4: the licence page shows Demo, re-reading keeps Demo (the check stays in force), and
+    ' The licence page shows Demo, re-reading keeps Demo (the check stays in force), and
     ' "create hardware key" writes Hardware.key from the machine's hardware ID.
     <Fact>
     Public Sub Licence_page_shows_demo_rereads_and_writes_the_hardware_key()
@@ -189,7 +189,7 @@ Public Class OptionPagesTests
                     End Sub)
     End Sub
 
-    ' Job 6: the diagnostic ZIP holds the exception log, the settings export and the /status of
+    ' The diagnostic ZIP holds the exception log, the settings export and the /status of
     ' each board.
     <Fact>
     Public Sub Diagnostic_zip_holds_exception_log_settings_and_board_status()
@@ -246,7 +246,7 @@ Public Class OptionPagesTests
         End Try
     End Sub
 
-    ' Job 7, local patch: the update button finds the files in Patches\, backs them up in Backup\
+    ' Local patch: the update button finds the files in Patches\, backs them up in Backup\
     ' and writes the restart batch that moves them over the program's files. Mono cannot start
     ' the .bat (Process.Start throws), so SystemStop is not reached and the host lives on.
     <Fact>
@@ -285,7 +285,7 @@ Public Class OptionPagesTests
         End Try
     End Sub
 
-    ' Job 9: a digit→value table entered on the curve page is saved, and a sensor using it
+    ' A digit→value table entered on the curve page is saved, and a sensor using it
     ' converts its raw reading.
     <Fact>
     Public Sub Characteristic_curve_converts_a_sensor_reading()

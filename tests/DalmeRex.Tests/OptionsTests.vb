@@ -6,7 +6,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issues 14 and 15: the settings export/import of the Option screen, its other/network page
+''' The settings export/import of the Option screen, its other/network page
 ''' (csOptionNetwork as ctrOptionOther) and the X10 remote: the receiver stand-in X10Receifer.exe
 ''' started and stopped by modX10, and its key posts reaching modX10.X10_Event through the device
 ''' server.
@@ -43,7 +43,7 @@ Public Class OptionsTests
         Next
     End Sub
 
-    ' Issue 14, job 5: the program's settings go to a .reg file and come back from it.
+    ' The program's settings go to a .reg file and come back from it.
     <Fact>
     Public Sub Settings_export_to_reg_file_and_import_back()
         SystemBoot = False
@@ -78,7 +78,7 @@ Public Class OptionsTests
         File.Delete(regFile)
     End Sub
 
-    ' Issue 14, job 8: the other/network page stores the kWh prices and the exception file switch.
+    ' The other/network page stores the kWh prices and the exception file switch.
     <Fact>
     Public Sub Other_page_stores_kWh_price_and_exception_file_switch()
         RunUi(Sub()
@@ -107,9 +107,9 @@ Public Class OptionsTests
               End Sub)
     End Sub
 
-    ' Issue 14: the Option screen opens with its pages; the other/network page is csOptionNetwork.
-    ' Job 7: the version check reads Version.txt from the host the setting System\UpdateHost names.
-    ' Issue 32: the page shows a plain version (the build gave "1.0.0+<commit>", which Version.TryParse
+    ' The Option screen opens with its pages; the other/network page is csOptionNetwork.
+    ' The version check reads Version.txt from the host the setting System\UpdateHost names.
+    ' The page shows a plain version (the build gave "1.0.0+<commit>", which Version.TryParse
     ' refused, so the check compared strings and offered "1.0.0.0"); only a newer version is offered.
     <Fact>
     Public Sub Option_screen_opens_its_pages_and_shows_a_newer_version()
@@ -164,7 +164,7 @@ Public Class OptionsTests
         End Try
     End Sub
 
-    ' Issue 14, job 8: the debug button of the other/network page opens frmDebug, 002's DebugForm.
+    ' The debug button of the other/network page opens frmDebug, 002's DebugForm.
     <Fact>
     Public Sub Other_page_debug_button_opens_the_debug_form()
         Dim wifiPort As Integer = CommonTools.modGlobal.WifiPort
@@ -193,7 +193,7 @@ Public Class OptionsTests
         End Try
     End Sub
 
-    ' Issue 15, job 1: modX10 starts the receiver from the exe folder and stops it again.
+    ' modX10 starts the receiver from the exe folder and stops it again.
     <Fact>
     Public Sub Remote_receiver_is_started_and_stopped()
         Dim placed = PlaceReceiver()
@@ -212,7 +212,7 @@ Public Class OptionsTests
         End Try
     End Sub
 
-    ' Issue 15, job 2: without the remote-control screen a key drives the schematic's remote input
+    ' Without the remote-control screen a key drives the schematic's remote input
     ' (a contact named after the key) and shows the remote indicator of the info bar.
     <Fact>
     Public Sub Receiver_key_without_the_remote_control_screen_drives_the_schematic_remote_input()
@@ -266,7 +266,7 @@ Public Class OptionsTests
               End Sub)
     End Sub
 
-    ' Issue 15, job 3: the remote-control screen shows the key it is given (the macro trigger
+    ' The remote-control screen shows the key it is given (the macro trigger
     ' picker presets it) and keeps its view in the settings; OK hands the key back.
     <Fact>
     Public Sub Remote_control_screen_keeps_the_preset_key_and_stores_its_view()
@@ -292,7 +292,7 @@ Public Class OptionsTests
               End Sub)
     End Sub
 
-    ' Issue 15, job 2: a key the receiver posts to the device server reaches X10_Event; with the
+    ' A key the receiver posts to the device server reaches X10_Event; with the
     ' remote-control screen open it selects that key there.
     <Fact>
     Public Sub Receiver_key_post_selects_the_key_in_the_open_remote_control()

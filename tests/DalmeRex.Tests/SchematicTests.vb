@@ -5,7 +5,7 @@ Imports DalmeRex.modPublic
 Imports DalmeRex.modSchaltplan
 
 ''' <summary>
-''' Issue 8: the Schaltplan editor (csSchaltplanEditor) and its runtime on the Schaltplan screen
+''' The Schaltplan editor (csSchaltplanEditor) and its runtime on the Schaltplan screen
 ''' (frmSchaltplan), driven through the program's own handlers.
 ''' </summary>
 Public Class SchematicTests
@@ -77,7 +77,7 @@ Public Class SchematicTests
                "|" & String.Join(";", sheet.Wire.Select(Function(w) $"{w.NetID}:{String.Join(",", w.Nodes.Select(Function(n) n.ComponentID & "/" & n.Pin))}"))
     End Function
 
-    ' Job 37: components from the library, a wire between their pins, undo/redo, the settings
+    ' Components from the library, a wire between their pins, undo/redo, the settings
     ' across a restart (saveObjectsToReg / loadObjectsFromReg) and export to / import from a file.
     <Fact>
     Public Sub Editor_PlaceWireUndoSaveLoadExportImport()
@@ -141,7 +141,7 @@ Public Class SchematicTests
               End Sub)
     End Sub
 
-    ' Job 38: a temperature from the board flows through a comparator (Schmitt trigger) and an
+    ' A temperature from the board flows through a comparator (Schmitt trigger) and an
     ' on-delay timer to the actor's switch command and an on-screen message, only while the
     ' schematic automatic (cMasterAutomatik.Schaltplan) is on. Settings as the program starts.
     <Fact>
@@ -248,7 +248,7 @@ Public Class SchematicTests
         Return Function() CType(prop.GetValue(Nothing), clsAudioPlayer)
     End Function
 
-    ' Issue 35, gap 1: the X10 key speaks the message with the ring tone before it: the file played
+    ' The X10 key speaks the message with the ring tone before it: the file played
     ' holds the gong and the spoken message (both MP3s decoded and mixed without Windows' ACM).
     <Fact>
     Public Sub X10_key_speaks_the_message_after_its_ring_tone()
@@ -266,7 +266,7 @@ Public Class SchematicTests
                                     End Sub)
     End Sub
 
-    ' Issue 35, gap 2: a spoken message that ends (its player is disposed as it ends) throws
+    ' A spoken message that ends (its player is disposed as it ends) throws
     ' nothing on the playback thread, which would end the program, and the key speaks it again.
     ' The test host outlives such an exception, so the test sees it as the sound output does: the
     ' end of the message, told by the adapter, reaches a handler added after the player's.

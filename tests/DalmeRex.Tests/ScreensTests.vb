@@ -3,8 +3,8 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' The screen buttons of the main bar (issue 18), the X10 key macros (issue 15) and the network
-''' scanner of the camera dialog (issue 11).
+''' The screen buttons of the main bar, the X10 key macros and the network scanner of the camera
+''' dialog.
 ''' </summary>
 Public Class ScreensTests
 
@@ -12,7 +12,7 @@ Public Class ScreensTests
         target.GetType.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {Nothing, EventArgs.Empty})
     End Sub
 
-    ' Issue 18, job 2: each screen button of the main bar fades its screen in front and hides the
+    ' Each screen button of the main bar fades its screen in front and hides the
     ' one before; minimise minimises the task bar form. (Help is left out: it opens a fixed
     ' internet host, and a failing start waits in a message box.)
     <Fact>
@@ -59,7 +59,7 @@ Public Class ScreensTests
               End Sub)
     End Sub
 
-    ' Issue 15, job 2: without the remote-control screen an X10 key runs the macro bound to it
+    ' Without the remote-control screen an X10 key runs the macro bound to it
     ' (and no other).
     <Fact>
     Public Sub X10_key_runs_the_macro_bound_to_it()
@@ -86,7 +86,7 @@ Public Class ScreensTests
                                     End Sub)
     End Sub
 
-    ' Issue 25, job 2: a board's report (stubs/board through the device server) of a contact
+    ' A board's report (stubs/board through the device server) of a contact
     ' runs the macro that has it as its "on" trigger, once: the next report still shows it on.
     <Fact>
     Public Sub Board_report_of_a_contact_runs_the_macro_triggered_by_it()
@@ -117,7 +117,7 @@ Public Class ScreensTests
                                       End Sub)
     End Sub
 
-    ' Issue 11, job 1: the scanner button of the camera dialog opens the network scanner (on the
+    ' The scanner button of the camera dialog opens the network scanner (on the
     ' loopback range; cancelled when a second scan, pressed with Refresh, has ended, which gives
     ' Refresh back on the scanner's own thread: the last ping's thread ends the scan).
     <Fact>

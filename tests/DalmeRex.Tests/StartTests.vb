@@ -7,7 +7,7 @@ Imports System.Threading
 Imports DalmeRex
 
 ''' <summary>
-''' Issue 18: DalmeRex.exe started as a process under Mono with HOME set to a fresh folder
+''' DalmeRex.exe started as a process under Mono with HOME set to a fresh folder
 ''' (frmStartup → MainInit → frmMain with the info bar), the command line handed to the running
 ''' program by a second start, and "stop" ending it. The settings for a headless start are
 ''' written through the program's own modRegistry (in this test process) and the registry folder
@@ -21,7 +21,7 @@ Public Class StartTests
     Private Shared ReadOnly ExePath As String = New Uri(GetType(modRegistry).Assembly.CodeBase).LocalPath
 
     ''' <summary>
-    ''' Writes the keys a headless start needs (jobs.md §0b): no firewall question, no Chromecast
+    ''' Writes the keys a headless start needs: no firewall question, no Chromecast
     ''' search, no controller probing, the update/weather/holiday/geocoding/radio hosts on a closed
     ''' loopback port, and one controller with one actor and one sensor (names in lower case,
     ''' as Mono's registry returns key names), and the music folder. Returns the new HOME.
@@ -133,7 +133,7 @@ Public Class StartTests
         Assert.True(PortFree(webPort), $"port {webPort} is taken by another program")
         Assert.True(PortFree(wifiPort), $"port {wifiPort} is taken by another program")
 
-        ' A saved music folder: the start reads its library (issue 26), which leaves its cache there.
+        ' A saved music folder: the start reads its library, which leaves its cache there.
         Dim music As String = Path.Combine(Path.GetTempPath(), "dalmerex-startmusic-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(music)
         Using w As New NAudio.Wave.WaveFileWriter(Path.Combine(music, "01.wav"), New NAudio.Wave.WaveFormat(8000, 16, 1))
@@ -182,7 +182,7 @@ Public Class StartTests
                                     End SyncLock
                                 End Function, 20000), "the running program did not print the lists and the sensor: " & output.ToString)
 
-            ' Issue 42 gap 1: the presence simulator lists the lights loaded at the start, so the
+            ' The presence simulator lists the lights loaded at the start, so the
             ' chosen one is switched (its script runs) on the simulator's first ticks.
             Assert.True(WaitFor(Function() File.Exists(Path.Combine(music, "simulator-switched")), 90000),
                         "the presence simulator switched no light: its list was empty after the start")
@@ -216,7 +216,7 @@ Public Class StartTests
         End Using
     End Function
 
-    ' Issue 42 gap 4: a first start (no InstallPath) asks whether to load the demo project shipped
+    ' A first start (no InstallPath) asks whether to load the demo project shipped
     ' beside the program; Yes imports its house (a floor with a room, a window and a light) before
     ' the boot reads the settings.
     <Fact>
@@ -275,7 +275,7 @@ Public Class StartTests
         public_frmOption.csOnOff_SaveSettings.Value = True
     End Sub
 
-    ' Job 4: the exit (SystemStop(False), as the Option screen's exit button and "stop" call it)
+    ' The exit (SystemStop(False), as the Option screen's exit button and "stop" call it)
     ' saves the settings, switches the heating actors off and stops the web and device servers.
     ' In this process, behind the licence check; the test's forms cancel the closing
     ' Application.Exit asks for, so the test host keeps its windows.

@@ -3,7 +3,7 @@ Imports System.Threading
 Imports DalmeRex
 
 ''' <summary>
-''' Issue 12: weather screen, sun position and computed lux, location and holiday calendar, run
+''' Weather screen, sun position and computed lux, location and holiday calendar, run
 ''' through the program's own classes against the stand-in for the internet services
 ''' (stubs/weather, started in the test on a free loopback port; the registry points
 ''' System\WetterHost, GeoCodingHost and HolidayHost at it).
@@ -45,7 +45,7 @@ Public Class WeatherTests
         End SyncLock
     End Function
 
-    ' Job 3: sun position and computed lux for a given place and time (Marktheidenfeld).
+    ' Sun position and computed lux for a given place and time (Marktheidenfeld).
     <Fact>
     Public Sub SunPositionAndLux_ForPlaceAndTime()
         Standort.GeoLat = 49.845
@@ -70,7 +70,7 @@ Public Class WeatherTests
         Assert.InRange(calc_GeoSunLux(at(3, 20, 5, 30), Standort.GeoLon, Standort.GeoLat, 6), 900, 1050)
     End Sub
 
-    ' Job 2: the program's own sun, wind and rain sensors feed the weather values the info bar and
+    ' The program's own sun, wind and rain sensors feed the weather values the info bar and
     ' the shading read; below 500 lux of the (computed) north value every direction follows it.
     <Fact>
     Public Sub OwnSensors_SunWindRain()
@@ -120,7 +120,7 @@ Public Class WeatherTests
               End Sub)
     End Sub
 
-    ' Job 1: the weather panel reads current values and the 3-hourly forecast for its place with
+    ' The weather panel reads current values and the 3-hourly forecast for its place with
     ' the stored key and hands them to the speech, heating and web-page code.
     <Fact>
     Public Sub Weather_CurrentAndForecastForLocation()
@@ -173,7 +173,7 @@ Public Class WeatherTests
               End Sub)
     End Sub
 
-    ' Job 1: without a key no request is sent, a refused key gets no data; both are reported
+    ' Without a key no request is sent, a refused key gets no data; both are reported
     ' (storeException) and the panel's click leads to the key page (noDataClick).
     <Fact>
     Public Sub Weather_MissingOrRefusedKeyIsReported()
@@ -204,7 +204,7 @@ Public Class WeatherTests
               End Sub)
     End Sub
 
-    ' Job 1 through the screen: the key and the refresh interval are saved from frmWetter.
+    ' Through the screen: the key and the refresh interval are saved from frmWetter.
     <Fact>
     Public Sub WeatherScreen_SavesKeyAndInterval()
         RunUi(Sub()
@@ -224,7 +224,7 @@ Public Class WeatherTests
               End Sub)
     End Sub
 
-    ' Job 4: a place picked on the map is looked up (reverse geocoding), applied on the location
+    ' A place picked on the map is looked up (reverse geocoding), applied on the location
     ' page of the Options screen, and the weather follows the new place.
     <Fact>
     Public Sub Location_ApplyPickedPlace_WeatherFollows()
@@ -267,7 +267,7 @@ Public Class WeatherTests
               End Sub)
     End Sub
 
-    ' Job 5: the day tick asks the holiday service for public and school holidays of the stored
+    ' The day tick asks the holiday service for public and school holidays of the stored
     ' province and sets Feiertag, Ferien and Urlaub, which the time programs read (getWeekDay).
     <Fact>
     Public Sub Holidays_DayTickSetsCalendarFlags()
@@ -294,7 +294,7 @@ Public Class WeatherTests
               End Sub)
     End Sub
 
-    ' Job 5: a province with no holiday today (by the stand-in's own calendar) gives no flag.
+    ' A province with no holiday today (by the stand-in's own calendar) gives no flag.
     <Fact>
     Public Async Function Holidays_OtherProvinceFollowsServiceCalendar() As Task
         m_Server.Holidays.Extra.Add(New WeatherStub.HolidayModel.Entry(Today, Today, "Public", "Testfeiertag", "DE-BY"))
@@ -303,7 +303,7 @@ Public Class WeatherTests
         Assert.True(Await isHoliday("Bayern", eHolidayType.PublicHolidays))
     End Function
 
-    ' Job 5: the vacation dialog takes the dates and sets Urlaub for today.
+    ' The vacation dialog takes the dates and sets Urlaub for today.
     <Fact>
     Public Sub Vacation_DialogSetsDatesAndFlag()
         RunUi(Sub()

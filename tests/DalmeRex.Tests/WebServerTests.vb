@@ -6,7 +6,7 @@ Imports DalmeRex
 Imports DalmeRex.modPublic
 
 ''' <summary>
-''' Issue 10: the built-in web server (modWebServer) on a free loopback port — login page, refused
+''' The built-in web server (modWebServer) on a free loopback port — login page, refused
 ''' and accepted login, menu page, logout, the script poll and a setValue request; the switch and
 ''' access timeout, web users and request log of frmWeb; Google Home SYNC, QUERY and EXECUTE.
 ''' </summary>
@@ -150,7 +150,7 @@ Public Class WebServerTests
         End Using
     End Sub
 
-    ' Issue 34: the house page's data script holds every room, window and light of a house whose
+    ' The house page's data script holds every room, window and light of a house whose
     ' room has no sensor of its name (the power sensor has a name of its own) and whose light's
     ' sensor of its name has no tariff; a window that never moved has an empty event log.
     <Fact>
@@ -225,7 +225,7 @@ Public Class WebServerTests
         Return web
     End Function
 
-    ' Job 43: the switch on the Web screen stops and starts the server; a session left longer than
+    ' The switch on the Web screen stops and starts the server; a session left longer than
     ' the access timeout set on the screen gets the login page again.
     <Fact>
     Public Sub SwitchStopsAndStartsServer_TimeoutEndsSession()
@@ -248,7 +248,7 @@ Public Class WebServerTests
               End Sub)
     End Sub
 
-    ' Job 42: web users added, edited and deleted on the Web screen are kept in the settings with
+    ' Web users added, edited and deleted on the Web screen are kept in the settings with
     ' the password encrypted (the access timeout kept beside them); the request log is saved to a file.
     <Fact>
     Public Sub WebUsersAddEditDelete_Stored_RequestLogSaved()
@@ -304,7 +304,7 @@ Public Class WebServerTests
         Return m_client.PostAsync("smarthome", body).Result.Content.ReadAsStringAsync().Result
     End Function
 
-    ' Job 45: QUERY reports the published light's and blind's states, EXECUTE OnOff and OpenClose
+    ' QUERY reports the published light's and blind's states, EXECUTE OnOff and OpenClose
     ' reach their actors' board (on 127.0.0.2, behind the licence check).
     <Fact>
     Public Sub GoogleQueryReportsStates_ExecuteSwitches()
