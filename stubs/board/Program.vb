@@ -1,4 +1,4 @@
-' Stand-in for the ESP controller boards and Shelly relays of DalmeRex (issue 5): one program that
+' Stand-in for the ESP controller boards and Shelly relays of DalmeRex: one program that
 ' runs one or more simulated boards, each on its own loopback address.
 '
 '   BoardStub.exe [--server http://127.0.0.1:8081/] --board name=Ctrl1,ip=127.0.0.2,port=80,device=smcontroller,type=0,in=8,out=8,motors=1,power=0,adc=2,temp=1,heating=0 [--board ...]

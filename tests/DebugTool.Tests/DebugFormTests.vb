@@ -7,7 +7,7 @@ Imports DalmeRex.modRegistry
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' Issue 16: DebugTool's one window, DebugForm (compiled in 005), through its own handlers,
+''' DebugTool's one window, DebugForm (compiled in 005), through its own handlers,
 ''' against the board stand-in (stubs/board) on 127.0.0.9:80.
 ''' </summary>
 Public Class DebugFormTests
@@ -71,7 +71,7 @@ Public Class DebugFormTests
         End Try
     End Function
 
-    ' Job 1: the start shows the licence (Demo: command groups off), starts the device server and
+    ' The start shows the licence (Demo: command groups off), starts the device server and
     ' lists the controllers of the settings; closing stops the server.
     <Fact>
     Public Sub Start_shows_licence_starts_server_and_lists_controllers()
@@ -92,7 +92,7 @@ Public Class DebugFormTests
         End Try
     End Sub
 
-    ' Job 2: the host entry registers this PC with the board (the start reads the system settings
+    ' The host entry registers this PC with the board (the start reads the system settings
     ' it rests on) and is shown again at the next start.
     <Fact>
     Public Sub Host_entry_registers_server_and_is_stored()
@@ -118,7 +118,7 @@ Public Class DebugFormTests
                      End Sub)
     End Sub
 
-    ' Job 3: each command button sends its command as GET /?ID=1&CMD1&CMD2&VALUE (each character
+    ' Each command button sends its command as GET /?ID=1&CMD1&CMD2&VALUE (each character
     ' as 3-digit ASCII); the EEPROM address is kept in 0-511; the bin-to-dec panel builds the mask
     ' the used-port button sends.
     <Fact>
@@ -162,7 +162,7 @@ Public Class DebugFormTests
                      End Sub)
     End Sub
 
-    ' Job 3: a command button's send lands in the send log, the board's answers (the first with its boot)
+    ' A command button's send lands in the send log, the board's answers (the first with its boot)
     ' and its own report of an input change in the board log; a host that does not answer gives
     ' a line there too.
     <Fact>

@@ -13,7 +13,7 @@ using Xunit;
 namespace SchaltplanEditor.Tests
 {
     /// <summary>
-    /// Issue 8, the stand-alone SchaltplanEditor (003): its start, the settings it loads, editing and
+    /// The stand-alone SchaltplanEditor (003): its start, the settings it loads, editing and
     /// saving a schematic, and the simulator window driving the running schematic.
     /// The settings are written through the program's own modRegistry (Mono keeps them under $HOME).
     /// </summary>
