@@ -7,7 +7,7 @@ Imports CommonTools
 Imports CommonTools.modGlobal
 Imports SpeechServer
 
-''' <summary>One test per job of the SpeechServer (issue 17), run through its own modules.</summary>
+''' <summary>One test per job of the SpeechServer, run through its own modules.</summary>
 Public Class SpeechServerTests
 
     Private Shared Sub InitRecognizer()
@@ -42,9 +42,9 @@ Public Class SpeechServerTests
         Return l.Requests.Where(Function(r) r.StartsWith("POST ")).Select(Function(r) JsonConvert.DeserializeObject(Of clsSpeechServerMessage)(r.Split({" "c}, 3)(2))).ToList()
     End Function
 
-    ' Job 1: settings from key=value (case-insensitive key, arguments without exactly one "=" ignored).
+    ' Settings from key=value (case-insensitive key, arguments without exactly one "=" ignored).
     <Fact>
-    Public Sub Job1_CommandLineSetsTheSettings()
+    Public Sub CommandLineSetsTheSettings()
         Ui.Run(Sub()
                    Dim app As New Global.SpeechServer.My.MyApplication()
                    Dim init = GetType(Global.SpeechServer.My.MyApplication).GetMethod("init", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -58,9 +58,9 @@ Public Class SpeechServerTests
                End Sub)
     End Sub
 
-    ' Job 1: the program starts hidden and stays up; a second start hands its arguments over and ends.
+    ' The program starts hidden and stays up; a second start hands its arguments over and ends.
     <Fact>
-    Public Sub Job1_StartsAndASecondStartHandsOver()
+    Public Sub StartsAndASecondStartHandsOver()
         Dim exe = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SpeechServer.exe")
         Dim home = IO.Path.Combine(IO.Path.GetTempPath(), "speechserver-test-home-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(home)
@@ -97,10 +97,10 @@ Public Class SpeechServerTests
         End Try
     End Sub
 
-    ' Issue 35, gap 3: the stop words a second start hands over are listed in the window, as the
+    ' The stop words a second start hands over are listed in the window, as the
     ' wake words are.
     <Fact>
-    Public Sub Job1_SecondStartListsItsStopWords()
+    Public Sub SecondStartListsItsStopWords()
         Ui.Run(Sub()
                    Dim saved = (modSpeechRecognizer.BrakeWords, modSpeechRecognizer.hideForm)
                    Dim frm = Global.SpeechServer.My.MyProject.Forms.frmSpeechMain
@@ -121,11 +121,11 @@ Public Class SpeechServerTests
                End Sub)
     End Sub
 
-    ' Jobs 2-4 in one pass: UDP audio from a loopback microphone is cut into utterances, a wake word
+    ' In one pass: UDP audio from a loopback microphone is cut into utterances, a wake word
     ' tells DalmeRex, the next utterance is transcribed and sent to DalmeRex (AnalyseText), its answer
     ' is spoken to a file the speaker from the room settings fetches over HTTP, and a stop word stops it.
     <Fact>
-    Public Sub Job2to4_WakeWordQuestionAnswerAndStopWord()
+    Public Sub WakeWordQuestionAnswerAndStopWord()
         Dim roomKey = RegPath & "\RaumParameter\SpeechServerTest"
         Dim heardFile = IO.Path.GetTempFileName()
         Dim authFile = ServiceAccountFile()
@@ -211,9 +211,9 @@ Public Class SpeechServerTests
         End Using
     End Sub
 
-    ' Job 3: AnalyseText posts to DalmeRex; the AI (base URL from the settings) answers, 503 = overloaded.
+    ' AnalyseText posts to DalmeRex; the AI (base URL from the settings) answers, 503 = overloaded.
     <Fact>
-    Public Sub Job3_AnalyseTextAndTheAIAnswer()
+    Public Sub AnalyseTextAndTheAIAnswer()
         Using dalmeRex As New LoopbackListener(), ai As New LoopbackListener()
             dalmeRex.Reply = Function(b) JsonConvert.SerializeObject(New clsSpeechTextPhrase With {.isLocalCmd = True, .response = "Das Licht ist an."})
             ai.Reply = Function(b) "{""choices"":[{""index"":0,""message"":{""role"":""assistant"",""content"":""Hallo!""}}],""usage"":{""total_tokens"":12}}"
@@ -238,10 +238,10 @@ Public Class SpeechServerTests
         End Using
     End Sub
 
-    ' Job 4: a spoken answer's length (espeak-ng, lame) comes back in whole seconds, rounded up, for
+    ' A spoken answer's length (espeak-ng, lame) comes back in whole seconds, rounded up, for
     ' the reset after the answer; lame's decode measures the MP3 apart from the program.
     <Fact>
-    Public Sub Job4_SpokenAnswerGivesItsLength()
+    Public Sub SpokenAnswerGivesItsLength()
         Using speaker As New LoopbackListener()
             Ui.Run(Sub()
                        InitRecognizer()
@@ -261,10 +261,10 @@ Public Class SpeechServerTests
         End Using
     End Sub
 
-    ' Job 4: the HTTP server serves GET /<name>.wav from the temp folder, answers "{}" for GET / after
+    ' The HTTP server serves GET /<name>.wav from the temp folder, answers "{}" for GET / after
     ' it (no stale buffer), and nothing outside the temp folder.
     <Fact>
-    Public Sub Job4_HttpServerServesTempSoundFilesOnly()
+    Public Sub HttpServerServesTempSoundFilesOnly()
         Dim name = "speechserver-test-" & Guid.NewGuid().ToString("N") & ".wav"
         Dim inTemp = IO.Path.Combine(IO.Path.GetTempPath(), name)
         IO.File.WriteAllBytes(inTemp, {82, 73, 70, 70, 1, 2, 3})
