@@ -152,7 +152,7 @@ namespace SchaltplanEditor.Tests
             f.Dispose();
         }
 
-        // Job: 003 starts and shows the licence mode in its title; without a licence file it is Demo.
+        // 003 starts and shows the licence mode in its title; without a licence file it is Demo.
         [Fact]
         public void Start_ShowsLicenceModeInTitle()
         {
@@ -172,7 +172,7 @@ namespace SchaltplanEditor.Tests
             });
         }
 
-        // Job: 003 loads the controllers' sensors and actors from the settings; the simulator window
+        // 003 loads the controllers' sensors and actors from the settings; the simulator window
         // lists them.
         [Fact]
         public void Load_ListsControllersSensorsAndActorsInSimulator()
@@ -206,7 +206,7 @@ namespace SchaltplanEditor.Tests
             });
         }
 
-        // Job: 003 edits a schematic and saves it to the settings; the next start loads it again.
+        // 003 edits a schematic and saves it to the settings; the next start loads it again.
         [Fact]
         public void EditAndSave_SchematicIsLoadedAgainAfterRestart()
         {
@@ -279,7 +279,7 @@ namespace SchaltplanEditor.Tests
             });
         }
 
-        // Job: the simulator window drives the running schematic; the actor the schematic switches
+        // The simulator window drives the running schematic; the actor the schematic switches
         // goes through ExecuteAktor to the named actor, and the simulator logs it.
         [Fact]
         public void Simulator_SensorDrivesSchematic_ExecuteAktorSwitchesNamedActor()
