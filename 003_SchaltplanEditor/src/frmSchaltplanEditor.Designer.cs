@@ -232,8 +232,7 @@ namespace SchaltplanEditor
                 loadParameters();
                 csSchaltplanEditor.SingleProgrammMode = true;
                 My.MyProject.Forms.frmSchaltplanSimulator.Hide();
-                short Idx = (short)(SensorList.Count - 1);
-                for (short I = 0, loopTo = Idx; I <= loopTo; I++)
+                for (short I = 0, loopTo = (short)(SensorList.Count - 1); I <= loopTo; I++)
                     My.MyProject.Forms.frmSchaltplanSimulator.cbo_Sensor.Items.Add(SensorList[I]);
                 DalmeRex.modPublic.SystemBoot = false;
                 DalmeRex.modPublic.SystemReady = true;
