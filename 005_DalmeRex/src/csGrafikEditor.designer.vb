@@ -289,7 +289,7 @@ Partial Class csGrafikEditor
         Me.chk_FilledFigure.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.chk_FilledFigure.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.chk_FilledFigure.Location = New System.Drawing.Point(206, 155)
-        Me.chk_FilledFigure.Margin = New System.Windows.Forms.Padding(3, 3, m_MaxZoom, 3)
+        Me.chk_FilledFigure.Margin = New System.Windows.Forms.Padding(3, 3, 10, 3)
         Me.chk_FilledFigure.Name = "chk_FilledFigure"
         Me.chk_FilledFigure.Size = New System.Drawing.Size(100, 20)
         Me.chk_FilledFigure.TabIndex = 52
@@ -421,7 +421,7 @@ Partial Class csGrafikEditor
         Me.chk_ClosedFigure.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.chk_ClosedFigure.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.chk_ClosedFigure.Location = New System.Drawing.Point(206, 129)
-        Me.chk_ClosedFigure.Margin = New System.Windows.Forms.Padding(3, 3, m_MaxZoom, 3)
+        Me.chk_ClosedFigure.Margin = New System.Windows.Forms.Padding(3, 3, 10, 3)
         Me.chk_ClosedFigure.Name = "chk_ClosedFigure"
         Me.chk_ClosedFigure.Size = New System.Drawing.Size(100, 20)
         Me.chk_ClosedFigure.TabIndex = 69
@@ -452,7 +452,7 @@ Partial Class csGrafikEditor
         Me.chk_Fixed.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.chk_Fixed.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.chk_Fixed.Location = New System.Drawing.Point(206, 181)
-        Me.chk_Fixed.Margin = New System.Windows.Forms.Padding(3, 3, m_MaxZoom, 3)
+        Me.chk_Fixed.Margin = New System.Windows.Forms.Padding(3, 3, 10, 3)
         Me.chk_Fixed.Name = "chk_Fixed"
         Me.chk_Fixed.Size = New System.Drawing.Size(100, 20)
         Me.chk_Fixed.TabIndex = 78
@@ -982,7 +982,7 @@ Partial Class csGrafikEditor
         Me.chk_saveLastCmd.CheckState = System.Windows.Forms.CheckState.Checked
         Me.TLPanel_Algemein.SetColumnSpan(Me.chk_saveLastCmd, 2)
         Me.chk_saveLastCmd.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.chk_saveLastCmd.Location = New System.Drawing.Point(6, m_MaxZoom)
+        Me.chk_saveLastCmd.Location = New System.Drawing.Point(6, 10)
         Me.chk_saveLastCmd.Name = "chk_saveLastCmd"
         Me.chk_saveLastCmd.Size = New System.Drawing.Size(152, 20)
         Me.chk_saveLastCmd.TabIndex = 95
@@ -1017,7 +1017,7 @@ Partial Class csGrafikEditor
         Me.chk_Group.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.chk_Group.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.chk_Group.Location = New System.Drawing.Point(206, 103)
-        Me.chk_Group.Margin = New System.Windows.Forms.Padding(3, 3, m_MaxZoom, 3)
+        Me.chk_Group.Margin = New System.Windows.Forms.Padding(3, 3, 10, 3)
         Me.chk_Group.Name = "chk_Group"
         Me.chk_Group.Size = New System.Drawing.Size(100, 20)
         Me.chk_Group.TabIndex = 98
@@ -1159,7 +1159,7 @@ Partial Class csGrafikEditor
         Me.tpl_Raum.Controls.Add(Me.Label17, 0, 13)
         Me.tpl_Raum.Controls.Add(Me.cbo_RaumAktor, 0, 2)
         Me.tpl_Raum.Controls.Add(Me.Label28, 1, 1)
-        Me.tpl_Raum.Controls.Add(Me.cbo_RaumGraphName, 0, m_MaxZoom)
+        Me.tpl_Raum.Controls.Add(Me.cbo_RaumGraphName, 0, 10)
         Me.tpl_Raum.Controls.Add(Me.cbo_RaumLeistung, 0, 12)
         Me.tpl_Raum.Controls.Add(Me.cbo_Microphone, 0, 6)
         Me.tpl_Raum.Controls.Add(Me.Label6, 0, 11)
@@ -1290,7 +1290,7 @@ Partial Class csGrafikEditor
         Me.tpl_Fenster.Controls.Add(Me.txt_NickNamesFenster, 0, 13)
         Me.tpl_Fenster.Controls.Add(Me.LabSensorFenster, 0, 1)
         Me.tpl_Fenster.Controls.Add(Me.Label22, 0, 12)
-        Me.tpl_Fenster.Controls.Add(Me.cbo_MotorMWG, 0, m_MaxZoom)
+        Me.tpl_Fenster.Controls.Add(Me.cbo_MotorMWG, 0, 10)
         Me.tpl_Fenster.Controls.Add(Me.Label23, 0, 9)
         Me.tpl_Fenster.Controls.Add(Me.btn_rwDalmeRexFenster, 0, 11)
         Me.tpl_Fenster.Controls.Add(Me.cbo_FensterSensor, 0, 2)
@@ -1404,7 +1404,7 @@ Partial Class csGrafikEditor
         Me.csUpDown_RollSysWinkelZeit.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.csUpDown_RollSysWinkelZeit.Image = Nothing
         Me.csUpDown_RollSysWinkelZeit.Location = New System.Drawing.Point(3, 288)
-        Me.csUpDown_RollSysWinkelZeit.Maximum = m_MaxZoom
+        Me.csUpDown_RollSysWinkelZeit.Maximum = 10
         Me.csUpDown_RollSysWinkelZeit.Minimum = 0
         Me.csUpDown_RollSysWinkelZeit.MinimumSize = New System.Drawing.Size(20, 20)
         Me.csUpDown_RollSysWinkelZeit.Name = "csUpDown_RollSysWinkelZeit"
@@ -1465,7 +1465,7 @@ Partial Class csGrafikEditor
         Me.tpl_Licht.Controls.Add(Me.btn_rwDalmeRexLicht, 0, 4)
         Me.tpl_Licht.Controls.Add(Me.cbo_LichtTyp, 0, 3)
         Me.tpl_Licht.Controls.Add(Me.txt_NickNamesLicht, 0, 11)
-        Me.tpl_Licht.Controls.Add(Me.Label9, 0, m_MaxZoom)
+        Me.tpl_Licht.Controls.Add(Me.Label9, 0, 10)
         Me.tpl_Licht.Controls.Add(Me.cbo_LichtGraphName, 0, 9)
         Me.tpl_Licht.Controls.Add(Me.Label13, 0, 8)
         Me.tpl_Licht.Controls.Add(Me.cbo_LichtLeistung, 0, 7)
@@ -1692,7 +1692,7 @@ Partial Class csGrafikEditor
         'txt_GrafikTextString
         Me.txt_GrafikTextString.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.txt_GrafikTextString.Location = New System.Drawing.Point(57, m_MaxZoom)
+        Me.txt_GrafikTextString.Location = New System.Drawing.Point(57, 10)
         Me.txt_GrafikTextString.Name = "txt_GrafikTextString"
         Me.txt_GrafikTextString.Size = New System.Drawing.Size(257, 22)
         Me.txt_GrafikTextString.TabIndex = 1
@@ -2032,7 +2032,7 @@ Partial Class csGrafikEditor
         Me.csUpDown_RoomDarkness.Image = Nothing
         Me.csUpDown_RoomDarkness.Location = New System.Drawing.Point(3, 244)
         Me.csUpDown_RoomDarkness.Maximum = 90
-        Me.csUpDown_RoomDarkness.Minimum = m_MaxZoom
+        Me.csUpDown_RoomDarkness.Minimum = 10
         Me.csUpDown_RoomDarkness.MinimumSize = New System.Drawing.Size(20, 20)
         Me.csUpDown_RoomDarkness.Name = "csUpDown_RoomDarkness"
         Me.csUpDown_RoomDarkness.Orientation = System.Windows.Forms.Orientation.Horizontal
