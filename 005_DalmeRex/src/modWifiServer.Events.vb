@@ -3,12 +3,6 @@ Imports System.Threading
 Partial Public Module modWifiServer
 
     ''' <summary>
-    ''' Delegates for BeginInvoke with a parameterless lambda.
-    ''' </summary>
-    Private Delegate Sub _do()
-    Private Delegate Sub StringArgReturningVoidDelegate()
-
-    ''' <summary>
     ''' The listener loop started by WifiServerStart; it runs until WifiServerStop cancels the token.
     ''' </summary>
     Private Function WifiServerTask() As Task

@@ -127,9 +127,9 @@ Partial Public Module modWifiServer
             If Not Data.Radar Is Nothing Then
                 ' Radar is handed to the options form's UI thread without waiting, so Event_Radar
                 ' may run after this function has returned and after the redraw below.
-                public_frmOption.BeginInvoke(New _do(Sub()
-                                                         Event_Radar(smCtrl, Data.Radar)
-                                                     End Sub))
+                public_frmOption.BeginInvoke(New MethodInvoker(Sub()
+                                                                  Event_Radar(smCtrl, Data.Radar)
+                                                              End Sub))
             End If
 
             ' These values are taken over only after every section above has run, so the SMLucy

@@ -535,7 +535,7 @@ Partial Public Module modWifiServer
                     If aktor IsNot Nothing AndAlso aktor.Name IsNot Nothing Then
                         ' The toggle is queued on the UI thread and not awaited; aktor.Ein is read
                         ' when the delegate runs there.
-                        public_frmSchaltplan.BeginInvoke(New StringArgReturningVoidDelegate(Sub() aktor.EinAus(Not aktor.Ein)))
+                        public_frmSchaltplan.BeginInvoke(New MethodInvoker(Sub() aktor.EinAus(Not aktor.Ein)))
                     End If
                 Case eOutPortMode.Motor
                     Dim aktor As clDalmeRex_Aktor = getAktor(smCtrl, port, MotorAktors)
