@@ -132,7 +132,7 @@ Module modAudioTools
         End Try
         Return filteredSamples
     End Function
-    Public Function deNoiceAudioData(data As Integer()) As Integer()
+    Public Function deNoiseAudioData(data As Integer()) As Integer()
         Dim result(data.Count - 1) As Integer
         Try
             Dim windowSize As Integer = 3

@@ -52,7 +52,7 @@ Module modSpeechRecognizer
         Public Event HandleTranscription(sender As clsSpeechRecognizer, text As String, SpeechRecognizer As modGlobal.eSpeechRecognizer)
         Public Event HandleWakeWordDetect(sender As clsSpeechRecognizer, WakeWordDetect As Boolean)
         Public Event HandleMicDataReceiveInfo(sender As clsSpeechRecognizer, OnOff As Boolean)
-        Public Event HandleRunTranscription(sender As clsSpeechRecognizer, TransScription As Boolean, SpeechRecognizer As modGlobal.eSpeechRecognizer)
+        Public Event HandleRunTranscription(sender As clsSpeechRecognizer, Transcription As Boolean, SpeechRecognizer As modGlobal.eSpeechRecognizer)
         Public Event HandleStopSpeaker(sender As clsSpeechRecognizer)
         Public Event HandleMicStatusChanged(sender As clsSpeechRecognizer, MicStatus As modGlobal.eMicStatus)
         Public Property Host As String = ""
@@ -95,12 +95,12 @@ Module modSpeechRecognizer
         Private Property m_ChatGPTResetTime As Object = 10000
         Private WithEvents m_TimerData As New modTimer.Timer With {.Interval = 200, .Enabled = False}
         Private WithEvents m_TimerReset As New modTimer.Timer With {.Interval = 5000, .Enabled = False}
-        Private Property m_isMicDataReceifed As Boolean
-        WriteOnly Property isMicDataReceifed As Boolean
+        Private Property m_isMicDataReceived As Boolean
+        WriteOnly Property isMicDataReceived As Boolean
             Set(value As Boolean)
-                If value <> m_isMicDataReceifed Then
-                    m_isMicDataReceifed = value
-                    RaiseEvent HandleMicDataReceiveInfo(Me, m_isMicDataReceifed)
+                If value <> m_isMicDataReceived Then
+                    m_isMicDataReceived = value
+                    RaiseEvent HandleMicDataReceiveInfo(Me, m_isMicDataReceived)
                 End If
             End Set
         End Property
@@ -125,7 +125,7 @@ Module modSpeechRecognizer
         Private Sub m_TimerData_Tick(sender As Object, e As EventArgs) Handles m_TimerData.Tick
             Try
                 m_TimerData.Stop()
-                isMicDataReceifed = False
+                isMicDataReceived = False
                 If m_AudioData.Count = 0 Then Return
                 ' ToArray hands over a copy, so clearing the buffer right after does not affect
                 ' the async recognition.
@@ -152,7 +152,7 @@ Module modSpeechRecognizer
         Public Sub AddAudioData(ByVal data() As Byte)
             Try
                 m_TimerData.Stop()
-                isMicDataReceifed = True
+                isMicDataReceived = True
                 ' Without a loaded Vosk model no audio is buffered at all. The data timer then
                 ' finds an empty buffer, and Google is never reached either.
                 If VoskEnabled Then
@@ -484,10 +484,10 @@ Module modSpeechRecognizer
             storeException(ex)
         End Try
     End Sub
-    Friend Sub SpeechRecognizer_HandleRunTranscription(sender As clsSpeechRecognizer, TransScription As Boolean, SpeechRecognizer As eSpeechRecognizer)
+    Friend Sub SpeechRecognizer_HandleRunTranscription(sender As clsSpeechRecognizer, Transcription As Boolean, SpeechRecognizer As eSpeechRecognizer)
         Try
             If SpeechRecognizer = eSpeechRecognizer.Google Then
-                sendMessage2SM(New modGlobal.clsSpeechServerMessage With {.Host = sender.Host, .evtName = eSpeechServerEvent.RunTranscription, .evtState = TransScription, .SpeechRecognizer = SpeechRecognizer})
+                sendMessage2SM(New modGlobal.clsSpeechServerMessage With {.Host = sender.Host, .evtName = eSpeechServerEvent.RunTranscription, .evtState = Transcription, .SpeechRecognizer = SpeechRecognizer})
             End If
             Dim col As Color
             If SpeechRecognizer = eSpeechRecognizer.Google Then
@@ -495,7 +495,7 @@ Module modSpeechRecognizer
             Else
                 col = Color.Yellow
             End If
-            frmSpeechMain.Invoke(New ShowDevicesCallback(Sub() frmSpeechMain.showStatus(frmSpeechMain.Label3, col, TransScription)))
+            frmSpeechMain.Invoke(New ShowDevicesCallback(Sub() frmSpeechMain.showStatus(frmSpeechMain.Label3, col, Transcription)))
         Catch ex As Exception
             storeException(ex)
         End Try
