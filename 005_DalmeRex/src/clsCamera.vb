@@ -366,13 +366,13 @@ Public Class clsCamera
                 End If
                 DrawObjectStrings(g, bbox, String.Format("{0}%", c.Pos), Opacity, paintOffset)
                 If m_EditMode And c.Selected Then
-                    Dim collorPointAndBorder As SolidBrush = New SolidBrush(Color.FromArgb(Opacity, Color.White))
+                    Dim colorPointAndBorder As SolidBrush = New SolidBrush(Color.FromArgb(Opacity, Color.White))
                     For Each pt As PointF In c.Path.PathPoints
                         Dim rect As RectangleF
                         ' Each handle is a 12 px square centred on its point. MouseDown hit-tests
                         ' the same square.
                         rect = New RectangleF(pt.X - DotSize / 2, pt.Y - DotSize / 2, DotSize, DotSize)
-                        g.FillRectangle(collorPointAndBorder, rect)
+                        g.FillRectangle(colorPointAndBorder, rect)
                     Next
                 End If
             Next
@@ -389,11 +389,11 @@ Public Class clsCamera
                 End If
                 DrawObjectStrings(g, box, If(l.OnOff, "Ein", "Aus"), Opacity, paintOffset)
                 If m_EditMode And l.Selected Then
-                    Dim collorPointAndBorder As SolidBrush = New SolidBrush(Color.FromArgb(Opacity, Color.White))
+                    Dim colorPointAndBorder As SolidBrush = New SolidBrush(Color.FromArgb(Opacity, Color.White))
                     For Each pt As PointF In l.Path.PathPoints
                         Dim rect As RectangleF
                         rect = New RectangleF(pt.X - DotSize / 2, pt.Y - DotSize / 2, DotSize, DotSize)
-                        g.FillRectangle(collorPointAndBorder, rect)
+                        g.FillRectangle(colorPointAndBorder, rect)
                     Next
                 End If
             Next

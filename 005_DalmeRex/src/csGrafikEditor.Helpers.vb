@@ -216,7 +216,7 @@ Partial Public Class csGrafikEditor
         End Try
     End Sub
 
-    Private Function getRetangleFromPoints(ByVal p1 As PointF, ByVal p2 As PointF) As Rectangle
+    Private Function getRectangleFromPoints(ByVal p1 As PointF, ByVal p2 As PointF) As Rectangle
         Return Rectangle.Round(RectangleF.FromLTRB(Math.Min(p1.X, p2.X), Math.Min(p1.Y, p2.Y), Math.Max(p1.X, p2.X), Math.Max(p1.Y, p2.Y)))
     End Function
 

@@ -567,7 +567,7 @@ Partial Public Class csGrafikEditor
                             setOriginBounds()
                             m_PicBox.Invalidate()
                         ElseIf mausIstLinks Then
-                            m_SelectingBox = getRetangleFromPoints(m_MouseMovePosNoZoom, m_MouseDownPosNoZoom)
+                            m_SelectingBox = getRectangleFromPoints(m_MouseMovePosNoZoom, m_MouseDownPosNoZoom)
                             If m_SelectingBoxActiv Then
                                 Call selectObjectsInBox()
                             End If

@@ -107,7 +107,7 @@ Partial Public Class csSchaltplanEditor
             gp.Dispose()
             ' The aligned positions are stored as the new previous data after the wires are
             ' updated.
-            setObjectsPreviusData()
+            setObjectsPreviousData()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
@@ -507,7 +507,7 @@ Partial Public Class csSchaltplanEditor
         Return -1
     End Function
 
-    Private Function getRetangleFromPoints(ByVal pt1 As PointF, ByVal pt2 As PointF) As Rectangle
+    Private Function getRectangleFromPoints(ByVal pt1 As PointF, ByVal pt2 As PointF) As Rectangle
         Dim r2 As Rectangle
         Try
             Dim Path As New GraphicsPath

@@ -24,10 +24,10 @@ Partial Public Class csSchaltplanEditor
             Dim pt0 As PointF = New PointF(rec.Right, rec.Bottom)
             Dim pt1 As PointF = New PointF(rec.Right, rec.Top)
             'Pfad des Schattens:
-            DrawObjectsSchadow(g, pt0, pt1, sx)
+            DrawObjectsShadow(g, pt0, pt1, sx)
             pt0 = New PointF(rec.Left, rec.Bottom)
             pt1 = New PointF(rec.Right, rec.Bottom)
-            DrawObjectsSchadow(g, pt0, pt1, sx)
+            DrawObjectsShadow(g, pt0, pt1, sx)
 
             For p As Integer = 0 To c.InportCount - 1
                 DrawCompPin(g,
@@ -271,7 +271,7 @@ Partial Public Class csSchaltplanEditor
             ' line for DrawPath.
             Dim bPath As Drawing2D.GraphicsPath = Path.Clone
             bPath.Widen(wpOff1)
-            DrawObjectsSchadow(g, bPath.GetBounds, 4 * Zoom)
+            DrawObjectsShadow(g, bPath.GetBounds, 4 * Zoom)
             bPath.Dispose()
             ' Analog pins are always magenta. Digital pins are red for any non-zero value and
             ' black for zero.
@@ -395,7 +395,7 @@ Partial Public Class csSchaltplanEditor
 
                 wire.LinePath = getZoomPath(wire.LinePath, Origin, Zoom)
                 ' Shadows are left out in print mode.
-                If Not PrintMode Then DrawObjectsSchadow(g, wire.LinePath, Zoom)
+                If Not PrintMode Then DrawObjectsShadow(g, wire.LinePath, Zoom)
                 ' The white 5*Zoom highlight is drawn before the 2*Zoom wire, so it shows only as
                 ' an outline around the coloured line.
                 If wire.Selected Then g.DrawPath(wpSelect, wire.LinePath)
@@ -462,7 +462,7 @@ Partial Public Class csSchaltplanEditor
 
             Dim rec As RectangleF = ob.BodyPath.GetBounds
             Dim sx As Single = IIf(ob.Selected, 7.5 * Zoom, 5 * Zoom)
-            DrawObjectsSchadow(g, ob.BodyPath.GetBounds, sx)
+            DrawObjectsShadow(g, ob.BodyPath.GetBounds, sx)
 
             g.FillPath(BodyBrush, ob.BodyPath)
 

@@ -36,7 +36,7 @@ Partial Public Class csSchaltplanEditor
                 ' Border and shadow are drawn before the fill, so the semi-transparent paper
                 ' (alpha 192) lies over their inner edges.
                 DrawBodyBorder(g, recBound, Zoom, Color.White, Color.Black)
-                DrawObjectsSchadow(g, recBound, 15.0F * Zoom)
+                DrawObjectsShadow(g, recBound, 15.0F * Zoom)
                 g.FillPath(PaperPathBrush, pa)
                 PaperPathBrush.Dispose()
                 pa.Dispose()
@@ -180,7 +180,7 @@ Partial Public Class csSchaltplanEditor
     ''' Fills two quadrilaterals below and to the right of the body, each ShadowWidth deep, fading
     ''' from alpha 180 to 10.
     ''' </summary>
-    Private Sub DrawObjectsSchadow(ByRef g As Graphics, BodyRec As RectangleF, ShadowWidth As Single)
+    Private Sub DrawObjectsShadow(ByRef g As Graphics, BodyRec As RectangleF, ShadowWidth As Single)
         Try
             Dim pa As New GraphicsPath
             Dim pa1 As New GraphicsPath
@@ -210,7 +210,7 @@ Partial Public Class csSchaltplanEditor
     ''' Shadow of the segment pt0 to pt1, shifted diagonally by ShadowWidth. The gradient runs at
     ''' right angles to the segment.
     ''' </summary>
-    Private Sub DrawObjectsSchadow(ByRef g As Graphics, pt0 As PointF, pt1 As PointF, ShadowWidth As Single)
+    Private Sub DrawObjectsShadow(ByRef g As Graphics, pt0 As PointF, pt1 As PointF, ShadowWidth As Single)
         Try
             Dim pt3 As New PointF(pt1.X + ShadowWidth, pt1.Y + ShadowWidth)
             Dim pt2 As New PointF(pt0.X + ShadowWidth, pt0.Y + ShadowWidth)
@@ -229,7 +229,7 @@ Partial Public Class csSchaltplanEditor
             storeException(ex)
         End Try
     End Sub
-    Private Sub DrawObjectsSchadow(ByRef g As Graphics, WirePath As GraphicsPath, Zoom As Single)
+    Private Sub DrawObjectsShadow(ByRef g As Graphics, WirePath As GraphicsPath, Zoom As Single)
         Try
             Dim pen As New Pen(Color.FromArgb(25, Color.Black), 2.0F * Zoom)
             Dim matrix As New Matrix

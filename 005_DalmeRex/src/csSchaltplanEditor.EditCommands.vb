@@ -84,7 +84,7 @@ Partial Public Class csSchaltplanEditor
     ''' only happen when at least one object really moved, so a click without movement writes no
     ''' undo step.
     ''' </summary>
-    Private Sub setObjectsPreviusData()
+    Private Sub setObjectsPreviousData()
         Dim Changed As Boolean
         Try
             For N As Integer = 0 To Sheets(curSheet).Component.Count - 1

@@ -39,8 +39,8 @@ Partial Public Class csSchaltplanEditor
                         ' Recall runs only when the pointer is still inside 0 to Count - 1; the
                         ' pointer is then clamped. With 5 entries and pointer 0, Ctrl+Z moves it
                         ' to -1, recalls nothing and puts it back to 0.
-                        Dim accessable As Boolean = isinLimit(Of Integer)(Sheets(Me.curSheet).Undo.Pointer, 0, Sheets(Me.curSheet).Undo.Data.Count - 1)
-                        If accessable Then UndoRecall()
+                        Dim accessible As Boolean = isinLimit(Of Integer)(Sheets(Me.curSheet).Undo.Pointer, 0, Sheets(Me.curSheet).Undo.Data.Count - 1)
+                        If accessible Then UndoRecall()
                         setLimit(Of Integer)(Sheets(Me.curSheet).Undo.Pointer, 0, Sheets(Me.curSheet).Undo.Data.Count - 1)
                     End If
 
@@ -50,8 +50,8 @@ Partial Public Class csSchaltplanEditor
                         ' Redo is the mirror of undo: step forward, recall only if in range, then
                         ' clamp to the last entry.
                         curUndo.Pointer += 1
-                        Dim accessable As Boolean = isinLimit(Of Integer)(Sheets(Me.curSheet).Undo.Pointer, 0, Sheets(Me.curSheet).Undo.Data.Count - 1)
-                        If accessable Then UndoRecall()
+                        Dim accessible As Boolean = isinLimit(Of Integer)(Sheets(Me.curSheet).Undo.Pointer, 0, Sheets(Me.curSheet).Undo.Data.Count - 1)
+                        If accessible Then UndoRecall()
                         setLimit(Of Integer)(Sheets(Me.curSheet).Undo.Pointer, 0, Sheets(Me.curSheet).Undo.Data.Count - 1)
                     End If
 

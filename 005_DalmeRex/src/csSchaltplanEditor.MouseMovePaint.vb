@@ -240,7 +240,7 @@ Partial Public Class csSchaltplanEditor
                         If m_SetLupeActiv Then 'Draw the Rectangle
                             ' The frame is kept in screen coordinates (NoZoom), so Paint draws it
                             ' without a zoom transform.
-                            m_SelectingBox = Rectangle.Round(getRetangleFromPoints(m_MouseDownPosNoZoom, m_MouseMovePosNoZoom))
+                            m_SelectingBox = Rectangle.Round(getRectangleFromPoints(m_MouseDownPosNoZoom, m_MouseMovePosNoZoom))
                             m_PicBox.Invalidate()
                         End If
                     End If
@@ -248,7 +248,7 @@ Partial Public Class csSchaltplanEditor
                 Case eWorkingMode.None                                  'bei draw frame
                     If e.Button = MouseButtons.Left Then
                         If m_SelectingBoxActiv Then                     'select frame
-                            m_SelectingBox = Rectangle.Round(getRetangleFromPoints(m_MouseDownPosNoZoom, m_MouseMovePosNoZoom))
+                            m_SelectingBox = Rectangle.Round(getRectangleFromPoints(m_MouseDownPosNoZoom, m_MouseMovePosNoZoom))
                             ' Shift selects Touching, otherwise Overlap. Paint draws Overlap in
                             ' blue and Touching in green.
                             If ModifierKeys = Keys.Shift Then       'Touching
@@ -413,14 +413,14 @@ ExitProc:
                     ' A wire is added only when the pointer is on a snap point.
                     If m_SnapPointActiv Then addWire(False)
                 Case eWorkingMode.MoveTextBox
-                    setObjectsPreviusData()
+                    setObjectsPreviousData()
                     m_WorkingMode = eWorkingMode.None
                 Case eWorkingMode.MoveComponent, eWorkingMode.MoveWireSegment, eWorkingMode.MoveString
                     ' Equal snapped press and release points count as a click, not a drag, even if
                     ' the pointer moved within one grid cell. Only then is the single object under
                     ' the pointer selected.
                     If m_MouseDownPos = Point2Grid(getPointZoom(CType(e.Location, PointF), m_Origin, m_Zoom)) Then selectSingleObjectAtLocation(m_MouseDownPosNoGrid)
-                    setObjectsPreviusData()
+                    setObjectsPreviousData()
                     m_WorkingMode = eWorkingMode.None
                     '*****************************************************************************************
                 Case eWorkingMode.CopyObjects

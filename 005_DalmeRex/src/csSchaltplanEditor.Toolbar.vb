@@ -161,9 +161,9 @@ Partial Public Class csSchaltplanEditor
 
 
             ' A single dialog instance is created once and reused on later calls.
-            If UsagedDialog Is Nothing Then UsagedDialog = New frmUsageDialog
+            If UsageDialog Is Nothing Then UsageDialog = New frmUsageDialog
 
-            With UsagedDialog
+            With UsageDialog
                 .Owner = Me.ParentForm
                 .Header = CompType.ToString
                 .ObjectList = CompList

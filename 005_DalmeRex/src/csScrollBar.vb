@@ -68,7 +68,7 @@ Friend Class csScrollBar
         End Set
     End Property
 
-    Public Property ScrollBarLenth As Single
+    Public Property ScrollBarLength As Single
         Get
             Return m_ScrollBarLength
         End Get

@@ -29,10 +29,10 @@ Partial Public Class frmUsageDialog
             Dim FormBounds As String
 
             ' With an empty list the dialog gets no columns, no restored bounds or zoom, and is
-            ' not registered in UsagedDialog. A list that was never set makes Count throw, and the
+            ' not registered in UsageDialog. A list that was never set makes Count throw, and the
             ' Catch below stores that exception.
             If ObjectList.Count() = 0 Then Exit Sub
-            UsagedDialog = Me
+            UsageDialog = Me
             Me.TopMost = True 'make visible to the front
 
             With Me.LV_ObjectUsage
@@ -190,7 +190,7 @@ Partial Public Class frmUsageDialog
             Call writeRegistryValue("Optionen", "UsageDialog", FormBounds, False)
             Call writeRegistryValue("Optionen", "UsageZoolLevel", Me.slZoomLevel.Value.ToString(), False)
 
-            UsagedDialog = Nothing
+            UsageDialog = Nothing
             Me.DialogResult = DialogResult.OK
             Me.Close()
 

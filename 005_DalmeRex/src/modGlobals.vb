@@ -72,7 +72,7 @@ Public Module modGlobals
     Public Property AppFormSize As New clAppFormSize
     Public Property sysColor As New clColor
     Public Property ScreenSaver As New clScreenSaver
-    Friend Property UsagedDialog As frmUsageDialog
+    Friend Property UsageDialog As frmUsageDialog
 
     Public Property IconPath As String = ""
     Public Property ESPUpdatePath As String = ""
