@@ -707,7 +707,7 @@ Public Class SmartHomeIntentRecognizer
             message.Add(New With {.role = "user", .content = text})
             ' If this call throws, everything below is skipped, and the result comes back with
             ' only query, isLocal and success set.
-            Dim aiRresult As modSpeechAnalyser.clSmartHomeCommand = Await getOllama_AssistantAsync(message)
+            Dim aiResult As modSpeechAnalyser.clSmartHomeCommand = Await getOllama_AssistantAsync(message)
             ' Normalisieren des Texts für bessere Erkennung
             text = text.ToLower().Trim()
 

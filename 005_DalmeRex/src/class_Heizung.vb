@@ -575,9 +575,9 @@ Public Class class_Heizung
     Friend Sub setTempRücklauf(Sensor As clDalmeRex_Sensor)
         Try
             m_TempIstHeizRuecklauf = Sensor.Value
-            Dim TempIstHeizRueklaufstring As String = Replace(Format(m_TempIstHeizRuecklauf, "+0.0;-0.0"), ",", ".")
+            Dim TempIstHeizRuecklaufstring As String = Replace(Format(m_TempIstHeizRuecklauf, "+0.0;-0.0"), ",", ".")
             If public_frmInfo IsNot Nothing Then
-                public_frmInfo.Img_TempRücklauf.Value = TempIstHeizRueklaufstring & "°"
+                public_frmInfo.Img_TempRücklauf.Value = TempIstHeizRuecklaufstring & "°"
             End If
         Catch ex As Exception
             storeException(ex)

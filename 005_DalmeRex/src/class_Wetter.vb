@@ -7,7 +7,7 @@ Public Class class_Wetter
     ''' Both arrays have slots 0 to 4 and are indexed by CInt(eHimmelsrichtung).
     ''' </summary>
     Dim m_SunLightness(4) As Integer
-    Dim m_SunAvialable(4) As Boolean
+    Dim m_SunAvailable(4) As Boolean
     Private Property m_Rain As Boolean
 
     Private Property m_WindIstWert As Integer
@@ -93,10 +93,10 @@ Public Class class_Wetter
                     Case Else
                         setLimit(value, 0, 100000)
                 End Select
-                m_SunAvialable(CInt(Himmelsrichtung)) = True
+                m_SunAvailable(CInt(Himmelsrichtung)) = True
                 ' This becomes True only after all four directions have been set at least once.
                 ' The flags are never cleared.
-                isSunControllerRead = m_SunAvialable(eHimmelsrichtung.Ost) And m_SunAvialable(eHimmelsrichtung.Süd) And m_SunAvialable(eHimmelsrichtung.West) And m_SunAvialable(eHimmelsrichtung.Nord)
+                isSunControllerRead = m_SunAvailable(eHimmelsrichtung.Ost) And m_SunAvailable(eHimmelsrichtung.Süd) And m_SunAvailable(eHimmelsrichtung.West) And m_SunAvailable(eHimmelsrichtung.Nord)
 
                 ' Below 500 on the north reference, every direction is given the same value.
                 If SunSensorNordGeo.Value < 500 Then

@@ -48,7 +48,7 @@ Public Module modGeografics
             Dim time As Double
 
             Dim cosDeklination As Single
-            Dim sinDeklinatin As Single
+            Dim sinDeklination As Single
 
             Dim cosHourAngle As Single
             Dim cosLongitude As Single
@@ -65,7 +65,7 @@ Public Module modGeografics
             Deklination = SunDeklination([DateTime].DayOfYear)
 
             cosDeklination = Math.Cos(Deklination)
-            sinDeklinatin = Math.Sin(Deklination)
+            sinDeklination = Math.Sin(Deklination)
 
             ' Takes only the sign and hours of the UTC offset, so minutes of a 30-minute offset
             ' are lost.
@@ -86,11 +86,11 @@ Public Module modGeografics
             sinLongitude = Math.Sin(Breitengrad)
 
 
-            SunAzimut = Math.Atan2(-cosDeklination * sinHourAngle, sinDeklinatin * cosLongitude - cosDeklination * cosHourAngle * sinLongitude)
+            SunAzimut = Math.Atan2(-cosDeklination * sinHourAngle, sinDeklination * cosLongitude - cosDeklination * cosHourAngle * sinLongitude)
             ' Atan2 gives -π..π; shifting negatives gives 0..2π.
             If SunAzimut < 0 Then SunAzimut = SunAzimut + 6.2831855F
 
-            SunHeight = Math.Asin(sinDeklinatin * sinLongitude + cosDeklination * cosHourAngle * cosLongitude)
+            SunHeight = Math.Asin(sinDeklination * sinLongitude + cosDeklination * cosHourAngle * cosLongitude)
 
             ReturnValues.Azimut = SunAzimut / rad - 180
             ReturnValues.Height = SunHeight / rad

@@ -63,7 +63,7 @@ Partial Public Module modPublic
 
                         ' CopyInvers flips the copied state, e.g. source On with CopyInvers True
                         ' switches the light Off.
-                        Dim corectlyOnOff As Boolean = Me.fx.CopyInvers Xor OnOff
+                        Dim correctedOnOff As Boolean = Me.fx.CopyInvers Xor OnOff
                         Dim triggerEin As Boolean = Me.fx.CopyEin And OnOff
                         Dim triggerAus As Boolean = Me.fx.CopyAus And Not OnOff
                         ' Brightness passes if the lux check is off, or if the north brightness is
@@ -73,10 +73,10 @@ Partial Public Module modPublic
 
                         ' Only sends when the target differs from the current state, so repeated
                         ' source events cause no traffic.
-                        Dim setit As Boolean = Me.OnOff Xor corectlyOnOff
+                        Dim setit As Boolean = Me.OnOff Xor correctedOnOff
 
                         If (triggerEin Or triggerAus) And (triggerLux Or triggerLuxVal) And setit Then
-                            result = Await Me.setLightValue(corectlyOnOff, eTriggerLicht.AutomaticCopy)
+                            result = Await Me.setLightValue(correctedOnOff, eTriggerLicht.AutomaticCopy)
                         End If
                     End If
                 End If
@@ -138,9 +138,9 @@ Partial Public Module modPublic
                     Await ViewProtection()
                     ' check if OnTime specified
                     If fx.MasterOnOff Then
-                        Dim mutted As Boolean
-                        Dim timeMutted As Boolean
-                        Dim luxMutted As Boolean
+                        Dim muted As Boolean
+                        Dim timeMuted As Boolean
+                        Dim luxMuted As Boolean
 
                         If fx.ZeitOnOff Then
                             Call Increase(fx.ZeitCnt, m_TimerUnit)
@@ -150,14 +150,14 @@ Partial Public Module modPublic
                         End If
 
                         If fx.ZeitOnOff And fx.RemainTime <= 0 Then
-                            mutted = True
+                            muted = True
                         ElseIf fx.LuxOnOff And cWetter(eHimmelsrichtung.Nord) > fx.LuxVal Then
-                            mutted = True
+                            muted = True
                         ElseIf fx.CopyMode = 1 Or Not (fx.ZeitOnOff And fx.LuxOnOff) Then
-                            mutted = timeMutted Or luxMutted
+                            muted = timeMuted Or luxMuted
                         End If
 
-                        If mutted Then
+                        If muted Then
                             ' The counter is reset only if the light really went off, so a failed
                             ' switch-off is repeated.
                             If Await setLightValue(False, eTriggerLicht.AutomaticTime) Then fx.ZeitCnt = 0
