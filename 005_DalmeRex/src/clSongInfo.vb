@@ -20,7 +20,7 @@ Public Class clSongInfo
     ''' <summary>
     ''' Sets encryptUrl to a new random URL-safe token built from keyLen random bytes.
     ''' </summary>
-    Public Sub buildEncrypUrl(keyLen As Integer)
+    Public Sub buildEncryptUrl(keyLen As Integer)
         Try
             encryptUrl = GenerateSecureToken(keyLen)
         Catch ex As Exception

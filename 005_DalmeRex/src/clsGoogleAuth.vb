@@ -77,14 +77,14 @@ Public Class clsGoogleAuth
                     ' early. E.g. iat 1000 with expires_in "3599" gives expireAt 4599.
                     Dim _expires_at As Double = iat + CDbl(_expiresin)
 
-                    Dim newtoke As New clsGoogleAccessToken With {
+                    Dim newToken As New clsGoogleAccessToken With {
                         .token = _tmp("access_token"),
                         .type = _tmp("token_type"),
                         .expires = CInt(_expiresin),
                         .expireAt = CLng(_expires_at)
                     }
 
-                    GoogleAccessToken = newtoke
+                    GoogleAccessToken = newToken
                     Return GoogleAccessToken
                 Else
                     ' Thrown so the shared catch stores it and the empty token is returned.

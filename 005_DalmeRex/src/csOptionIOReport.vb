@@ -106,7 +106,7 @@ Public Class csOptionIOReport
         End Try
     End Sub
 
-    Friend Sub addRecieveCmd(cmd As String)
+    Friend Sub addReceiveCmd(cmd As String)
         Try
             lst_SMReceive.Add(cmd)
 

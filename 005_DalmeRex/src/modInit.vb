@@ -417,9 +417,9 @@ Module modInit
             ' The archive holds the incoming patch files, not the files they replace. The
             ' timestamp in the name gives each run its own zip.
             Using archive As ZipArchive = ZipFile.Open(backupZip, ZipArchiveMode.Create)
-                For Each patchfilen As String In patchFiles
-                    Dim relativePath As String = System.IO.Path.GetFileName(patchfilen)
-                    archive.CreateEntryFromFile(patchfilen, relativePath)
+                For Each patchFile As String In patchFiles
+                    Dim relativePath As String = System.IO.Path.GetFileName(patchFile)
+                    archive.CreateEntryFromFile(patchFile, relativePath)
                 Next
             End Using
 
@@ -437,22 +437,22 @@ Module modInit
                 $"tasklist | find ""{exeName.Replace("%", "%%")}"" >nul && goto warten{System.Environment.NewLine}"
 
             ' Jede Datei aus Patches dynamisch verschieben
-            For Each patchfilen As String In patchFiles
+            For Each patchFile As String In patchFiles
                 Dim origFile As String
                 ' Web files (.js, .css, .html) go to the Script folder; every other patch file
                 ' replaces the file of the same name next to the executable. Only top-level
                 ' files of Patches are handled, since GetFiles does not recurse.
-                Select Case System.IO.Path.GetExtension(patchfilen).ToLower
+                Select Case System.IO.Path.GetExtension(patchFile).ToLower
                     Case ".js", ".css", ".html"
-                        origFile = System.IO.Path.Combine(scriptFolder, System.IO.Path.GetFileName(patchfilen))
+                        origFile = System.IO.Path.Combine(scriptFolder, System.IO.Path.GetFileName(patchFile))
                     Case Else
-                        origFile = System.IO.Path.Combine(startup, System.IO.Path.GetFileName(patchfilen))
+                        origFile = System.IO.Path.Combine(startup, System.IO.Path.GetFileName(patchFile))
                 End Select
 
 
                 ' Percent signs are doubled because cmd expands %...% inside a batch file; an
                 ' unescaped % in a path would be read as a variable reference.
-                updateScriptContent &= $"move /Y ""{patchfilen.Replace("%", "%%")}"" ""{origFile.Replace("%", "%%")}""{System.Environment.NewLine}"
+                updateScriptContent &= $"move /Y ""{patchFile.Replace("%", "%%")}"" ""{origFile.Replace("%", "%%")}""{System.Environment.NewLine}"
             Next
 
             ' Neue Anwendung starten

@@ -506,7 +506,7 @@ Public Module modInternet
         Property officialLanguages As String()
     End Class
 
-    Public Class clSubDevisions
+    Public Class clSubdivisions
         Property code As String
         Property isoCode As String
         Property shortName As String
@@ -611,9 +611,9 @@ Public Module modInternet
                 ' Die Daten als String erhalten
                 Dim jsonData As String = response.ToString
                 If jsonData IsNot Nothing Then
-                    Dim provinces As List(Of clSubDevisions) =
-                        JsonConvert.DeserializeObject(Of List(Of clSubDevisions))(jsonData)
-                    For Each subdivision As clSubDevisions In provinces
+                    Dim provinces As List(Of clSubdivisions) =
+                        JsonConvert.DeserializeObject(Of List(Of clSubdivisions))(jsonData)
+                    For Each subdivision As clSubdivisions In provinces
                         For Each name As clName In subdivision.name
 
                             ' The match is case-insensitive against every localized name of a

@@ -438,7 +438,7 @@ Public Module modMultimedia
 
             Dim tmp = query.ToList
             If encrypt Then
-                For Each si In tmp : si.buildEncrypUrl(32) : Next
+                For Each si In tmp : si.buildEncryptUrl(32) : Next
             End If
 
             Return query.ToList
@@ -466,7 +466,7 @@ Public Module modMultimedia
 
             Dim tmp = query.ToList
             If encrypt Then
-                For Each si In tmp : si.buildEncrypUrl(32) : Next
+                For Each si In tmp : si.buildEncryptUrl(32) : Next
             End If
 
             Return query.ToList

@@ -18,7 +18,7 @@ Partial Public Module modWifiServer
             If Aktor IsNot Nothing Then
                 Aktor.setFeedBack(OnOff)
                 AktorChanged(Aktor, OnOff)
-                EventIncommingData(Aktor)
+                EventIncomingData(Aktor)
             End If
         Catch ex As Exception
             storeException(ex, $"From: modWifiServer.Event_OutPort({smCtrl.Name})")
@@ -121,7 +121,7 @@ Partial Public Module modWifiServer
                 Aktor.Value = Position
                 Aktor.State = Position > 0
                 AktorChanged(Aktor, Aktor.State)
-                EventIncommingData(Aktor)
+                EventIncomingData(Aktor)
             End If
         Catch ex As Exception
             storeException(ex, $"From: modWifiServer.Event_MotorPos({smCtrl.Name})")

@@ -156,7 +156,7 @@ Partial Public Module modWifiServer
             Await sendResponseAsync(response, output, "application/json", $"{smCtrl.Name} GET Audio2")
 
             ' event incomming path response
-            EventIncommingData(smCtrl, path)
+            EventIncomingData(smCtrl, path)
 
         Catch ex As Exception
             storeException(ex, $"From: modWifiServer.handleGetRequestAudio({smCtrl.Name})")

@@ -47,7 +47,7 @@ Partial Public Module modWifiServer
     ''' actuators show Ein/Aus, motors show the position, all others show State as text. Example:
     ''' "Mo 14:03:27 Ctrl1: Aktor : Lamp = Ein".
     ''' </summary>
-    Private Sub EventIncommingData(Aktor As clDalmeRex_Aktor)
+    Private Sub EventIncomingData(Aktor As clDalmeRex_Aktor)
 
         Try
 
@@ -86,12 +86,12 @@ Partial Public Module modWifiServer
                                           End Sub)
 
         Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.EventIncommingData({Aktor.Name})")
+            storeException(ex, $"From: modWifiServer.EventIncomingData({Aktor.Name})")
         End Try
 
     End Sub
 
-    Private Sub EventIncommingData(smCtrl As clSMController, Data As Stream_)
+    Private Sub EventIncomingData(smCtrl As clSMController, Data As Stream_)
 
         Try
 
@@ -102,12 +102,12 @@ Partial Public Module modWifiServer
                                               frmOption.EventOrder.Add(rxEvent)
                                           End Sub)
         Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.EventIncommingData({smCtrl.Name})")
+            storeException(ex, $"From: modWifiServer.EventIncomingData({smCtrl.Name})")
         End Try
 
     End Sub
 
-    Private Sub EventIncommingData(smCtrl As clSMController, Data As Voice_)
+    Private Sub EventIncomingData(smCtrl As clSMController, Data As Voice_)
 
         Try
 
@@ -118,12 +118,12 @@ Partial Public Module modWifiServer
                                               frmOption.EventOrder.Add(rxEvent)
                                           End Sub)
         Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.EventIncommingData({smCtrl.Name})")
+            storeException(ex, $"From: modWifiServer.EventIncomingData({smCtrl.Name})")
         End Try
 
     End Sub
 
-    Private Sub EventIncommingData(smCtrl As clSMController, Data As String)
+    Private Sub EventIncomingData(smCtrl As clSMController, Data As String)
 
         Try
 
@@ -134,7 +134,7 @@ Partial Public Module modWifiServer
                                               frmOption.EventOrder.Add(rxEvent)
                                           End Sub)
         Catch ex As Exception
-            storeException(ex, $"From: modWifiServer.EventIncommingData({smCtrl?.Name})")
+            storeException(ex, $"From: modWifiServer.EventIncomingData({smCtrl?.Name})")
         End Try
 
     End Sub
@@ -319,12 +319,12 @@ Partial Public Module modWifiServer
                             Case "/stream"
 
                                 Await handleStreamRequestAsync(request, response)
-                                EventIncommingData(smCtrl, $"GET: {getUri}")
+                                EventIncomingData(smCtrl, $"GET: {getUri}")
 
                             Case "/radio"
 
                                 Await handleGetRequestAudioAsync(smCtrl, request, response)
-                                EventIncommingData(smCtrl, $"GET: {getUri}")
+                                EventIncomingData(smCtrl, $"GET: {getUri}")
 
                             Case Else
 
@@ -336,7 +336,7 @@ Partial Public Module modWifiServer
                                     ' path with its original casing.
                                     Await handlePathRequestAsync(request, response, getUri, ip)
 
-                                    EventIncommingData(smCtrl, $"GET: {getUri}")
+                                    EventIncomingData(smCtrl, $"GET: {getUri}")
 
                                 End If
 

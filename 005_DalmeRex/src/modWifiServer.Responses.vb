@@ -184,7 +184,7 @@ Partial Public Module modWifiServer
                                                    public_frmInfo.updSpeechListen(False)
                                                End Sub)
 
-                ' These states have no action here but still reach EventIncommingData below.
+                ' These states have no action here but still reach EventIncomingData below.
                 Case eVoice_State.VoiceUp
 
                 Case eVoice_State.VoiceDown
@@ -235,7 +235,7 @@ Partial Public Module modWifiServer
             End Select
 
             ' Runs for every voice state, after any reply for a transcript has been awaited.
-            EventIncommingData(smCtrl, Data)
+            EventIncomingData(smCtrl, Data)
         Catch ex As Exception
             storeException(ex, $"From: modWifiServer.Event_GoogleResponse({smCtrl.Name})")
         End Try

@@ -87,10 +87,10 @@ Partial Public Module modWifiServer
                                                          $"HtmlPort={WebPort}&" +
                                                          $"SMServer={SMServer}&" +
                                                          $"SMPort={WifiPort}&")
-                Dim ESPRespons As clSMControllerDevice = JsonConvert.DeserializeObject(Of clSMControllerDevice)(_response, json_settings)
+                Dim ESPResponse As clSMControllerDevice = JsonConvert.DeserializeObject(Of clSMControllerDevice)(_response, json_settings)
                 ' Valid JSON without an ESP part still counts as a failure.
-                If ESPRespons IsNot Nothing Then
-                    If ESPRespons.ESP IsNot Nothing Then
+                If ESPResponse IsNot Nothing Then
+                    If ESPResponse.ESP IsNot Nothing Then
                         Return True
                     End If
                 End If
@@ -121,10 +121,10 @@ Partial Public Module modWifiServer
                                                          $"HtmlPort={WebPort}&" +
                                                          $"SMServer={SMServer}&" +
                                                          $"SMPort={WifiPort}&")
-                Dim ESPRespons As clSMControllerDevice = JsonConvert.DeserializeObject(Of clSMControllerDevice)(_response, json_settings)
-                If ESPRespons?.ESP IsNot Nothing Then
+                Dim ESPResponse As clSMControllerDevice = JsonConvert.DeserializeObject(Of clSMControllerDevice)(_response, json_settings)
+                If ESPResponse?.ESP IsNot Nothing Then
                     EventOutgoingData(smCtrl.Name, $"setSMServerAndPort({SMServer})")
-                    Return ESPRespons.ESP.Name
+                    Return ESPResponse.ESP.Name
                 End If
             End Using
 

@@ -326,7 +326,7 @@ Partial Public Module modWifiServer
     Private Sub ShellyMotorStatus(smCtrl As clSMController, Data As clsShelly.clShellyMotorStatus)
         Try
             Dim smAktor As clDalmeRex_Aktor = getAktor(eAktorFunktion.Motor)
-            EventIncommingData(smAktor)
+            EventIncomingData(smAktor)
         Catch ex As Exception
             storeException(ex, $"From: modWifiServer.ShellyMotorStatus({smCtrl.Name})")
         End Try

@@ -273,7 +273,7 @@ Public Class DeviceServerTests
                              page.cbo_HostFilter.Text = "Ctrl1"
                              For Each h In {"Ctrl1", "Ctrl2"}
                                  page.addSendCmd($"Mo 10:00:00 {h}: OutPortState(1): True")
-                                 page.addRecieveCmd($"Mo 10:00:00 {h}: Aktor : Licht = Ein")
+                                 page.addReceiveCmd($"Mo 10:00:00 {h}: Aktor : Licht = Ein")
                                  page.addErrorCmd($"Mo 10:00:00 {h} antwortet nicht!")
                              Next
                              Assert.Equal({"Mo 10:00:00 Ctrl1: OutPortState(1): True"}, page.lst_SMSend.Lines)
