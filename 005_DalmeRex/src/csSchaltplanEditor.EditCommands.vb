@@ -365,13 +365,12 @@ Partial Public Class csSchaltplanEditor
     ''' </summary>
     Private Sub removeObjects(onlySelected As Boolean)
         Try
-            Dim notSelectedonlySelected As Boolean = Not onlySelected
 
             If m_EditMode Then
                 ' The lists are walked backwards so RemoveAt does not shift indices that have not
                 ' been visited yet.
                 For N As Integer = Sheets(curSheet).Component.Count - 1 To 0 Step -1
-                    If notSelectedonlySelected OrElse Sheets(curSheet).Component(N).Selected Then
+                    If Not onlySelected OrElse Sheets(curSheet).Component(N).Selected Then
                         removeWire(Sheets(curSheet).Component(N))
                         ' Handlers are detached before Dispose so the removed component cannot
                         ' raise events into the editor.
@@ -389,7 +388,7 @@ Partial Public Class csSchaltplanEditor
                     End If
                 Next
                 For N As Integer = Sheets(curSheet).Wire.Count - 1 To 0 Step -1
-                    If notSelectedonlySelected OrElse Sheets(curSheet).Wire(N).Selected Then
+                    If Not onlySelected OrElse Sheets(curSheet).Wire(N).Selected Then
                         removeWire(N)
 
                         Sheets(curSheet).Wire(N).Dispose()
@@ -400,13 +399,13 @@ Partial Public Class csSchaltplanEditor
                 ' Runs only after all component and wire removals are done.
                 resetOpenCompPinNetID()
                 For N As Integer = Sheets(curSheet).TextBox.Count - 1 To 0 Step -1
-                    If notSelectedonlySelected OrElse Sheets(curSheet).TextBox(N).Selected Then
+                    If Not onlySelected OrElse Sheets(curSheet).TextBox(N).Selected Then
                         Sheets(curSheet).TextBox(N).Dispose()
                         Sheets(curSheet).TextBox.RemoveAt(N)
                     End If
                 Next
                 For N As Integer = Sheets(curSheet).TextString.Count - 1 To 0 Step -1
-                    If notSelectedonlySelected OrElse Sheets(curSheet).TextString(N).Selected Then
+                    If Not onlySelected OrElse Sheets(curSheet).TextString(N).Selected Then
                         Sheets(curSheet).TextString.RemoveAt(N)
                     End If
                 Next

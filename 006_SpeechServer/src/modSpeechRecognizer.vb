@@ -207,8 +207,7 @@ Module modSpeechRecognizer
         Private Async Sub HandleSpeechToText(AudioData As Byte())
             Try
                 Dim temp As String = ""
-                Dim MicStatusimp = MicStatus
-                Select Case MicStatusimp
+                Select Case MicStatus
                     Case eMicStatus.Idle
                         ' Leaving Idle before the await makes overlapping calls hit Case Else
                         ' instead of feeding the shared VoskClient twice.
