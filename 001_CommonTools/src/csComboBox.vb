@@ -29,6 +29,9 @@ Public Class csComboBox
     Public Sub Items_Clear()
         Me.Items.Clear()
         Me.ItemEnabled.Clear()
+        For Each b As SolidBrush In Me.ItemColor
+            b.Dispose()
+        Next
         Me.ItemColor.Clear()
     End Sub
 
