@@ -15,7 +15,7 @@ Public Class DebugForm
 	Friend WithEvents WifiControl As New csWifiControl With {.SMController = SMController}
 
     Private Sub DebugForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Any error jumps to ende and silently skips the remaining steps, including starting the
+        ' Any error shows a message and skips the remaining steps, including starting the
         ' server.
         On Error GoTo Err
 
@@ -79,13 +79,14 @@ Public Class DebugForm
         m_smCtrl.IP = readRegistryValue(Of String)("Debug", "Host", "")
         If m_smCtrl.IP <> "" Then txt_Host.Text = m_smCtrl.IP
 
-        Dim List As String() = readRegistrySubKeys("System\Controller")
+        Dim List As String() = If(readRegistrySubKeys("System\Controller"), {})
         SMController.AddRange(List.Select(Function(ctrName) New clSMController(ctrName) With {.IP = readRegistryValue(Of String)("System\Controller\" & ctrName, "IP", "")}))
         ' the device server finds a reporting board in the program's list, which only 005 fills
         If modGlobals.SMController.Count = 0 Then modGlobals.SMController.AddRange(SMController)
 
         GoTo ende
 Err:
+        MessageBox.Show(Err.Description, "Fehler")
 ende:
     End Sub
 
@@ -297,7 +298,7 @@ ende:
                 e.SuppressKeyPress = True
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Fehler")
         End Try
 
     End Sub
@@ -306,7 +307,7 @@ ende:
     Private Sub btn_Browser_Click(sender As Object, e As EventArgs) Handles btn_Browser.Click
         Try
             Dim Host As String = txt_Host.Text
-            If Not IsNothing(Host) Then
+            If Host <> "" Then
                 Dim url As String = "http://" & Host
                 System.Diagnostics.Process.Start(url)
             End If
@@ -335,8 +336,9 @@ ende:
         ' The boxes are created in DebugForm_Load, so this exits until then.
         If IsNothing(chk_Bin2Dec(0)) Then Exit Sub
 
-        ' The text must hold a whole number for this conversion.
-        Dim Port As Integer = txtBox.Text
+        ' Text that is not a whole number is ignored.
+        Dim Port As Integer
+        If Not Integer.TryParse(txtBox.Text, Port) Then Exit Sub
         For i = 0 To UBound(chk_Bin2Dec)
             ' Each box mirrors one bit of Port; for example, Port=5 checks boxes 0 and 2 and
             ' clears the rest.

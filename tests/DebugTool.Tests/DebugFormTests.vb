@@ -143,6 +143,10 @@ Public Class DebugFormTests
                              Click(boxes(3))
                              Assert.Equal("13", f.txt_UsedInPort.Text)
                              Click(f.btnUsedInPort)
+                             ' text that is no whole number leaves the boxes as they are
+                             f.txt_UsedInPort.Text = "1x"
+                             Raise(f.txt_UsedInPort, "OnKeyUp", New KeyEventArgs(Keys.X))
+                             Assert.True(boxes(3).Checked)
 
                              Dim expected = {"C&CMD2=?&VALUE=048082082048", "A&CMD2=1&VALUE=048048048048", "F&CMD2=?&VALUE=048050048049",
                                              "J&CMD2=?&VALUE=050049048048", "J&CMD2=0&VALUE=050048048048", "T&CMD2=?&VALUE=048048048048",
