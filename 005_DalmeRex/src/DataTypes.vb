@@ -186,6 +186,9 @@ Public Class clWeatherTimeZone
           brush = SystemBrushes.ControlLight
         End If
         e.Graphics.DrawString(Me.Items(e.Index).ToString(), e.Font, brush, e.Bounds)
+        If ItemEnabled.Item(e.Index) Then
+          brush.Dispose()
+        End If
         e.DrawFocusRectangle()
       Catch ex As Exception
         storeException(ex, Nothing)
