@@ -58,9 +58,13 @@ Friend Class IPPinger
             ' DoPing returns -1 for any non-success status or exception, so -1 alone marks the
             ' host as down.
             If elapsedTime <> -1 Then 'connection successful
-                ' The reverse lookup runs only for hosts that replied. If it throws, the Catch
-                ' skips RaiseEvent and no result is reported for this address.
-                hostname = Dns.GetHostEntry(IP.ToString).HostName
+                ' The reverse lookup runs only for hosts that replied. If it throws, the host is
+                ' still reported as up, with an empty hostname.
+                Try
+                    hostname = Dns.GetHostEntry(IP.ToString).HostName
+                Catch
+                    hostname = String.Empty
+                End Try
                 result = New PingResult(IP.ToString(), True, elapsedTime, hostname, m_TimeOut)
 
             Else 'no successful connection, host down
@@ -97,6 +101,8 @@ Friend Class IPPinger
 
         Catch ex As Exception
             storeException(ex, "")
+        Finally
+            If m_ping IsNot Nothing Then m_ping.Dispose()
         End Try
 
         Return -1

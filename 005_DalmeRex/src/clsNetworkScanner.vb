@@ -100,13 +100,14 @@ Friend Class clsNetworkScanner
 				Dim result As New PingResult(IP.ToString(), False, -1, String.Empty, String.Empty, m_TimeOut)
 				Dim rtt As Long = DoPing(IP.ToString())
 				If rtt <> -1 Then
+					' A host that answers the ping counts as found; its name is added when the
+					' lookup succeeds.
+					result = New PingResult(IP.ToString(), True, rtt, String.Empty, String.Empty, m_TimeOut)
 					Try
 						Dim ipEntry As Net.IPHostEntry = Net.Dns.GetHostEntry(IP.ToString())
 						If ipEntry IsNot Nothing Then
 							Dim hostName As String = ipEntry.HostName
 							If hostName IsNot Nothing Then
-								' A host counts as found only if it answers the ping and its name
-								' lookup succeeds.
 								result = New PingResult(IP.ToString(), True, rtt, hostName, String.Empty, m_TimeOut)
 							End If
 						End If
