@@ -162,8 +162,8 @@ Public MustInherit Class clBaseLibrary(Of TItem)
                 If Not t.StartsWith(".") Then t = "." & t
                 result.Add(t)
             Next
-            ' An empty or all-blank input gives an empty array, not the defaults, so no files
-            ' will match.
+            ' An empty or all-blank input gives the defaults.
+            If result.Count = 0 Then Return default_Ext
             Return result.ToArray()
         Catch ex As Exception
             storeException(ex)
@@ -202,8 +202,8 @@ Public Class clMusicLibrary
     End Sub
 
     ''' <summary>
-    ''' Files that taglib cannot read, or whose tag values fail conversion, are left out of the
-    ''' list. They still advance progress.
+    ''' Files that taglib cannot read, or whose tag values fail conversion, are added with only
+    ''' their path and title. They still advance progress.
     ''' </summary>
     Public Overrides Function BuildLibraryAsync(progress As IProgress(Of clFileCount)) As Task
         Dim foundFiles As New List(Of clSongInfo)
@@ -232,6 +232,10 @@ Public Class clMusicLibrary
                         }
                     foundFiles.Add(info)
                 Catch
+                    foundFiles.Add(New clSongInfo With {
+                            .FilePath = file,
+                            .Title = Path.GetFileNameWithoutExtension(file)
+                        })
                 End Try
                 current += 1
                 progress?.Report(New clFileCount With {.current = current, .count = total})
@@ -359,9 +363,9 @@ Public Class clPhotoLibrary
                             info.Width = dims.Item1
                             info.Height = dims.Item2
                         End If
-                        ' Throws if the tag is absent. The catch below then leaves the camera
-                        ' model and GPS unset for this photo, but the dimensions are kept.
-                        info.DateTaken = subIfd.GetDateTime(MetadataExtractor.Formats.Exif.ExifDirectoryBase.TagDateTimeOriginal)
+                        ' DateTaken stays unset if the tag is absent.
+                        Dim taken As DateTime
+                        If subIfd.TryGetDateTime(MetadataExtractor.Formats.Exif.ExifDirectoryBase.TagDateTimeOriginal, taken) Then info.DateTaken = taken
                     End If
                     '
                     ' 2. Camera and GPS

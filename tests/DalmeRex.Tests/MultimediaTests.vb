@@ -136,6 +136,12 @@ Public Class MultimediaTests
         Dim none As New clMusicLibrary(root, {"*.mp3"})
         none.BuildLibraryAsync(Nothing).Wait()
         Assert.Empty(none.Items)
+
+        ' A file without readable tags is listed by its name, so the cache still fits the folder.
+        File.WriteAllText(Path.Combine(root, "Kaputt.wav"), "kein Ton")
+        ml.BuildLibraryAsync(Nothing).Wait()
+        Assert.Contains(ml.Items, Function(s) s.Title = "Kaputt")
+        Assert.True(New clMusicLibrary(root, {"*.wav"}).isCacheValid().Result)
     End Sub
 
     <Fact>
