@@ -204,7 +204,7 @@ Public Class clCamera
             Dim r() As String = Split(b, ":")
             ' getDeviceStatus is an Async Sub and is not awaited, so the stream starts at once
             ' and m_CamProperty is filled later, if at all.
-            getDeviceStatus(Replace(r(1), "/", ""))
+            getDeviceStatus(Split(Replace(r(1), "//", ""), "/")(0))
 
             If cts IsNot Nothing Then cts.Cancel()
 
@@ -279,6 +279,8 @@ Public Class clCamera
 
     Protected Friend Overridable Sub Dispose()
         StopDevice()
+        m_TimerHistory.Dispose()
+        m_TimerCompare.Dispose()
     End Sub
 
 #Region "setFenster"
@@ -421,6 +423,7 @@ Public Class clCamera
                 ' ein schwarzes bild
                 g.Clear(Color.Black)
                 g.DrawString($"{Name}  Angehalten", m_font, Brushes.White, New Point(Grid, Grid))
+                p.Dispose()
                 Exit Sub
             End If
 
@@ -433,6 +436,7 @@ Public Class clCamera
                 ' zeichne Polygon
                 Dim polyBrush As SolidBrush = New SolidBrush(Color.FromArgb(62, Color.Blue))
                 g.FillPath(polyBrush, f.Path)
+                polyBrush.Dispose()
                 p.Reset()
                 ' Position einzeichnen
                 Dim posBrush As SolidBrush = New SolidBrush(Color.FromArgb(62, Color.White))
@@ -448,10 +452,12 @@ Public Class clCamera
                 pts(3) = getMidPoint(f.Path.PathPoints(0), f.Path.PathPoints(3), pos)
                 p.AddPolygon(pts)
                 g.FillPath(posBrush, p)
+                posBrush.Dispose()
                 ' Linie zeichnen
                 Dim col As Color = public_frmHaus.csHausEditor.getObjectColor(eHausObjType.Fenster, f.Name)
-                Dim pen As Pen = New Pen(New SolidBrush(Color.FromArgb(Opacity, col)), 2)
+                Dim pen As Pen = New Pen(Color.FromArgb(Opacity, col), 2)
                 g.DrawPath(pen, f.Path)
+                pen.Dispose()
                 ' Texte ausgegeben
                 Dim bounds = f.Path.GetBounds()
                 If WebCamShowName Then DrawObjectStrings(g, bounds, f.Name, Opacity, -diff)
@@ -464,6 +470,7 @@ Public Class clCamera
                         Dim r As RectangleF = New RectangleF(pt.X - 6, pt.Y - 6, DotSize, DotSize)
                         g.FillRectangle(b, r)
                     Next
+                    b.Dispose()
                 End If
             Next
 
@@ -473,9 +480,11 @@ Public Class clCamera
                 ' zeichne Polygon
                 Dim polyBrush As SolidBrush = New SolidBrush(Color.FromArgb(62, col))
                 g.FillEllipse(polyBrush, l.Path.GetBounds())
+                polyBrush.Dispose()
                 ' Linie zeichnen
-                Dim pen As Pen = New Pen(New SolidBrush(Color.FromArgb(62, Color.Yellow)), 2)
+                Dim pen As Pen = New Pen(Color.FromArgb(62, Color.Yellow), 2)
                 g.DrawEllipse(pen, l.Path.GetBounds())
+                pen.Dispose()
                 ' Texte ausgegeben
                 Dim bounds = l.Path.GetBounds
                 If WebCamShowName Then DrawObjectStrings(g, bounds, l.Name, Opacity, -diff)
@@ -488,8 +497,10 @@ Public Class clCamera
                         Dim r As RectangleF = New RectangleF(pt.X - 6, pt.Y - 6, DotSize, DotSize)
                         g.FillRectangle(b, r)
                     Next
+                    b.Dispose()
                 End If
             Next
+            p.Dispose()
 
         Catch ex As Exception
             storeException(ex)
@@ -523,6 +534,7 @@ Public Class clCamera
             Next
 
             For i As Integer = 0 To Fenster.Count - 1
+                If found Then Exit For
                 Dim f As clWebCamFenster = Fenster.Item(i)
                 If m_EditMode Then
                     For j As Integer = 0 To f.Path.PathPoints.Count - 1
@@ -543,8 +555,8 @@ Public Class clCamera
                         f.Selected = True
                         m_PicBox.Cursor = Cursors.Hand
                     End If
-                    ' Overlapping objects can all end up selected. The field then holds the
-                    ' clone of the last one, and m_ActivPoint holds the last point hit.
+                    ' Only the first object hit is selected. The field then holds its clone,
+                    ' and m_ActivPoint holds the point hit on it.
                     If f.Selected Then
                         m_oldObjectPath.Reset()
                         ' Snapshot of the shape at mouse-down; editPath moves this copy by the
@@ -564,6 +576,7 @@ Public Class clCamera
             Next
 
             For i As Integer = 0 To Licht.Count - 1
+                If found Then Exit For
                 Dim l As clWebCamLicht = Licht.Item(i)
                 If m_EditMode Then
                     For j As Integer = 0 To l.Path.PathPoints.Count - 1
@@ -718,7 +731,9 @@ Public Class clCamera
             CompareInfo.Text = Format(v, "0.00")
             ' m_ImageOld is shared with the history tick, which therefore compares against the
             ' frame kept here up to 250 ms earlier, or against the previous snapshot.
+            Dim prev = m_ImageOld
             m_ImageOld = m_Image.Clone()
+            prev.Dispose()
 
         Catch ex As Exception
             storeException(ex)
@@ -798,7 +813,10 @@ Public Class clCamera
                     g.FillRectangle(b, New Rectangle(p, s))
                     g.DrawString(fn, fnt, Brushes.White, p)
                     g.Dispose()
+                    b.Dispose()
+                    fnt.Dispose()
                     tmp.Save(Path.Combine(HistoryPath, $"{fn}_{f}"), Imaging.ImageFormat.Jpeg)
+                    tmp.Dispose()
                     ' SensorChanged is raised only when the state changes, not on every tick
                     ' above or below the level.
                     If Not m_CompareTrigger Then
@@ -827,15 +845,20 @@ Public Class clCamera
             Dim req As HttpWebRequest = WebRequest.Create(Url.ToString())
             req.Credentials = New NetworkCredential(User, Pwd)
             req.Timeout = TimeOut
-            Dim resp As HttpWebResponse = req.GetResponse()
+            Dim ms As New MemoryStream()
+            Using resp As HttpWebResponse = req.GetResponse()
+                resp.GetResponseStream().CopyTo(ms)
+            End Using
+            ms.Position = 0
 
             ' The current image moves to m_ImageOld first, so the next comparison sees the two
             ' latest snapshots.
             If Not IsNothing(m_Image) Then m_ImageOld = m_Image.Clone()
-            m_Image = Image.FromStream(resp.GetResponseStream())
+            m_Image = Image.FromStream(ms)
 
         Catch ex As WebException
             Dim t = ex.Message
+            If ex.Response IsNot Nothing Then ex.Response.Close()
         Catch ex As Exception
             storeException(ex)
         End Try

@@ -177,7 +177,7 @@ Public Class clsCamera
             Dim uri As String() = Split(String.Format("{0}:", m_Url), ":")
             ' getCamStatus is Async Sub, so it runs on without being awaited. m_CamProperty may be
             ' filled later or never.
-            getCamStatus(Replace(uri(1), "/", ""))
+            getCamStatus(Split(Replace(uri(1), "//", ""), "/")(0))
             If cts IsNot Nothing Then cts.Cancel()
             ' The stream is built only once. A later change to Url, User or Pwd does not reach an
             ' existing device.
@@ -333,6 +333,7 @@ Public Class clsCamera
             If m_Image Is Nothing Then
                 g.Clear(Color.Black)
                 g.DrawString(String.Format("{0}  Angehalten", Name), m_font, Brushes.White, New Point(Grid, Grid))
+                tmpPath.Dispose()
                 Exit Sub
             End If
 
@@ -344,6 +345,7 @@ Public Class clsCamera
                 ' giving alpha 62.
                 Dim b As New SolidBrush(Color.FromArgb(Opacity / 2, Color.Blue))
                 g.FillPath(b, c.Path)
+                b.Dispose()
                 tmpPath.Reset()
                 Dim percentBrush As New SolidBrush(Color.FromArgb(Opacity / 2, Color.White))
                 ' Pos runs from 0 to 100. The shaded part spans from edge 0-1 toward edge 3-2 by
@@ -357,9 +359,11 @@ Public Class clsCamera
                 tmpPathPt(3) = getMidPoint(c.Path.PathPoints(0), c.Path.PathPoints(3), percent)
                 tmpPath.AddPolygon(tmpPathPt)
                 g.FillPath(percentBrush, tmpPath)
+                percentBrush.Dispose()
                 Dim col As Color = public_frmHaus.csHausEditor.getObjectColor(eHausObjType.Fenster, c.Name)
-                Dim pen = New Pen(New SolidBrush(Color.FromArgb(Opacity, col)), 2)
+                Dim pen = New Pen(Color.FromArgb(Opacity, col), 2)
                 g.DrawPath(pen, c.Path)
+                pen.Dispose()
                 Dim bbox = c.Path.GetBounds
                 If WebCamShowName Then
                     DrawObjectStrings(g, bbox, c.Name, Opacity, -paintOffset)
@@ -374,6 +378,7 @@ Public Class clsCamera
                         rect = New RectangleF(pt.X - DotSize / 2, pt.Y - DotSize / 2, DotSize, DotSize)
                         g.FillRectangle(colorPointAndBorder, rect)
                     Next
+                    colorPointAndBorder.Dispose()
                 End If
             Next
 
@@ -381,8 +386,10 @@ Public Class clsCamera
                 Dim col As Color = Color.FromArgb(Opacity, If(l.OnOff, Color.Yellow, Color.Gray))
                 Dim b As New SolidBrush(Color.FromArgb(Opacity / 2, col))
                 g.FillEllipse(b, l.Path.GetBounds)
-                Dim pen = New Pen(New SolidBrush(Color.FromArgb(Opacity / 2, Color.Yellow)), 2)
+                b.Dispose()
+                Dim pen = New Pen(Color.FromArgb(Opacity / 2, Color.Yellow), 2)
                 g.DrawEllipse(pen, l.Path.GetBounds)
+                pen.Dispose()
                 Dim box = l.Path.GetBounds
                 If WebCamShowName Then
                     DrawObjectStrings(g, box, l.Name, Opacity, -paintOffset)
@@ -395,8 +402,10 @@ Public Class clsCamera
                         rect = New RectangleF(pt.X - DotSize / 2, pt.Y - DotSize / 2, DotSize, DotSize)
                         g.FillRectangle(colorPointAndBorder, rect)
                     Next
+                    colorPointAndBorder.Dispose()
                 End If
             Next
+            tmpPath.Dispose()
 
         Catch ex As Exception
             storeException(ex, Nothing)
@@ -421,6 +430,7 @@ Public Class clsCamera
                 l.Selected = False
             Next
             For I = 0 To Fenster.Count - 1
+                If somethingSelected Then Exit For
                 Dim c = Fenster(I)
                 If m_EditMode = True Then
                     For p = 0 To c.Path.PathPoints.Count - 1
@@ -428,8 +438,7 @@ Public Class clsCamera
                         Dim pt = c.Path.PathPoints(p)
                         cntrP.AddRectangle(New Rectangle(pt.X - DotSize / 2, pt.Y - DotSize / 2, DotSize, DotSize))
                         ' A corner handle hit sets m_ActivPoint, which makes a drag move that
-                        ' corner instead of the whole object. A later object under the cursor can
-                        ' overwrite it.
+                        ' corner instead of the whole object.
                         If cntrP.IsVisible(e.Location) Then
                             m_ActivPoint = p
                             c.Selected = True
@@ -458,6 +467,7 @@ Public Class clsCamera
                 Fenster(I) = c
             Next
             For I = 0 To Licht.Count - 1
+                If somethingSelected Then Exit For
                 Dim l = Licht(I)
                 If m_EditMode = True Then
                     For p = 0 To l.Path.PathPoints.Count - 1
@@ -595,7 +605,9 @@ Public Class clsCamera
             CompareInfo.Text = Format(dif, "0.00")
             ' The reference is replaced every tick, so each value compares frames about 250 ms
             ' apart.
+            Dim prev = m_ImageOld
             m_ImageOld = m_Image.Clone
+            prev.Dispose()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
@@ -658,7 +670,10 @@ Public Class clsCamera
                     g.FillRectangle(b, New Rectangle(pt, s_string))
                     g.DrawString(s, font, Brushes.White, pt)
                     g.Dispose()
+                    b.Dispose()
+                    font.Dispose()
                     clone.Save(IO.Path.Combine(HistoryPath, String.Format("{0}_{1}", s, fStr)), Drawing.Imaging.ImageFormat.Jpeg)
+                    clone.Dispose()
                     ' Motion is reported edge-triggered: once when the difference first rises
                     ' above CompareLevel and once when it drops back.
                     If m_CompareTrigger = False Then

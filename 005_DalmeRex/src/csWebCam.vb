@@ -208,7 +208,7 @@ Public Class csWebCam
             If IsNothing(m_Source) OrElse m_Source.Length = 0 Then Exit Sub
 
             Dim ar() As String = Split(m_Source & ":", ":")
-            getDeviceStatus(Replace(ar(1), "/", ""))
+            getDeviceStatus(Split(Replace(ar(1), "//", ""), "/")(0))
 
             m_Device.Source = m_Source
             m_Device.Login = User
@@ -363,12 +363,15 @@ Public Class csWebCam
     End Sub
 
     ''' <summary>
-    ''' Only signals the stream to stop. It neither waits for it nor disposes components.
+    ''' Signals the stream to stop without waiting for it, and disposes the timers.
     ''' </summary>
     Protected Friend Overridable Overloads Sub Dispose()
         Try
             If m_Device.IsRunning Then _
                 m_Device.SignalToStop()
+            m_TimerHistory.Dispose()
+            m_TimerCompare.Dispose()
+            m_TimerRefresh.Dispose()
         Catch ex As Exception
             storeException(ex, "")
         End Try
@@ -479,9 +482,10 @@ Public Class csWebCam
                 o.Selected = False
             Next
 
-            ' Windows win over lamps: lamps are tested only when no window was hit. Overlapping
-            ' windows can all be selected, and the last one supplies m_oldObjectPath.
+            ' Windows win over lamps: lamps are tested only when no window was hit. Only the first
+            ' window hit is selected and supplies m_oldObjectPath.
             For c As Integer = 0 To Fenster.Count - 1
+                If bFoundFenster Then Exit For
                 Dim myWebCamFenster As tWebCamFenster = Fenster(c)
                 If m_EditMode Then
                     For d As Integer = 0 To myWebCamFenster.Path.PathPoints.Count - 1
@@ -515,6 +519,7 @@ Public Class csWebCam
 
             If Not bFoundFenster Then
                 For c As Integer = 0 To Licht.Count - 1
+                    If bFoundFenster Then Exit For
                     Dim myWebCamLicht As tWebCamLicht = Licht(c)
                     If m_EditMode Then
                         For d As Integer = 0 To myWebCamLicht.Path.PathPoints.Count - 1
@@ -728,9 +733,12 @@ Public Class csWebCam
                     g.FillRectangle(MyBrush, New Rectangle(pos, myStringSize))
                     g.DrawString(myDate, myFont, Brushes.White, pos)
                     g.Dispose()
+                    MyBrush.Dispose()
+                    myFont.Dispose()
 
                     bmpTmp.Save(IO.Path.Combine(HistoryPath, myDate & "_" & shortFN), _
                                                                         Imaging.ImageFormat.Jpeg)
+                    bmpTmp.Dispose()
                     m_ErrorCounter = 0
                     ' SensorChanged fires once on the rising edge and once on the falling edge,
                     ' not on every tick.

@@ -218,6 +218,17 @@ Public Class CameraTests
                           Assert.True(WaitFor(Function() board.Requests.Count = 2, 5000))
                           Assert.StartsWith("/MotorPos", board.Requests(1))
                           Assert.Contains("""Position"":50", board.Requests(1))
+
+                          ' editing: a drag moves only the first of two overlapping windows
+                          Dim cam = WebCam.Single
+                          cam.Fenster.Add(New clsCamera.clWebCamFenster With {.Name = "Fenster2", .Path = New Drawing2D.GraphicsPath})
+                          cam.Fenster(1).Path.AddRectangle(New Rectangle(150, 150, 100, 100))
+                          cam.EditMode = True
+                          Raise(pb, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 175, 175, 0))
+                          Raise(pb, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 185, 185, 0))
+                          Raise(pb, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 185, 185, 0))
+                          Assert.Equal(New RectangleF(110, 110, 100, 200), cam.Fenster(0).Path.GetBounds)
+                          Assert.Equal(New RectangleF(150, 150, 100, 100), cam.Fenster(1).Path.GetBounds)
                       End Using
                   End Sub)
         End Using
