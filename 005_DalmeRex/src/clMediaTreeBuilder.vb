@@ -66,7 +66,7 @@ Public Class clMediaTreeBuilder
                     Next
 
                     ' Finally, add the file node
-                    currentNode.Nodes.Add(New TreeNode(getTitle(item)) With {
+                    currentNode.Nodes.Add(New TreeNode(If(Not String.IsNullOrWhiteSpace(getTitle(item)), getTitle(item), Path.GetFileNameWithoutExtension(filePath))) With {
                     .Tag = item,
                     .ImageIndex = itemIcon,
                     .SelectedImageIndex = itemIcon
