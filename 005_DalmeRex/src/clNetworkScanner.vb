@@ -46,9 +46,8 @@ Friend Class clNetworkScanner
             Try
                 Dim result As PingResult
 
-                ' The default is an unsuccessful result with RTT -1. It is replaced only when the
-                ' ping succeeds and the host name resolves, so a device that answers but has no
-                ' resolvable name is reported as unsuccessful.
+                ' The default is an unsuccessful result with RTT -1. It is replaced when the
+                ' ping succeeds, and the host name is added when it resolves.
                 result = New PingResult(IP.ToString, False, -1, String.Empty, m_TimeOut)
 
                 Dim RTT As Long
@@ -56,6 +55,7 @@ Friend Class clNetworkScanner
                 RTT = DoPing(IP.ToString)
 
                 If RTT <> -1 Then
+                    result = New PingResult(IP.ToString, True, RTT, String.Empty, m_TimeOut)
                     Try
                         Dim Host As Net.IPHostEntry
 
@@ -97,6 +97,10 @@ Friend Class clNetworkScanner
                 End If
             Catch ex As Exception
                 storeException(ex, Nothing)
+            Finally
+                If m_ping IsNot Nothing Then
+                    m_ping.Dispose()
+                End If
             End Try
 
             ' -1 means no reply or an error.
@@ -107,6 +111,8 @@ Friend Class clNetworkScanner
 
     Protected Property m_Subnet As String
     Protected Property m_ResultCounter As Integer
+    Private ReadOnly m_CounterLock As New Object
+    Private m_Completed As Integer
 
     Private Property m_PingList As New List(Of IPPinger)
     Private WithEvents m_Timer As New Timer
@@ -125,18 +131,22 @@ Friend Class clNetworkScanner
 
     Private Sub m_Timer_Tick(sender As Object, e As EventArgs) Handles m_Timer.Tick
         m_Timer.Stop()
-        RaiseEvent ScanComplete()
+        If Threading.Interlocked.Exchange(m_Completed, 1) = 0 Then
+            RaiseEvent ScanComplete()
+        End If
     End Sub
 
     Friend Sub New(Subnet As String)
         m_Subnet = Subnet
-
-        ' Fallback: the tick raises ScanComplete after 10000 ms even if some answers never arrive.
-        m_Timer.ReStart(10000)
     End Sub
 
     Friend Sub Scan()
         Try
+            m_Completed = 0
+
+            ' Fallback: the tick raises ScanComplete after 10000 ms even if some answers never arrive.
+            m_Timer.ReStart(10000)
+
             For iIP As Integer = 1 To 254
                 Dim Pinger As IPPinger
 
@@ -154,7 +164,7 @@ Friend Class clNetworkScanner
 
     Friend ReadOnly Property IsScanning As Boolean
         Get
-            Return m_ResultCounter < 253
+            Return m_PingList.Count > 0 AndAlso m_ResultCounter < 254
         End Get
     End Property
 
@@ -172,11 +182,17 @@ Friend Class clNetworkScanner
                 RaiseEvent Result(e)
             End If
 
-            m_ResultCounter += 1
+            Dim Count As Integer
+            SyncLock m_CounterLock
+                m_ResultCounter += 1
+                Count = m_ResultCounter
+            End SyncLock
 
             ' One result per address 1 to 254, so the 254th result completes the scan.
-            If m_ResultCounter > 253 Then
-                RaiseEvent ScanComplete()
+            If Count > 253 Then
+                If Threading.Interlocked.Exchange(m_Completed, 1) = 0 Then
+                    RaiseEvent ScanComplete()
+                End If
                 m_Timer.Stop()
             End If
         Catch ex As Exception
