@@ -184,7 +184,8 @@ Public Class clSmartHomeScheduler
                 audio_player.Volume = AssistantSpeakerSettings.Volume
                 audio_player.Play(task.RadioUrl, -1, 0, False, False, False)
                 ' === SEND RESULT
-                modWifiServer.EventOutgoingData($"Scheduler", $"sendGetCmdAsync: {task.AudioMessage.Message.Substring(0, 25)}...")
+                Dim resultMsg As String = If(task.AudioMessage?.Message, "")
+                modWifiServer.EventOutgoingData($"Scheduler", $"sendGetCmdAsync: {resultMsg.Substring(0, Math.Min(25, resultMsg.Length))}...")
 
             End If
 
