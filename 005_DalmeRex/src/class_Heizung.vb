@@ -1016,6 +1016,7 @@ Public Class class_Heizung
                     ' off. Minutes where only a room program is on are never reported.
                     Dim Achtung As Boolean = MasterArray(A, B) And Not ClientArray(A, B)
                     If Achtung And achtungfirst = False Then
+                        TimeProgItemTimes = New clTimeProgItemTimes(0, 0, A, A)
                         TimeProgItemTimes.StartTime = B
                         achtungfirst = True
                     ElseIf Not Achtung And achtungfirst = True Then
@@ -1063,6 +1064,7 @@ Public Class class_Heizung
                 For Zeit As Integer = 0 To 1440
                     Dim Achtung As Boolean = isDayTime(Tag, Zeit, TimeProgs)
                     If Achtung And achtungfirst = False Then
+                        TimeProgItemTimes = New clTimeProgItemTimes(0, 0, Tag, Tag)
                         TimeProgItemTimes.StartTime = Zeit
                         achtungfirst = True
                     ElseIf Not Achtung And achtungfirst = True Then

@@ -207,6 +207,21 @@ Public Class HeatingTests
               End Sub)
     End Sub
 
+    ' Two heating periods of a day that no room program covers are both marked on the time control.
+    <Fact>
+    Public Sub Uncovered_heating_periods_are_each_marked()
+        RunUi(Sub()
+                  Dim f = OpenHeiz()
+                  Try
+                      cHeizung.setHeizTimeProgs(0, New List(Of clTimeProgItemTimes) From {New clTimeProgItemTimes(360, 480, 0, 0), New clTimeProgItemTimes(600, 720, 0, 0)})
+                      Application.DoEvents()
+                      Assert.Equal({"360-480", "600-720"}, f.csTimeProgHeiz.ErrorTimeProg.Select(Function(i) $"{i.StartTime}-{i.EndTime}"))
+                  Finally
+                      CloseForm(f)
+                  End Try
+              End Sub)
+    End Sub
+
     ' A click on the pump image asks the board for its state; the heating pump shows on.
     <Fact>
     Public Sub Click_on_pump_image_refreshes_its_state()
