@@ -109,7 +109,7 @@ Public Class class_Wetter
                     End If
                     For Osten As eHimmelsrichtung = eHimmelsrichtung.Nord To eHimmelsrichtung.West
                         m_SunLightness(Osten) = value
-                        RaiseEvent SunChanged(Himmelsrichtung, value)
+                        RaiseEvent SunChanged(Osten, value)
                     Next
                 Else
                     ' At 500 or more, the reference value becomes the lower bound for this
