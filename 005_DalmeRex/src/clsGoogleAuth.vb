@@ -57,6 +57,7 @@ Public Class clsGoogleAuth
             ' SignData with a hash OID uses PKCS#1 v1.5 padding, which together with SHA-256 is
             ' what RS256 requires.
             Dim signatureBytes() As Byte = rsa.SignData(Encoding.UTF8.GetBytes(unsignedToken), CryptoConfig.MapNameToOID("SHA256"))
+            rsa.Dispose()
             Dim encodedSignature As String = Base64UrlEncode(signatureBytes)
 
             Dim jwt As String = $"{unsignedToken}.{encodedSignature}"
@@ -191,6 +192,7 @@ Public Class clsGoogleAuth
                 If rsa Is Nothing Then
                     Return (False, "Private Key konnte nicht geladen werden.")
                 End If
+                rsa.Dispose()
             Catch ex As Exception
                 Return (False, "Fehler beim Parsen des Private Key: " & ex.Message)
             End Try
@@ -222,6 +224,7 @@ Public Class clsGoogleAuth
                     Dim rsa As System.Security.Cryptography.RSACryptoServiceProvider = LoadPrivateKey(privateKeyPem)
 
                     Dim signatureBytes() As Byte = rsa.SignData(Encoding.UTF8.GetBytes(unsignedToken), CryptoConfig.MapNameToOID("SHA256"))
+                    rsa.Dispose()
                     Dim encodedSignature As String = Base64UrlEncode(signatureBytes)
 
                     Dim jwt As String = $"{unsignedToken}.{encodedSignature}"
