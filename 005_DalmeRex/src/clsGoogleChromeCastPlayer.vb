@@ -147,7 +147,8 @@ Public Class clsGoogleChromeCastPlayer
             Dim dblAudioMaxTime As Double? = dblDuration * 1000
             ' The wait is the reported duration in seconds times 1000 plus 2000 ms of margin. For
             ' example, 12.5 s gives 14500 ms. Volume and mute are restored only after this wait.
-            Await Task.Delay(CInt(dblAudioMaxTime + 2000))
+            ' Without a reported duration there is no wait.
+            If dblAudioMaxTime.HasValue Then Await Task.Delay(CInt(dblAudioMaxTime.Value + 2000))
 
             'Wieder einschalten
             If ChangeVol = True Then
@@ -158,7 +159,7 @@ Public Class clsGoogleChromeCastPlayer
             End If
             Await Me.DisconnectAsync
         Catch ex As Exception
-            Dim TaskDisconnect As Task = Me.m_client.DisconnectAsync
+            Dim TaskDisconnect As Task = Me.DisconnectAsync
             RaiseEvent ErrorMsg(Me, ex)
         End Try
     End Function
