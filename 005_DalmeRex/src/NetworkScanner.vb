@@ -7,6 +7,8 @@ Friend Class NetworkScanner
     Protected m_ResultCounter As Integer
     Private m_PingList As New List(Of IPPinger)
     Private WithEvents m_Timer As New Timer()
+    Private ReadOnly m_Lock As New Object()
+    Private m_Completed As Boolean
 
     '    Scan the network.
     Private Const StartIP As Integer = 1   'Start at this IP
@@ -22,7 +24,7 @@ Friend Class NetworkScanner
 
     Friend ReadOnly Property IsScanning() As Boolean
         Get
-            Return m_ResultCounter < 253
+            Return m_ResultCounter < 254
         End Get
     End Property
 
@@ -30,8 +32,16 @@ Friend Class NetworkScanner
 ByVal e As EventArgs)
         'Stop the timer.
         m_Timer.Stop()
-        RaiseEvent ScanComplete()
+        If MarkComplete() Then RaiseEvent ScanComplete()
     End Sub
+
+    Private Function MarkComplete() As Boolean
+        SyncLock m_Lock
+            If m_Completed Then Return False
+            m_Completed = True
+            Return True
+        End SyncLock
+    End Function
 
     Friend Sub New(ByVal Subnet As String)
         'Save the current base address.
@@ -39,13 +49,12 @@ ByVal e As EventArgs)
 
         'Setup the timer.
         AddHandler m_Timer.Tick, AddressOf m_Timer_Tick
-        ' The 10-second timeout starts in New, not in Scan, so it counts from construction. Tick
-        ' runs on the UI thread.
-        m_Timer.Interval = 10000
-        m_Timer.Start()
     End Sub
 
     Friend Sub Scan()
+        ' The 10-second timeout starts when Scan is called. Tick runs on the UI thread.
+        m_Timer.Interval = 10000
+        m_Timer.Start()
         Try
             For i As Integer = StartIP To EndIP
                 'Create a new IPPinger object, but don't start the Pings just yet.
@@ -84,10 +93,14 @@ ByVal e As EventArgs)
             If e.Successful Then RaiseEvent Result(e)
 
             'Increment the ping counter by 1.
-            m_ResultCounter += 1
+            Dim allIn As Boolean
+            SyncLock m_Lock
+                m_ResultCounter += 1
+                allIn = m_ResultCounter > 253
+            End SyncLock
 
             'Determine if we are finished with this round of ping attempts.
-            If m_ResultCounter > 253 Then
+            If allIn AndAlso MarkComplete() Then
                 'Clean this up.
                 RaiseEvent ScanComplete()
                 m_Timer.Stop()

@@ -5,13 +5,24 @@ Friend Class clsNetworkScanner
 	Protected Property m_ResultCounter As Int32
 	Private Property m_PingList As New List(Of IPPinger)
 	Private WithEvents m_Timer As New Timer()
+	Private ReadOnly m_Lock As New Object()
+	Private m_Completed As Boolean
 	Friend Event ScanComplete()
 	Friend Event Result(e As PingResult)
 
 	Private Sub m_Timer_Tick(sender As Object, e As EventArgs)
 		Call m_Timer.Stop
-		RaiseEvent ScanComplete
+		If MarkComplete() Then
+			RaiseEvent ScanComplete
+		End If
 	End Sub
+	Private Function MarkComplete() As Boolean
+		SyncLock m_Lock
+			If m_Completed Then Return False
+			m_Completed = True
+			Return True
+		End SyncLock
+	End Function
 	Friend ReadOnly Property Subnet As String
 		Get
 			Return m_Subnet
@@ -21,16 +32,16 @@ Friend Class clsNetworkScanner
 		Get
 			' 254 hosts are pinged and each sends one result, so this stays True until every
 			' result is in.
-			Return m_ResultCounter < 253
+			Return m_ResultCounter < 254
 		End Get
 	End Property
 	Friend Sub New(Subnet As String)
 		m_Subnet = Subnet
 		AddHandler m_Timer.Tick, AddressOf m_Timer_Tick
-		' The ten-second timeout starts when the object is built, not when Scan is called.
-		Call m_Timer.ReStart(10000)
 	End Sub
 	Friend Sub Scan()
+		' The ten-second timeout starts when Scan is called.
+		Call m_Timer.ReStart(10000)
 		Try
 			For i As Integer = StartIP To EndIP
 				Dim pinger As New IPPinger(Me, $"{m_Subnet}.{i}", 1000)
@@ -53,9 +64,13 @@ Friend Class clsNetworkScanner
 			If e.Successful Then
 				RaiseEvent Result(e)
 			End If
-			m_ResultCounter += 1
+			Dim allIn As Boolean
+			SyncLock m_Lock
+				m_ResultCounter += 1
+				allIn = m_ResultCounter > 253
+			End SyncLock
 			' This fires after the 254th result.
-			If m_ResultCounter > 253 Then
+			If allIn AndAlso MarkComplete() Then
 				RaiseEvent ScanComplete
 				Call m_Timer.Stop()
 			End If
@@ -91,7 +106,7 @@ Friend Class clsNetworkScanner
 			End Try
 		End Sub
 		Friend Sub Abort()
-			Call m_ping.Dispose()
+			m_ping?.Dispose()
 		End Sub
 		Private Sub ping_ip_thread(IP As Object)
 			Try
@@ -132,6 +147,8 @@ Friend Class clsNetworkScanner
 				End If
 			Catch ex As Exception
 				Call storeException(ex, Nothing)
+			Finally
+				m_ping?.Dispose()
 			End Try
 			Return -1
 		End Function
