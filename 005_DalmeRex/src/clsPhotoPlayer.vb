@@ -161,6 +161,7 @@ Public Class clsPhotoPlayer
                 'start the position timer
                 m_PositionTimer.ReStart(5000)
 
+                m_playedIndices.Add(m_currentIndex)
                 Call Play(m_playlist.First)
             End If
         Catch ex As Exception
@@ -225,7 +226,9 @@ Public Class clsPhotoPlayer
                 ' BeginInvoke only queues the assignment, so PhotoChanged handlers may run before
                 ' the new image is visible. It throws if the form has no handle yet.
                 form.BeginInvoke(Sub()
+                                     Dim oldImg As Image = PhotoDevice.BackgroundImage
                                      PhotoDevice.BackgroundImage = img
+                                     If oldImg IsNot Nothing AndAlso oldImg IsNot img Then oldImg.Dispose()
                                  End Sub)
 
                 'raise event
@@ -296,9 +299,14 @@ Public Class clsPhotoPlayer
                 Dim unplayedIndices As List(Of Integer) = Enumerable.Range(0, m_playlist.Count).
                 Where(Function(i) Not m_playedIndices.Contains(i)).ToList()
 
-                ' If all indices have been played, start over
+                ' If all indices have been played, start over when looping, otherwise stop
                 If unplayedIndices.Count = 0 Then
                     m_playedIndices.Clear()
+                    If Not m_loopPlay Then
+                        StopPlayback()
+                        RaiseEvent PlaybackFinished()
+                        Return
+                    End If
                     unplayedIndices = Enumerable.Range(0, m_playlist.Count).ToList()
                 End If
 
