@@ -68,7 +68,7 @@ Public Module clsShelly
             ' one.
             script.AppendLine($"Const powerThreshold = {1};")
             script.AppendLine($"Const voltageThreshold = {1};")
-            script.AppendLine($"Const currentThreshold = {0.1};")
+            script.AppendLine($"Const currentThreshold = 0.1;")
             script.AppendLine($"let SMServer = '{url}';")
             ' Part order is header, HTTP request, body, load info, trailer. Both builders keep
             ' this order and differ only in the body file.
@@ -98,7 +98,7 @@ Public Module clsShelly
 
             script.AppendLine($"Const powerThreshold = {1};")
             script.AppendLine($"Const voltageThreshold = {1};")
-            script.AppendLine($"Const currentThreshold = {0.1};")
+            script.AppendLine($"Const currentThreshold = 0.1;")
             script.AppendLine($"let SMServer = '{url}';")
             script.AppendLine(readShellyScript("ShellyHeader.js"))
             script.AppendLine(readShellyScript("ShellyHttpRequest.js"))
@@ -539,7 +539,7 @@ Public Module clsShelly
             storeException(ex, $"Shelly.ShellyPutAsync: IP: {IP}")
         End Try
 
-        Return Nothing
+        Return returnJson
 
     End Function
 
@@ -617,7 +617,9 @@ Public Module clsShelly
 
             If script IsNot Nothing Then
                 If Not script.Running Then
-                    Await ShellyGetAsync(host, $"Script.Start?id={script.ID}")
+                    result = (Await ShellyGetAsync(host, $"Script.Start?id={script.ID}")) IsNot Nothing
+                Else
+                    result = True
                 End If
             End If
 
@@ -635,9 +637,9 @@ Public Module clsShelly
     Public Async Sub ShellySetInPortName(ByVal host As String, ByVal Port As Integer, ByVal Name As String)
         Try
             ' %22 is a URL-encoded double quote. For Port 1 and Name Door, the request is
-            ' Input.SetConfig?id=1&config={%22name%22:%22Door%22}. Name is inserted without
-            ' escaping.
-            Dim result As String = Await ShellyGetAsync(host, $"Input.SetConfig?id={Port}&config={{%22name%22:%22{Name}%22}}")
+            ' Input.SetConfig?id=1&config={%22name%22:%22Door%22}. Name is JSON-escaped and then
+            ' URL-encoded.
+            Dim result As String = Await ShellyGetAsync(host, $"Input.SetConfig?id={Port}&config={{%22name%22:{Uri.EscapeDataString(JsonConvert.ToString(If(Name, "")))}}}")
 
         Catch ex As Exception
             storeException(ex, $"Shelly.ShellySetInPortName: Host: {host}")
@@ -647,7 +649,7 @@ Public Module clsShelly
 
     Public Async Sub ShellySetOutPortName(ByVal host As String, ByVal Port As Integer, ByVal Name As String)
         Try
-            Dim result As String = Await ShellyGetAsync(host, $"Switch.SetConfig?id={Port}&config={{%22name%22:%22{Name}%22}}")
+            Dim result As String = Await ShellyGetAsync(host, $"Switch.SetConfig?id={Port}&config={{%22name%22:{Uri.EscapeDataString(JsonConvert.ToString(If(Name, "")))}}}")
 
         Catch ex As Exception
             storeException(ex, $"Shelly.ShellySetOutPortName: Host: {host}")

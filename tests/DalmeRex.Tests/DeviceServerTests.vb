@@ -153,6 +153,10 @@ Public Class DeviceServerTests
 
         Assert.True(Finish(Function() setOutPortStateAsync(Ctrl(sw), 0, True)), "Switch.Set")
         Assert.True(CBool(Sim(sw, "state")("Status")("OutPort")("Port")(0)("State")), "shelly switch")
+        ' A port name with "&" reaches the Shelly whole.
+        writeRegistryValue("System\ShellyHost", sw.Name, $"{sw.IP}:{sw.Port}")
+        clsShelly.ShellySetOutPortName(sw.Name, 0, "Flur & Bad")
+        Assert.True(WaitFor(Function() CStr(Sim(sw, "state")("SwitchNames")("0")) = "Flur & Bad", 10000, 200), "shelly switch name")
         Finish(Function() setMotorPosAsync(Ctrl(cv), 0, 30, 0))
         Assert.Equal(70, CInt(Sim(cv, "state")("CoverPos")))
     End Sub
