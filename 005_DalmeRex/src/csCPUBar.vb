@@ -124,6 +124,15 @@ Class csCPUBar
 
     End Sub   
 
+    'Release the timer, the counters and the background image with the control
+    Private Sub csCPUBar_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        m_Timer.Stop()
+        m_Timer.Dispose()
+        If CPU_Counter IsNot Nothing Then CPU_Counter.Dispose()
+        If App_Counter IsNot Nothing Then App_Counter.Dispose()
+        If PicBox IsNot Nothing AndAlso PicBox.BackgroundImage IsNot Nothing Then PicBox.BackgroundImage.Dispose()
+    End Sub
+
     'Add New line to the points at each interval
     Private Sub CPU_Timer_Tick(sender As Object, e As EventArgs)
         Try
@@ -158,7 +167,7 @@ Class csCPUBar
             Dim x As Single, yCPU As Single, yApp As Single
             For i = 0 To m_Points.Count - 1
                 'Place it on the graph
-                x = ((i / (Data_Capacity - 1)) * PicBox.Width)
+                x = ((i / Data_Capacity) * PicBox.Width)
                 ' A load of 0 sits on the bottom edge and 100 on the top; with a height of 80, a
                 ' load of 25 gives y = 60.
                 yCPU = ((1 - (m_Points(i).CPU / 100)) * PicBox.Height)
@@ -179,15 +188,17 @@ Class csCPUBar
             gp.CloseFigure()
             ' Until the first resize, this brush still has its 10-pixel starting gradient.
             g.FillPath(m_BrushCPU, gp)
+            gp.Dispose()
 
             ' Draw lines
-            g.DrawLines(m_PenCPU, tmpPointsCPU.ToArray)
+            g.DrawLines(m_PenCPU, tmpPointsCPU.GetRange(0, tmpPointsCPU.Count - 2).ToArray)
             g.DrawLines(m_PenApp, tmpPointsApp.ToArray)
 
             'Display the box around the chart
             If m_ShowBorder Then
                 Dim borderPen As New Pen(Color.FromArgb(255 \ 2, 230, 230, 230), 1)
                 g.DrawRectangle(borderPen, 0, 0, PicBox.Width - 1, PicBox.Height - 1)
+                borderPen.Dispose()
             End If
         Catch ex As Exception
             storeException(ex, Nothing)
@@ -209,6 +220,7 @@ Class csCPUBar
         Dim colorTop As Color = Color.FromArgb(200, Color.White)
         Dim colorBottom As Color = Color.FromArgb(200, Color.Black)
         ' Rebuilt here so the fill gradient spans the current height.
+        m_BrushCPU.Dispose()
         m_BrushCPU = New LinearGradientBrush(New Point(0, 0), New Point(0, PicBox.Height), colorTop, colorBottom)
 
     End Sub
@@ -217,7 +229,7 @@ Class csCPUBar
     Private Sub PicBox_Click(sender As Object, e As EventArgs) Handles PicBox.Click
         Try
             'Start the timers
-            m_Timer.Start()
+            If CPU_Counter IsNot Nothing Then m_Timer.Start()
 
             'Redraw the picbox
             m_showProcessName = True
@@ -247,8 +259,12 @@ Class csCPUBar
 
             ' PicBox sits at 0,0, so its Bounds cover the whole bitmap.
             g.FillRectangle(brush, PicBox.Bounds)
+            brush.Dispose()
+            g.Dispose()
 
+            Dim oldImage As Image = PicBox.BackgroundImage
             PicBox.BackgroundImage = bmp
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
@@ -260,6 +276,7 @@ Class csCPUBar
             ' The newest sample is shown; the seed points keep the list non-empty.
             DrawName(g, String.Format("System {0}%", m_Points.Last.CPU), 5, m_ColorCPU, font)
             DrawName(g, String.Format("Dalmerex {0}%", m_Points.Last.App), 20, m_ColorApp, font)
+            font.Dispose()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
@@ -276,6 +293,7 @@ Class csCPUBar
 
             'Draw the string
             g.DrawString(name, font, brush, New PointF((PicBox.Width - size) / 2, top))
+            brush.Dispose()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
