@@ -92,6 +92,9 @@ Public Class csChatPanelControl
 
     Public Sub ClearMessages()
         Try
+            Do While tableMessages.Controls.Count > 0
+                tableMessages.Controls(0).Dispose()
+            Loop
             tableMessages.Controls.Clear()
             ' Resetting the rows and row styles makes the next AddMessage start again at row 0.
             tableMessages.RowCount = 0
@@ -150,6 +153,7 @@ Public Class csChatPanelControl
         Try
             ' Delta is positive when the wheel rolls away from the user, usually 120 per notch, so
             ' the view moves up 120 pixels.
+            If TypeOf e Is HandledMouseEventArgs AndAlso DirectCast(e, HandledMouseEventArgs).Handled Then Return
             Dim newScrollValue As Integer = tableMessages.VerticalScroll.Value - e.Delta
             newScrollValue = Math.Max(tableMessages.VerticalScroll.Minimum, newScrollValue)
             newScrollValue = Math.Min(tableMessages.VerticalScroll.Maximum, newScrollValue)
