@@ -310,10 +310,24 @@ Public Class csCheckComboBox
             ' ItemCheck fires before the new state is stored, so CheckedItems still holds the old
             ' state here. Deferring the update lets UpdateText read the new state. It also means
             ' the event fires once per changed item, after the text is refreshed.
-            BeginInvoke(New MethodInvoker(Sub()
-                                              UpdateText()
-                                              RaiseEvent ItemCheckStateChanged(Me, EventArgs.Empty)
-                                          End Sub))
+            If IsHandleCreated Then
+                BeginInvoke(New MethodInvoker(Sub()
+                                                  UpdateText()
+                                                  RaiseEvent ItemCheckStateChanged(Me, EventArgs.Empty)
+                                              End Sub))
+            Else
+                ' Without a window handle nothing can be deferred, so the text is built from the
+                ' incoming state and the event fires at once.
+                Dim items As New List(Of String)()
+                For i = 0 To m_checkList.Items.Count - 1
+                    Dim state = If(i = e.Index, e.NewValue, m_checkList.GetItemCheckState(i))
+                    If state <> CheckState.Unchecked Then
+                        items.Add(m_checkList.Items(i).ToString())
+                    End If
+                Next
+                m_textBox.Text = If(items.Count > 0, String.Join(Separator, items), String.Empty)
+                RaiseEvent ItemCheckStateChanged(Me, EventArgs.Empty)
+            End If
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
