@@ -170,14 +170,14 @@ Public Class csColorPicker
         Return Not (m_LED.Animation = cboAnimation.SelectedIndex And
                     m_LED.Duration = sldDuration.Value And
                     m_LED.Color.Equals(PicAnimColor.BackColor) And
-                    Not (m_Brightness = sldBrightness.Value))
+                    m_Brightness = sldBrightness.Value)
     End Function
 
     Private Sub btnSet_Click(sender As Object, e As EventArgs) Handles btnSet.Click
         Try
             ' A new clLED is sent, so m_LED keeps the old values until the owner assigns LED
             ' again.
-            RaiseEvent Changed(Me, New clLED With {.Animation = cboAnimation.SelectedIndex, .Duration = CInt(sldDuration.Value), .Color = PicAnimColor.BackColor}, m_Brightness)
+            RaiseEvent Changed(Me, New clLED With {.Animation = cboAnimation.SelectedIndex, .Duration = CInt(sldDuration.Value), .Color = PicAnimColor.BackColor}, CInt(sldBrightness.Value))
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try

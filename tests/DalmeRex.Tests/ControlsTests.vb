@@ -238,4 +238,25 @@ Public Class ControlsTests
               End Sub)
     End Sub
 
+    ' csColorPicker enables Set when only the brightness slider moved and sends the slider's value.
+    <Fact>
+    Public Sub ColorPicker_SendsTheNewBrightness()
+        RunUi(Sub()
+                  Dim cp As New csColorPicker With {.Size = New Size(400, 150)}
+                  Using f = Host(cp)
+                      cp.LED = New clLED With {.Animation = 1, .Duration = 20, .Color = Color.Red}
+                      cp.Brightness = 0
+                      Dim sent As Integer = -1
+                      AddHandler cp.Changed, Sub(s, led, b) sent = b
+                      Dim area = cp.sldBrightness.Controls.OfType(Of PictureBox).First
+                      Mouse(area, "OnMouseDown", area.Width - 1, 5)
+                      Mouse(area, "OnMouseUp", area.Width - 1, 5)
+                      Assert.True(cp.btnSet.Enabled)
+                      cp.btnSet.PerformClick()
+                      Assert.True(sent > 0)
+                      Assert.Equal(CInt(cp.sldBrightness.Value), sent)
+                  End Using
+              End Sub)
+    End Sub
+
 End Class
