@@ -266,12 +266,13 @@ Partial Public Class csDalmeRex
         Try
             ' IsOutlineVisible with an 8-pixel pen accepts points about 4 pixels either side of
             ' the outline. This gives thin shapes a usable hover area.
-            Dim p1 As New Pen(Brushes.Black, 8)
+            Using p1 As New Pen(Brushes.Black, 8)
 
-            For x As Integer = 0 To SMController.InPort.Count - 1
-                ' Unused ports never show the hand cursor, even over their plug.
-                If SMController.InPort(x).Used And m_GraphikInPort(x).MapPlug.IsOutlineVisible(pos, p1) Then Return True
-            Next
+                For x As Integer = 0 To SMController.InPort.Count - 1
+                    ' Unused ports never show the hand cursor, even over their plug.
+                    If SMController.InPort(x).Used And m_GraphikInPort(x).MapPlug.IsOutlineVisible(pos, p1) Then Return True
+                Next
+            End Using
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -280,11 +281,12 @@ Partial Public Class csDalmeRex
 
     Private Function isOutPortHover(ByVal pos As Point) As Boolean
         Try
-            Dim p1 As New Pen(Brushes.Black, 8)
+            Using p1 As New Pen(Brushes.Black, 8)
 
-            For x As Integer = 0 To SMController.OutPort.Count - 1
-                If SMController.OutPort(x).Used And m_GraphikOutPort(x).MapPlug.IsOutlineVisible(pos, p1) Then Return True
-            Next
+                For x As Integer = 0 To SMController.OutPort.Count - 1
+                    If SMController.OutPort(x).Used And m_GraphikOutPort(x).MapPlug.IsOutlineVisible(pos, p1) Then Return True
+                Next
+            End Using
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -475,7 +477,7 @@ Partial Public Class csDalmeRex
             For x As Integer = 0 To SMController.InPort.Count - 1
                 ' When both sides are used, in port x is paired 1:1 with out port x as a push
                 ' button. Otherwise it becomes a plain contact.
-                If SMController.InPort(x).Used And SMController.OutPort(x).Used Then
+                If SMController.InPort(x).Used AndAlso x < SMController.OutPort.Count AndAlso SMController.OutPort(x).Used Then
                     SMController.InPort(x).Mode = eInPortMode.Taster
                     SMController.InPort(x).IOMap = x
                 Else
