@@ -156,16 +156,24 @@ Partial Public Class csDalmeRex
             ' SelectedIndex is used directly as the list index, so m_PortModeTypes must keep the
             ' same order as the combo items.
             Dim SelectedMode As clPortModeTyp = m_PortModeTypes(cbo_OutPortMode.SelectedIndex)
-            ' Only a change of Mode is applied. Picking another motor or direction under the same
-            ' mode sends nothing.
-            If SMController.OutPort(m_CurOutPort).Mode <> SelectedMode.PortMode Then
-                ' The local port is updated before the send, so it keeps the new mode even if the
-                ' device does not answer.
+            ' A change of Mode, motor or direction is applied.
+            If SMController.OutPort(m_CurOutPort).Mode <> SelectedMode.PortMode OrElse SMController.OutPort(m_CurOutPort).MotorID <> SelectedMode.MotorID OrElse SMController.OutPort(m_CurOutPort).MotorDir <> SelectedMode.MotorDir Then
+                ' The local port is updated before the send and restored if the device does not
+                ' answer.
+                Dim OldMode As eOutPortMode = SMController.OutPort(m_CurOutPort).Mode
+                Dim OldMotorID As Integer = SMController.OutPort(m_CurOutPort).MotorID
+                Dim OldMotorDir As eMotorDir = SMController.OutPort(m_CurOutPort).MotorDir
                 SMController.OutPort(m_CurOutPort).Mode = SelectedMode.PortMode
                 SMController.OutPort(m_CurOutPort).MotorID = SelectedMode.MotorID
                 SMController.OutPort(m_CurOutPort).MotorDir = SelectedMode.MotorDir
                 m_GraphikCom(0).Activate()
                 Dim bOK As Boolean = Await modWifiServer.setOutPortPropertiesAsync(SMController, m_CurOutPort, SMController.OutPort(m_CurOutPort))
+                If bOK = False Then
+                    SMController.OutPort(m_CurOutPort).Mode = OldMode
+                    SMController.OutPort(m_CurOutPort).MotorID = OldMotorID
+                    SMController.OutPort(m_CurOutPort).MotorDir = OldMotorDir
+                    MessageBox.Show(SMController.Name & " reagiert nicht!")
+                End If
                 setActivOutport(m_CurOutPort)
                 PicBox.Invalidate()
             End If
@@ -186,6 +194,7 @@ Partial Public Class csDalmeRex
             If SMController.OutPort(m_CurOutPort).DriveTime <> NewTime Then
                 SMController.OutPort(m_CurOutPort).DriveTime = NewTime
                 Dim MotorID As Integer = SMController.OutPort(m_CurOutPort).MotorID
+                Dim bAllOK As Boolean = True
                 ' Every motor port with the same MotorID gets the same time. A motor with both a
                 ' Hoch and a Tief port is sent twice, one awaited call after the other.
                 For I = 0 To SMController.OutPort.Count - 1
@@ -193,11 +202,15 @@ Partial Public Class csDalmeRex
                         If SMController.OutPort(I).MotorID = MotorID Then
                             SMController.OutPort(I).DriveTime = NewTime
                             Dim bOK As Boolean = Await modWifiServer.setMotorTimeAsync(SMController, SMController.OutPort(I).MotorID, SMController.OutPort(I).DriveTime, SMController.OutPort(I).AngleTime)
+                            If bOK = False Then bAllOK = False
                         End If
                     End If
                 Next
                 ' Flashes once, after all sends have finished.
                 m_GraphikCom(0).Activate()
+                If bAllOK = False Then
+                    MessageBox.Show(SMController.Name & " reagiert nicht!")
+                End If
             End If
         Catch ex As Exception
             storeException(ex, Nothing)
