@@ -23,8 +23,8 @@ Partial Public Class csGrafikEditor
                         ' Wraps from the last entry to the first, e.g. with three entries, index 2
                         ' moves to index 0.
                         Dim nextIndex As Integer = If(i = m_ObjectListFromPoint.Count - 1, 0, i + 1)
-                        m_ObjectListFromPoint(nextIndex).Selected = True
                         m_ObjectListFromPoint(i).Selected = False
+                        m_ObjectListFromPoint(nextIndex).Selected = True
                         ' Repaints so the new selection becomes visible.
                         m_PicBox.Invalidate()
                         ' Without this exit, the entry just selected at i + 1 would be found on
