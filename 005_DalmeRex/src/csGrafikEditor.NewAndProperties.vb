@@ -321,7 +321,7 @@ Partial Public Class csGrafikEditor
                         m_PicBox.BackgroundImage = m_BackgroundImage(m_Etage).Image
                         m_PicBox.Invalidate()
 
-                        btn_delBackImage.Enabled = m_BackgroundImage(m_Etage) IsNot Nothing
+                        btn_delBackImage.Enabled = m_BackgroundImage(m_Etage).Image IsNot Nothing
                         cbo_BackgroundLayout.Enabled = btn_delBackImage.Enabled
                     End If
 
