@@ -57,10 +57,10 @@ Partial Public Class csGrafikEditor
                                 If activObject.Pen(0).Width > w Then w = CInt(activObject.Pen(0).Width)
                                 Dim P As New Pen(Color.Black, w)
                                 Dim L As List(Of PointF) = activObject.Path.PathPoints.ToList
-                                For n As Integer = 0 To L.Count - 1
+                                For n As Integer = 0 To If(activObject.Closed, L.Count - 1, L.Count - 2)
                                     Dim j As Integer = n + 1
-                                    ' j wraps to 0, so the segment from the last point back to the
-                                    ' first is tested too.
+                                    ' On a closed figure j wraps to 0, so the segment from the last
+                                    ' point back to the first is tested too.
                                     If j = L.Count Then j = 0
                                     Using path As New GraphicsPath()
                                         path.AddLine(L(n), L(j))
@@ -75,6 +75,7 @@ Partial Public Class csGrafikEditor
                                         End If
                                     End Using
                                 Next
+                                P.Dispose()
                             End If
                         Else
                             'remove point
@@ -590,6 +591,7 @@ Partial Public Class csGrafikEditor
                                 If Not obj.isImage And Not obj.Filled Then
                                     Dim pen As New Pen(Color.Black, obj.Pen(0).Width)
                                     p.Widen(pen)
+                                    pen.Dispose()
                                 End If
                                 Dim pktCenter As PointF = getObjectCenter(obj)
                                 Dim idx As Integer = getSelectedObjectPoint(obj.Path, m_MouseMovePos)
@@ -614,6 +616,7 @@ Partial Public Class csGrafikEditor
                                 ElseIf p.IsVisible(m_MouseMovePos) Then
                                     m_Cursor = Cursors.SizeAll
                                 End If
+                                p.Dispose()
                             End If
                         End If
                         m_PicBox.Cursor = m_Cursor
