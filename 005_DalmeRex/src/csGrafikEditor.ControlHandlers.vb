@@ -24,6 +24,8 @@ Partial Public Class csGrafikEditor
             Dim index As Integer = CType(ObjectBox.Tag, Integer)
 
             Dim changed As Integer = 0
+            Dim imageSwapped As Boolean = False
+            Dim colorSwapped As Boolean = False
             ' The drag data holds the name of the source box. Any other text ends the drop without
             ' a change.
             Dim s As String = e.Data.GetData(DataFormats.Text).ToString()
@@ -63,20 +65,22 @@ Partial Public Class csGrafikEditor
                         swap(o.Img(srcIndex).Path, o.Img(index).Path)
                         swap(o.Img(srcIndex).Image, o.Img(index).Image)
 
-                        ' The preview boxes are swapped once for every selected image object.
-                        swap(srcBox.BackgroundImage, ObjectBox.BackgroundImage)
+                        ' The preview boxes are swapped once after the loop.
+                        imageSwapped = True
                     Else
 
                         swap(o.Pen(srcIndex).Color, o.Pen(index).Color)
-                        swap(srcBox.BackColor, ObjectBox.BackColor)
+                        colorSwapped = True
 
                     End If
                     changed += 1
                 End If
             Next
 
-            ' Runs only when no object was selected.
-            If changed = 0 Then
+            If imageSwapped Then swap(srcBox.BackgroundImage, ObjectBox.BackgroundImage)
+
+            ' Runs once when no object or a figure was selected.
+            If changed = 0 Or colorSwapped Then
 
                 swap(srcBox.BackColor, ObjectBox.BackColor)
             End If
