@@ -226,7 +226,7 @@ Partial Public Class csGrafikEditor
             ' A point is dropped if the direction barely changes through it (under 4 degrees) or
             ' if it lies under 10 units from its predecessor. Duplicate points give distance 0, so
             ' they are removed even though their angle is NaN.
-            If (Math.Abs(sa1 - sa2) < 4) Or dist < 10 Then
+            If (Math.Abs(sa1 - sa2) < 4) Or (Math.Abs(sa1 - sa2) > 356) Or dist < 10 Then
               PointList.RemoveAt(p)
               Counter = True
               ' Removing a point shifts the indices, so the scan restarts from the beginning. The
@@ -235,6 +235,7 @@ Partial Public Class csGrafikEditor
             End If
           Next
         Loop While Counter
+        If Me.Closed AndAlso PointList.Count < 3 Then Exit Sub
         Me.Path.Reset()
         If Me.Closed Then
           ' AddPolygon closes the figure, while AddLines leaves it open.
