@@ -43,6 +43,9 @@ Public Class csHausFenster
                 csOnOff_SichtSchutzRoll.Value = m_FensterPar.ViewProtect.OnOff
                 csUpDown_SichtSchutzRoll.Value = m_FensterPar.ViewProtect.Lightness
             End If
+            csOnOff_FensterAufRollHoch_Change(csOnOff_FensterAufRollHoch, EventArgs.Empty)
+            csOnOff_RegenRollTief_Change(csOnOff_RegenRollTief, EventArgs.Empty)
+            csOnOff_SichtSchutzRoll_Change(csOnOff_SichtSchutzRoll, EventArgs.Empty)
         Catch ex As Exception
             ' The error is recorded and not rethrown, so a failure partway leaves the panel partly
             ' loaded.
@@ -179,6 +182,8 @@ Public Class csHausFenster
             ' panel shows.
             Dim tmp As clFensterParameter = FensterPar(m_id)
             tmp.WindowOpen = m_FensterPar.WindowOpen
+            tmp.Rain = m_FensterPar.Rain
+            tmp.ViewProtect = m_FensterPar.ViewProtect
             FensterPar(m_id) = tmp
 
         Catch ex As Exception
