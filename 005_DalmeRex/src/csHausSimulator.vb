@@ -183,21 +183,21 @@ Public Class csHausSimulator
                 Dim tmpTimeOff As Single = Rnd() * sldTimeDif.Value
 
                 For Each tmpLicht As clLichtParameter In m_Devices
-                    If tmpLicht.SimulationActiv AndAlso tmpLicht.OnOff Then
+                    If tmpLicht.SimulationActiv Then
 
                         ' The flag is cleared before the actor lookup, so a device whose actor is
                         ' not found still counts as no longer simulated.
                         tmpLicht.SimulationActiv = False
 
                         Dim tmpAktor As clDalmeRex_Aktor = getAktor(tmpLicht.Aktor)
-                        If tmpAktor IsNot Nothing Then
+                        If tmpAktor IsNot Nothing AndAlso tmpLicht.OnOff Then
 
                             ' The actor is switched on a thread-pool thread after the delay. The
                             ' flag and the list view change at once, before the light actually
                             ' goes off.
                             Task.Run(Sub()
-                                         ' Timespan summiert/differenziert Fließkommawerte nicht richtig ... daher direkt in Sekunden
-                                         Thread.Sleep(CInt(tmpTimeOff * 1000))
+                                         ' Timespan summiert/differenziert Fließkommawerte nicht richtig ... daher direkt in Millisekunden
+                                         Thread.Sleep(CInt(tmpTimeOff * 60000))
                                          tmpAktor.setValue(False)
                                      End Sub)
 
@@ -501,6 +501,8 @@ Public Class csHausSimulator
             Next
 
             m_LVRefresh = False
+
+            m_Sensors = LV_Sensors.Items.Cast(Of ListViewItem).Where(Function(x) x.Checked).Select(Function(x) x.Name).ToList
 
         Catch ex As Exception
             storeException(ex)

@@ -365,12 +365,15 @@ Public Class AutomationTests
                       lp.TimerEnabled = False
                       lp.EventLog.Add(New clLichtEventLog With {.Time = Now.AddDays(-1), .State = True})
                       LichtPar.Add(lp)
+                      Dim door As New clDalmeRex_Sensor With {.Name = "Tuer", .Funktion = eSensorFunktion.Digital, .Controller = SMController(0)}
+                      SMController(0).Sensor.Add(door)
                       Using f As New Form With {.ShowInTaskbar = False}
                           Dim sim As New csHausSimulator
                           f.Controls.Add(sim)
                           f.Show()
                           sim.refreshSimulationDevices()
                           sim.LV_Devices.Items("L1").Checked = True
+                          sim.LV_Sensors.Items("Tuer").Checked = True
                           sim.sldTimeDif.Value = 10
                           sim.sldSimLightness.Value = 100
                           sim.csOnOff_Simulator.Value = True
@@ -392,6 +395,11 @@ Public Class AutomationTests
                           sim2.csOnOff_Simulator.Value = True
                           Tick(sim2)
                           Assert.True(lp.SimulationActiv)
+                          ' and so is the choice of sensors: an event of one pauses the simulator
+                          lp.SimulationActiv = False
+                          sim2.SensorChanged(door)
+                          Tick(sim2)
+                          Assert.False(lp.SimulationActiv)
                           sim2.csOnOff_Simulator.Value = False
                       End Using
                   End Using
