@@ -51,7 +51,7 @@ Public Class csHausSonne
                 csUpDown_RollSonnePosTief.Value = m_FensterPar.Sun.PosDown
                 ' Set after the toggle value so it uses the value just loaded. Unlike the Change
                 ' handlers, this also requires a motor.
-                csUpDown_RollSonneWinkelTief.Enabled = (m_isMotor And m_isWinkel And csOnOff_RollSonneTief.Value)
+                csUpDown_RollSonneWinkelTief.Enabled = (m_isMotor And m_isWinkel And csOnOff_RollSonneTief.Value And csOnOff_RollSonneTief.Enabled)
                 csUpDown_RollSonneWinkelTief.Value = m_FensterPar.Sun.AngleDown
                 csOnOff_RollSonneHoch.Value = m_FensterPar.Sun.UpOnOff
                 csUpDown_RollSonneHoch.Value = m_FensterPar.Sun.LightnessUp
@@ -59,10 +59,11 @@ Public Class csHausSonne
                 csUpDown_RollTempGrenzAussenHoch.Value = m_FensterPar.Sun.TempGrenzAussenHoch
                 csUpDown_RollTempGrenzInnenHoch.Value = m_FensterPar.Sun.TempGrenzInnenHoch
                 csUpDown_RollSonnePosHoch.Value = m_FensterPar.Sun.PosUp
-                csUpDown_RollSonneWinkelHoch.Enabled = (m_isMotor And m_isWinkel And csOnOff_RollSonneHoch.Value)
+                csUpDown_RollSonneWinkelHoch.Enabled = (m_isMotor And m_isWinkel And csOnOff_RollSonneHoch.Value And csOnOff_RollSonneHoch.Enabled)
                 csUpDown_RollSonneWinkelHoch.Value = m_FensterPar.Sun.AngleUp
                 csUpDown_RollSonneAzimut.Value = m_FensterPar.Sun.Azimut
                 csUpDown_RollSonnenHöhenWinkel.Value = m_FensterPar.Sun.Altitude
+                csUpDown_SonneBalanceTime.Value = m_FensterPar.Sun.BalanceTime
             End If
         Catch ex As Exception
             ' Errors are logged, not rethrown, so the controls can be left partly loaded.
