@@ -158,7 +158,7 @@ Public Class csID3TagEditor
       If tagInfo.Genre IsNot Nothing Then mp3File.Tag.Genres = {tagInfo.Genre}
       ' A year of zero is never written, so the file keeps its year; strings are written whenever
       ' not Nothing, even when empty.
-      If CULng(tagInfo.Year) > 0 Then mp3File.Tag.Year = CUInt(CULng(tagInfo.Year))
+      If tagInfo.Year > 0 Then mp3File.Tag.Year = CUInt(CULng(tagInfo.Year))
       mp3File.Save()
 
     Catch ex As Exception
