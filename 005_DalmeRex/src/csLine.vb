@@ -32,7 +32,11 @@ Public Class csLine
         Dim col2 As Color = getSlideColor(Background, Color.White, 0.2F)
         Dim graphics As Graphics = e.Graphics
         graphics.Clear(Background)
-        graphics.DrawLine(New Pen(New SolidBrush(col1), 1), m_pt1, m_pt2)
-        graphics.DrawLine(New Pen(New SolidBrush(col2), 1), m_pt3, m_pt4)
+        Using b1 As New SolidBrush(col1), p1 As New Pen(b1, 1)
+            graphics.DrawLine(p1, m_pt1, m_pt2)
+        End Using
+        Using b2 As New SolidBrush(col2), p2 As New Pen(b2, 1)
+            graphics.DrawLine(p2, m_pt3, m_pt4)
+        End Using
     End Sub
 End Class
