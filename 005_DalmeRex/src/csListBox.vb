@@ -36,6 +36,7 @@ Public Class csListBox
                 ' lines, while 5 or less drops none.
                 NewLines.RemoveRange(0, Capacity / 10)
                 Me.Lines = NewLines.ToArray
+                Me.SelectionStart = Me.TextLength
             End If
             If EnsureLastItemVisible Then
                 Me.ScrollToCaret()
@@ -65,6 +66,7 @@ Public Class csListBox
                 Dim NewLines As List(Of String) = Me.Lines.ToList
                 NewLines.RemoveRange(0, Capacity / 10)
                 Me.Lines = NewLines.ToArray
+                Me.SelectionStart = Me.TextLength
             End If
             If EnsureLastItemVisible Then
                 Me.ScrollToCaret()
