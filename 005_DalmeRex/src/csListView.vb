@@ -232,10 +232,13 @@ Public Class csListView
 
             Dim colIndex = info.Item.SubItems.IndexOf(info.SubItem)
             If colIndex = m_ButtonColumnIndex Then
+                timeLabel.Hide()
                 Me.Cursor = If(m_ButtonColumnEnabled, Cursors.Hand, Cursors.Default)
             ElseIf colIndex = m_LinkColumnIndex Then
+                timeLabel.Hide()
                 Me.Cursor = If(m_LinkColumnEnabled, Cursors.Hand, Cursors.Default)
             ElseIf colIndex = m_TimeProgColumnIndex Then
+                Me.Cursor = Cursors.Default
                 ' --- Show time tooltip ---
                 Dim eventLogs As csList(Of clLichtEventLog) = TryCast(info.Item.Tag, csList(Of clLichtEventLog))
                 If eventLogs IsNot Nothing Then
@@ -246,6 +249,8 @@ Public Class csListView
                     Else
                         ShowTimeLabel(str, e.Location)
                     End If
+                Else
+                    timeLabel.Hide()
                 End If
             Else
                 timeLabel.Hide()
@@ -350,7 +355,7 @@ Public Class csListView
             ' Scroll bis zum Ende prüfen (nur für vertikales Scrollen)
             If m.Msg = WM_VSCROLL Then
                 ' With no items, TopItem and Items(0) are unavailable. The exception ends in
-                ' the empty Catch, so an empty list never raises ScrolledToEnd.
+                ' the Catch, so an empty list never raises ScrolledToEnd.
                 Dim topVisibleItemIndex As Integer = Me.TopItem.Index
                 ' VB "/" divides as floating point, so Floor keeps only whole rows; a plain
                 ' CInt would round instead. For example, 200 / 17 = 11.76 gives 11 rows, and a
@@ -368,6 +373,7 @@ Public Class csListView
                 End If
             End If
         Catch ex As Exception
+            storeException(ex, Nothing)
         End Try
     End Sub
     Private Sub HandleMouseWheel(ByRef m As Message)
@@ -431,7 +437,7 @@ Public Class csListView
             Dim brush As Brush = If(c1 Or c2, Brushes.Silver, Brushes.Black)
 
             ' Draw the header text using the custom header font and calculated position.
-            e.Graphics.DrawString(e.Header.Text, m_HeaderFont, brush, position, sf)
+            e.Graphics.DrawString(e.Header.Text, m_HeaderFont, brush, New RectangleF(position.X, position.Y, e.Bounds.Width - 2 * vpadding, sz.Height), sf)
             sf.Dispose()
         Catch ex As Exception
             storeException(ex, Nothing)
@@ -496,10 +502,11 @@ Public Class csListView
 
             ' Set up colors for the link.
             Dim linkColor As Color = If(m_LinkColumnEnabled, Color.Blue, Color.Black)
-            Dim linkFont As New Font(e.SubItem.Font, FontStyle.Underline)
+            Using linkFont As New Font(e.SubItem.Font, FontStyle.Underline)
 
-            ' Draw the link text.
-            TextRenderer.DrawText(e.Graphics, e.SubItem.Text, linkFont, e.Bounds, linkColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+                ' Draw the link text.
+                TextRenderer.DrawText(e.Graphics, e.SubItem.Text, linkFont, e.Bounds, linkColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+            End Using
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
@@ -515,14 +522,18 @@ Public Class csListView
             Dim smallFont As New Font(e.SubItem.Font.FontFamily, CSng(e.SubItem.Font.Size * 0.9))
             Dim sigBounds As Rectangle = Nothing
             ' Alles weiße löschen
-            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+            Using whiteBrush As New SolidBrush(Color.White)
+                e.Graphics.FillRectangle(whiteBrush, e.Bounds)
+            End Using
 
             ' A value of 0 is treated as no response from the device, not as a signal level.
             If signalValue = 0 Then
                 txt = "keine Antwort"
                 ' This leaves 1 px free above and below the filled bar.
                 sigBounds = New Rectangle(e.Bounds.X, e.Bounds.Y + 1, e.Bounds.Width, e.Bounds.Height - 2) ' Leeren Rechteck mit 1px Rand
-                e.Graphics.FillRectangle(getWifiErrorBrush(), sigBounds) ' Rot für "kein Signal"
+                Using errBrush As HatchBrush = getWifiErrorBrush()
+                    e.Graphics.FillRectangle(errBrush, sigBounds) ' Rot für "kein Signal"
+                End Using
             Else
                 ' Anzeige formatieren
                 txt = signalValue.ToString() & "dBm"
@@ -536,14 +547,19 @@ Public Class csListView
                 ' bar. Colour therefore depends on absolute position, and a weak signal shows
                 ' only the red and yellow part. Row 0 must have a subitem at this column.
                 Dim rec As Rectangle = Me.Items(0).SubItems(m_WifiSignalColumnIndex).Bounds
-                e.Graphics.FillRectangle(getWifiSignalBrush(rec), sigBounds)
+                Using sigBrush As LinearGradientBrush = getWifiSignalBrush(rec)
+                    e.Graphics.FillRectangle(sigBrush, sigBounds)
+                End Using
             End If
 
             ' Text ganz normal zentriert darüberlegen
             Dim textSize As SizeF = e.Graphics.MeasureString(txt, smallFont)
             ' The -1 raises the centred text by one pixel.
             Dim textPos As New PointF(e.Bounds.X + (e.Bounds.Width - textSize.Width) / 2, e.Bounds.Y + (e.Bounds.Height - textSize.Height) / 2 - 1)
-            e.Graphics.DrawString(txt, smallFont, New SolidBrush(Color.Gray), textPos)
+            Using grayBrush As New SolidBrush(Color.Gray)
+                e.Graphics.DrawString(txt, smallFont, grayBrush, textPos)
+            End Using
+            smallFont.Dispose()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
