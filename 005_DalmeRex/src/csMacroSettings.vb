@@ -23,7 +23,7 @@ Public Class csMacroSettings
             Next
         End If
         ' The remote combo is sorted, so its first item is the alphabetically first key name.
-        cbo_MacEventRemote.Text = cbo_MacEventRemote.Items(0)
+        setFirstComboItem(cbo_MacEventRemote)
         setFirstComboItem(cbo_MacEventSensor)
         setFirstComboItem(cbo_MacEventAktor)
         setFirstComboItem(cbo_MacActionLicht)
@@ -34,10 +34,11 @@ Public Class csMacroSettings
         Lab_HilfeMacro.Text = "Mit Macros können mehrere Aktionen durch verschiedene Auslöser gestartet werden. " &
             "Optional kann an jede Aktion eine Bedingung Sonne und/oder Verzögerung geknüpft werden. Zum ändern der Einstellungen " &
             "klicken Sie auf ein Objekt in der Auflistung links und bearbeiten dann die Parameter rechts."
-        ' The combos showing the same actor list share one data source object.
-        cbo_MacEventSensor.DataSource = dataSourceSensorDigital
-        cbo_MacEventAktor.DataSource = dataSourceAktorEinAus
-        cbo_MacActionLicht.DataSource = dataSourceAktorEinAus
+        ' The combos showing the same list (here and on the light page) share one data source
+        ' object, each through a BindingSource of its own so that its selection stays its own.
+        cbo_MacEventSensor.DataSource = New BindingSource(dataSourceSensorDigital, Nothing)
+        cbo_MacEventAktor.DataSource = New BindingSource(dataSourceAktorEinAus, Nothing)
+        cbo_MacActionLicht.DataSource = New BindingSource(dataSourceAktorEinAus, Nothing)
         cbo_MacActionMotor.DataSource = dataSourceAktorMotor
         cbo_MacActionIRcmd.DataSource = dataSourceAktorIRcmd
         cbo_MacActionRadio.DataSource = dataSourceAktorRadio
@@ -548,11 +549,13 @@ Public Class csMacroSettings
                     node.SelectedImageIndex = _img
                 End If
             End If
-            TVMacro.EndUpdate()
-            TVMacro.Enabled = True
-
         Catch ex As Exception
             storeException(ex, Nothing)
+        Finally
+            If Not (IsNothing(TVMacro)) Then
+                TVMacro.EndUpdate()
+                TVMacro.Enabled = True
+            End If
         End Try
     End Sub
 

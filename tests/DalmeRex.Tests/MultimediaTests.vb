@@ -669,6 +669,18 @@ Public Class MultimediaTests
                       Assert.Equal("Sensor", f.TVMacro.Nodes(0).Nodes(0).Text)
                       Assert.Single(f.TVMacro.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode))
 
+                      Dim ctrl As New clSMController("CtrlM", "127.0.0.2", 1, True)
+                      ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "LA", .Port = 3, .Funktion = eAktorFunktion.OnOff, .Controller = ctrl})
+                      ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "LB", .Port = 4, .Funktion = eAktorFunktion.OnOff, .Controller = ctrl})
+                      SMController.Add(ctrl)
+                      refreshAktorDataSource()
+                      Application.DoEvents()
+                      Dim ev = f.ctlMacroSettings.cbo_MacEventAktor.SelectedIndex
+                      f.ctlMacroSettings.cbo_MacActionLicht.SelectedIndex = 2
+                      Application.DoEvents()
+                      SMController.Remove(ctrl)
+                      Assert.Equal(2, f.ctlMacroSettings.cbo_MacActionLicht.SelectedIndex)
+                      Assert.Equal(ev, f.ctlMacroSettings.cbo_MacEventAktor.SelectedIndex)
                       ' test run
                       f.ctlMacroSettings.btnTestMacro.PerformClick()
                       Assert.Contains("----Starte Macro Macro 1----", f.ctlMacroSettings.csLstMacAction.Text)
