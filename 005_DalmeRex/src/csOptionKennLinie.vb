@@ -3,6 +3,8 @@
 ''' </summary>
 Public Class csOptionKennLinie
 
+    Private selKennLinie As String = ""
+
 
 #Region "    Load Control"
     Private Sub csOptionKennLinie_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -31,6 +33,7 @@ Public Class csOptionKennLinie
         Try
             If Not String.IsNullOrEmpty(cbo_Kennlinie.Text) Then
                 csKennLinienViewer.PointList = SensorKennLinie(cbo_Kennlinie.Text).Items
+                selKennLinie = cbo_Kennlinie.Text
             End If
         Catch ex As Exception
             Call storeException(ex, Nothing)
@@ -44,15 +47,22 @@ Public Class csOptionKennLinie
             End If
             ' Only Enter commits the typed text as a new name.
             If e.KeyChar = vbCr Then
-                Dim skl As clSensorKennLinienListe = SensorKennLinie(cbo_Kennlinie.Text)
+                Dim skl As clSensorKennLinienListe = SensorKennLinie(selKennLinie)
                 Dim old As String = skl.Name
                 Dim New_ As String = cbo_Kennlinie.Text
+                ' A name that another curve already has would overwrite that curve.
+                If SensorKennLinie.ContainsKey(New_) AndAlso Not String.Equals(New_, selKennLinie, StringComparison.OrdinalIgnoreCase) Then
+                    MessageBox.Show("Name bereits vorhanden!")
+                    Exit Sub
+                End If
                 skl.Name = New_
-                SensorKennLinie(cbo_Kennlinie.Text) = skl
+                SensorKennLinie.Remove(selKennLinie)
+                SensorKennLinie(New_) = skl
                 Call updKennLinieList()
                 ' Refilling the list drops the current selection, so the new name is written back
                 ' into the box.
                 cbo_Kennlinie.Text = skl.Name
+                selKennLinie = New_
                 ' KennLinien is copied from the combo items, so it must run after the combo list
                 ' has been refilled.
                 Call updSensorKennLinieList()
@@ -97,7 +107,7 @@ Public Class csOptionKennLinie
             Call updKennLinieList()
             ' Changing the selection fires SelectedIndexChanged, which loads the new curve's empty
             ' point list into the viewer.
-            cbo_Kennlinie.SelectedIndex = cbo_Kennlinie.Items.Count - 1
+            cbo_Kennlinie.SelectedIndex = cbo_Kennlinie.Items.IndexOf(kl.Name)
             ' The curve exists only in memory until the save button calls writeRegSystem.
             btn_SaveKennlinie.Enabled = True
         Catch ex As Exception
@@ -113,6 +123,7 @@ Public Class csOptionKennLinie
             If MessageBox.Show("Kennlinie " & cbo_Kennlinie.Text & " löschen?", "Achtung", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 SensorKennLinie.Remove(cbo_Kennlinie.Text)
                 Call updKennLinieList()
+                Call updSensorKennLinieList()
                 csKennLinienViewer.Clear()
                 cbo_Kennlinie.Text = ""
                 btn_SaveKennlinie.Enabled = True
@@ -126,7 +137,14 @@ Public Class csOptionKennLinie
         Try
             Dim idx As Integer = cbo_Kennlinie.SelectedIndex
             ' Text typed into the box that matches no list entry gives -1, and nothing is saved.
-            If idx = -1 Then Exit Sub
+            ' An empty box (after a delete) still writes the stored curves.
+            If idx = -1 Then
+                If String.IsNullOrEmpty(cbo_Kennlinie.Text) Then
+                    btn_SaveKennlinie.Enabled = False
+                    Call writeRegSystem(False)
+                End If
+                Exit Sub
+            End If
             btn_SaveKennlinie.Enabled = False
 
             ' A new object replaces the stored entry under the same name and takes the viewer's

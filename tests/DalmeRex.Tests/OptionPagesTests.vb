@@ -316,4 +316,29 @@ Public Class OptionPagesTests
         End Try
     End Sub
 
+    ' A curve renamed on its page (new name typed, Enter) is kept under the new name only.
+    <Fact>
+    Public Sub Characteristic_curve_is_renamed()
+        If SensorKennLinie Is Nothing Then SensorKennLinie = New Dictionary(Of String, clSensorKennLinienListe)
+        SensorKennLinie.Remove("TestKL")
+        SensorKennLinie.Add("TestKL", New clSensorKennLinienListe("TestKL") With {.Items = New List(Of clSensorKennLinienPunkt)})
+        Try
+            RunUi(Sub()
+                      Dim page As New csOptionKennLinie
+                      Using f As New Form With {.ShowInTaskbar = False}
+                          f.Controls.Add(page)
+                          f.Show()
+                          Application.DoEvents()
+                          page.cbo_Kennlinie.SelectedIndex = page.cbo_Kennlinie.Items.IndexOf("TestKL")
+                          page.cbo_Kennlinie.Text = "TestKL2"
+                          page.GetType().GetMethod("cbo_Kennlinie_KeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(page, {page.cbo_Kennlinie, New KeyPressEventArgs(ChrW(13))})
+                      End Using
+                  End Sub)
+            Assert.True(SensorKennLinie.ContainsKey("TestKL2"))
+            Assert.False(SensorKennLinie.ContainsKey("TestKL"))
+        Finally
+            SensorKennLinie.Remove("TestKL") : SensorKennLinie.Remove("TestKL2")
+        End Try
+    End Sub
+
 End Class
