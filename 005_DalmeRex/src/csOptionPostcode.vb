@@ -249,7 +249,7 @@ Public Class csOptionPostcode
     '
     Private Sub read_Postcodes()
         Dim dataX() As String
-        Dim myStreamReader As StreamReader
+        Dim myStreamReader As StreamReader = Nothing
         Dim strFile As String
         Dim itemEntry As tPostCodes
         Dim strX() As String
@@ -289,6 +289,8 @@ Public Class csOptionPostcode
             myStreamReader.Close()
         Catch ex As Exception
             storeException(ex, Nothing)
+        Finally
+            If myStreamReader IsNot Nothing Then myStreamReader.Close()
         End Try
     End Sub
     '
