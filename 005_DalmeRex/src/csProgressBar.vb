@@ -136,7 +136,7 @@ Friend Class csProgressBar
                 Dim w As Int32 = PicBox.Width - 1
                 ' Fill width is the value's share of the range; with Minimum 0, Maximum 100, Value
                 ' 50 and a 300 px box, w is 299 and wv is CInt(149.5) = 150.
-                Dim wv As Int32 = CInt(m_Value / (m_Maximum - m_Minimum) * w)
+                Dim wv As Int32 = CInt((m_Value - m_Minimum) / (m_Maximum - m_Minimum) * w)
                 Dim h As Int32 = PicBox.Height - 1
                 Dim rect As New Rectangle(0, 0, w, h)
                 Dim rectv As New Rectangle(0, 0, wv, h)
@@ -156,12 +156,16 @@ Friend Class csProgressBar
                     CL = Color.FromArgb(GrayC, GrayC, GrayC)
                 End If
 
-                G.FillRectangle(New SolidBrush(m_BackColor), rect)
-                G.FillRectangle(New SolidBrush(CL), rectv)
+                Using bgBrush As New SolidBrush(m_BackColor), valBrush As New SolidBrush(CL)
+                    G.FillRectangle(bgBrush, rect)
+                    G.FillRectangle(valBrush, rectv)
+                End Using
 
                 If Not m_flatStyle Then
-                    G.FillRectangle(New Drawing2D.LinearGradientBrush(New PointF(0, 0), New PointF(0, rectG.Height), Color.FromArgb(225, Color.White), Color.FromArgb(125, Color.White)), rectG)
-                    G.FillRectangle(New Drawing2D.LinearGradientBrush(New PointF(0, 0), New PointF(0, rectG2.Height), Color.FromArgb(0, Color.White), Color.FromArgb(80, Color.Black)), rectG2)
+                    Using gb1 As New Drawing2D.LinearGradientBrush(New PointF(0, 0), New PointF(0, rectG.Height), Color.FromArgb(225, Color.White), Color.FromArgb(125, Color.White)), gb2 As New Drawing2D.LinearGradientBrush(New PointF(0, 0), New PointF(0, rectG2.Height), Color.FromArgb(0, Color.White), Color.FromArgb(80, Color.Black))
+                        G.FillRectangle(gb1, rectG)
+                        G.FillRectangle(gb2, rectG2)
+                    End Using
                     G.DrawRectangle(Pens.DarkGray, rect)
                 End If
 
@@ -169,7 +173,7 @@ Friend Class csProgressBar
                 If m_showValue Then
                     ' The backslash makes % a literal sign, so Format does not multiply by 100;
                     ' Value 42.4 with Maximum 100 shows "42 %".
-                    Dim str As String = Format(CInt(m_Value * 100 / m_Maximum), "0 \%")
+                    Dim str As String = Format(CInt((m_Value - m_Minimum) * 100 / (m_Maximum - m_Minimum)), "0 \%")
                     Dim fnt As Font = New Font("Arial", 11, FontStyle.Bold)
                     Dim rectM As SizeF = G.MeasureString(str, fnt)
                     Dim rectS As New PointF((PicBox.Width - rectM.Width) / 2, (PicBox.Height - rectM.Height) / 2)
@@ -178,6 +182,7 @@ Friend Class csProgressBar
                     ' The shadow is drawn first so the white text lands on top of it.
                     G.DrawString(str, fnt, Brushes.Black, rectS2)
                     G.DrawString(str, fnt, Brushes.White, rectS)
+                    fnt.Dispose()
                 End If
             End If
         Catch ex As Exception
