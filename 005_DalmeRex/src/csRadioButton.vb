@@ -94,13 +94,13 @@ Public Class csRadioButton
                     m_Value = value
 
                     ' Outside SystemBoot, OnClick raises Click, and csRadioButton_Click then runs
-                    ' RadioFunction as well as the call below.
+                    ' RadioFunction; during SystemBoot it is called directly below.
                     If m_Value Then
                         If Not SystemBoot Then
                             OnClick(EventArgs.Empty)
+                        Else
+                            RadioFunction(Me)
                         End If
-
-                        RadioFunction(Me)
                     Else
                         If Not SystemBoot Then
                             RaiseEvent Change(Me, Nothing)
@@ -255,7 +255,7 @@ Public Class csRadioButton
                 OnClick(Nothing)
             End If
         Catch ex As Exception
-
+            storeException(ex, Nothing)
         End Try
     End Sub
 
@@ -276,11 +276,15 @@ Public Class csRadioButton
                 ' Each redraw builds from the stored source bitmaps, so repeated redraws do not
                 ' stack the fading. A Nothing image leaves the previous picture in place.
                 If Not IsNothing(m_BackImage) Then
+                    Dim oldBack As Image = PicBox.BackgroundImage
                     PicBox.BackgroundImage = getTransparentImage(m_BackImage, opa)
+                    If oldBack IsNot Nothing AndAlso oldBack IsNot m_BackImage AndAlso oldBack IsNot PicBox.BackgroundImage Then oldBack.Dispose()
                 End If
 
                 If Not IsNothing(m_Image) Then
+                    Dim oldImg As Image = PicBox.Image
                     PicBox.Image = getTransparentImage(m_Image, opa)
+                    If oldImg IsNot Nothing AndAlso oldImg IsNot m_Image AndAlso oldImg IsNot PicBox.Image Then oldImg.Dispose()
                 End If
             End If
         Catch ex As Exception

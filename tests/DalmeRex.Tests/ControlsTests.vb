@@ -238,6 +238,24 @@ Public Class ControlsTests
               End Sub)
     End Sub
 
+    ' Selecting a csRadioButton from code clears its peer and raises Change once.
+    <Fact>
+    Public Sub RadioButton_ValueSelectsOneAndRaisesChangeOnce()
+        RunUi(Sub()
+                  SystemBoot = False
+                  Dim rb1 As New csRadioButton With {.Size = New Size(40, 40)}
+                  Dim rb2 As New csRadioButton With {.Size = New Size(40, 40), .Left = 50, .Value = True}
+                  Using f = Host(rb1)
+                      f.Controls.Add(rb2)
+                      Dim changes As Integer = 0
+                      AddHandler rb1.Change, Sub(s, e) changes += 1
+                      rb1.Value = True
+                      Assert.False(rb2.Value)
+                      Assert.Equal(1, changes)
+                  End Using
+              End Sub)
+    End Sub
+
     ' csColorPicker enables Set when only the brightness slider moved and sends the slider's value.
     <Fact>
     Public Sub ColorPicker_SendsTheNewBrightness()
