@@ -518,7 +518,7 @@ Partial Public Class csSchaltplanEditor
     ''' </summary>
     Private Sub DrawBodyBorder(g As Graphics, pt As PointF(), Zoom As Single, Color As Color)
         Try
-            Using p As New Pen(New SolidBrush(Color), Zoom / 2)
+            Using p As New Pen(Color, Zoom / 2)
                 For i As Integer = 0 To pt.Count - 2
                     g.DrawLine(p, pt(i), pt(i + 1))
                 Next

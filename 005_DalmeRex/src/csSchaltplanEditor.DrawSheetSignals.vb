@@ -65,8 +65,12 @@ Partial Public Class csSchaltplanEditor
                         gr2.AddLine(New PointF(BodyStart + (w + 2) * 10, BodyTop), New PointF(BodyStart + (w + 2) * 10, BodyBottom))
                     Next
 
-                    g.DrawPath(New Pen(Color.FromArgb(80, Color.White), CSng(0.6 * Zoom)), getZoomPath(gr1, Origin, Zoom))
-                    g.DrawPath(New Pen(Color.FromArgb(100, Color.White), CSng(1.2 * Zoom)), getZoomPath(gr2, Origin, Zoom))
+                    Using p1 As New Pen(Color.FromArgb(80, Color.White), CSng(0.6 * Zoom)), z1 As GraphicsPath = getZoomPath(gr1, Origin, Zoom)
+                        g.DrawPath(p1, z1)
+                    End Using
+                    Using p2 As New Pen(Color.FromArgb(100, Color.White), CSng(1.2 * Zoom)), z2 As GraphicsPath = getZoomPath(gr2, Origin, Zoom)
+                        g.DrawPath(p2, z2)
+                    End Using
                     gr1.Dispose()
                     gr2.Dispose()
 
@@ -83,12 +87,13 @@ Partial Public Class csSchaltplanEditor
             Dim FontStyle As FontStyle = FontStyle.Regular
             Dim Size As Single = 12
 
-            Dim LeftFramePen As New Pen(New SolidBrush(Color.FromArgb(50, 50, 50)), Zoom)
-            Dim RightFramePen As New Pen(New SolidBrush(Color.FromArgb(50, 50, 50)), 3 * Zoom)
+            Dim LeftFramePen As New Pen(Color.FromArgb(50, 50, 50), Zoom)
+            Dim RightFramePen As New Pen(Color.FromArgb(50, 50, 50), 3 * Zoom)
             Dim TextBrush As New SolidBrush(Color.FromArgb(50, 50, 50))
 
             Dim FramePath As New GraphicsPath
             Dim TextPath As New GraphicsPath
+            Try
             DrawZoomedObject(g, New Rectangle(BodyStart, BodyTop, BodyEnd - BodyStart, BodyBottom - BodyTop), LeftFramePen, Origin, Zoom)
             DrawZoomedObject(g, New Rectangle(FrameStart, FrameTop, FrameEnd - FrameStart, FrameBottom - FrameTop), RightFramePen, Origin, Zoom)
             ' The top and bottom bands get 8 numbered columns and the side bands get 6 lettered
@@ -149,11 +154,14 @@ Partial Public Class csSchaltplanEditor
             FramePath.AddLine(New PointF(CSng(FrameEnd - TitleSize.Width), CSng(FrameBottom - TitleSize.Height)), New PointF(FrameEnd, CSng(FrameBottom - TitleSize.Height)))
             DrawZoomedObject(g, FramePath, RightFramePen, Origin, Zoom)
 
+            Finally
             FramePath.Dispose()
             TextPath.Dispose()
             LeftFramePen.Dispose()
             RightFramePen.Dispose()
             TextBrush.Dispose()
+            FontFam.Dispose()
+            End Try
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -202,6 +210,8 @@ Partial Public Class csSchaltplanEditor
             g.FillPath(lb1, pa1)
             pa.Dispose()
             pa1.Dispose()
+            lb.Dispose()
+            lb1.Dispose()
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -306,14 +316,16 @@ Partial Public Class csSchaltplanEditor
     End Sub
     Private Overloads Sub Component_OutPortChanged(Component As clComponentObject, NetID As Integer, Value As Single, SignalType As eSignalType)
         ' ack is a Static local, so its count survives between calls and rises with each nested
-        ' call while a signal is still propagating. It drops again only when a call reaches its
-        ' end. Above 200, the call shows a message box and stops forwarding.
+        ' call while a signal is still propagating. It drops again when a call ends, on any
+        ' path. Above 200, the call shows a message box and stops forwarding.
         Static ack As Integer
         Dim ByPasser As Boolean
+        Dim counted As Boolean
         Try
             ' The status text shows the count from before this call's own increment.
             m_StatusStrip.Items(2).Text = "Prozesse: " & ack.ToString
             ack += 1
+            counted = True
             If ack > 200 Then
                 MessageBox.Show("Zu viele Aktionen, evtl. Endlosschleife eingebaut?", "Fehler", MessageBoxButtons.OK)
                 Exit Sub
@@ -356,10 +368,11 @@ Partial Public Class csSchaltplanEditor
                         Next
                     Next
             End Select
-            ack -= 1
             m_PicBox.Invalidate()
         Catch ex As Exception
             storeException(ex)
+        Finally
+            If counted Then ack -= 1
         End Try
     End Sub
     ''' <summary>
