@@ -19,7 +19,7 @@ Partial Public Class csSchaltplanEditor
             Dim rg As RectangleF
 
             ' Aligning needs at least two selected objects of any kind combined.
-            If (m_SelectedObjects.Components.Count + m_SelectedObjects.Strings.Count + m_SelectedObjects.TextBoxes.Count) < 2 Then Exit Sub
+            If (m_SelectedObjects.Components.Count + m_SelectedObjects.Strings.Count + m_SelectedObjects.TextBoxes.Count) < 2 Then gp.Dispose() : Exit Sub
             For i As Integer = 0 To m_SelectedObjects.Components.Count - 1
                 gp.AddPath(Sheets(curSheet).Component(m_SelectedObjects.Components(i)).BodyPath, False)
             Next i
@@ -208,8 +208,8 @@ Partial Public Class csSchaltplanEditor
     End Sub
 
     Private Function getObjectFromLocation(ByVal Location As PointF) As Object
+        Dim mp As New Pen(Brushes.Black, 20)
         Try
-            Dim mp As New Pen(Brushes.Black, 20)
             Dim gp As GraphicsPath
             Dim cp As clComponentPin
 
@@ -273,6 +273,8 @@ Partial Public Class csSchaltplanEditor
             mp.Dispose()
         Catch ex As Exception
             storeException(ex, Nothing)
+        Finally
+            mp.Dispose()
         End Try
         ' Returns Nothing when nothing is hit or when an exception is caught.
         Return Nothing
@@ -418,13 +420,14 @@ Partial Public Class csSchaltplanEditor
                 Next k
             Next i
             ' A pen width of 5 gives a wire hit band of about 2.5 units on each side of the line.
-            Dim p As New Pen(Color.Black, 5)
+            Using p As New Pen(Color.Black, 5)
             For i As Integer = 0 To Sheets(curSheet).Wire.Count - 1
                 Dim WO As clWireObject = Sheets(curSheet).Wire(i)
                 If WO.LinePath.IsOutlineVisible(m_SnapPoint, p) Then
                     Return True
                 End If
             Next i
+            End Using
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
