@@ -440,8 +440,18 @@ Partial Public Class csSchaltplanEditor
             Next
             Dim sNewSheetName As String = newSheet.Name
             ' The name is matched case-insensitively, the same way registry key names compare.
-            ' With 3 existing sheets a clash yields "Importiert 4".
-            If SheetAlreadyExists Then sNewSheetName = String.Format("Importiert {0}", Sheets.Count + 1)
+            ' With 3 existing sheets a clash yields "Importiert 4", or the next free number.
+            If SheetAlreadyExists Then
+                Dim n As Integer = Sheets.Count
+                Do
+                    n += 1
+                    sNewSheetName = String.Format("Importiert {0}", n)
+                    SheetAlreadyExists = False
+                    For Each s As clSheet In Sheets
+                        If s.Name.ToLower = sNewSheetName.ToLower Then SheetAlreadyExists = True
+                    Next
+                Loop While SheetAlreadyExists
+            End If
 
             ' The order matters. The imported objects are copied before the new sheet is added,
             ' and pasted only after CurrentSheet points at it, so the paste lands on the new sheet

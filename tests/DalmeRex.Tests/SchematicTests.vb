@@ -134,6 +134,10 @@ Public Class SchematicTests
                           Assert.Equal("LichtFlur", ed.Sheets(1).Component(1).AktorName)
                           Assert.Single(ed.Sheets(1).Wire)
                           Assert.Equal(ed.Sheets(1).Wire(0).NetID, ed.Sheets(1).Component(1).Inport(0).NetID)
+                          ' the fallback name is not one a sheet already has
+                          ed.Sheets(1).Name = "Importiert 3"
+                          Invoke(ed, "m_PicBox_DragDrop", ed.m_PicBox, New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {file}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                          Assert.Equal({"Blatt 1", "Importiert 3", "Importiert 4"}, ed.Sheets.Select(Function(s) s.Name).ToArray)
                       Finally
                           IO.File.Delete(file)
                       End Try
