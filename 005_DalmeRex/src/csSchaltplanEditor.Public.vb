@@ -445,17 +445,18 @@ Partial Public Class csSchaltplanEditor
             ' If drawing fails later, the partly drawn bitmap is returned.
             newImage = New Bitmap(SheetRect.Width, SheetRect.Height)
 
-            Dim gr = Graphics.FromImage(newImage)
-            gr.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-            ' Drawing order sets the overlap: text boxes, then components, then wires, then
-            ' strings on top. Origin 0 and scale 1 give an image the size of SheetRect.
-            DrawSheet(gr, curSheet, New PointF(0, 0), 1, False)
+            Using gr = Graphics.FromImage(newImage)
+                gr.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
+                ' Drawing order sets the overlap: text boxes, then components, then wires, then
+                ' strings on top. Origin 0 and scale 1 give an image the size of SheetRect.
+                DrawSheet(gr, curSheet, New PointF(0, 0), 1, False)
 
-            DrawTextBoxObjects(gr, Sheets(curSheet).TextBox, New PointF(0, 0), 1)
-            DrawComponentObjects(gr, Sheets(curSheet).Component, New PointF(0, 0), 1)
-            DrawWireObjects(gr, Sheets(curSheet).Wire, New PointF(0, 0), 1, False)
+                DrawTextBoxObjects(gr, Sheets(curSheet).TextBox, New PointF(0, 0), 1)
+                DrawComponentObjects(gr, Sheets(curSheet).Component, New PointF(0, 0), 1)
+                DrawWireObjects(gr, Sheets(curSheet).Wire, New PointF(0, 0), 1, False)
 
-            DrawStringObjects(gr, Sheets(curSheet).TextString, New PointF(0, 0), 1)
+                DrawStringObjects(gr, Sheets(curSheet).TextString, New PointF(0, 0), 1)
+            End Using
 
         Catch ex As Exception
             storeException(ex, Nothing)
