@@ -23,6 +23,9 @@ Partial Public Class csSchaltplanEditor
     Private m_Dragging As Boolean
     Private m_DraggingTimer As Timer
     Private m_DraggingImage As Bitmap
+    Private m_DragCursor As Cursor
+    Private m_DragCursorIcon As IntPtr = IntPtr.Zero
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     Public SheetRect As New Rectangle(0, 0, 1485, 1050)
     Private sheetView As Bitmap
     Private m_LastTabPressed As Boolean
@@ -351,7 +354,13 @@ Partial Public Class csSchaltplanEditor
             ' as the cursor only for library objects.
             If e.Effect = DragDropEffects.All Then
                 e.UseDefaultCursors = False
-                Cursor.Current = New Cursor(CType(m_DragDropImage, Bitmap).GetHicon)
+                Dim oldCursor As Cursor = m_DragCursor
+                Dim oldIcon As IntPtr = m_DragCursorIcon
+                m_DragCursorIcon = CType(m_DragDropImage, Bitmap).GetHicon
+                m_DragCursor = New Cursor(m_DragCursorIcon)
+                Cursor.Current = m_DragCursor
+                If oldCursor IsNot Nothing Then oldCursor.Dispose()
+                If oldIcon <> IntPtr.Zero Then DestroyIcon(oldIcon)
             End If
 
         Catch Exception As Exception
