@@ -357,7 +357,7 @@ Partial Public Class csSchaltplanEditor
                     ' Ctrl+Shift shows the magnifier, Ctrl alone the move cursor, anything else
                     ' the default cursor.
                     If Control.ModifierKeys = Keys.Shift + Keys.Control Then
-                        m_Cursor = New Cursor(My.Resources.Resources.Lupe.Handle)
+                        m_Cursor = LupeCursor
 
                     ElseIf Control.ModifierKeys = Keys.Control Then
                         m_Cursor = Cursors.SizeAll

@@ -7,6 +7,19 @@ Partial Public Class csSchaltplanEditor
 
 #Region "Deklarationen"
 
+    Private m_LupeIcon As Icon = Nothing
+    Private m_LupeCursor As Cursor = Nothing
+    ''' <summary>
+    ''' One magnifier cursor for all uses. The icon is kept with it, because the cursor does not
+    ''' own the icon's handle and the icon frees that handle when it is collected.
+    ''' </summary>
+    Private ReadOnly Property LupeCursor As Cursor
+        Get
+            If m_LupeCursor Is Nothing Then m_LupeIcon = My.Resources.Resources.Lupe : m_LupeCursor = New Cursor(m_LupeIcon.Handle)
+            Return m_LupeCursor
+        End Get
+    End Property
+
 #End Region
 
 #Region "Mouse Down + Enter + DoubleClick"
@@ -35,15 +48,16 @@ Partial Public Class csSchaltplanEditor
             If e.Button <> MouseButtons.Left Then Exit Sub
             If Me.Sheets.Count = 0 Then Exit Sub
             Me.m_MouseDownPosNoZoom = CType(e.Location, PointF)
-            Me.m_MouseDownPos = Point2Grid(getPointZoom(Me.m_MouseDownPosNoZoom, Me.m_Origin, Me.m_Zoom))
+            Me.m_MouseDownPosNoGrid = getPointZoom(Me.m_MouseDownPosNoZoom, Me.m_Origin, Me.m_Zoom)
+            Me.m_MouseDownPos = Point2Grid(Me.m_MouseDownPosNoGrid)
             ' A pen width of 20 lets a click within about 10 units either side of a wire count as
             ' a hit.
-            Dim PenCheck As Pen = New Pen(Brushes.Black, 20)
+            Using PenCheck As Pen = New Pen(Brushes.Black, 20)
 
             ' Hits are tested in this order: components, selected wires, text boxes, strings. The
             ' first hit wins, and a double click on empty space zooms to fit all objects.
             For i As Integer = 0 To Me.Sheets(curSheet).Component.Count - 1
-                If Me.Sheets(curSheet).Component(i).BodyPath.IsVisible(Me.m_MouseDownPos) Then
+                If Me.Sheets(curSheet).Component(i).BodyPath.IsVisible(Me.m_MouseDownPosNoGrid) Then
                     Dim tComp As clComponentObject = Me.Sheets(curSheet).Component(i)
                     If tComp.CompType = eCompType.Taster Then
                         Dim tOut As clComponentPin = tComp.Outport
@@ -77,20 +91,21 @@ Partial Public Class csSchaltplanEditor
             Next
 
             For i As Integer = 0 To Me.Sheets(curSheet).TextBox.Count - 1
-                If Me.Sheets(curSheet).TextBox(i).SelectPath.IsVisible(Me.m_MouseDownPos) Then
+                If Me.Sheets(curSheet).TextBox(i).SelectPath.IsVisible(Me.m_MouseDownPosNoGrid) Then
                     editProperties(Me.Sheets(curSheet).TextBox(i))
                     Exit Sub
                 End If
             Next
 
             For i As Integer = 0 To Me.Sheets(curSheet).TextString.Count - 1
-                If Me.Sheets(curSheet).TextString(i).StringPath.IsVisible(Me.m_MouseDownPos) Then
+                If Me.Sheets(curSheet).TextString(i).StringPath.IsVisible(Me.m_MouseDownPosNoGrid) Then
                     editProperties(Me.Sheets(curSheet).TextString(i))
                     Exit Sub
                 End If
             Next
 
             setZoomAllObjects(False, 1)
+            End Using
 
         Catch ex As Exception
             storeException(ex, Nothing)
@@ -264,7 +279,7 @@ Partial Public Class csSchaltplanEditor
                     ElseIf e.Button = MouseButtons.Right Then
 
                         If Control.ModifierKeys = Keys.Control Then
-                            Me.m_Cursor = New Cursor(My.Resources.Resources.Lupe.Handle)
+                            Me.m_Cursor = Me.LupeCursor
                             ' The zoom center is in drawing coordinates, screen / zoom - origin.
                             ' For example, screen (200,100), zoom 2 and origin (10,5) give
                             ' (90,45).

@@ -271,7 +271,7 @@ Partial Public Class csSchaltplanEditor
                     If ModifierKeys = Keys.Control Then             'zoom frame
                         m_Cursor = Cursors.SizeAll
                     ElseIf ModifierKeys = (Keys.Control Or Keys.Shift) Then 'zoom frame
-                        m_Cursor = New Cursor(My.Resources.Resources.Lupe.Handle)
+                        m_Cursor = LupeCursor
                     End If
                     ' Default text shows the unsnapped position and the zoom with two decimals. A
                     ' hit below replaces it.
@@ -456,7 +456,7 @@ ExitProc:
                     End If
                     ' Holding Ctrl at release shows the magnifier cursor.
                     If ModifierKeys = Keys.Control Then             'zoom frame
-                        m_Cursor = New Cursor(My.Resources.Resources.Lupe.Handle)
+                        m_Cursor = LupeCursor
                     Else                                            'default cursor
                         m_Cursor = Cursors.Default
                     End If
