@@ -263,6 +263,7 @@ Partial Public Class csSchaltplanEditor
                             m_PicBox.Invalidate()
                             ' Leaves before the status bar update, so the text stays unchanged
                             ' while a select frame is dragged.
+                            emptyPen.Dispose()
                             Exit Sub
                         End If
                     End If
@@ -322,6 +323,7 @@ Partial Public Class csSchaltplanEditor
                                         Else
                                             m_Cursor = Cursors.SizeNS
                                         End If
+                                        linePath.Dispose()
                                         Exit For
                                     End If
                                     linePath.Dispose()
@@ -532,6 +534,7 @@ ExitProc:
                 Graph.FillRectangle(sbb, m_SelectingBox)
                 Graph.DrawRectangle(sbp, m_SelectingBox)
                 sbp.Dispose()
+                sbb.Dispose()
             End If
 
             Select Case m_WorkingMode
