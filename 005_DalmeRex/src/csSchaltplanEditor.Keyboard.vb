@@ -353,7 +353,7 @@ Partial Public Class csSchaltplanEditor
 
             Select Case e.KeyCode
 
-                Case Keys.Shift, Keys.Control
+                Case Keys.ShiftKey, Keys.ControlKey
                     ' Ctrl+Shift shows the magnifier, Ctrl alone the move cursor, anything else
                     ' the default cursor.
                     If Control.ModifierKeys = Keys.Shift + Keys.Control Then
@@ -366,12 +366,11 @@ Partial Public Class csSchaltplanEditor
                         m_Cursor = Cursors.Default
                     End If
 
-                Case Keys.ControlKey
-                    If Me.m_WorkingMode = eWorkingMode.None Then
+                    If e.KeyCode = Keys.ControlKey AndAlso Me.m_WorkingMode = eWorkingMode.None Then
                         m_MouseDownPosNoZoom = m_MouseMovePosNoZoom
                         m_OriginOld = m_Origin
                         m_ZoomOld = m_Zoom
-                        m_ZoomCenter = New PointF(m_MouseDownPosNoZoom.X - m_Origin.X, m_MouseDownPosNoZoom.Y - m_Origin.Y)
+                        m_ZoomCenter = New PointF((m_MouseDownPosNoZoom.X / m_Zoom) - m_Origin.X, (m_MouseDownPosNoZoom.Y / m_Zoom) - m_Origin.Y)
                     End If
 
             End Select
