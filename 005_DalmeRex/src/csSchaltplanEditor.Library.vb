@@ -278,7 +278,7 @@ Partial Public Class csSchaltplanEditor
     Private Sub m_PicLib_MouseDoubleClick(sender As Object, e As EventArgs) Handles m_PicLib.DoubleClick
         Try
             ' A 4 px pen lets a double-click on or near a body's outline also count as a hit.
-            Dim Penis As New Pen(Brushes.Black, 4)
+            Using Penis As New Pen(Brushes.Black, 4)
 
             ' Deselection happens even when edit mode then refuses the insert.
             setAllSelectStatus(False)
@@ -294,6 +294,7 @@ Partial Public Class csSchaltplanEditor
                     ' one in the sheet's list, as added below. A second double-click drops it
                     ' before starting a new one.
                     Sheets(curSheet).Component.RemoveAt(Sheets(curSheet).Component.Count - 1)
+                    m_WorkingMode = eWorkingMode.None
 
                 Case eWorkingMode.DrawWire
                     newWireObject.Clear()
@@ -353,6 +354,7 @@ Partial Public Class csSchaltplanEditor
             Penis.Dispose()
             ' Repaints the schematic so the pending item shows.
             m_PicBox.Invalidate()
+            End Using
 
         Catch ex As Exception
             storeException(ex)
@@ -448,14 +450,21 @@ Partial Public Class csSchaltplanEditor
             Dim Image2Show As Image = New Bitmap(W, H)
             Dim g As Graphics = Graphics.FromImage(Image2Show)
             Dim tmpPath As New Drawing2D.GraphicsPath
-            g.SmoothingMode = SmoothingMode.AntiAlias
-            ' The line from the first inport to the outport widens the bounds so wire stubs fit.
-            ' Drawing at minus those bounds puts their top-left at 0,0.
-            tmpPath.AddPath(tmp.BodyPath, False)
-            'Add inport wires
-            tmpPath.AddLine(tmp.Inport(0).Location, tmp.Outport.Location)
-            Dim bVar As Rectangle = Rectangle.Round(tmpPath.GetBounds)
-            DrawSingleComponentObject(g, tmp, New PointF(-bVar.X, -bVar.Y), m_Zoom)
+            Try
+                g.SmoothingMode = SmoothingMode.AntiAlias
+                ' The line from the first inport to the outport widens the bounds so wire stubs fit.
+                ' Drawing at minus those bounds puts their top-left at 0,0.
+                tmpPath.AddPath(tmp.BodyPath, False)
+                'Add inport wires
+                tmpPath.AddLine(tmp.Inport(0).Location, tmp.Outport.Location)
+                Dim bVar As Rectangle = Rectangle.Round(tmpPath.GetBounds)
+                DrawSingleComponentObject(g, tmp, New PointF(-bVar.X, -bVar.Y), m_Zoom)
+            Catch
+                Image2Show.Dispose()
+                Throw
+            Finally
+                g.Dispose()
+            End Try
             tmpPath.Dispose()
             m_DragDropImage = Image2Show
             ' Booleans are lowercased because Boolean.ToString yields "True"/"False". The time
@@ -522,6 +531,7 @@ Partial Public Class csSchaltplanEditor
                     tmp.Dispose()
 
             End Select
+            g.Dispose()
 
         Catch ex As Exception
             storeException(ex)

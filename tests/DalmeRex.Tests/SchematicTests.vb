@@ -88,6 +88,19 @@ Public Class SchematicTests
                       Dim sensor = Drop(ed, eCompType.Sensor, 200, 200)
                       Dim aktor = Drop(ed, eCompType.Aktor, 500, 200)
                       Assert.Equal(2, ed.Sheets(0).Component.Count)
+                      ' a double-click on a library entry picks up a component, one on an empty spot of the
+                      ' library drops it again; a further one leaves the placed components alone
+                      Dim libY = CInt(ed.GetType.GetField("m_LibY", Flags).GetValue(ed))
+                      Dim libDoubleClick = Sub(pt As PointF)
+                                               Raise(ed.m_PicLib, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 2, CInt(pt.X), CInt(pt.Y) + libY, 0))
+                                               Raise(ed.m_PicLib, "OnDoubleClick", EventArgs.Empty)
+                                           End Sub
+                      Dim libBounds = ed.getLibComps.First.BodyPath.GetBounds
+                      libDoubleClick(New PointF(libBounds.X + libBounds.Width / 2, libBounds.Y + libBounds.Height / 2))
+                      Assert.Equal(3, ed.Sheets(0).Component.Count)
+                      libDoubleClick(New PointF(1, 1))
+                      libDoubleClick(New PointF(1, 1))
+                      Assert.Equal(2, ed.Sheets(0).Component.Count)
                       sensor.SensorName = "TempInnen"
                       aktor.AktorName = "LichtFlur"
 
