@@ -98,6 +98,9 @@ Partial Public Class csSchaltplanEditor
             g.FillPath(m_LibScrollBarSliderBrush, m_LibScrollBar)
             g.FillPath(Transparent, m_LibScrollBarSlider)
 
+            m_LibScrollBarSliderBrush.Dispose()
+            Transparent.Dispose()
+
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
@@ -413,7 +416,9 @@ Partial Public Class csSchaltplanEditor
                             Case ".gif"
                                 Img.Save(Filename, ImageFormat.Gif)
                         End Select
+                        Img.Dispose()
                     End If
+                    fb.Dispose()
 
                 Case eSchTools.tsUndo
                     If m_EditMode Then
@@ -629,6 +634,8 @@ Partial Public Class csSchaltplanEditor
 
                     g.DrawString(TextStr, ToolFont, FgrndBrush, PtOutline)
                     g.DrawString(TextStr, ToolFont, BgrndBrush, P)
+                    FgrndBrush.Dispose()
+                    BgrndBrush.Dispose()
                 End If
             Next
 
