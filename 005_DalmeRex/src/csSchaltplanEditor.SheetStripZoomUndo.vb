@@ -29,6 +29,12 @@ Partial Public Class csSchaltplanEditor
 
             SheetStripTextLength = 0
 
+            For Each pa As GraphicsPath In SheetStripRectPath
+                pa.Dispose()
+            Next
+            For Each pa As GraphicsPath In SheetStripTextPath
+                pa.Dispose()
+            Next
             SheetStripRectPath.Clear()
             SheetStripTextPath.Clear()
 
@@ -74,6 +80,8 @@ Partial Public Class csSchaltplanEditor
             Next
 
             SheetStripTextBottom = y + 22
+
+            SheetStripFontReg.Dispose()
 
             m_PicSheet.Invalidate()
 
@@ -229,10 +237,14 @@ Partial Public Class csSchaltplanEditor
 
             Next
 
+            FillBrush.Dispose()
+            FillBrushSel.Dispose()
+
             If SheetStripTextLength + UndoLimit > m_PicSheet.Height Then
                 Dim FontSize As Integer = 14
                 Dim scrlFont As New Font("Arial", FontSize, FontStyle.Bold)
                 Dim scrlPosition As Integer = m_PicSheet.Width / 2 - FontSize / 2
+                scrlFont.Dispose()
             End If
 
 
@@ -249,9 +261,11 @@ Partial Public Class csSchaltplanEditor
 
         ' A change in height changes the allowed scroll range, so the offset is clamped again
         ' after the rebuild.
-        setLimit(SheetStripYPos, 0 - (SheetStripTextLength + UndoLimit - m_PicSheet.Height), 0)
+        setLimit(SheetStripYPos, 0 - (SheetStripTextLength - m_PicSheet.Height), 0)
 
         If SheetStripYPos > 0 Then SheetStripYPos = 0
+
+        SheetStripUpdate()
 
 
     End Sub
