@@ -82,6 +82,7 @@ Partial Public Class csSchaltplanEditor
 
             ' The body is filled before the border, images and texts so they paint over it.
             g.FillPath(BodyBrush, c.BodyPath)
+            BodyBrush.Dispose()
 
             If c.isLibComp Then
                 DrawUsageCount(g, rec, Zoom, c.UsageCount)
@@ -245,6 +246,8 @@ Partial Public Class csSchaltplanEditor
             c.Dispose()
             Font1.Dispose()
             Font2.Dispose()
+            Font4.Dispose()
+            brush1.Dispose()
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -347,6 +350,7 @@ Partial Public Class csSchaltplanEditor
             Dim pa3 As PointF = New PointF(xm, pt0Z.Y + dxx3)
             g.FillPolygon(Brushes.White, {pa1, pa2, pa3})
             FontPin.Dispose()
+            Path.Dispose()
             wpOff1.Dispose()
             wpOn1.Dispose()
             wpMeas.Dispose()
@@ -448,6 +452,8 @@ Partial Public Class csSchaltplanEditor
 
             wp.Dispose()
             wpSelect.Dispose()
+            br.Dispose()
+            Font6.Dispose()
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -488,6 +494,8 @@ Partial Public Class csSchaltplanEditor
             End If
 
             Font1.Dispose()
+            BodyBrush.Dispose()
+            TextBrush.Dispose()
             ob.Dispose()
         Catch ex As Exception
             storeException(ex)
@@ -506,8 +514,10 @@ Partial Public Class csSchaltplanEditor
               New PointF(BodyRec.Right, BodyRec.Top),
               New PointF(BodyRec.Right, BodyRec.Bottom),
               New PointF(BodyRec.Left, BodyRec.Bottom)}
-            g.DrawLines(New Pen(New SolidBrush(LightColor), Zoom / 2), ptsLight)
-            g.DrawLines(New Pen(New SolidBrush(DarkColor), Zoom / 2), ptsDark)
+            Using pl As New Pen(LightColor, Zoom / 2), pd As New Pen(DarkColor, Zoom / 2)
+                g.DrawLines(pl, ptsLight)
+                g.DrawLines(pd, ptsDark)
+            End Using
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -538,6 +548,8 @@ Partial Public Class csSchaltplanEditor
             ' body.
             Dim ptUsage As PointF = New PointF(BodyRec.Left + 1, BodyRec.Top + 1)
             g.DrawString($"({UsageCount})", FontUsage, BrushUsage, ptUsage)
+            FontUsage.Dispose()
+            BrushUsage.Dispose()
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -571,8 +583,11 @@ Partial Public Class csSchaltplanEditor
             g.DrawString(S.Text, f, brush2, p)
             If S.Selected Then
                 g.DrawPath(Pens.White, gp)
-                gp.Dispose()
             End If
+            gp.Dispose()
+            f.Dispose()
+            brush1.Dispose()
+            brush2.Dispose()
 
         Catch ex As Exception
             storeException(ex)
