@@ -27,8 +27,10 @@ Partial Public Class csSchaltplanEditor
 
             Dim CompPos As PointF
             If CompBuffer.Count > 0 Then
-                CompPos = Point2Grid(CompBuffer(0).Location)
-                SnapOffset = New SizeF(CompPos.X - CompBuffer(0).Location.X, CompPos.Y - CompBuffer(0).Location.Y)
+                Dim RawPos As New PointF(CompBuffer(0).PrevPos.X + m_MouseMovePos.X - m_MouseCopyPos.X,
+                                         CompBuffer(0).PrevPos.Y + m_MouseMovePos.Y - m_MouseCopyPos.Y)
+                CompPos = Point2Grid(RawPos)
+                SnapOffset = New SizeF(CompPos.X - RawPos.X, CompPos.Y - RawPos.Y)
             ElseIf TextBoxBuffer.Count > 0 Then
                 Dim nCompPos As PointF = Point2Grid(TextBoxBuffer(0).Location)
                 SnapOffset = New SizeF(nCompPos.X - TextBoxBuffer(0).Location.X,
@@ -103,8 +105,8 @@ Partial Public Class csSchaltplanEditor
                     Changed = True
                     ' The baseline is a clone, so later edits to LinePath leave it unchanged. Only
                     ' wires that changed are smoothed.
-                    Wire.PrevLinePath = CType(Wire.LinePath.Clone(), GraphicsPath)
                     Wire.Smooth()
+                    Wire.PrevLinePath = CType(Wire.LinePath.Clone(), GraphicsPath)
                     Sheets(curSheet).Wire(N) = Wire
                 End If
             Next
@@ -158,6 +160,7 @@ Partial Public Class csSchaltplanEditor
                 Wire.Selected = Wire.LinePath.IsOutlineVisible(Location, myPen)
                 Sheets(curSheet).Wire(N) = Wire
             Next
+            myPen.Dispose()
 
             For N As Integer = 0 To Sheets(curSheet).TextBox.Count - 1
                 Dim TB As clTextBoxObject = Sheets(curSheet).TextBox(N)
@@ -306,7 +309,7 @@ Partial Public Class csSchaltplanEditor
             }
             'find segment that we touched to create connection point
             For I As Integer = 0 To wo.LinePath.PointCount - 2
-                Dim gp As New GraphicsPath
+                Using gp As New GraphicsPath
                 gp.AddLine(wo.LinePath.PathPoints(I), wo.LinePath.PathPoints(I + 1))
                 If gp.IsOutlineVisible(m_SnapPoint, myPen) Then
                     If I < wo.LinePath.PointCount / 2 Then
@@ -324,7 +327,9 @@ Partial Public Class csSchaltplanEditor
                     End If
                     Exit For
                 End If
+                End Using
             Next
+            myPen.Dispose()
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
