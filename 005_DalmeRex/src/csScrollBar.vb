@@ -17,6 +17,7 @@ Friend Class csScrollBar
     Private m_ScrollBarLength As Single = 0.1
     Private m_Opacity As Single = 1
     Private m_MouseDownPos As Point
+    Private m_MouseDownValue As Integer
     Public Event Change(sender As Object)
 
     Public Sub New()
@@ -127,13 +128,16 @@ Friend Class csScrollBar
     Private Sub Pic_MouseDown(sender As Object, e As MouseEventArgs) Handles Pic.MouseDown
         ' Stored so the drag distance is measured from where the button went down.
         m_MouseDownPos = e.Location
+        m_MouseDownValue = m_Value
     End Sub
 
     Private Sub Pic_MouseMove(sender As Object, e As MouseEventArgs) Handles Pic.MouseMove
-        If e.Button = MouseButtons.Left Then
-            ' Value becomes the pixel distance from the press point and bypasses the Value setter,
+        If e.Button = MouseButtons.Left AndAlso m_Enabled Then
+            ' Value moves by the drag distance scaled to the Min to Max span and bypasses the Value setter,
             ' so the repaint is requested here.
-            m_Value = e.X - m_MouseDownPos.X
+            Dim Travel As Single = (Pic.Width - 4) * (1 - m_ScrollBarLength)
+            If Travel > 0 Then m_Value = m_MouseDownValue + CInt((e.X - m_MouseDownPos.X) * (m_Max - m_Min) / Travel)
+            m_Value = Math.Max(m_Min, Math.Min(m_Max, m_Value))
             Pic.Invalidate()
             RaiseEvent Change(Me)
         End If
@@ -148,15 +152,16 @@ Friend Class csScrollBar
             ' BackColor paints as opaque white at Opacity 1.
             Pic.BackColor = Color.FromArgb(CInt(m_Opacity * 255), m_BackColor)
             With e.Graphics
-                Dim Brush = New SolidBrush(Color.FromArgb(CInt(m_Opacity * 255), m_ForeColor))
+                Using Brush As New SolidBrush(Color.FromArgb(CInt(m_Opacity * 255), m_ForeColor))
                 ' Four pixels leave a two-pixel margin on each side, matching the rectangle's top
                 ' of 2 and height minus 4.
                 W = (Pic.Width - 4) * m_ScrollBarLength
                 ' Offset spreads the free travel over the Min to Max span: with width 166, length
                 ' 0.1 and Value 5 of 0 to 10, W is 16.2 and P is 72.9. Max must differ from Min.
-                P = (Pic.Width - 4 - W) * m_Value / (m_Max - m_Min)
+                P = (Pic.Width - 4 - W) * (m_Value - m_Min) / (m_Max - m_Min)
                 Dim r As New RectangleF(P, 2, W, Pic.Height - 4)
                 .FillRectangle(Brush, r)
+                End Using
             End With
         Catch ex As Exception
             storeException(ex, Nothing)
