@@ -150,9 +150,9 @@ Friend Class csShowLimit
             Dim zero As Integer
             Dim p As String
 
-            ' Format pattern, e.g. DecPlace 2 and Ext " mm" give "0.00 mm"; DecPlace 0 gives "0"
-            ' plus Ext.
-            p = "0" & If(m_DecPlace > 0, ".", "") & New String("0"c, m_DecPlace) & m_Ext
+            ' Format pattern, e.g. DecPlace 2 gives "0.00"; DecPlace 0 gives "0". Ext is appended
+            ' to the formatted text.
+            p = "0" & If(m_DecPlace > 0, ".", "") & New String("0"c, m_DecPlace)
 
             Dim p1 As New Pen(m_LeftColor, 1), p2 As New Pen(m_RightColor, 1)
             Dim pM As New Pen(m_SplitterColor, 2)
@@ -215,7 +215,7 @@ Friend Class csShowLimit
                 Case eShowCaptionType.ShowValue
                     ' Rounded to the pattern, with a comma decimal separator replaced by a point
                     ' so the caption reads the same under any culture.
-                    Dim s = Replace(Format(m_Value, p), ",", ".")
+                    Dim s = Replace(Format(m_Value, p), ",", ".") & m_Ext
                     Dim z As SizeF = g.MeasureString(s, Font)
                     Dim pf As PointF = New Point(CType((PicBox.Width - z.Width) / 2, Integer), CType((PicBox.Height - z.Height) / 2, Integer))
 
@@ -224,6 +224,14 @@ Friend Class csShowLimit
                 Case eShowCaptionType.ShowNone
                     'nothing to do
             End Select
+
+            p1.Dispose()
+            p2.Dispose()
+            pM.Dispose()
+            b1.Dispose()
+            b2.Dispose()
+            c1.Dispose()
+            c2.Dispose()
 
         Catch ex As Exception
             storeException(ex, Nothing)
