@@ -498,7 +498,9 @@ Public Class csSlider
             End If
 
             ' Draw background layer for contrast
-            g.FillRectangle(New SolidBrush(Color.FromArgb(20, Color.White)), New Rectangle(0, 0, SliderArea.Width, SliderArea.Height))
+            Using bgBrush As New SolidBrush(Color.FromArgb(20, Color.White))
+                g.FillRectangle(bgBrush, New Rectangle(0, 0, SliderArea.Width, SliderArea.Height))
+            End Using
 
             ' Draw slider track
             If m_ShowTrackLine Then
@@ -545,7 +547,7 @@ Public Class csSlider
             Dim o As Integer = If(Enabled, 255, CInt(255 * m_Opacity))
 
             ' Fill rounded rectangle with subtle highlight to shadow gradient
-            Using br As New LinearGradientBrush(rect, Color.FromArgb(220, 220, 220), Color.FromArgb(120, 120, 120), m)
+            Using br As New LinearGradientBrush(rect, Color.FromArgb(o, 220, 220, 220), Color.FromArgb(o, 120, 120, 120), m)
                 Using p As New GraphicsPath()
                     ' Build rounded rectangle path manually (works on all .NET versions)
                     p.AddArc(rect.X, rect.Y, radius, radius, 180, 90)
@@ -574,12 +576,16 @@ Public Class csSlider
                 Dim spt As New PointF(pt.X - sz.Width / 2, pt.Y - sz.Height / 2)
 
                 ' Draw shadow
-                g.DrawString(slidervalue, Me.Font, New SolidBrush(txtColor),
-                                      spt.X + 1, spt.Y + 1)
+                Using shadowBrush As New SolidBrush(txtColor)
+                    g.DrawString(slidervalue, Me.Font, shadowBrush,
+                                          spt.X + 1, spt.Y + 1)
+                End Using
 
                 ' Draw text
-                g.DrawString(slidervalue, Me.Font, New SolidBrush(Color.FromArgb(o, Me.ForeColor)),
-                                      spt)
+                Using textBrush As New SolidBrush(Color.FromArgb(o, Me.ForeColor))
+                    g.DrawString(slidervalue, Me.Font, textBrush,
+                                          spt)
+                End Using
             End If
 
         Catch ex As Exception
@@ -590,7 +596,7 @@ Public Class csSlider
     Private Sub DrawBorder(rect As Rectangle, radius As Integer, opacity As Integer, g As Graphics)
         Try
             ' Draw outer highlight border
-            Using p As New Pen(New SolidBrush(Color.FromArgb(opacity, 220, 220, 220)), 1)
+            Using p As New Pen(Color.FromArgb(opacity, 220, 220, 220), 1)
                 Using gp As New GraphicsPath
                     ' Light arcs along the top-left and dark arcs along the bottom-right give a
                     ' raised look. The 45° arcs split the two corners where the colours meet.
@@ -602,7 +608,7 @@ Public Class csSlider
             End Using
 
             ' Draw inner shadow border
-            Using p As New Pen(New SolidBrush(Color.FromArgb(opacity, 40, 40, 40)), 1)
+            Using p As New Pen(Color.FromArgb(opacity, 40, 40, 40), 1)
                 Using gp As New GraphicsPath
                     gp.AddArc(rect.Right - radius, rect.Top, radius, radius, 315, 45)
                     gp.AddArc(rect.Right - radius, rect.Bottom - radius, radius, radius, 0, 90)
@@ -624,8 +630,8 @@ Public Class csSlider
                 Dim totalSeconds As Integer = CInt(m_Value)
                 Dim ts As TimeSpan = TimeSpan.FromSeconds(totalSeconds)
 
-                If ts.Hours > 0 Then
-                    Return ts.ToString("h\:mm\:ss") & m_Extention
+                If ts.TotalHours >= 1 Then
+                    Return CInt(Math.Floor(ts.TotalHours)).ToString(Me.glob) & ts.ToString("\:mm\:ss") & m_Extention
                 Else
                     Return ts.ToString("m\:ss") & m_Extention
                 End If
