@@ -31,10 +31,10 @@ Public Class csSliderButton
             ' The timer is stopped before the Enabled check, so a control disabled mid-press stops
             ' repeating.
             m_ClickTimer.Stop()
+            m_MouseButtonPressed = False
             If Not m_Enabled Then Exit Sub
             m_SliderMoving = False
             m_SliderPosOld = m_SliderPos
-            m_MouseButtonPressed = False
             PicBox.Invalidate()
             ' Focus goes back to the hidden text box so the keyboard keeps working after a mouse
             ' action.
@@ -88,10 +88,10 @@ Public Class csSliderButton
             ' left edge, using the position saved on MouseDown.
             Dim newSliderPos As Single = (m_SliderPosOld + e.X) - m_MouseDownPos.X
             ' Turns the dragged pixel position back into a value. Example at 250x70 with a thumb
-            ' 100 wide and margin 5: the span is 250 - 100 - 10 - 70 = 70 px for the range 0..100,
-            ' so a position of 105 gives (105 - 70) / 70 * 100 = 50. setValue then snaps and
-            ' limits the result.
-            Dim newValue As Single = ((newSliderPos - PicBox.Height) / (PicBox.Width - m_SliderSize.Width - 2 * m_SliderMargin - PicBox.Height) * (m_Max - m_Min)) + m_Min
+            ' 100 wide and margin 5: the slider area starts at 74 and is 175 px wide, so the span
+            ' is 175 - 100 - 10 = 65 px for the range 0..100, and a position of 139 gives
+            ' (139 - 74) / 65 * 100 = 100. setValue then snaps and limits the result.
+            Dim newValue As Single = ((newSliderPos - PicBox.Height - 4) / (m_SliderArea.Width - m_SliderSize.Width - 2 * m_SliderMargin) * (m_Max - m_Min)) + m_Min
             If setValue(newValue) Then
                 RaiseEvent MouseMove(Me, e)
             End If
@@ -146,15 +146,20 @@ Public Class csSliderButton
             Dim ShadowDif As Single = TextSize.Height / 15
             Dim c1 As Color = Color.FromArgb(opacity, 200, 200, 200)
             Dim c2 As Color = Color.FromArgb(opacity, 100, 100, 100)
-            g.FillRectangle(New SolidBrush(Color.FromArgb(20, Color.White)), m_SliderArea)
-            Dim GradBrush As New LinearGradientBrush(SliderBounds, c1, c2, 80)
-            g.FillPath(GradBrush, m_SliderPath)
-            Dim LightPen As New Pen(New SolidBrush(Color.FromArgb(opacity * 0.75, 220, 220, 220)), 1)
-            Dim DarkPen As New Pen(New SolidBrush(Color.FromArgb(opacity * 0.75, 40, 40, 40)), 1)
-            g.DrawPath(LightPen, m_LightBorderPath)
-            g.DrawPath(DarkPen, m_DarkBorderPath)
-            g.DrawString(m_ValueString, m_TextFont, New SolidBrush(ShadowColor), New PointF(TextPoint.X + ShadowDif, TextPoint.Y + ShadowDif))
-            g.DrawString(m_ValueString, m_TextFont, New SolidBrush(Color.FromArgb(opacity, Me.ForeColor)), TextPoint)
+            Using AreaBrush As New SolidBrush(Color.FromArgb(20, Color.White))
+                g.FillRectangle(AreaBrush, m_SliderArea)
+            End Using
+            Using GradBrush As New LinearGradientBrush(SliderBounds, c1, c2, 80)
+                g.FillPath(GradBrush, m_SliderPath)
+            End Using
+            Using LightPen As New Pen(Color.FromArgb(opacity * 0.75, 220, 220, 220), 1), DarkPen As New Pen(Color.FromArgb(opacity * 0.75, 40, 40, 40), 1)
+                g.DrawPath(LightPen, m_LightBorderPath)
+                g.DrawPath(DarkPen, m_DarkBorderPath)
+            End Using
+            Using ShadowBrush As New SolidBrush(ShadowColor), TextBrush As New SolidBrush(Color.FromArgb(opacity, Me.ForeColor))
+                g.DrawString(m_ValueString, m_TextFont, ShadowBrush, New PointF(TextPoint.X + ShadowDif, TextPoint.Y + ShadowDif))
+                g.DrawString(m_ValueString, m_TextFont, TextBrush, TextPoint)
+            End Using
             If Not IsNothing(m_Image) Then
                 g.DrawImage(If(m_Enabled, m_Image, getTransparentImage(m_Image, m_Opacity)), 0, 0, PicBox.Height, PicBox.Height)
             End If
@@ -203,10 +208,9 @@ Public Class csSliderButton
                 newValue = Int(newValue / m_Dif) * m_Dif
                 setLimit(newValue, m_Min, m_Max)
                 m_SliderPos = PicBox.Height + 4 + ((newValue - m_Min) / dif * (m_SliderArea.Width - m_SliderSize.Width - 2 * m_SliderMargin))
-                ' The unit suffix is joined into the format string, so any custom-format
-                ' characters in it (0, #, %, .) are read as format codes, not text. The replace
-                ' turns every comma into a dot, including commas in the suffix.
-                m_ValueString = Replace(Format(newValue, m_ValueFormat & m_Extention), ",", ".")
+                ' The unit suffix is appended as plain text after formatting. The replace turns
+                ' every comma in the formatted number into a dot.
+                m_ValueString = Replace(Format(newValue, m_ValueFormat), ",", ".") & m_Extention
                 ' Returns True only when the snapped value differs. Force redraws and rebuilds the
                 ' thumb even when the value is unchanged, for example after a resize or a new
                 ' suffix.
@@ -372,7 +376,7 @@ Public Class csSliderButton
             Return m_Value
         End Get
         Set(ByVal newValue As Single)
-            If setValue(newValue) Then
+            If setValue(newValue) AndAlso m_MouseButtonPressed Then
                 If Not SystemBoot Then RaiseEvent Change(Me)
             End If
         End Set
@@ -412,8 +416,9 @@ Public Class csSliderButton
         End Get
         Set(ByVal newValue As Integer)
             m_Min = newValue
-            ' Re-snaps and re-limits the current value to the new range without forcing a redraw.
-            setValue(m_Value)
+            ' Re-snaps and re-limits the current value to the new range. The thumb is rebuilt
+            ' even when the value stays the same.
+            If Not setValue(m_Value) Then updateSlider()
         End Set
     End Property
 
@@ -423,7 +428,7 @@ Public Class csSliderButton
         End Get
         Set(ByVal newValue As Integer)
             m_Max = newValue
-            setValue(m_Value)
+            If Not setValue(m_Value) Then updateSlider()
         End Set
     End Property
 
