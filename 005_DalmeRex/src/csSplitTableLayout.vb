@@ -192,8 +192,8 @@ Public Class csSplitTableLayout
 
     ''' <summary>
     ''' Marks boundaries that must not respond to the mouse. A drag needs a Percent track on each
-    ''' side, so boundaries with no Percent track after them, or tables with fewer than two, are
-    ''' excluded.
+    ''' side, so boundaries with no Percent track before or after them, or tables with fewer than
+    ''' two, are excluded.
     ''' </summary>
     Private Sub setFixedColumnsRows()
         Try
@@ -215,6 +215,12 @@ Public Class csSplitTableLayout
                         If .Item(j).SizeType = SizeType.Percent Then rightHasPct = True
                     Next
                     If Not rightHasPct Then m_fixedColumns.Add(i)
+                    ' all columns up to and including this one are Absolute
+                    Dim leftHasPct As Boolean = False
+                    For j = 0 To i
+                        If .Item(j).SizeType = SizeType.Percent Then leftHasPct = True
+                    Next
+                    If Not leftHasPct Then m_fixedColumns.Add(i)
                     ' Only ever one percent column at most?  Then all are fixed.
                     If pctCount < 2 Then m_fixedColumns.Add(i)
                 Next
@@ -229,6 +235,11 @@ Public Class csSplitTableLayout
                         If .Item(j).SizeType = SizeType.Percent Then belowHasPct = True
                     Next
                     If Not belowHasPct Then m_fixedRows.Add(i)
+                    Dim aboveHasPct As Boolean = False
+                    For j = 0 To i
+                        If .Item(j).SizeType = SizeType.Percent Then aboveHasPct = True
+                    Next
+                    If Not aboveHasPct Then m_fixedRows.Add(i)
                     ' Only ever one percent row at most?  Then all are fixed.
                     If pctCount < 2 Then m_fixedRows.Add(i)
                 Next
@@ -503,7 +514,7 @@ Public Class csSplitTableLayout
     End Sub
 
     Private Sub csSplitTableLayout_LostFocus(sender As Object, e As EventArgs) Handles Me.LostFocus
-        MyBase.OnMouseUp(New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        OnMouseUp(New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
     Public Class LayoutData
         Public Property X As Integer()
