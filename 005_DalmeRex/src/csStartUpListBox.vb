@@ -14,8 +14,10 @@ Public Class csStartUpListBox
 
             m_Items.Add(Text)
 
-            ' Only the last twenty messages are kept, and the oldest is dropped first.
-            If m_Items.Count > 20 Then m_Items.RemoveAt(0)
+            ' Only as many messages as fit in the box are kept, and the oldest is dropped first.
+            While m_Items.Count > 0 AndAlso m_Items.Count > m_maxItemCount
+                m_Items.RemoveAt(0)
+            End While
 
             PicBox.Invalidate()
 
@@ -29,6 +31,7 @@ Public Class csStartUpListBox
     Sub Clear()
 
         m_Items.Clear()
+        PicBox.Invalidate()
 
     End Sub
 
@@ -67,8 +70,12 @@ Public Class csStartUpListBox
             Dim g As Graphics = e.Graphics
 
             ' The faint white is drawn first so that the yellow lies over it.
-            g.DrawString(m_LogoString, m_LogoFont, New SolidBrush(Color.FromArgb(60, Color.White)), m_LogoPos1)
-            g.DrawString(m_LogoString, m_LogoFont, New SolidBrush(Color.FromArgb(175, Color.Yellow)), m_LogoPos2)
+            Using whiteBrush As New SolidBrush(Color.FromArgb(60, Color.White))
+                g.DrawString(m_LogoString, m_LogoFont, whiteBrush, m_LogoPos1)
+            End Using
+            Using yellowBrush As New SolidBrush(Color.FromArgb(175, Color.Yellow))
+                g.DrawString(m_LogoString, m_LogoFont, yellowBrush, m_LogoPos2)
+            End Using
 
             For idx As Integer = 0 To m_Items.Count - 1
 
