@@ -35,6 +35,7 @@ Friend Class csSunViewer
     Private m_MouseDownPos As Point
     Private m_OldSunAzimut As Single
     Private m_OldSunHeight As Single
+    Private m_ValueShown As Boolean
 
     ''' <summary>
     ''' One animated picture, slid horizontally by a timer between its laid-out place and 500 pixels
@@ -210,6 +211,7 @@ Friend Class csSunViewer
                 m_GraphicObject(3)?.Show(MaxVal < 40000 And DayImg)
                 m_GraphicObject(4)?.Show(MaxVal < 60000 And DayImg)
                 m_GraphicObject(5)?.Show(MaxVal < 80000 And DayImg)
+                m_ValueShown = True
 
                 m_PicBox.Invalidate()
 
@@ -347,17 +349,20 @@ Friend Class csSunViewer
         Try
 
             If m_PicBox IsNot Nothing Then
-                Dim G As Graphics = m_PicBox.CreateGraphics
+                Using G As Graphics = m_PicBox.CreateGraphics
 
                 ' Textgrößen ermitteln
+                m_SunDirFont?.Dispose()
                 m_SunDirFont = New Font(Me.Font.FontFamily, 7)
                 m_SunValueFont = Me.Font
+                m_SunAzimutFont?.Dispose()
                 m_SunAzimutFont = New Font(Me.Font.FontFamily, 8)
 
                 m_SunValueTxtSize = G.MeasureString("100kLx", m_SunValueFont)
                 m_SunDirTxtSize = G.MeasureString("West", m_SunDirFont)
 
                 m_AzimutHeightTextHeight = G.MeasureString("Sonnenstand", m_SunAzimutFont).Height
+                End Using
 
                 m_TextBlockSize = New SizeF(m_SunValueTxtSize.Width, m_SunValueTxtSize.Height + m_SunDirTxtSize.Height)
 
@@ -392,10 +397,10 @@ Friend Class csSunViewer
                             ' 17.28 to the right.
                             Dim X As Single = m_ImgPos.X + (m_GraphicObject(i).PosX * (m_ImgSize - Width))
                             Dim Y As Single = m_ImgPos.Y + (m_GraphicObject(i).PosY * (m_ImgSize - Height))
-                            ' Each object restarts i control widths to the right, clamped to 500.
-                            ' After a resize only object 0 sits in place until Show is called
-                            ' again.
-                            .AnimationPos = i * Me.Width
+                            ' Until Value has been set, each object restarts i control widths to
+                            ' the right, clamped to 500. After that a resize keeps the current
+                            ' slide positions.
+                            If Not m_ValueShown Then .AnimationPos = i * Me.Width
                             .Rect = New RectangleF(X, Y, Width, Height)
                         End With
                     Next
@@ -427,7 +432,7 @@ Friend Class csSunViewer
             ' The centre sits above the 1.5-line azimuth text at the bottom.
             ImgCenter = New PointF(Me.Width / 2, (Me.Height - (m_AzimutHeightTextHeight * 1.5)) / 2)
 
-            Dim DirTextBrush As SolidBrush = New SolidBrush(Me.ForeColor)
+            Using DirTextBrush As SolidBrush = New SolidBrush(Me.ForeColor)
 
             ' Hier sind die Wolkengrafiken gestapelt
             For i As Integer = 0 To m_GraphicObject.Count - 1
@@ -466,6 +471,7 @@ Friend Class csSunViewer
 
             txtSize = g.MeasureString(m_TextSunAzimutHeight, m_SunAzimutFont)
             g.DrawString(m_TextSunAzimutHeight, m_SunAzimutFont, DirTextBrush, New PointF((Me.Width - txtSize.Width) / 2, Me.Height - (txtSize.Height * 1.25)))
+            End Using
 
         Catch ex As Exception
             storeException(ex)
@@ -526,6 +532,7 @@ Friend Class csSunViewer
             Dim Img As Image = New Bitmap(m_PicBox.Size.Width, m_PicBox.Size.Height)
             Dim G As Graphics = Graphics.FromImage(Img)
             Draw_PicBox(G)
+            G.Dispose()
 
             Return Img
 

@@ -63,6 +63,23 @@ Public Class InfoBarTests
               End Sub)
     End Sub
 
+    ' A bright day reading slides the sun in and the moon out of the sun viewer; turning the
+    ' house (Rotation) keeps them there.
+    <Fact>
+    Public Sub Sun_viewer_keeps_the_sun_shown_when_the_house_turns()
+        RunUi(Sub()
+                  Using f As New frmInfo With {.Opacity = 0}
+                      f.Show()
+                      Dim objs = CType(GetType(csSunViewer).GetField("m_GraphicObject", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f.SunViewer), Array)
+                      Dim pos = Function(i As Integer) CInt(objs(i).GetType.GetProperty("AnimationPos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(objs(i)))
+                      f.SunViewer(eHimmelsrichtung.Nord) = 30000
+                      Assert.True(WaitFor(Function() pos(0) = 500 AndAlso pos(1) = 0, 5000), $"moon {pos(0)}, sun {pos(1)}")
+                      f.SunViewer.Rotation = 90
+                      Assert.Equal({500, 0}, {pos(0), pos(1)})
+                  End Using
+              End Sub)
+    End Sub
+
     ' A board's reports (stubs/board through the device server) of a window
     ' contact opening and of a light switched on change the counts of their floors, no click.
     <Fact>
