@@ -274,7 +274,7 @@ Friend Class csUpDown_Button
                         txtDummy.Font = m_TextFont
                         txtDummy.ForeColor = Me.ForeColor
                         txtDummy.Bounds = Rectangle.Round(m_TextBoxRec)
-                        txtDummy.Text = m_Value.ToString
+                        txtDummy.Text = m_Value.ToString(System.Globalization.CultureInfo.InvariantCulture)
                         txtDummy.Visible = True
                         txtDummy.SelectAll()
                         txtDummy.Focus()
@@ -381,6 +381,7 @@ Friend Class csUpDown_Button
                       m_TextBoxBackColor.Color,
                       Color.White)
             G.FillRectangle(_Gradient, m_IstValueRec)
+            _Gradient.Dispose()
             Dim _SizeF As SizeF = G.MeasureString(m_ValueString, m_TextFont)
             ' The text is centred horizontally in the text area but vertically in the whole
             ' control.
@@ -388,6 +389,7 @@ Friend Class csUpDown_Button
                          m_TextFont,
                          _SolidBrush,
                          New PointF(m_TextBoxRec.Left + (m_TextBoxRec.Width - _SizeF.Width) / 2, (PicBox.Height - _SizeF.Height) / 2))
+            _SolidBrush.Dispose()
 
             If m_ImageIsPresent Then G.DrawImage(If(m_Enabled, m_Image, getTransparentImage(m_Image, m_Opacity)), m_Border, m_Border, _BallSize, _BallSize)
             If Not ViewOnly Then
@@ -418,7 +420,7 @@ Friend Class csUpDown_Button
             If txtDummy.Visible Then
                 ' If parsing fails, the exception is stored and the edit box stays open, because
                 ' Visible is only cleared afterwards.
-                m_Value = Single.Parse(txtDummy.Text)
+                m_Value = Single.Parse(txtDummy.Text, System.Globalization.CultureInfo.InvariantCulture)
                 edit_Value(0, True)
                 txtDummy.Visible = False
                 PicBox.Invalidate()
@@ -447,6 +449,8 @@ Friend Class csUpDown_Button
                 Dim _CenterPoint As New Point(_ShadowRec.Left + _ShadowRec.Width * 0.5, _ShadowRec.Top + _ShadowRec.Height * 0.75)
                 _Shadow.CenterPoint = _CenterPoint
                 g.FillEllipse(_Shadow, _ShadowRec)
+                _Shadow.Dispose()
+                _ShadowGraph.Dispose()
             End If
 
             Dim _Ball As New Drawing2D.GraphicsPath
@@ -460,10 +464,14 @@ Friend Class csUpDown_Button
             ' diagonally.
             _Gradient.CenterPoint = New PointF(BallRec.X + LightCenter, BallRec.Y + LightCenter)
             g.FillEllipse(_Gradient, BallRec)
+            _Gradient.Dispose()
+            _Ball.Dispose()
 
-            g.FillPath(New SolidBrush(Color.FromArgb(Opacity, Color.White)), Symbol)
             ' The outline width is 1% of the ball height.
-            g.DrawPath(New Pen(Brushes.Gray, _BallSize / 100), Symbol)
+            Using _SymbolBrush As New SolidBrush(Color.FromArgb(Opacity, Color.White)), _Pen As New Pen(Brushes.Gray, _BallSize / 100)
+                g.FillPath(_SymbolBrush, Symbol)
+                g.DrawPath(_Pen, Symbol)
+            End Using
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -481,22 +489,24 @@ Friend Class csUpDown_Button
                 Static _DoIt As Boolean
                 If _DoIt Then Exit Sub
                 _DoIt = True
-                m_Value += Offset
-                setLimit(m_Value, m_Min, m_Max)
-                ' The extension is appended to the format string, so characters with a
-                ' numeric-format meaning such as 0, # or % are interpreted rather than shown.
-                ' Commas become dots, e.g. 12.5 with "0.0" and " bar" shows "12.5 bar" under any
-                ' culture.
-                m_ValueString = Replace(Format(m_Value, m_ValueFormat & m_Extention), ",", ".")
-                PicBox.Invalidate()
-                ' Change and Click are not raised while SystemBoot is set.
-                If Not SystemBoot Then
-                    RaiseEvent Change(Me)
-                    ' Click is raised only for button steps and committed edits, and always with e
-                    ' = Nothing.
-                    If _RaiseEvent Then RaiseEvent Click(Me, Nothing)
-                End If
-                _DoIt = False
+                Try
+                    m_Value += Offset
+                    setLimit(m_Value, m_Min, m_Max)
+                    ' The extension is appended as plain text after formatting. Commas in the
+                    ' number become dots, e.g. 12.5 with "0.0" and " bar" shows "12.5 bar" under any
+                    ' culture.
+                    m_ValueString = Replace(Format(m_Value, m_ValueFormat), ",", ".") & m_Extention
+                    PicBox.Invalidate()
+                    ' Change and Click are not raised while SystemBoot is set.
+                    If Not SystemBoot Then
+                        RaiseEvent Change(Me)
+                        ' Click is raised only for button steps and committed edits, and always with e
+                        ' = Nothing.
+                        If _RaiseEvent Then RaiseEvent Click(Me, Nothing)
+                    End If
+                Finally
+                    _DoIt = False
+                End Try
             End If
         Catch ex As Exception
             storeException(ex)

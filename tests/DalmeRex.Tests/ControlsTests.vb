@@ -186,6 +186,22 @@ Public Class ControlsTests
               End Sub)
     End Sub
 
+    ' A value typed into csUpDown_Button's text area with a decimal point is taken as shown,
+    ' also under a German culture.
+    <Fact>
+    Public Sub UpDownButton_DirectInputTakesTheDecimalPoint()
+        RunUi(Sub()
+                  Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                  Dim ud As New csUpDown_Button With {.Size = New Size(222, 60), .Min = 0, .Max = 200, .Dif = 0.5F}
+                  Using f = Host(ud)
+                      Mouse(ud.PicBox, "OnMouseDown", 20, 30)
+                      ud.txtDummy.Text = "12.5"
+                      GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ud.txtDummy, New Object() {New KeyEventArgs(Keys.Enter)})
+                      Assert.Equal(12.5F, ud.Value)
+                  End Using
+              End Sub)
+    End Sub
+
     ' csSliderButton keeps its value within Min..Max and on its step.
     <Fact>
     Public Sub SliderButton_KeepsItsLimits()
