@@ -381,8 +381,13 @@ Public Class csWebCam
         Try
             ' A copy is kept because e.Frame belongs to the stream and is reused after this
             ' handler returns. This runs on the stream's thread.
-            m_Image = New Bitmap(e.Frame)
-            Pic.Invalidate()
+            Dim frame As New Bitmap(e.Frame)
+            Me.BeginInvoke(New MethodInvoker(Sub()
+                                                 Dim old As Image = m_Image
+                                                 m_Image = frame
+                                                 If Not IsNothing(old) Then old.Dispose()
+                                                 Pic.Invalidate()
+                                             End Sub))
         Catch ex As Exception
             storeException(ex, "")
         End Try
@@ -407,6 +412,7 @@ Public Class csWebCam
 
                 Dim HBr As New SolidBrush(Color.FromArgb(o.Opacity / 2, Color.Blue))
                 G.FillPath(HBr, o.Path)
+                HBr.Dispose()
 
                 P.Reset()
                 Dim B As New SolidBrush(Color.FromArgb(o.Opacity / 2, Color.White))
@@ -420,10 +426,12 @@ Public Class csWebCam
                 pointArray(3) = getMidPoint(o.Path.PathPoints(0), o.Path.PathPoints(3), fac)
                 P.AddPolygon(pointArray)
                 G.FillPath(B, P)
+                B.Dispose()
 
                 Dim col As Color = public_frmHaus.csHausEditor.getObjectColor(eHausObjType.Fenster, o.Name)
-                Dim HPen As New Pen(New SolidBrush(Color.FromArgb(o.Opacity, col)), 2)
+                Dim HPen As New Pen(Color.FromArgb(o.Opacity, col), 2)
                 G.DrawPath(HPen, o.Path)
+                HPen.Dispose()
 
                 Dim HBox As RectangleF = o.Path.GetBounds
                 If WebCamShowName Then DrawObjectStrings(G, HBox, o.Name, o.Opacity, -iDotSize)
@@ -435,6 +443,7 @@ Public Class csWebCam
                         Dim objHolder As New RectangleF(PtF.X - (DotSize / 2), PtF.Y - (DotSize / 2), DotSize, DotSize)
                         G.FillRectangle(HBr1, objHolder)
                     Next
+                    HBr1.Dispose()
                 End If
             Next
 
@@ -443,10 +452,12 @@ Public Class csWebCam
 
                 Dim HBr As New SolidBrush(Color.FromArgb(o.Opacity / 2, Color.Blue))
                 G.FillEllipse(HBr, o.Path.GetBounds)
+                HBr.Dispose()
 
                 Dim col As Color = Color.FromArgb(o.Opacity, If(o.OnOff, Color.Yellow, Color.Gray))
-                Dim HPen As New Pen(New SolidBrush(col), 2)
+                Dim HPen As New Pen(col, 2)
                 G.DrawEllipse(HPen, o.Path.GetBounds)
+                HPen.Dispose()
                 Dim HBox As RectangleF = o.Path.GetBounds
                 If WebCamShowName Then DrawObjectStrings(G, HBox, o.Name, o.Opacity, -iDotSize)
                 DrawObjectStrings(G, HBox, If(o.OnOff, "Ein", "Aus"), o.Opacity, iDotSize)
@@ -457,6 +468,7 @@ Public Class csWebCam
                         Dim objHolder As New RectangleF(PtF.X - (DotSize / 2), PtF.Y - (DotSize / 2), DotSize, DotSize)
                         G.FillRectangle(HBr1, objHolder)
                     Next
+                    HBr1.Dispose()
                 End If
             Next
         Catch ex As Exception
@@ -667,7 +679,9 @@ Public Class csWebCam
 
             Dim f As Single = FastBitmapCompare(m_Image, m_ImageOld)
             CompareInfo.Text = Format(f, "0.00")
+            Dim prev As Image = m_ImageOld
             m_ImageOld = m_Image.Clone
+            prev.Dispose()
         Catch ex As Exception
             storeException(ex, "")
         End Try
@@ -773,10 +787,19 @@ Public Class csWebCam
             req.Credentials = New Net.NetworkCredential(User, Pwd)
             req.Timeout = TimeOut
 
-            Dim resp As Net.HttpWebResponse = DirectCast(req.GetResponse, Net.HttpWebResponse)
-            ' The previous image is kept so the history tick compares consecutive snapshots.
-            If Not IsNothing(m_Image) Then m_ImageOld = m_Image.Clone
-            m_Image = Image.FromStream(resp.GetResponseStream())
+            Using resp As Net.HttpWebResponse = DirectCast(req.GetResponse, Net.HttpWebResponse)
+                Using img As Image = Image.FromStream(resp.GetResponseStream())
+                    Dim snap As New Bitmap(img)
+                    ' The previous image is kept so the history tick compares consecutive snapshots.
+                    Me.BeginInvoke(New MethodInvoker(Sub()
+                                                         If Not IsNothing(m_Image) Then
+                                                             If Not IsNothing(m_ImageOld) Then m_ImageOld.Dispose()
+                                                             m_ImageOld = m_Image
+                                                         End If
+                                                         m_Image = snap
+                                                     End Sub))
+                End Using
+            End Using
         Catch wex As Net.WebException
             ' Network failures are not logged; other errors are.
             Dim com As String = wex.Message
