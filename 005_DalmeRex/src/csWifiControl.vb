@@ -324,6 +324,11 @@ Public Class csWifiControl
             End Using
         Catch ex As Exception
             modTools.storeException(ex, "Host: " & smCtrl.Host)
+            If smCtrl.Alive Then
+                If Not SystemBoot Then smCtrl.Alive = False
+                RaiseEvent AliveChanged(smCtrl)
+            End If
+            RaiseEvent SendFailMessage(New sWifiRequest With {.Host = smCtrl.Host})
         End Try
     End Sub
 
@@ -542,7 +547,7 @@ Public Class csWifiControl
                 response.Headers.Add("expires", "1")
                 response.Headers.Add("Cache-Control", "no-cache")
                 response.Headers.Add("Access-Control-Allow-Origin", "*")
-                response.Headers.Add("Access-Control-Request-Methods", "GET,POST")
+                response.Headers.Add("Access-Control-Allow-Methods", "GET,POST")
                 response.StatusCode = 200
                 response.ContentEncoding = Encoding.UTF8
 

@@ -271,7 +271,7 @@ Partial Public Module modWifiServer
                 response.Headers.Add("Pragma", "no-cache")
                 response.Headers.Add("Expires", "0")
                 response.Headers.Add("Access-Control-Allow-Origin", "*")
-                response.Headers.Add("Access-Control-Request-Methods", "GET,POST")
+                response.Headers.Add("Access-Control-Allow-Methods", "GET,POST")
                 response.StatusCode = HttpStatusCode.OK
                 response.ContentEncoding = Encoding.UTF8
 
