@@ -269,13 +269,18 @@ Public Class csX10Controller
               brush1 = New Drawing2D.LinearGradientBrush(New Point(.Left - 1, 0), New Point(.Right + 1, 0), col1, col2)
             End With
             g.FillPath(brush1, rKey.BodyPath)
+            brush1.Dispose()
           End If
           ' The Power key's TextPath is an open arc plus a line, with no text, so it is stroked.
           ' Filling it would close the arc into a solid shape.
           If rKey.Name = "Power" Then
-            g.DrawPath(New Pen(rKey.TextColor, 2), rKey.TextPath)
+            Using pn As New Pen(rKey.TextColor, 2)
+              g.DrawPath(pn, rKey.TextPath)
+            End Using
           Else
-            g.FillPath(New SolidBrush(rKey.TextColor), rKey.TextPath)
+            Using sb As New SolidBrush(rKey.TextColor)
+              g.FillPath(sb, rKey.TextPath)
+            End Using
           End If
         End With
       Next
@@ -294,6 +299,7 @@ Public Class csX10Controller
       ' dark ellipse drawn by DrawHousing0.
       Dim fWidth = g.MeasureString(m_KeyCommand, fnt)
       g.DrawString(m_KeyCommand, fnt, Brushes.White, New PointF((Me.Width - fWidth.Width) / 2, 15))
+      fnt.Dispose()
 
     Catch ex As Exception
       storeException(ex, Nothing)
@@ -383,6 +389,7 @@ Public Class csX10Controller
       g.DrawPath(Pens.DimGray, gP)
       g.DrawString("Vol", fnt, Brushes.White, New Point(x1 + 1, 195))
       g.DrawString("P", fnt, Brushes.White, New Point(x1 + 7, 350))
+      brush1.Dispose()
 
       For Each rKey As sRemoteKey In rKeys(curRemoteView)
         With rKey
@@ -401,11 +408,16 @@ Public Class csX10Controller
               brush1 = New Drawing2D.LinearGradientBrush(New Point(.Left - 1, 0), New Point(.Right + 1, 0), col1, col2)
             End With
             g.FillPath(brush1, rKey.BodyPath)
+            brush1.Dispose()
           End If
           If rKey.Name = "Power" Then
-            g.DrawPath(New Pen(rKey.TextColor, 2), rKey.TextPath)
+            Using pn As New Pen(rKey.TextColor, 2)
+              g.DrawPath(pn, rKey.TextPath)
+            End Using
           Else
-            g.FillPath(New SolidBrush(rKey.TextColor), rKey.TextPath)
+            Using sb As New SolidBrush(rKey.TextColor)
+              g.FillPath(sb, rKey.TextPath)
+            End Using
           End If
         End With
       Next
@@ -422,6 +434,8 @@ Public Class csX10Controller
       Dim fWidth = g.MeasureString(m_KeyCommand, fnt)
       ' The text is black here because view 1 has no dark area behind it.
       g.DrawString(m_KeyCommand, fnt, Brushes.Black, New PointF((Me.Width - fWidth.Width) / 2, 10))
+      fnt.Dispose()
+      gP.Dispose()
 
     Catch ex As Exception
       storeException(ex, Nothing)
@@ -444,6 +458,7 @@ Public Class csX10Controller
   Private Sub createRectKey(remote As List(Of sRemoteKey), ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal Text As String, ByVal Command As String, Optional ByVal FontSize As Single = 10, Optional YOffset As Integer = 0)
     Try
       Dim g As Graphics = PicBox.CreateGraphics
+      g.Dispose()
       Dim rKey As New sRemoteKey
       Dim sf As New StringFormat
       sf.Alignment = StringAlignment.Center
@@ -481,6 +496,7 @@ Public Class csX10Controller
   Private Sub createEllipseKey(remote As List(Of sRemoteKey), ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal Text As String, ByVal Command As String, Optional ByVal FontSize As Single = 10, Optional YOffset As Integer = 0, Optional TextColor As Color = Nothing, Optional ByVal HideBody As Boolean = False)
     Try
       Dim g As Graphics = PicBox.CreateGraphics
+      g.Dispose()
       Dim rKey As New sRemoteKey
       Dim sf As New StringFormat
 
@@ -522,6 +538,7 @@ Public Class csX10Controller
                                Orient As Integer, Text As String, Command As String, Optional FontSize As Single = 12)
     Try
       Dim g As Graphics = PicBox.CreateGraphics
+      g.Dispose()
       Dim rKey As New sRemoteKey
       Dim rect = New Rectangle(x - 0.5 * w, y - 0.5 * h, w, h)
       ' The inner box is inset by 20 on every side, so the ring is 20 px wide (w=120 gives radii
