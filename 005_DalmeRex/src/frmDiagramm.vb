@@ -18,7 +18,8 @@ Friend Class frmDiagramm
 
     Friend Sub setToolTips(state As Boolean)
         Try
-            ttp = New ToolTip() With {
+            If ttp Is Nothing Then
+                ttp = New ToolTip() With {
                 .AutomaticDelay = 500,
                 .AutoPopDelay = 10000,
                 .InitialDelay = 500,
@@ -26,6 +27,7 @@ Friend Class frmDiagramm
                 .ShowAlways = False,
                 .ReshowDelay = 500,
                 .ToolTipIcon = ToolTipIcon.None}
+            End If
             If (state) Then
                 ttp.SetToolTip(csDiagramm.PicGraph, "Klicken und ziehen um zu vergrössern oder verschieben")
             Else
@@ -192,9 +194,9 @@ Friend Class frmDiagramm
             If MessageBox.Show("Soll Graph """ & sName & """ gelöscht werden?", "Achtung", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 Me.csDiagramm.GraphRemove(sName)
                 Me.LV_Graph.Items.RemoveAt(iIndex)
+                deleteRegistryKey("Diagramm\" & sName)
             End If
             btn_GraphDel.Enabled = False
-            deleteRegistryKey("Diagramm\" & sName)
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -257,7 +259,7 @@ Friend Class frmDiagramm
 
     Private Sub cmdSaveGrafik2File_Click(sender As Object, e As EventArgs) Handles btn_SaveGrafik2File.Click
         Try
-            Dim SaveFileDialog As New SaveFileDialog() With {
+            Using SaveFileDialog As New SaveFileDialog() With {
                 .RestoreDirectory = True,
                 .Filter = "Bilder|*.jpg",
                 .FileName = "Diagramm_" & Format(Now(), "yyyy-MM-dd_HH-mm-ss").ToString & ".jpg",
@@ -265,10 +267,12 @@ Friend Class frmDiagramm
             }
             If (SaveFileDialog.ShowDialog() = DialogResult.OK) Then
                 Dim sFileName As String = SaveFileDialog.FileName
-                Dim bmp As Image = csDiagramm.getGraphImage()
-                ' The image is always written as JPEG, whatever extension was typed.
-                bmp.Save(sFileName, Imaging.ImageFormat.Jpeg)
+                Using bmp As Image = csDiagramm.getGraphImage()
+                    ' The image is always written as JPEG, whatever extension was typed.
+                    bmp.Save(sFileName, Imaging.ImageFormat.Jpeg)
+                End Using
             End If
+            End Using
         Catch ex As Exception
             storeException(ex)
             ' The user started the save, so the error is shown as well as logged.

@@ -409,6 +409,14 @@ Public Class HeatingTests
                           Assert.Equal(eSourceTyp.Sensor, f2.csDiagramm.GraphTyp(0))
                           Dim g = f2.csDiagramm.getGraphDataByName("Wohnen", 0, 0, Color.Empty)
                           Assert.Equal({20.5F, 21.0F}, g.Select(Function(p) p.Value).ToArray)
+                          ' "No" to the delete question keeps the graph's settings
+                          f2.LV_Graph.Items(0).Selected = True
+                          Dim no As New Timer With {.Interval = 200}
+                          AddHandler no.Tick, Sub() Answer("No")
+                          no.Start()
+                          f2.btn_GraphDel.PerformClick()
+                          no.Stop()
+                          Assert.Equal("TempWohnen", readRegistryValue(Of String)("Diagramm\Wohnen", "ParName", ""))
                       Finally
                           f2.Dispose()
                       End Try
