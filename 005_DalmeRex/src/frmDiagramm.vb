@@ -460,12 +460,11 @@ Friend Class frmDiagramm
                     Return "1 Tag"
                 Case < 7
                     Return DayCount.ToString & " Tage"
-                Case 7
+                Case 7 To 10
                     Return "1 Woche"
                 Case Else
-                    ' CInt rounds the week count, for example 10 days gives 1.43 and "1 Wochen",
-                    ' and 11 days gives 2. A 30-day "1 Monat" comes back as "4 Wochen", which
-                    ' saves as 28 days.
+                    ' CInt rounds the week count, for example 11 days gives 1.57 and "2 Wochen".
+                    ' A 30-day "1 Monat" comes back as "4 Wochen", which saves as 28 days.
                     Return CInt(DayCount / 7).ToString & " Wochen"
             End Select
         Catch ex As Exception

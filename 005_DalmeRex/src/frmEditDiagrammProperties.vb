@@ -19,7 +19,7 @@ Public Class frmEditDiagrammProperties
                 cbo_RecordTime.Items.Add($"{i.ToString} Tage")
             Next
             cbo_RecordTime.Items.Add("1 Woche")
-            For i As Integer = 1 To 4
+            For i As Integer = 2 To 4
                 cbo_RecordTime.Items.Add($"{i.ToString} Wochen")
             Next
             ' If GraphTyp matches neither branch, the designer default leaves rb_Sensor checked.
@@ -34,7 +34,8 @@ Public Class frmEditDiagrammProperties
                 cbo_AktorList.Text = GraphSource
             End If
             txt_GraphName.Text = GraphName
-            cbo_RecordTime.Text = RecordTime
+            Dim recordDays As Integer
+            cbo_RecordTime.Text = If(Integer.TryParse(RecordTime, recordDays), DaysToTimeString(recordDays), RecordTime)
             PanelGraphColor.BackColor = GraphColor
             ' An empty value on first use leaves the designer's CenterScreen placement.
             Dim json = modRegistry.readRegistryValue(Of String)("Diagramm", "GraphDialog", "")
@@ -205,7 +206,7 @@ Public Class frmEditDiagrammProperties
                     Return "1 Tag"
                 Case Is < 7
                     Return $"{DayCount.ToString} Tage"
-                Case 7
+                Case 7 To 10
                     Return "1 Woche"
                 Case Else
                     ' CInt rounds to the nearest whole number, so 14 gives "2 Wochen" and 11
