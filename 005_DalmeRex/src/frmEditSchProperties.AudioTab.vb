@@ -125,6 +125,8 @@ Partial Public Class frmEditSchProperties
             End If
         Catch ex As Exception
             storeException(ex, Nothing)
+        Finally
+            Me.UseWaitCursor = False
         End Try
     End Sub
 End Class
