@@ -289,7 +289,7 @@ Partial Friend Class frmInfo
             If TypeOf sender IsNot csImageBox Then Exit Sub
             Dim imgBox As csImageBox = sender
             ' Dropping a tile on itself is handled as a click.
-            If imgBox.Name = m_DragDropControl.Name Then
+            If m_DragDropControl IsNot Nothing AndAlso imgBox.Name = m_DragDropControl.Name Then
                 'check, ob es ein click war....
                 TempObject_Click(sender, Nothing)
                 Exit Sub
@@ -476,7 +476,7 @@ Partial Friend Class frmInfo
                 Dim raumId As Integer = getRaumID4Name(F.Raum)
                 If raumId > -1 Then
                     If RaumPar(getRaumID4Name(F.Raum)).Etage = index Then
-                        If Not F.Closed Then
+                        If F.hasSensor AndAlso Not F.Closed Then
                             str &= F.Name & vbCrLf
                             tot += 1
                         End If
