@@ -124,23 +124,25 @@ Partial Class frmMain
 
 			PrevMainForm = ActivMainForm
 			ActivMainForm = frm
+			' Each switch keeps its own forms, so a click during a fade does not redirect this fade.
+			Dim prevForm As Form = PrevMainForm
 
 
 			' Opacity is set to 0 before showing so the form never flashes at full opacity.
-			ActivMainForm.Opacity = 0
-			ActivMainForm.Visible = True
-			ActivMainForm.BringToFront()
+			frm.Opacity = 0
+			frm.Visible = True
+			frm.BringToFront()
 			For ct As Integer = 1 To FormFade.Steps
 				Await Task.Delay(FormFade.Interval)
 				' VB "/" is floating division, so with 5 steps the opacity runs 0.2, 0.4, 0.6,
 				' 0.8, 1.0.
-				ActivMainForm.Opacity = (ct / FormFade.Steps)
+				frm.Opacity = (ct / FormFade.Steps)
 			Next
 
 			' On the first switch there is no previous form.
-			If PrevMainForm IsNot Nothing Then
-				PrevMainForm.Opacity = 0
-				PrevMainForm.Visible = False
+			If prevForm IsNot Nothing AndAlso prevForm IsNot ActivMainForm Then
+				prevForm.Opacity = 0
+				prevForm.Visible = False
 			End If
 
 		Catch ex As Exception
