@@ -307,12 +307,14 @@ Partial Friend Class frmMultimedia
             txt_PhotoInfoCity.Text = "" ' wird später gesetzt
 
             Dim MetaData As TagLib.File = If(IO.File.Exists(photoInfo.FilePath), TagLib.File.Create(photoInfo.FilePath), Nothing)
+            Dim oldImage As Image = Img_CoverPhoto.BackgroundImage
             If IO.File.Exists(photoInfo.FilePath) Then
                 ' Image.FromFile keeps the file locked while the image is in use.
                 Img_CoverPhoto.BackgroundImage = Image.FromFile(photoInfo.FilePath)
             Else
                 Img_CoverPhoto.BackgroundImage = My.Resources.Musik
             End If
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             Img_CoverPhoto.Visible = True
 
 

@@ -934,7 +934,9 @@ Partial Class frmMultimedia
                 Pic_PhotoVideo.Visible = False
                 Exit Sub
             End If
-            Pic_PhotoVideo.BackgroundImage = pic.BackgroundImage
+            ' A copy, as the cover's own image is disposed when the next photo is shown.
+            Pic_PhotoVideo.BackgroundImage?.Dispose()
+            Pic_PhotoVideo.BackgroundImage = New Bitmap(pic.BackgroundImage)
             Pic_PhotoVideo.BackgroundImageLayout = ImageLayout.Zoom
             Pic_PhotoVideo.Bounds = PanelTV.Bounds
             Pic_PhotoVideo.Visible = True
