@@ -134,6 +134,8 @@ Friend Class frmNetScanner
                         SMType = getSMDeviceType(sDevice)
                     Case "Shelly"
                         SMType = getSMDeviceType(String.Concat("Shelly_", sDevice))
+                    Case "Dalmerex"
+                        SMType = CType([Enum].Parse(GetType(eESPType), sDevice), eESPType)
                 End Select
             ElseIf TypeOf (itm.Tag) Is Sharpcaster.Models.ChromecastReceiver Then
                 Device = "GoogleChromeCast"
@@ -301,6 +303,8 @@ Friend Class frmNetScanner
                     For Each lss As ListViewItem.ListViewSubItem In lvi.SubItems
                         lss.ForeColor = col
                     Next
+                    ' A row the filter hid while it had no name shows once its name matches.
+                    If HostFilter <> "" AndAlso Not LV_Network.Items.Contains(lvi) AndAlso lvi.SubItems(m_ColumnName).Text.ToLower.Contains(HostFilter.ToLower) Then LV_Network.Items.Add(lvi)
                     ' Only the first row with this IP is updated.
                     Exit For
                 End If
@@ -329,7 +333,7 @@ Friend Class frmNetScanner
             ' The ping threads hand their rows to the UI thread, which alone reads and clears Hosts.
             Me.BeginInvoke(Sub() Hosts.Add(lvi))
 
-            If e.Hostname.ToLower.Contains(HostFilter.ToLower) Then
+            If lvi.SubItems(m_ColumnName).Text.ToLower.Contains(HostFilter.ToLower) Then
                 LV_Network.BeginInvoke(Sub()
                                            LV_Network.Items.Add(lvi)
                                            LV_Network.Invalidate()
