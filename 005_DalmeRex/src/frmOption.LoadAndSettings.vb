@@ -388,9 +388,13 @@ Partial Friend Class frmOption
 
     End Sub
     Private Sub txt_ArchivMaxCount_TextChanged(sender As Object, e As EventArgs) Handles txt_ArchivMaxCount.TextChanged
-        ' Val reads digits up to the first other character, and an empty box yields 0.
-        ArchivSettingsMaxCount = CInt(Val(txt_ArchivMaxCount.Text))
-        writeRegistryValue("Optionen", "ArchivMaxCount", ArchivSettingsMaxCount, False)
+        Try
+            ' Val reads digits up to the first other character, and an empty box yields 0.
+            ArchivSettingsMaxCount = CInt(Val(txt_ArchivMaxCount.Text))
+            writeRegistryValue("Optionen", "ArchivMaxCount", ArchivSettingsMaxCount, False)
+        Catch ex As Exception
+            StoreException(ex, Nothing)
+        End Try
     End Sub
 
     Private Sub btn_CreateHardwareKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_CreateHardwareKey.Click
