@@ -165,7 +165,8 @@ Partial Friend Class frmOption
             If MessageBox.Show("Setze bei allen Controllern die Autosend Funktion auf " & cmd, "Achtung", MessageBoxButtons.OKCancel) = DialogResult.OK Then
                 ' "5 Minuten" gives t = 300 and "30 Sekunden" gives t = 30. Any other unit leaves
                 ' t at 0, and that value is still sent.
-                Select Case tArgs(1)
+                ' A bare number, as set by the interval-changed event, is taken as seconds.
+                Select Case If(tArgs.Length > 1, tArgs(1), "sekunden")
                     Case "sekunden"
                         t = tNr
                     Case "minuten"
@@ -233,13 +234,13 @@ Partial Friend Class frmOption
     End Sub
 
     ''' <summary>
-    ''' KeyPress fires before the key reaches Text, so this tests the text as it was.
+    ''' KeyPress fires before the key reaches Text, so a typed printable character is counted as well.
     ''' btn_ColorSchemaSave_Click checks the length again.
     ''' </summary>
     Private Sub txt_ColorSchema_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_ColorSchema.KeyPress
         Try
 
-            btn_ColorSchemaSave.Enabled = Len(txt_ColorSchema.Text) <> 0
+            btn_ColorSchemaSave.Enabled = Len(txt_ColorSchema.Text) <> 0 OrElse Not Char.IsControl(e.KeyChar)
 
         Catch ex As Exception
             Call storeException(ex, Nothing)
