@@ -135,6 +135,7 @@ Partial Friend Class frmOption
         Catch ex As Exception
             Call storeException(ex, Nothing)
             MessageBox.Show(ex.Message)
+            Me.PanelReadControllerStatus.Visible = False
 
         End Try
 
