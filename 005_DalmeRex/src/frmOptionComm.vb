@@ -32,6 +32,7 @@ Public Class frmOptionComm
     ''' holding the address for whichever button is checked.
     ''' </summary>
     Private Sub rb_ServerComHostNameIP_CheckedChanged(sender As Object, e As EventArgs) Handles rb_ServerComHostIP.CheckedChanged, rb_ServerComHostName.CheckedChanged
+        If Not DirectCast(sender, RadioButton).Checked Then Exit Sub
         Try
             Dim sServerName = Net.Dns.GetHostName()
             ' Appends the DNS suffix only when the host name lacks it, so it is never doubled.
@@ -160,6 +161,8 @@ Public Class frmOptionComm
             Me.DialogResult = DialogResult.OK
             Me.Dispose()
         Catch ex As Exception
+            btn_CtrlComOk.Enabled = True
+            btn_CtrlComCancel.Enabled = True
             storeException(ex, Nothing)
         End Try
     End Sub
