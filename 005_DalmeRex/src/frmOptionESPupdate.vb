@@ -187,7 +187,9 @@ Public Class frmOptionESPupdate
         ' soon as they arrive. Reading whole lines would only see them once a LF came.
         Dim ch As Char = ChrW(reader.Read())
         ' The raw text is kept with its line breaks for the "error" check in runUpdate.
-        outputBuilder.Append(ch)
+        SyncLock outputBuilder
+          outputBuilder.Append(ch)
+        End SyncLock
 
         ' CR and LF each end a line, so a CRLF pair produces an empty line, which
         ' ParseAndReportProgress skips.
@@ -375,8 +377,8 @@ Public Class frmOptionESPupdate
   '++
   Private Async Function runUpdate(ctrl As clSMController, progress As IProgress(Of Integer)) As Task(Of Boolean)
     Dim bres As Boolean
+    Dim otaProcess As Process = Nothing
     Try
-      Dim otaProcess As Process
       Dim psOutput As Text.StringBuilder
       Dim ctxRes As Boolean = Await Me.startOTAService(ctrl)
       If (ctxRes) Then
@@ -432,6 +434,7 @@ Public Class frmOptionESPupdate
         End If
         ' Ensure stdout finished before checking result
         Await stdOutTask
+        otaProcess.WaitForExit()
 
         ' If process completed normally
         Dim psResult As String = psOutput.ToString()
@@ -458,6 +461,10 @@ Public Class frmOptionESPupdate
     Catch ex As Exception
       storeException(ex, Nothing)
       bres = False
+    Finally
+      If (otaProcess IsNot Nothing) Then
+        otaProcess.Dispose()
+      End If
     End Try
     Return bres
   End Function
