@@ -185,7 +185,7 @@ Public Class frmOptionEditAktor
 
                 For Each a As clDalmeRex_Aktor In CurrentController.Aktor
                     If Not a.Equals(CurrentAktor) Then
-                        If a.Name.Equals(CurrentAktor.Name, StringComparison.OrdinalIgnoreCase) Then
+                        If Not a.Name.Equals(CurrentAktor.Name, StringComparison.OrdinalIgnoreCase) Then
                             If aktor_port_no >= 0 AndAlso a.Port = aktor_port_no AndAlso a.Funktion = aktor_function Then
                                 showErrorMessage("Port wird bereits verwendet!")
                                 Exit Sub
