@@ -260,9 +260,9 @@ Public Class frmOptionEditAktor
     End Sub
 
     Private Sub txt_AktorName_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txt_AktorName.KeyPress
-        ' KeyPress fires before the character reaches Text, so this reflects the text as it was
-        ' before the key.
-        btn_AktorOk.Enabled = (Len(txt_AktorName.Text) <> 0)
+        ' KeyPress fires before the character reaches Text, so the check is posted to run after
+        ' the key.
+        Me.BeginInvoke(Sub() btn_AktorOk.Enabled = (Len(txt_AktorName.Text) <> 0))
     End Sub
 
     Private Sub txt_AktorName_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_AktorName.KeyDown

@@ -264,7 +264,7 @@ Public Class frmOptionEditSensor
                     ' The sensor under edit must not conflict with itself.
                     If sens.Equals(Me.CurrentSensor) Then Continue For
 
-                    If sens.Name.Equals(Me.CurrentSensor.Name, StringComparison.OrdinalIgnoreCase) Then
+                    If sens.Funktion <> eSensorFunktion.External AndAlso sens.Funktion <> eSensorFunktion.IRcmd AndAlso Not sensorOneWireDevice Then
 
                         If sens.Port = sensorPort And sens.Funktion = SensorFunk Then
 
@@ -375,12 +375,12 @@ Public Class frmOptionEditSensor
     End Sub
 
     ''' <summary>
-    ''' KeyPress fires before the typed character reaches Text, so this sees the text as it was
-    ''' before the keystroke.
+    ''' KeyPress fires before the typed character reaches Text, so the check is posted to run
+    ''' after the keystroke.
     ''' </summary>
     Private Sub txt_SensorName_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txt_SensorName.KeyPress
 
-        Me.btn_SensorOk.Enabled = (Len(Me.txt_SensorName.Text) <> 0)
+        Me.BeginInvoke(Sub() Me.btn_SensorOk.Enabled = (Len(Me.txt_SensorName.Text) <> 0))
 
     End Sub
 
@@ -550,8 +550,8 @@ Public Class frmOptionEditSensor
 
                 For i As Integer = 0 To Me.CurrentController.ADCPort.Count - 1
 
-                    ' This overload does not skip CurrentSensor, so in edit mode the sensor's own
-                    ' port is listed as used. The address overload below does skip it.
+                    ' This overload, like the address overload below, skips CurrentSensor, so in
+                    ' edit mode the sensor's own port stays selectable.
                     Dim usedPort As Boolean = isUsedSensorPort(Me.CurrentController.Sensor, i, modGlobals.AnalogSensors)
                     Me.cbo_SensorPort.Items_Add(i.ToString, usedPort = False)
 
@@ -642,7 +642,7 @@ Public Class frmOptionEditSensor
 
         Try
 
-            Return (From s In sensors Where s.Port = port And (func.Count = 0 OrElse func.Contains(s.Funktion))).Count > 0
+            Return (From s In sensors Where s.Equals(Me.CurrentSensor) = False And s.Port = port And (func.Count = 0 OrElse func.Contains(s.Funktion))).Count > 0
 
         Catch ex As Exception
             storeException(ex, Nothing)
