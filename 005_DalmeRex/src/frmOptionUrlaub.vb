@@ -23,10 +23,10 @@ Public Class frmOptionUrlaub
     Private Sub btn_UrlaubOK_Click(sender As Object, e As EventArgs) Handles btn_UrlaubOK.Click
         Try
 
-            UrlaubStart = Date.FromOADate(CInt(dtp_UrlaubStart.Value.ToOADate))
+            UrlaubStart = Date.FromOADate(Int(dtp_UrlaubStart.Value.ToOADate))
             ' Adding 0.999999 of a day (about 86399.9 seconds) puts the end at the last moment of
             ' its day, so the whole end day counts in the check below.
-            UrlaubEnd = Date.FromOADate(CInt(dtp_UrlaubEnd.Value.ToOADate) + 0.999999)
+            UrlaubEnd = Date.FromOADate(Int(dtp_UrlaubEnd.Value.ToOADate) + 0.999999)
 
             Urlaub = Now.Date >= UrlaubStart And Now.Date <= UrlaubEnd
             setOptionFormFerienText()

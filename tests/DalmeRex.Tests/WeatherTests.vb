@@ -319,4 +319,16 @@ Public Class WeatherTests
                   Assert.True(Urlaub)
               End Sub)
     End Sub
+
+    ' Confirming the dialog on a stored end date keeps its day.
+    <Fact>
+    Public Sub Vacation_DialogKeepsStoredEndDay()
+        RunUi(Sub()
+                  Dim dlg As New frmOptionUrlaub With {.UrlaubStart = Today, .UrlaubEnd = Date.FromOADate(Today.AddDays(3).ToOADate + 0.999999)}
+                  dlg.Show()
+                  Application.DoEvents()
+                  dlg.btn_UrlaubOK.PerformClick()
+                  Assert.Equal(Today.AddDays(3), dlg.UrlaubEnd.Date)
+              End Sub)
+    End Sub
 End Class
