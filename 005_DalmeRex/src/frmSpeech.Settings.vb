@@ -30,6 +30,7 @@ Partial Friend Class frmSpeech
                 e.NewValue = e.CurrentValue
                 Exit Sub
             End If
+            m_checkByClick = False
 
             ' During ItemCheck the item still shows its old state, so the new sharing flag must
             ' come from e.NewValue, not from the item's Checked property.
@@ -290,6 +291,7 @@ Partial Friend Class frmSpeech
             Me.btn_SaveAuthKeys.Enabled = True
         Catch ex As Exception
             storeException(ex, Nothing)
+            Me.btn_SaveAuthKeys.Enabled = True
         End Try
         SaveSettingsEnabled = saveSettingsEnabledSave
     End Sub
