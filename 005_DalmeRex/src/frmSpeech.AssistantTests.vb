@@ -56,6 +56,8 @@ Partial Friend Class frmSpeech
 
 #End Region
 
+    Private m_modelRequestId As Integer
+
     ''' <summary>
     ''' Fires on every text change, so typing a name that matches no provider leaves
     ''' CurrentAssistant as Nothing and the exception goes to storeException. Mono's DropDownList
@@ -63,6 +65,8 @@ Partial Friend Class frmSpeech
     ''' </summary>
     Private Async Sub cbo_Assistant_TextChanged(sender As Object, e As EventArgs) Handles cbo_Assistant.TextChanged, cbo_Assistant.SelectedIndexChanged
         Try
+            m_modelRequestId += 1
+            Dim requestId As Integer = m_modelRequestId
             If cbo_Assistant.Text = "" Then Exit Sub
             CurrentAssistant = AssistantProviders.FirstOrDefault(Function(p) p.Name.ToLower = cbo_Assistant.Text.ToLower)
             ' The provider is stored before the model list loads, so it stays saved even when
@@ -72,6 +76,7 @@ Partial Friend Class frmSpeech
             ' one.
             cbo_AssistantModel.Items.Clear()
             Dim models As List(Of String) = Await CurrentAssistant.GetAvailableModelsAsync()
+            If requestId <> m_modelRequestId Then Exit Sub
             ' Combobox füllen
             If models IsNot Nothing AndAlso models.Count > 0 Then
                 cbo_AssistantModel.Items.AddRange(models.ToArray())
