@@ -377,6 +377,7 @@ Friend Class frmWeb
                     Dim s As SizeF = .MeasureString(t, f)
                     Dim p As New Point(CInt((Cam.PicBox.Width - s.Width) / 2), CInt((Cam.PicBox.Height - s.Height) / 2))
                     .DrawString(t, f, Brushes.White, p)
+                    f.Dispose()
                     .Dispose()
                 End With
             End If
@@ -488,8 +489,9 @@ Friend Class frmWeb
             Dim fHor, fVer As Integer
 
             Select Case WebCam.Count
-                ' With no cameras nothing is laid out and the Add button keeps its previous state.
+                ' With no cameras nothing is laid out, and the Add button is enabled again.
                 Case 0
+                    btn_WebCamAdd.Enabled = True
                     Exit Sub
                 Case 1
                     fHor = 1
@@ -628,6 +630,13 @@ Friend Class frmWeb
             ' WebUser and lst_WebUser share indexes because the list box is always rebuilt from
             ' WebUser below. This is why the old entry can be removed by the list position.
             If WebUsrCmdEditMode Then
+                'check if another user already has this name
+                For i = 0 To WebUser.Count - 1
+                    If i <> lst_WebUser.SelectedIndex AndAlso WebUser(i).Name.ToLower = User.Name.ToLower Then
+                        MessageBox.Show("Name existiert bereits!", "WebUser", MessageBoxButtons.OK)
+                        Exit Sub
+                    End If
+                Next
                 'when editing remove old
                 WebUser.RemoveAt(lst_WebUser.SelectedIndex)
             Else
@@ -762,6 +771,9 @@ Friend Class frmWeb
 
                 'start web server 
                 Dim errMessage As String = WebServerStart()
+                If Not String.IsNullOrEmpty(errMessage) Then
+                    MessageBox.Show(errMessage, "WebServer", MessageBoxButtons.OK)
+                End If
 
             Else
 
@@ -791,7 +803,7 @@ Friend Class frmWeb
             Dim Cam As clsCamera = CType(ref.Source, clsCamera)
             If Cam Is Nothing Then Exit Sub
 
-            Dim itm As ListViewItem = LV_WebCam.Items.Find(Cam.Name, False).FirstOrDefault
+            Dim itm As ListViewItem = LV_WebCam.Items.Cast(Of ListViewItem).FirstOrDefault(Function(x) x.Text = Cam.Name)
 
             If Not itm Is Nothing Then
                 LV_WebCam.SelectedItems.Clear()

@@ -276,6 +276,20 @@ Public Class WebServerTests
                       readRegWebServer()
                       Assert.Equal("pw2", WebUser.Single.PWD)
                       Assert.Equal(HttpStatusCode.OK, Login("bert", "pw2").StatusCode)
+                      ' renaming a user to another user's name is refused: no two users of one name
+                      web.btn_WebUserAdd.PerformClick()
+                      web.txt_WebUserName.Text = "carl" : web.txt_WebUserPwd.Text = "pw3" : web.txt_WebUserPwd2.Text = "pw3"
+                      web.btn_WebUserAddOk.PerformClick()
+                      web.lst_WebUser.SelectedIndex = 1
+                      web.btn_WebUserEdit.PerformClick()
+                      web.txt_WebUserName.Text = "bert"
+                      Dim ok As New Timer With {.Interval = 200}
+                      AddHandler ok.Tick, Sub() TestUi.Answer("OK")
+                      ok.Start() : web.btn_WebUserAddOk.PerformClick() : ok.Stop()
+                      web.btn_WebUserAddCancel.PerformClick()
+                      Assert.Equal({"bert", "carl"}, WebUser.Select(Function(u) u.Name))
+                      web.lst_WebUser.SelectedIndex = 1
+                      web.btn_WebUserDelete.PerformClick()
 
                       web.lst_WebUser.SelectedIndex = 0
                       web.btn_WebUserDelete.PerformClick()
