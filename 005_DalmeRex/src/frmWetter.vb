@@ -72,6 +72,7 @@ Friend Class frmWetter
          writeRegistryValue("System", "WetterApiKey", WetterApiKey, False)
          btn_SaveAuthKeys.Enabled = True
       Catch ex As Exception
+         btn_SaveAuthKeys.Enabled = True
          storeException(ex, Nothing)
       End Try
       SaveSettingsEnabled = bSaveSettings
