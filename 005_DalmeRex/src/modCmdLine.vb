@@ -26,14 +26,14 @@ Module modCmdLine
                 Case "aktor", "motor"
                     ' With an empty C2 the fresh instance from above is checked instead.
                     If Not C2 = "" Then mAktor = getAktor(C2)
-                    If Not mAktor.Name = "" Then
+                    If Not IsNothing(mAktor) AndAlso Not mAktor.Name = "" Then
 
                     Else
                         Return
                     End If
                 Case "sensor"
                     If Not C2 = "" Then mSensor = getSensor(C2)
-                    If Not mSensor.Name = "" Then
+                    If Not IsNothing(mSensor) AndAlso Not mSensor.Name = "" Then
 
                     Else
                         Return
