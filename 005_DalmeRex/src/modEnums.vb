@@ -62,6 +62,7 @@ End Structure
 
 Friend Module CustomFont
     Private m_pfc As Drawing.Text.PrivateFontCollection = Nothing
+    Private m_fontMem As IntPtr = IntPtr.Zero
     Public ReadOnly Property GetInstance(ByVal Size As Single, ByVal Style As FontStyle) As Font
         Get
             If m_pfc Is Nothing Then LoadFont()
@@ -74,7 +75,7 @@ Friend Module CustomFont
             Dim fontMemPointer = Runtime.InteropServices.Marshal.AllocCoTaskMem(My.Resources.pd.Length)
             Runtime.InteropServices.Marshal.Copy(My.Resources.pd, 0, fontMemPointer, My.Resources.pd.Length)
             m_pfc.AddMemoryFont(fontMemPointer, My.Resources.pd.Length)
-            Runtime.InteropServices.Marshal.FreeCoTaskMem(fontMemPointer)
+            m_fontMem = fontMemPointer
         Catch ex As Exception
             storeException(ex)
         End Try
