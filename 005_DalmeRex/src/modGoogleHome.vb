@@ -225,6 +225,8 @@ Module modGoogleHome
     ''' </summary>
     Friend Sub handleGoogleSmartHome(request As HttpListenerRequest, response As HttpListenerResponse)
         Try
+            If String.IsNullOrEmpty(m_publicBaseUrl) Then m_publicBaseUrl = $"https://{request.Url.Host}"
+
             ' Read the entire POST body
             Dim bodyContent As String
             Using reader As New StreamReader(request.InputStream, request.ContentEncoding)
@@ -419,7 +421,7 @@ Module modGoogleHome
                     ' Fenster
                     Dim fenster = getFensterPar4Name(deviceId)
                     If fenster IsNot Nothing Then
-                        If fenster.isPublic Then stateDict.Add("openPercent", fenster.CurPos)
+                        If fenster.isPublic Then stateDict.Add("openPercent", 100 - fenster.CurPos)
                     End If
 
                     ' Licht
@@ -507,7 +509,7 @@ Module modGoogleHome
                 End If
 
                 responseCommand.states.Add("online", True)
-                responseCommand.status = "SUCCESS"
+                If Not responseCommand.status.StartsWith("ERROR") Then responseCommand.status = "SUCCESS"
 
                 ' Add the response command to the overall response.
                 exeResp.payload.commands.Add(responseCommand)
@@ -552,8 +554,8 @@ Module modGoogleHome
                     If licht IsNot Nothing AndAlso licht.isPublic AndAlso licht.isMainLight Then
                         Dim aktor = getAktor(licht.Aktor)
                         If aktor IsNot Nothing Then aktor.setValue(state)
+                        Exit For
                     End If
-                    Exit For
                 Next
             Else
                 ' ansonsten alle betroffenen Device der Liste anfahren
@@ -611,7 +613,7 @@ Module modGoogleHome
                 End If
 
                 ' ---------- 2. Suche nur nach query string ----------------------------------
-                If MusicSearchResult Is Nothing AndAlso searchObj("query") IsNot Nothing Then
+                If (ent Is Nothing OrElse Not ent.HasValues OrElse MusicSearchResult Is Nothing) AndAlso searchObj("query") IsNot Nothing Then
                     Dim query = searchObj("query").ToString
                     MusicSearchResult = getMusicByFilter(query, True)
                 End If
@@ -675,10 +677,14 @@ Module modGoogleHome
             If Not String.IsNullOrEmpty(rangeHeader) Then
                 ' Erwarteter Range-Header: bytes=1234-5678 oder bytes=1234-
                 Dim range As String() = rangeHeader.Replace("bytes=", "").Split("-"c)
-                start = Long.Parse(range(0))
+                If String.IsNullOrEmpty(range(0)) Then
+                    start = Math.Max(0, totalLength - Long.Parse(range(1)))
+                Else
+                    start = Long.Parse(range(0))
 
-                If range.Length > 1 AndAlso Not String.IsNullOrEmpty(range(1)) Then
-                    [end] = Long.Parse(range(1))
+                    If range.Length > 1 AndAlso Not String.IsNullOrEmpty(range(1)) Then
+                        [end] = Math.Min(Long.Parse(range(1)), totalLength - 1)
+                    End If
                 End If
 
                 ' 206 Partial Content für gültige Range-Requests
@@ -750,7 +756,7 @@ Module modGoogleHome
         If Not fenster.isPublic Then Exit Sub
 
         Dim report = New clGoogleReportWindowState() With {
-            .openPercent = fenster.CurPos,
+            .openPercent = 100 - fenster.CurPos,
             .openDirection = fenster.CurAngle
         }
 

@@ -332,7 +332,7 @@ Public Class WebServerTests
 
             Dim json = Google("QUERY", "{""devices"":[{""id"":""Stehlampe""},{""id"":""Rollo""}]}")
             Assert.Matches("""on"":\s*true", json)
-            Assert.Matches("""openPercent"":\s*30", json)
+            Assert.Matches("""openPercent"":\s*70", json)
 
             modSecurity.License.Mode = eLicenseMode.Full
             Dim exec = "{{""commands"":[{{""devices"":[{{""id"":""{0}""}}],""execution"":[{{""command"":""action.devices.commands.{1}"",""params"":{2}}}]}}]}}"
@@ -344,6 +344,12 @@ Public Class WebServerTests
             Assert.True(WaitFor(Function() board.Requests.Count = 2, 5000))
             Assert.StartsWith("/MotorPos", board.Requests.ElementAt(1))
             Assert.Contains("""Position"":60", board.Requests.ElementAt(1))
+            ' all published lights at once: only the main light is switched
+            ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "L2", .Port = 4, .Funktion = eAktorFunktion.OnOff, .Controller = ctrl})
+            LichtPar.Add(New clLichtParameter With {.Name = "Decke", .Aktor = "L2", .isPublic = True, .isMainLight = True})
+            Google("EXECUTE", "{""commands"":[{""devices"":[{""id"":""Stehlampe""},{""id"":""Decke""}],""execution"":[{""command"":""action.devices.commands.OnOff"",""params"":{""on"":true}}]}]}")
+            Assert.True(WaitFor(Function() board.Requests.Count = 3, 5000))
+            Assert.Contains("""State"":true", board.Requests.ElementAt(2))
         End Using
     End Sub
 
