@@ -102,6 +102,7 @@ Module modInit
             calc_BrauchWasserOnOff()
             inProzess = False
         Catch ex As Exception
+            inProzess = False
             storeException(ex)
         End Try
     End Sub
