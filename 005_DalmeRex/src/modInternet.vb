@@ -714,7 +714,7 @@ Public Module modInternet
         Property place_id As Integer
         Property licence As String
         Property osm_type As String
-        Property osm_id As Integer
+        Property osm_id As Long
         Property lat As String
         Property lon As String
         Property category As String
