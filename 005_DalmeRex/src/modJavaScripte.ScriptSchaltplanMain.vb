@@ -331,8 +331,8 @@ Partial Module modJavaScripte
             "     OriginOld.x=Origin.x;" & vbCrLf &
             "     OriginOld.y=Origin.y;" & vbCrLf &
             "     ZoomOld=Zoom;" & vbCrLf &
-            "     ZoomCenter.x=mouseDownPosNoZoom.x-Origin.x;" & vbCrLf &
-            "     ZoomCenter.y=mouseDownPosNoZoom.y-Origin.y;" & vbCrLf &
+            "     ZoomCenter.x=mouseDownPosNoZoom.x/Zoom-Origin.x;" & vbCrLf &
+            "     ZoomCenter.y=mouseDownPosNoZoom.y/Zoom-Origin.y;" & vbCrLf &
             "    }" & vbCrLf &
             "}" & vbCrLf
 
@@ -356,7 +356,7 @@ Partial Module modJavaScripte
             "      ZoomCenter.y=mouseDownPosNoZoom.y/Zoom-Origin.y;" & vbCrLf &
             "	  }" & vbCrLf &
             "  var isObjSelected=(activeComp>=0 || activeWire>=0 || activeBox>=0 || activeString>=0);" & vbCrLf &
-            "  var isGroupSelected=(selectedComp.length>=0 || selectedWire.length>=0 || selectedBox.length>=0 || selectedString.length>=0);" & vbCrLf &
+            "  var isGroupSelected=(selectedComp.length>0 || selectedWire.length>0 || selectedTextBox.length>0 || selectedString.length>0);" & vbCrLf &
             "  if(!isObjSelected && !isGroupSelected)" & vbCrLf &
             "    {switch(e.keyCode)" & vbCrLf &
             "        {case 8: //Backspace" & vbCrLf &
@@ -502,7 +502,7 @@ Partial Module modJavaScripte
             "             {if(activeComp>=0)" & vbCrLf &
             "               {var comp=Sheet[curSheet].Component[activeComp];" & vbCrLf &
             "                clipBoardComp={x:mouseMovePosNoZoom.x,y:mouseMovePosNoZoom.y,typ:comp.typ,inport:comp.inport.length,outValue:0,mirror:comp.mirror,aktor:comp.aktor,sensor:comp.sensor,enabled:comp.enabled}" & vbCrLf &
-            "                clipBoardComp.outport={x:0,y:0,value:comp.outValue,name:''};" & vbCrLf &
+            "                clipBoardComp.outport={x:0,y:0,value:comp.outValue,name:'',signalTyp:comp.outport.signalTyp};" & vbCrLf &
             "	              clipBoardComp.inport=createInportArray(comp.typ,comp.inport.length);" & vbCrLf &
             "	              clipBoardComp.id=getFreeCompId();" & vbCrLf &
             "                clipBoardComp.xprev=clipBoardComp.x;" & vbCrLf &
@@ -527,10 +527,10 @@ Partial Module modJavaScripte
             "             }" & vbCrLf &
             "           break;" & vbCrLf &
             "         case 88: //x" & vbCrLf &
-            "           if(e.ctrlKey)" & vbCrLf &
+            "           if(e.ctrlKey && activeComp>=0)" & vbCrLf &
             "             {var comp=Sheet[curSheet].Component[activeComp];" & vbCrLf &
             "              clipBoardComp={x:mouseMovePosNoZoom.x,y:mouseMovePosNoZoom.y,typ:comp.typ,inport:comp.inport.length,outValue:0,mirror:comp.mirror,aktor:comp.aktor,sensor:comp.sensor,enabled:comp.enabled}" & vbCrLf &
-            "              clipBoardComp.outport={x:0,y:0,value:comp.outValue,name:''};" & vbCrLf &
+            "              clipBoardComp.outport={x:0,y:0,value:comp.outValue,name:'',signalTyp:comp.outport.signalTyp};" & vbCrLf &
             "	            clipBoardComp.inport=createInportArray(comp.typ,comp.inport.length);" & vbCrLf &
             "	            clipBoardComp.id=getFreeCompId();" & vbCrLf &
             "              clipBoardComp.xprev=clipBoardComp.x;" & vbCrLf &
@@ -581,11 +581,11 @@ Partial Module modJavaScripte
             "              {removeComponent(selectedComp[i].id);}" & vbCrLf &
             "           for(var i=0;i<selectedWire.length;i++)" & vbCrLf &
             "              {removeWire(selectedWire[i].id);}" & vbCrLf &
-            "           for(var i=0;i<Sheet[curSheet].TextBox.length;i++)" & vbCrLf &
+            "           for(var i=Sheet[curSheet].TextBox.length-1;i>=0;i--)" & vbCrLf &
             "              {if(Sheet[curSheet].TextBox[i].selected)" & vbCrLf &
             "                 {Sheet[curSheet].TextBox.splice(i,1);}" & vbCrLf &
             "              }" & vbCrLf &
-            "           for(var i=0;i<Sheet[curSheet].TextString.length;i++)" & vbCrLf &
+            "           for(var i=Sheet[curSheet].TextString.length-1;i>=0;i--)" & vbCrLf &
             "              {if(Sheet[curSheet].TextString[i].selected)" & vbCrLf &
             "                 {Sheet[curSheet].TextString.splice(i,1);}" & vbCrLf &
             "              }" & vbCrLf &
@@ -1101,7 +1101,7 @@ Partial Module modJavaScripte
             "            Sheet[curSheet].TextBox[activeBox]=newTxt;" & vbCrLf &
             "            break;" & vbCrLf &
             "         default:" & vbCrLf &
-            "            if(isMobil)" & vbCrLf &
+            "            if(isMobil())" & vbCrLf &
             "              {mouseMovePos.x=SheetCanvas.clientWidth/Zoom/2-Origin.x;" & vbCrLf &
             "               mouseMovePos.y=SheetCanvas.clientHeight/Zoom/2-Origin.y;" & vbCrLf &
             "              }" & vbCrLf &
@@ -2700,7 +2700,7 @@ Partial Module modJavaScripte
             ' 0 and re-executed, so downstream logic sees the loss. An outport on the net is set
             ' back to unconnected (-2). Only the current sheet is searched.
             s &= "function removeWire(id)" & vbCrLf &
-            "{ for(var i=0;i<Sheet[curSheet].Wire.length;i++)" & vbCrLf &
+            "{ for(var i=Sheet[curSheet].Wire.length-1;i>=0;i--)" & vbCrLf &
             "     {if(Sheet[curSheet].Wire[i].id==id)" & vbCrLf &
             "        {for(var c=0;c<Sheet[curSheet].Component.length;c++)" & vbCrLf &
             "            {var comp=Sheet[curSheet].Component[c];" & vbCrLf &
