@@ -227,6 +227,7 @@ Partial Module modJavaScripte
             strData &= "    {case 16: //shift" & vbCrLf                ' nothing
             strData &= "       break; " & vbCrLf
             strData &= "     case 37: //left" & vbCrLf                'close node
+            strData &= "       if(ref===undefined) {break;}" & vbCrLf
             strData &= "       if(mmData[mmTyp][ref].typ==eFolder && mmData[mmTyp][ref].open)" & vbCrLf
             strData &= "         {mmData[mmTyp][ref].open=false;}" & vbCrLf
             strData &= "       else if((mmData[mmTyp][ref].typ==eFolder && !mmData[mmTyp][ref].open) || mmData[mmTyp][ref].typ==eFile)" & vbCrLf
@@ -242,9 +243,10 @@ Partial Module modJavaScripte
             strData &= "       setSelectNode(-1);" & vbCrLf
             strData &= "       break;" & vbCrLf
             strData &= "     case 39: //right" & vbCrLf                'open node
+            strData &= "       if(ref===undefined) {break;}" & vbCrLf
             strData &= "       if(mmData[mmTyp][ref].typ==eFolder && !mmData[mmTyp][ref].open)" & vbCrLf
             strData &= "         {mmData[mmTyp][ref].open=true;" & vbCrLf
-            strData &= "          readfile('getMmData_'+mmTyp+'_'+mmData[mmTyp][ref].ref,'loadmmData',ref);}" & vbCrLf
+            strData &= "          if(mmData[mmTyp][ref].thumb=='') {mmData[mmTyp][ref].thumb='.';readfile('getMmData_'+mmTyp+'_'+mmData[mmTyp][ref].ref,'loadmmData',ref);}}" & vbCrLf
             strData &= "       else if(mmData[mmTyp][ref].typ==eFolder)" & vbCrLf
             ' Right on a folder that is already open moves to the next visible row, its first
             ' child. setSelectNode clamps this at the end of the list.
@@ -256,9 +258,10 @@ Partial Module modJavaScripte
             strData &= "       break;" & vbCrLf
             strData &= "     case 13: //return" & vbCrLf                   'open or play node
             strData &= "     case 32: //space" & vbCrLf                   'open or play node
+            strData &= "       if(ref===undefined) {break;}" & vbCrLf
             strData &= "       if(mmData[mmTyp][ref].typ==eFolder && !mmData[mmTyp][ref].open)" & vbCrLf
             strData &= "         {mmData[mmTyp][ref].open=true;" & vbCrLf
-            strData &= "          readfile('getMmData_'+mmTyp+'_'+mmData[mmTyp][ref].ref,'loadmmData',ref);}" & vbCrLf
+            strData &= "          if(mmData[mmTyp][ref].thumb=='') {mmData[mmTyp][ref].thumb='.';readfile('getMmData_'+mmTyp+'_'+mmData[mmTyp][ref].ref,'loadmmData',ref);}}" & vbCrLf
             strData &= "       else if(mmData[mmTyp][ref].typ==eFolder)" & vbCrLf
             strData &= "         {selectedNode[mmTyp]++;}" & vbCrLf
             strData &= "       else if(mmData[mmTyp][ref].typ==eFile)" & vbCrLf
@@ -273,9 +276,8 @@ Partial Module modJavaScripte
             ' With shift, folders already in mmData from the selection onward are marked open. No
             ' children are requested, so unloaded folders open empty.
             strData &= "         {var st=ref,en=mmData[mmTyp].length-1,x=TvClick[selectedNode[mmTyp]].x;" & vbCrLf
-            strData &= "          for(var i=st+1,len=TvClick.length;i < len;i++)" & vbCrLf
-            strData &= "             {if(TvClick[i].x<=x) {en=TvClick[i].ref;}" & vbCrLf
-            strData &= "              break;" & vbCrLf
+            strData &= "          for(var i=selectedNode[mmTyp]+1,len=TvClick.length;i < len;i++)" & vbCrLf
+            strData &= "             {if(TvClick[i].x<=x) {en=TvClick[i].ref;break;}" & vbCrLf
             strData &= "             }" & vbCrLf
             strData &= "          for(var i=st,len=mmData[mmTyp].length;i < en;i++)" & vbCrLf
             strData &= "             {if(mmData[mmTyp][i].typ==eFolder)" & vbCrLf
@@ -283,8 +285,8 @@ Partial Module modJavaScripte
             strData &= "             }" & vbCrLf
             strData &= "         }" & vbCrLf
             strData &= "       else  " & vbCrLf
-            strData &= "         {if(mmData[mmTyp][ref+1].typ<=mmData[mmTyp][ref].typ)" & vbCrLf
-            strData &= "            {readfile('getMmData_'+mmTyp+'_'+mmData[mmTyp][ref].ref,'loadmmData',ref);}" & vbCrLf
+            strData &= "         {if(mmData[mmTyp][ref+1].level<=mmData[mmTyp][ref].level)" & vbCrLf
+            strData &= "            {if(mmData[mmTyp][ref].typ==eFolder) {mmData[mmTyp][ref].thumb='.';} readfile('getMmData_'+mmTyp+'_'+mmData[mmTyp][ref].ref,'loadmmData',ref);}" & vbCrLf
             strData &= "          mmData[mmTyp][ref].open=true;" & vbCrLf
             strData &= "         }" & vbCrLf
             strData &= "       setSelectNode(0);" & vbCrLf
@@ -570,7 +572,8 @@ Partial Module modJavaScripte
             ' never drawn keep 0,0.
             strData &= "        {if(mouseDownPos.x>ThumbList[i].x && mouseDownPos.x<ThumbList[i].x+100 && mouseDownPos.y>ThumbList[i].y && mouseDownPos.y<ThumbList[i].y +100)" & vbCrLf
             strData &= "           {ThumbMode=false;" & vbCrLf
-            strData &= "            selectedNode[mmTyp]=ThumbList[i].id;" & vbCrLf
+            strData &= "            selectedNode[mmTyp]=-1;" & vbCrLf
+            strData &= "            for(var k=0;k < TvClick.length;k++) {if(TvClick[k].ref==ThumbList[i].id) {selectedNode[mmTyp]=k;break;}}" & vbCrLf
             strData &= "            DrawTreeView();" & vbCrLf
             strData &= "            executeFile(mmData[mmTyp][ThumbList[i].id].ref);" & vbCrLf
             strData &= "            break;}" & vbCrLf
@@ -579,13 +582,13 @@ Partial Module modJavaScripte
             strData &= "  else" & vbCrLf
             ' The 35 px strips on the left and right match the arrow bars drawn by DrawImage. A
             ' strip steps only if the neighbouring visible row is a file.
-            strData &= "    {if(mouseDownPos.x<35 && mmData[mmTyp][TvClick[selectedNode[mmTyp]-1].ref].typ==2)" & vbCrLf
+            strData &= "    {if(mouseDownPos.x<35 && selectedNode[mmTyp]>0 && mmData[mmTyp][TvClick[selectedNode[mmTyp]-1].ref].typ==2)" & vbCrLf
             strData &= "       {selectedNode[mmTyp]--;" & vbCrLf
             strData &= "        var ref=TvClick[selectedNode[mmTyp]].ref;" & vbCrLf
             strData &= "        executeFile(mmData[mmTyp][ref].ref);" & vbCrLf
             strData &= "        DrawTreeView();" & vbCrLf
             strData &= "       }" & vbCrLf
-            strData &= "     if(mouseDownPos.x>PhotoCanvas.width-35 && mmData[mmTyp][TvClick[selectedNode[mmTyp]+1].ref].typ==2)" & vbCrLf
+            strData &= "     if(mouseDownPos.x>PhotoCanvas.width-35 && selectedNode[mmTyp]+1<TvClick.length && mmData[mmTyp][TvClick[selectedNode[mmTyp]+1].ref].typ==2)" & vbCrLf
             strData &= "       {selectedNode[mmTyp]++;" & vbCrLf
             strData &= "        var ref=TvClick[selectedNode[mmTyp]].ref;" & vbCrLf
             strData &= "        executeFile(mmData[mmTyp][ref].ref);" & vbCrLf
