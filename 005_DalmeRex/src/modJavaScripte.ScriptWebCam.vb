@@ -18,6 +18,7 @@ var ActivControl=eLicht;
 var FullWebCam=-1;
 var curFenster=-1;
 var curLicht=-1;
+var DrawTimer=null;
 var minOpacity=0.25;
 var maxOpacity=0.75;
 var showObjName=" & WebCamShowName.ToString.ToLower & ";
@@ -175,7 +176,7 @@ var LichtPar = new Array();
                 "        var cmd='setValue_Fenster_' + id + '_' + 'CurPo' + '_' + fp.CurPo;" & vbCrLf &
                 "        readfile(cmd,0,0);" & vbCrLf &
                 "       }" & vbCrLf &
-                "     else if(curLicht>-1)" & vbCrLf &
+                "     else if(curLicht>-1 && WebCam[FullWebCam].Licht[curLicht].DiVal!=null)" & vbCrLf &
                 "       {var wl=WebCam[FullWebCam].Licht[curLicht];" & vbCrLf &
                 "        var id=getLichtID(wl.Name);" & vbCrLf &
                 "        var lp=LichtPar[id];" & vbCrLf &
@@ -380,13 +381,14 @@ var LichtPar = new Array();
                 "                   DrawLichtPolyDiVal(cam.Ctx,li,'rgba(200,200,200,'+li.Opacity/2+')');" & vbCrLf &
                 "                   color='rgba('+ (lp.OnOff ? '255,255,0,' : '125,125,125,') +li.Opacity+')';" & vbCrLf &
                 "                   DrawLichtPoly(cam.Ctx,false,2,li,1,color);" & vbCrLf &
-                "                   DrawObjectStrings(cam.Ctx,li,'rgba(255,255,255,'+li.Opacity+')',Math.floor(li.OnOff)+'%');" & vbCrLf &
+                "                   DrawObjectStrings(cam.Ctx,li,'rgba(255,255,255,'+li.Opacity+')',Math.floor(li.DiVal||0)+'%');" & vbCrLf &
                 "                  }" & vbCrLf &
                 "               }" & vbCrLf &
                 "           }" & vbCrLf &
                 "        }" & vbCrLf &
                 "     }" & vbCrLf &
-                "  setTimeout(function(){DrawWebCamImage();}, 50);" & vbCrLf &
+                "  clearTimeout(DrawTimer);" & vbCrLf &
+                "  DrawTimer=setTimeout(function(){DrawWebCamImage();}, 50);" & vbCrLf &
                 "}" & vbCrLf
 
       ' Unfocused overlays lose 0.025 opacity per frame. Fading from maxOpacity 0.75 to minOpacity
@@ -570,10 +572,6 @@ var LichtPar = new Array();
                 "}" & vbCrLf
 
       Script &= "function setRaumPar(a,b,c)" & vbCrLf &
-                "{" & vbCrLf &
-                "}" & vbCrLf
-
-      Script &= "function setFensterPar(a,b,c)" & vbCrLf &
                 "{" & vbCrLf &
                 "}" & vbCrLf
 
