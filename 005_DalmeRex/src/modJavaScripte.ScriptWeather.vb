@@ -158,6 +158,7 @@ Partial Module modJavaScripte
                                   "  UnitCtx.textAlign='center';" & vbCrLf &
                                   "  UnitCtx.fillStyle='#FFFFFF';" & vbCrLf &
                                   "  var x=UnitCanvas.width/2;" & vbCrLf &
+                                  "  UnitCtx.beginPath();" & vbCrLf &
                                   "  UnitCtx.moveTo(UnitCanvas.width-0.5,0);" & vbCrLf &
                                   "  UnitCtx.lineTo(UnitCanvas.width-0.5,UnitCanvas.height);" & vbCrLf &
                                   "  UnitCtx.strokeStyle='rgba(255,255,255,0.2)';" & vbCrLf &
@@ -283,7 +284,7 @@ Partial Module modJavaScripte
                                   "  //Tag-Nachtverlauf" & vbCrLf &
                                   "  var DayCount=Math.ceil(WeatherZone.length*(SecondTimeZone-FirstTimeZone));" & vbCrLf &
                                   "  var SunRiseOffset=DayWidth*(FirstTimeZone-Current.SunRise);" & vbCrLf &
-                                  "  var startX=GraphPosX-SunRiseOffset;" & vbCrLf &
+                                  "  var startX=GraphBorder+GraphPosX-SunRiseOffset;" & vbCrLf &
                                   "  var endX=startX+DayWidth;" & vbCrLf &
                                   "  const blendwidth=0.05;" & vbCrLf &
                                   "" & vbCrLf &
@@ -315,7 +316,7 @@ Partial Module modJavaScripte
                                   "         }" & vbCrLf &
                                   "    } " & vbCrLf &
                                   "  //Vertikale Linie für aktuellen Zeitpunkt" & vbCrLf &
-                                  "  var x=(Now-WeatherZone[0].Time)*DayWidth+GraphPosX;" & vbCrLf &
+                                  "  var x=(Now-WeatherZone[0].Time)*DayWidth+GraphBorder+GraphPosX;" & vbCrLf &
                                   "  ForeCastCtx.strokeStyle='rgba(255,255,255,1)';" & vbCrLf &
                                   "  ForeCastCtx.fillStyle='rgba(255,255,255,1)';" & vbCrLf &
                                   "  ForeCastCtx.beginPath();" & vbCrLf &
