@@ -136,7 +136,8 @@ function Init()
   SunImgList[6].dest=(isRain) ? 0:imgOutpos;
   for(var i=0;i < SunImgList.length;i++)
      {if(SunImgList[i].dest-SunImgList[i].pos)
-        {tSunImgMover=setInterval(function(){SunImgMover()}, 30);
+        {clearInterval(tSunImgMover);
+         tSunImgMover=setInterval(function(){SunImgMover()}, 30);
          break;
         }
      }
