@@ -816,7 +816,7 @@ Module modHtmlPage
         Dim result As String = ""
         Try
             result = " <div id='ControlLicht' class='HausCtrlDiv'>" & vbCrLf
-            result += "  <table id='HausCtrlTable5' class='HausCtrlTable' width='100%'>" & vbCrLf
+            result += "  <table id='HausCtrlTable6' class='HausCtrlTable' width='100%'>" & vbCrLf
             result += "   <!-- 1.Zeile -->" & vbCrLf
             result += "   <tr height='36'>" & vbCrLf
             result += writeHTMLOnOffTableData(UserId, "Kopieren", 45, "CopyOn")
@@ -841,7 +841,7 @@ Module modHtmlPage
         Dim result As String = ""
         Try
             result = " <div id='ControlFenster' class='HausCtrlDiv'>" & vbCrLf
-            result += "  <table id='HausCtrlTable6' class='HausCtrlTable' width='100%'>" & vbCrLf
+            result += "  <table id='HausCtrlTable5' class='HausCtrlTable' width='100%'>" & vbCrLf
             result += "   <!-- 1.Zeile -->" & vbCrLf
             result += "   <tr height='36' colspan='3'>" & vbCrLf
             result += writeHTMLOnOffTableData(UserId, "Fenster offen -> Rollladen hoch", 45, "FaRoHo")

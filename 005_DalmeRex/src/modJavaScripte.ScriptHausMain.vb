@@ -433,7 +433,7 @@ Partial Module modJavaScripte
             "    DisableDiv.style.top=ControlDiv[ActivControl].offsetTop+'px';" & vbCrLf &
             "    var ctrl=document.getElementsByClassName('HausCtrlDiv');" & vbCrLf &
             "    for(i=0;i<ctrl.length;i++)" & vbCrLf &
-            "       {ctrl[i].style.width=ControlDiv[ActivControl].width;}" & vbCrLf &
+            "       {ctrl[i].style.width=ControlDiv[ActivControl].offsetWidth+'px';}" & vbCrLf &
             "   }" & vbCrLf &
             " setViewPortZoom();" & vbCrLf &
             " setCtrlTabEnabled();" & vbCrLf &
@@ -505,7 +505,9 @@ Partial Module modJavaScripte
             "{ if(SunHeight < 0.1) {return false;}" & vbCrLf &
             "  if(SunLightness < 0.1) {return false;}" & vbCrLf &
             "  var FensterID=getFensterID(go);" & vbCrLf &
+            "  if(FensterID<0) {return false;}" & vbCrLf &
             "  var Raum=getRaum4Fenster(FensterID);" & vbCrLf &
+            "  if(Raum==-1) {return false;}" & vbCrLf &
             "  var Fline=getFensterInSideLine(go.PointList,getObjectCenter(Raum));" & vbCrLf &
             "  var EffectAngle=(360 - 90 + HausRotation + SunAzimut) % 360;" & vbCrLf &
             "  var RollPos=1-FensterPar[FensterID].CurPo/100;" & vbCrLf &
@@ -663,6 +665,7 @@ Partial Module modJavaScripte
             "  switch(go.ObjType)" & vbCrLf &
             "     {case eRaum: " & vbCrLf &
             "        par=RaumPar[getRaumIdByName(go.Name)];" & vbCrLf &
+            "        if(par==null) {return;}" & vbCrLf &
             "        if(par.hatHeizung)" & vbCrLf &
             "          {info[info.length]=new property('Heizung:',par.HeizIsOn ? 'Ein' : 'Aus');}" & vbCrLf &
             "        if(par.isL)" & vbCrLf &
@@ -675,6 +678,7 @@ Partial Module modJavaScripte
             "        break;" & vbCrLf &
             "      case eFenster: " & vbCrLf &
             "        par=FensterPar[getFensterIdByName(go.Name)];" & vbCrLf &
+            "        if(par==null) {return;}" & vbCrLf &
             "        if(par.isKontakt)" & vbCrLf &
             "          {info[info.length]=new property('Status:',par.Closed ? 'geschlossen' : 'offen');}" & vbCrLf &
             "        if(par.isMotor)" & vbCrLf &
@@ -689,6 +693,7 @@ Partial Module modJavaScripte
             "        break;" & vbCrLf &
             "      case eLicht: " & vbCrLf &
             "        par=LichtPar[getLichtIdByName(go.Name)];" & vbCrLf &
+            "        if(par==null) {return;}" & vbCrLf &
             "        if(par.Typ!='None')" & vbCrLf &
             "          {info[info.length]=new property('Status:',par.LiOn ? 'Ein' : 'Aus');}" & vbCrLf &
             "        if(par.isL)" & vbCrLf &
@@ -1601,8 +1606,8 @@ Partial Module modJavaScripte
             "     (ActivControl==2 && ActivFensterPar > -1)||" & vbCrLf &
             "     (ActivControl==3 && ActivFensterPar > -1)||" & vbCrLf &
             "     (ActivControl==4 && ActivFensterPar > -1)||" & vbCrLf &
-            "     (ActivControl==5 && ActivLichtPar > -1)  ||" & vbCrLf &
-            "     (ActivControl==6 && ActivFensterPar > -1))" & vbCrLf &
+            "     (ActivControl==5 && ActivFensterPar > -1)||" & vbCrLf &
+            "     (ActivControl==6 && ActivLichtPar > -1))" & vbCrLf &
             "    {disp='none';}" & vbCrLf &
             "  DisableDiv.style.display=disp;" & vbCrLf &
             "  var parentTable=document.getElementById('HausCtrlTable'+ActivControl);" & vbCrLf &
