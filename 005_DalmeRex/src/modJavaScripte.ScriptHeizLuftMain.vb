@@ -108,7 +108,8 @@ Partial Module modJavaScripte
              "  var tcan=document.getElementById('TimeCanvas');" & vbNewLine &
              "  tcan.width=tdiv.clientWidth-5;" & vbNewLine &
              "  tcan.height=tdiv.clientHeight-5;" & vbNewLine &
-             "  resizeTimeControl(HeizProg[ActivObjectTyp].TcOn);" & vbNewLine &
+             "  var ao=getActivObjectPar();" & vbNewLine &
+             "  resizeTimeControl(ao!=null ? ao.TcOn : HeizProg[ActivObjectTyp].TcOn);" & vbNewLine &
              "}" & vbNewLine
       ' Only mobile layouts react. Angle 0 gets the compact full-width layout without the banner.
       ' Any other angle restores the desktop sizes.
@@ -180,7 +181,7 @@ Partial Module modJavaScripte
              "             activ=false;}" & vbNewLine &
              "         }" & vbNewLine &
              "         if(activ)" & vbNewLine &
-             "           {if(et-st>0) {tpl[tpl.length]={StartDay:d,EndDay:d,StartTime:st,EndTime:1440};}" & vbNewLine &
+             "           {if(1440-st>0) {tpl[tpl.length]={StartDay:d,EndDay:d,StartTime:st,EndTime:1440};}" & vbNewLine &
              "           }" & vbNewLine &
              "     }" & vbNewLine &
              "  return tpl;" & vbNewLine &
@@ -315,6 +316,9 @@ Partial Module modJavaScripte
              "  if(elem.className=='OnOffImgDisabled') {return false;}" & vbNewLine &
              "  var value=!getOnOffImage(elem);" & vbNewLine &
              "  setOnOffImage(elem,value);" & vbNewLine &
+             "  if(ActivControlId==1) {HeizProgWasser.TcOn=value;}" & vbNewLine &
+             "  else if(ActivControlId==2) {HeizProgZirk.TcOn=value;}" & vbNewLine &
+             "  else {for(var i=0;i<HeizProg.length;i++) {HeizProg[i].TcOn=value;}}" & vbNewLine &
              "  DrawTimeControl(value);" & vbNewLine &
              "  var tmp='HeizungOnOff';" & vbNewLine &
              "  switch(ActivControlId)" & vbNewLine &
@@ -438,6 +442,7 @@ Partial Module modJavaScripte
              "    luftr.style.width='';" & vbNewLine &
              "    luftr.style.height='initial';" & vbNewLine &
              "    luftc.style.width='';luftc.style.height='initial';" & vbNewLine &
+             "    timec.style.width='';" & vbNewLine &
              "   }" & vbNewLine &
              " setViewPortZoom();" & vbNewLine &
              " SliderRefresh();" & vbNewLine &
@@ -473,6 +478,7 @@ Partial Module modJavaScripte
              "  var cmd='';" & vbNewLine &
              "  switch(elem.id)" & vbNewLine &
              "    {case 'TcOn':" & vbNewLine &
+             "        TimeProgLuft.TcOn=value;" & vbNewLine &
              "        DrawTimeControl(value);" & vbNewLine &
              "        cmd='setValue_Lüftung_0_LüftungOnOff_' + value;" & vbNewLine &
              "        break;" & vbNewLine &
