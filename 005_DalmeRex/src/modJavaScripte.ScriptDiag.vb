@@ -43,7 +43,7 @@ Partial Module modJavaScripte
                     ' Field order must match the eGraph* constants. Visible is lowercased so VB's
                     ' "True"/"False" become JavaScript booleans. Name, color and sensor type go
                     ' out as single-quoted string literals.
-                    Str &= "Graph[" & i.ToString & "] = ['" & .GraphName(i) & "'," & .Ymax(i).ToString & "," & .Ymin(i).ToString & "," & .Ycnt(i).ToString & ",'" & Color & "'," & .GraphVisible(i).ToString.ToLower & ",'" & .SensorTyp(i).ToString & "'," & .Tarif(i).ToString & "];" & vbCrLf
+                    Str &= "Graph[" & i.ToString & "] = [" & Newtonsoft.Json.JsonConvert.ToString(.GraphName(i), "'"c, Newtonsoft.Json.StringEscapeHandling.EscapeHtml) & "," & .Ymax(i).ToString & "," & .Ymin(i).ToString & "," & .Ycnt(i).ToString & ",'" & Color & "'," & .GraphVisible(i).ToString.ToLower & ",'" & .SensorTyp(i).ToString & "'," & .Tarif(i).ToString & "];" & vbCrLf
                 Next
                 ' Times are in days. DataMin/DataMax are floored and ceiled to whole days, so the
                 ' x axis always starts and ends on a day boundary. For example, records from
@@ -158,7 +158,7 @@ Partial Module modJavaScripte
                        "     }" & vbCrLf &
                        "  if(!isDemo)" & vbCrLf &
                        "    {for(var i=0;i<GraphCount;i++)" & vbCrLf &
-                       "        {readGraphData(i," & CInt(firstTime).ToString & "," & CInt(lastTime + 1).ToString & ");}" & vbCrLf &
+                       "        {readGraphData(i," & CInt(Math.Floor(firstTime)).ToString & "," & CInt(lastTime + 1).ToString & ");}" & vbCrLf &
                        "    }" & vbCrLf &
                        "}" & vbCrLf
 
@@ -876,7 +876,7 @@ Partial Module modJavaScripte
                        "    {if(measuring && measureStart!=measureEnd)" & vbCrLf &
                        "       {var gArea=setGraphLineArea();" & vbCrLf &
                        "        var mtxt=new Array();" & vbCrLf &
-                       "        switch(Graph[ActivGraph][eGraphSensorTyp])" & vbCrLf &
+                       "        if(gArea) switch(Graph[ActivGraph][eGraphSensorTyp])" & vbCrLf &
                        "           {case 'Leistung':" & vbCrLf &
                        "            case 'Leistung3P':" & vbCrLf &
                        "              mtxt[0]={name:'Zeitraum:',value:gArea.timeSpan};" & vbCrLf &
@@ -896,7 +896,7 @@ Partial Module modJavaScripte
                        "     DrawLine(ActivGraph,4,getColorLight(Graph[ActivGraph][eGraphColor],0.75));" & vbCrLf &
                        "     DiagCtx.shadowColor='transparent';" & vbCrLf &
                        "     DrawLine(ActivGraph,1.5,Graph[ActivGraph][eGraphColor]);" & vbCrLf &
-                       "     if(measuring && measureStart!=measureEnd)" & vbCrLf &
+                       "     if(measuring && measureStart!=measureEnd && gArea)" & vbCrLf &
                        "       {DrawInfoBoxDiag(mtxt,(gArea.left+gArea.right)/2,(gArea.top+gArea.bottom)/2);}" & vbCrLf &
                        "    }" & vbCrLf
 
@@ -990,14 +990,15 @@ Partial Module modJavaScripte
                        "         y=Graph2PixelY(ActivGraph,gdVal);" & vbCrLf &
                        "         if(y<t) {t=y;}" & vbCrLf &
                        "         DiagCtx.lineTo(x,y);" & vbCrLf &
-                       "         if(typeof(gdPrevTime)=='undefined') {gdPrevTime=gdTime;}" & vbCrLf &
-                       "         if(typeof(gdPrevVal)=='undefined') {gdPrevVal=gdVal;}" & vbCrLf &
+                       "         if(typeof(gdPrevTime)=='undefined' || startTime==gdTime) {gdPrevTime=gdTime;}" & vbCrLf &
+                       "         if(typeof(gdPrevVal)=='undefined' || startTime==gdTime) {gdPrevVal=gdVal;}" & vbCrLf &
                        "         area+=(gdTime-gdPrevTime)*24*((gdVal+gdPrevVal)/2);" & vbCrLf &
                        "         middleVal+=gdVal;" & vbCrLf &
                        "         middleCnt++;" & vbCrLf &
                        "        }" & vbCrLf &
                        "      gdPrevTime=gdTime;gdPrevVal=gdVal;" & vbCrLf &
                        "     }" & vbCrLf &
+                       "  if(middleCnt==0) {return false;}" & vbCrLf &
                        "  DiagCtx.lineTo(lastx,CanvasHeight);" & vbCrLf &
                        "  DiagCtx.closePath();" & vbCrLf &
                        "  var grd=DiagCtx.createLinearGradient(l,t,l,CanvasHeight);" & vbCrLf &
