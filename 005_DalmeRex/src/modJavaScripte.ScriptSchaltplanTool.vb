@@ -664,7 +664,7 @@ Partial Module modJavaScripte
       str += "     ts.foreColor=hex2Color(inputTextStringColor.value.trim(),inputTextStringAlpha.value);" & vbCrLf
       str += "     ts.backColor=hex2Color(inputTextStringBackColor.value.trim(),inputTextStringBackAlpha.value);" & vbCrLf
       str += "     ts.font='" & Chr(34) & "'+inputTextStringFont.value.trim()+'" & Chr(34) & "';" & vbCrLf
-      str += "     ts.fontSize=inputTextStringFontSize.value.trim();" & vbCrLf
+      str += "     ts.fontSize=parseFloat(inputTextStringFontSize.value.trim());" & vbCrLf
       str += "     ts.fontStyle=(inputTextStringFontBold.checked?'bold':'');" & vbCrLf
       str += "     }" & vbCrLf
       str += "  hidePropertyDiv();" & vbCrLf
