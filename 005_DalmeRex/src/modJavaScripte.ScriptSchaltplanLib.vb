@@ -196,7 +196,7 @@ Partial Module modJavaScripte
                       "  if(b) {LibActivId=id;}" & vbCrLf &
                       "  if(b!=obj.selected) " & vbCrLf &
                       "    {obj.selected=b;" & vbCrLf &
-                      "     InfoTxt.innerHTML=obj.info;" & vbCrLf &
+                      "     if(b) {InfoTxt.innerHTML=obj.info;}" & vbCrLf &
                       "     return true;" & vbCrLf &
                       "    }" & vbCrLf &
                       "  return true;" & vbCrLf &
