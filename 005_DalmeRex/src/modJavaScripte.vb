@@ -80,7 +80,7 @@ Partial Module modJavaScripte
       tmp &= "{ if(e.changedTouches)" & vbCrLf
       tmp &= "    { var rect=obj.getBoundingClientRect();" & vbCrLf
       tmp &= "      var pt=new Array();" & vbCrLf
-      tmp &= "      for(var i=0;i<e.touches.length;i++)" & vbCrLf
+      tmp &= "      for(var i=0;i<e.changedTouches.length;i++)" & vbCrLf
       tmp &= "         {pt[i]={x:e.changedTouches[i].clientX-rect.left,y:e.changedTouches[i].clientY-rect.top};" & vbCrLf
       tmp &= "         }" & vbCrLf
       tmp &= "      return pt;" & vbCrLf
@@ -258,12 +258,12 @@ Partial Module modJavaScripte
       tmp &= "{ readfile('getChangedPar','updParameter',0);" & vbCrLf
       tmp &= "}" & vbCrLf
       tmp &= "function updParameter(readData)" & vbCrLf
-      tmp &= "{ if(readData!='')" & vbCrLf
+      tmp &= "{ var interval=readParInterval;" & vbCrLf
+      tmp &= "  if(readData!='')" & vbCrLf
       tmp &= "    {if(startWith(readData,'<!DOCTYPE html')) {return false;}" & vbCrLf
       ' Wire format is entries split by ';' and fields by '_', so no value may contain either
       ' character. A trailing ';' yields an empty entry that matches no case.
       tmp &= "     var parList=readData.split(';');" & vbCrLf
-      tmp &= "     var interval=readParInterval;" & vbCrLf
       tmp &= "     for(var i=0;i < parList.length;i++)" & vbCrLf
       tmp &= "        {var pt=parList[i].split('_');" & vbCrLf
       tmp &= "         switch(pt[0])" & vbCrLf
@@ -283,7 +283,7 @@ Partial Module modJavaScripte
       tmp &= "               setLichtPar(parseInt(pt[1]),'Lw',pt[2]);break;" & vbCrLf
       tmp &= "            case 'LichtOn':" & vbCrLf
       tmp &= "               setLichtPar(parseInt(pt[1]),'LiOn',(pt[2]=='true'));" & vbCrLf
-      tmp &= "               if(ActivLichtPar==id) {setOnOffBtn('LiOn',(val=='true'));};" & vbCrLf
+      tmp &= "               if(ActivLichtPar==parseInt(pt[1])) {setOnOffBtn('LiOn',(pt[2]=='true'));};" & vbCrLf
       tmp &= "               break;" & vbCrLf
       tmp &= "            case 'FensterClosed':" & vbCrLf
       tmp &= "               setFensterPar(parseInt(pt[1]),'Closed',(pt[2]=='true'));break;" & vbCrLf
@@ -405,15 +405,15 @@ Partial Module modJavaScripte
       tmp &= "}" & vbCrLf
       tmp &= "function replaceUml(s)" & vbCrLf
       tmp &= "{" & vbCrLf
-      ' With a string pattern, replace changes only the first occurrence of each entity.
-      tmp &= " s=s.replace('&auml;','ä');" & vbCrLf
-      tmp &= " s=s.replace('&Auml;','Ä');" & vbCrLf
-      tmp &= " s=s.replace('&ouml;','ö');" & vbCrLf
-      tmp &= " s=s.replace('&Ouml;','Ö');" & vbCrLf
-      tmp &= " s=s.replace('&uuml;','ü');" & vbCrLf
-      tmp &= " s=s.replace('&Uuml;','Ü');" & vbCrLf
-      tmp &= " s=s.replace('&szlig;','ß');" & vbCrLf
-      tmp &= " s=s.replace('&apos;',""'"");" & vbCrLf
+      ' With a global regex pattern, replace changes every occurrence of each entity.
+      tmp &= " s=s.replace(/&auml;/g,'ä');" & vbCrLf
+      tmp &= " s=s.replace(/&Auml;/g,'Ä');" & vbCrLf
+      tmp &= " s=s.replace(/&ouml;/g,'ö');" & vbCrLf
+      tmp &= " s=s.replace(/&Ouml;/g,'Ö');" & vbCrLf
+      tmp &= " s=s.replace(/&uuml;/g,'ü');" & vbCrLf
+      tmp &= " s=s.replace(/&Uuml;/g,'Ü');" & vbCrLf
+      tmp &= " s=s.replace(/&szlig;/g,'ß');" & vbCrLf
+      tmp &= " s=s.replace(/&apos;/g,""'"");" & vbCrLf
       tmp &= " return s;" & vbCrLf
       tmp &= "}" & vbCrLf
       tmp &= "function placeUml(s)" & vbCrLf
