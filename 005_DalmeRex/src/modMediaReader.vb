@@ -129,7 +129,7 @@ Module modMediaReader
             End If
 
             ' Recursively search the directory and filter by extensions
-            Return Directory.EnumerateFiles(rootPath, "*.*", SearchOption.AllDirectories).
+            Return EnumerateAccessibleFiles(rootPath).
                 Where(Function(f)
                           ' Lower-casing the full path makes the folder checks case-insensitive.
                           ' Extensions must be lower case with a leading dot: "Song.MP3" gives
@@ -148,6 +148,20 @@ Module modMediaReader
 
         Return mediaFiles
 
+    End Function
+
+    ' Recursively collect files, skipping folders that cannot be read
+    Private Function EnumerateAccessibleFiles(dirPath As String) As List(Of String)
+        Dim files As New List(Of String)
+        Try
+            files.AddRange(Directory.GetFiles(dirPath))
+            For Each subDir As String In Directory.GetDirectories(dirPath)
+                files.AddRange(EnumerateAccessibleFiles(subDir))
+            Next
+        Catch ex As UnauthorizedAccessException
+            ' Folders without read access are skipped.
+        End Try
+        Return files
     End Function
 
 
@@ -212,7 +226,7 @@ Module modMediaReader
             If Not Directory.Exists(rootPath) Then Return Enumerable.Empty(Of String)()
 
             ' Recursively search the directory and filter by extensions
-            Return Directory.GetFiles(rootPath, "*.*", SearchOption.AllDirectories).
+            Return EnumerateAccessibleFiles(rootPath).
                 Where(Function(f)
                           ' Ignore unwanted system folders
                           Return Not f.Contains("$RECYCLE.BIN") AndAlso
@@ -275,7 +289,7 @@ Module modMediaReader
             If force And Not silent Then useMusicCache = queryUpdateMediaDB(useMusicCache, mmType.Musik.ToString)
 
             If Not useMusicCache Then
-                Await Task.Run(Sub() ml.BuildLibraryAsync(progress))
+                Await Task.Run(Function() ml.BuildLibraryAsync(progress))
             End If
 
             ' The shared library is replaced only after the check or rebuild completes. If
@@ -356,7 +370,7 @@ Module modMediaReader
             If force And Not silent Then cacheIsValid = queryUpdateMediaDB(cacheIsValid, mmType.Video.ToString)
 
             If Not cacheIsValid Then
-                Await Task.Run(Sub() vl.BuildLibraryAsync(progress))
+                Await Task.Run(Function() vl.BuildLibraryAsync(progress))
             End If
 
             VideoLibrary = vl
@@ -426,7 +440,7 @@ Module modMediaReader
             If force And Not silent Then cacheIsValid = queryUpdateMediaDB(cacheIsValid, mmType.Photo.ToString)
 
             If Not cacheIsValid Then
-                Await Task.Run(Sub() pl.BuildLibraryAsync(progress))
+                Await Task.Run(Function() pl.BuildLibraryAsync(progress))
             End If
 
             PhotoLibrary = pl
