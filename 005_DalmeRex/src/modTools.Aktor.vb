@@ -352,7 +352,7 @@ Partial Public Module modTools
 
         Try
 
-            ' Cancel at any prompt returns False but keeps every change already accepted. True is
+            ' Cancel at any prompt returns False but keeps every change already accepted. False is
             ' also returned after a caught exception. Matches are copied with ToArray before
             ' prompting, so each loop works on a fixed set.
             If oldName = newName Then Return True
@@ -459,6 +459,7 @@ Partial Public Module modTools
 
         Catch ex As Exception
             storeException(ex)
+            Return False
         End Try
 
         Return True

@@ -186,9 +186,9 @@ Partial Public Module modTools
             ' through Invoke so it runs on the thread that owns public_frmHaus.
             If changeProtocoll Then Call public_frmHaus.Invoke(Sub() public_frmHaus.csHausSimulator.refreshSimulationDevices())
 
-            ' Every macro is queried, whether or not it uses the sensor. Only the macSensor
+            ' Only macros that use the sensor are queried. Only the macSensor
             ' entries that match oldName are renamed.
-            For Each mac As clMacro In Macro.Where(Function(m) 1 = 1)
+            For Each mac As clMacro In Macro.Where(Function(m) m.macSensor.Any(Function(s) s.Sensor = oldName))
                 queryChangeDialog(dialogHandler, "Macro: " & mac.Name)
                 If dialogHandler = DialogResult.Cancel Then
                     Return False
@@ -212,9 +212,10 @@ Partial Public Module modTools
             End If
 
         Catch ex As Exception
-            ' An exception still ends in True, so the caller cannot tell a failure from a finished
+            ' An exception ends in False, so the caller can tell a failure from a finished
             ' rename.
             storeException(ex)
+            Return False
         End Try
 
         Return True
