@@ -491,7 +491,7 @@ Partial Public Module modTools
             AddHandler parentControl.Click, AddressOf GlobalClickHandler
 
             For Each ctrl As Control In parentControl.Controls
-                If Not NonGlobalClickControls.Any(Function(t) t Is ctrl.GetType) Then
+                If Not ctrl.HasChildren AndAlso Not NonGlobalClickControls.Any(Function(t) t Is ctrl.GetType) Then
                     AddHandler ctrl.Click, AddressOf GlobalClickHandler
                 End If
 
