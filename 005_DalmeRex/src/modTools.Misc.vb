@@ -104,13 +104,14 @@ Partial Public Module modTools
         Try
             With Array
                 For c = 0 To .Count - 1
-                    ' The comparison ignores case. Items are checked once, in list order, against
-                    ' the current candidate. For example, items "Macro1" and "Macro2" with
+                    ' The comparison ignores case. Items are checked again from the start whenever
+                    ' the candidate changes. For example, items "Macro1" and "Macro2" with
                     ' BaseName "Macro" give "Macro3".
                     If .Item(c).Text.ToLower = String.Format("{0}{1}", BaseName, n).ToLower Then
                         Do
                             n += 1
                         Loop While .Item(c).Text.ToLower = String.Format("{0}{1}", BaseName, n).ToLower
+                        c = -1
                     End If
                 Next
             End With
@@ -129,6 +130,7 @@ Partial Public Module modTools
                         Do
                             n += 1
                         Loop While .Item(c).Name.ToLower = String.Format("{0}{1}", BaseName, n).ToLower
+                        c = -1
                     End If
                 Next
             End With
