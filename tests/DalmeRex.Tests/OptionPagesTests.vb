@@ -285,13 +285,13 @@ Public Class OptionPagesTests
         End Try
     End Sub
 
-    ' A digit→value table entered on the curve page is saved, and a sensor using it
-    ' converts its raw reading.
+    ' A curve renamed on its page (new name typed, Enter) is kept under the new name only; a
+    ' digit→value table entered for it is saved, and a sensor using it converts its raw reading.
     <Fact>
     Public Sub Characteristic_curve_converts_a_sensor_reading()
         If SensorKennLinie Is Nothing Then SensorKennLinie = New Dictionary(Of String, clSensorKennLinienListe)
         SensorKennLinie.Remove("TestKL")
-        SensorKennLinie.Add("TestKL", New clSensorKennLinienListe("TestKL") With {.Items = New List(Of clSensorKennLinienPunkt)})
+        SensorKennLinie.Add("TestKL0", New clSensorKennLinienListe("TestKL0") With {.Items = New List(Of clSensorKennLinienPunkt)})
         Try
             RunUi(Sub()
                       SystemBoot = False
@@ -300,44 +300,22 @@ Public Class OptionPagesTests
                           f.Controls.Add(page)
                           f.Show()
                           Application.DoEvents()
-                          page.cbo_Kennlinie.SelectedIndex = page.cbo_Kennlinie.Items.IndexOf("TestKL")
+                          page.cbo_Kennlinie.SelectedIndex = page.cbo_Kennlinie.Items.IndexOf("TestKL0")
+                          page.cbo_Kennlinie.Text = "TestKL"
+                          page.GetType().GetMethod("cbo_Kennlinie_KeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(page, {page.cbo_Kennlinie, New KeyPressEventArgs(ChrW(13))})
                           Dim grid = CType(page.csKennLinienViewer.GetType().GetField("_dgv_Points", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(page.csKennLinienViewer), DataGridView)
                           grid.Rows.Add("0", "-10,5")
                           grid.Rows.Add("1000", "89,5")
                           Handler(page, "btn_SaveKennlinie_Click")
                       End Using
                   End Sub)
+            Assert.False(SensorKennLinie.ContainsKey("TestKL0"))
             Assert.Contains("TestKL", KennLinien)
             Dim s As New clDalmeRex_Sensor With {.Name = "KL", .KennLinie = "TestKL"}
             s.setFeedBack(500.0F)
             Assert.Equal(39.5F, s.Value, 2)
         Finally
-            SensorKennLinie.Remove("TestKL")
-        End Try
-    End Sub
-
-    ' A curve renamed on its page (new name typed, Enter) is kept under the new name only.
-    <Fact>
-    Public Sub Characteristic_curve_is_renamed()
-        If SensorKennLinie Is Nothing Then SensorKennLinie = New Dictionary(Of String, clSensorKennLinienListe)
-        SensorKennLinie.Remove("TestKL")
-        SensorKennLinie.Add("TestKL", New clSensorKennLinienListe("TestKL") With {.Items = New List(Of clSensorKennLinienPunkt)})
-        Try
-            RunUi(Sub()
-                      Dim page As New csOptionKennLinie
-                      Using f As New Form With {.ShowInTaskbar = False}
-                          f.Controls.Add(page)
-                          f.Show()
-                          Application.DoEvents()
-                          page.cbo_Kennlinie.SelectedIndex = page.cbo_Kennlinie.Items.IndexOf("TestKL")
-                          page.cbo_Kennlinie.Text = "TestKL2"
-                          page.GetType().GetMethod("cbo_Kennlinie_KeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(page, {page.cbo_Kennlinie, New KeyPressEventArgs(ChrW(13))})
-                      End Using
-                  End Sub)
-            Assert.True(SensorKennLinie.ContainsKey("TestKL2"))
-            Assert.False(SensorKennLinie.ContainsKey("TestKL"))
-        Finally
-            SensorKennLinie.Remove("TestKL") : SensorKennLinie.Remove("TestKL2")
+            SensorKennLinie.Remove("TestKL0") : SensorKennLinie.Remove("TestKL")
         End Try
     End Sub
 
