@@ -51,7 +51,7 @@ Public Class csOptionKennLinie
                 Dim old As String = skl.Name
                 Dim New_ As String = cbo_Kennlinie.Text
                 ' A name that another curve already has would overwrite that curve.
-                If SensorKennLinie.ContainsKey(New_) AndAlso Not String.Equals(New_, selKennLinie, StringComparison.OrdinalIgnoreCase) Then
+                If Not String.Equals(New_, selKennLinie, StringComparison.OrdinalIgnoreCase) AndAlso Not isUniqueComboItem(New_, cbo_Kennlinie) Then
                     MessageBox.Show("Name bereits vorhanden!")
                     Exit Sub
                 End If
