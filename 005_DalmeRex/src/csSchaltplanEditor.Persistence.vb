@@ -446,11 +446,7 @@ Partial Public Class csSchaltplanEditor
                 Do
                     n += 1
                     sNewSheetName = String.Format("Importiert {0}", n)
-                    SheetAlreadyExists = False
-                    For Each s As clSheet In Sheets
-                        If s.Name.ToLower = sNewSheetName.ToLower Then SheetAlreadyExists = True
-                    Next
-                Loop While SheetAlreadyExists
+                Loop While Sheets.Any(Function(s) s.Name.ToLower = sNewSheetName.ToLower)
             End If
 
             ' The order matters. The imported objects are copied before the new sheet is added,
