@@ -628,8 +628,13 @@ Public Class clsAudioPlayer
         'Soll alle aktiven Geräte nach Namen zurückgeben
 
         Try
-            Dim devices As MMDeviceCollection = MMDeviceEnumerator.EnumerateDevices(DataFlow.Render, DeviceState.Active)
-            Return devices.Select(Function(d) d.FriendlyName).ToList
+            Using devices As MMDeviceCollection = MMDeviceEnumerator.EnumerateDevices(DataFlow.Render, DeviceState.Active)
+                Return devices.Select(Function(d)
+                                          Using d
+                                              Return d.FriendlyName
+                                          End Using
+                                      End Function).ToList
+            End Using
         Catch ex As Exception
             storeException(ex)
         End Try

@@ -275,10 +275,14 @@ Partial Public Module modTools
 
     Public Function ImageFromFile(File As String) As Image
         Try
-            Dim fs As New FileStream(File, FileMode.Open, FileAccess.Read)
-            Dim tmpImage = Image.FromStream(fs)
-            fs.Close()
-            Return tmpImage
+            Using fs As New FileStream(File, FileMode.Open, FileAccess.Read)
+                Dim ms As New MemoryStream()
+                fs.CopyTo(ms)
+                ms.Position = 0
+                Dim tmpImage = Image.FromStream(ms)
+                fs.Close()
+                Return tmpImage
+            End Using
         Catch ex As Exception
             storeException(ex, Nothing)
             Return Nothing
@@ -292,11 +296,10 @@ Partial Public Module modTools
             Dim bd2 As System.Drawing.Imaging.BitmapData = bmp2.LockBits(New Rectangle(0, 0, bmp2.Width, bmp2.Height), System.Drawing.Imaging.ImageLockMode.[ReadOnly], System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             Dim Scan01 As IntPtr = bd1.Scan0
             Dim Scan02 As IntPtr = bd2.Scan0
-            ' Each buffer holds Height*Width+1 bytes, since a VB array bound is inclusive. Only
-            ' that many bytes from the start of the locked 24bpp data are copied and compared, not
-            ' every row's full stride.
-            Dim data1 As Byte() = New Byte(bmp1.Height * bd1.Width) {}
-            Dim data2 As Byte() = New Byte(bmp2.Height * bd2.Width) {}
+            ' Each buffer holds Stride*Height bytes, so the whole locked 24bpp data of every row
+            ' is copied and compared.
+            Dim data1 As Byte() = New Byte(bd1.Stride * bmp1.Height - 1) {}
+            Dim data2 As Byte() = New Byte(bd2.Stride * bmp2.Height - 1) {}
             System.Runtime.InteropServices.Marshal.Copy(Scan01, data1, 0, data1.Length)
             System.Runtime.InteropServices.Marshal.Copy(Scan02, data2, 0, data2.Length)
             bmp1.UnlockBits(bd1)
@@ -392,12 +395,8 @@ Partial Public Module modTools
             G(2) = CInt(Farbe2.G)
             B(2) = CInt(Farbe2.B)
 
-            ' Each channel is ordered low to high on its own, so SlideVal 0 gives the smaller
-            ' value per channel, not Farbe1. Example: R 200 and 100 at SlideVal 0 give 100. The
-            ' result is always opaque.
-            If R(1) > R(2) Then swap(R(1), R(2))
-            If G(1) > G(2) Then swap(G(1), G(2))
-            If B(1) > B(2) Then swap(B(1), B(2))
+            ' Each channel slides from Farbe1 to Farbe2, so SlideVal 0 gives Farbe1. Example: R 200
+            ' and 100 at SlideVal 0 give 200. The result is always opaque.
 
             R(0) = CInt(R(1) + (R(2) - R(1)) * SlideVal)
             G(0) = CInt(G(1) + (G(2) - G(1)) * SlideVal)
@@ -482,7 +481,7 @@ Partial Public Module modTools
     End Function
 
     Friend Function Color2HashColor(col As Color, alpha As Integer) As String
-        Dim A0 As Single = CSng(alpha / 155)
+        Dim A0 As Single = CSng(alpha / 255)
         ' The alpha value is written with invariant culture and three decimals.
         Return String.Format("rgba({0},{1},{2},{3})", col.R, col.G, col.B, A0.ToString("0.000", System.Globalization.CultureInfo.InvariantCulture))
     End Function
@@ -577,13 +576,15 @@ Partial Public Module modTools
             End If
 
             If includeSystemDevices Then
-                Dim devices As MMDeviceCollection = CSCore.CoreAudioAPI.MMDeviceEnumerator.EnumerateDevices(CSCore.CoreAudioAPI.DataFlow.Render, CSCore.CoreAudioAPI.DeviceState.Active)
+                Using devices As MMDeviceCollection = CSCore.CoreAudioAPI.MMDeviceEnumerator.EnumerateDevices(CSCore.CoreAudioAPI.DataFlow.Render, CSCore.CoreAudioAPI.DeviceState.Active)
 
-                For Each sysDev In devices
-                    ' Inserting at index 0 places the system devices before the sorted
-                    ' controllers, in reverse enumeration order.
-                    NameList.Insert(0, sysDev.FriendlyName)
-                Next
+                    For Each sysDev In devices
+                        ' Inserting at index 0 places the system devices before the sorted
+                        ' controllers, in reverse enumeration order.
+                        NameList.Insert(0, sysDev.FriendlyName)
+                        sysDev.Dispose()
+                    Next
+                End Using
             End If
         Catch ex As Exception
             storeException(ex, Nothing)

@@ -187,6 +187,12 @@ Public Class CameraTests
                       Pump(3000)
                       Assert.Empty(Directory.GetFiles(m_Dir))
                       cam.HistoryOnOff = False
+
+                      ' motion in the lower part of the picture counts too
+                      Using still As New Bitmap(320, 240, Imaging.PixelFormat.Format24bppRgb), moved As New Bitmap(320, 240, Imaging.PixelFormat.Format24bppRgb)
+                          Using g = Graphics.FromImage(moved) : g.FillRectangle(Brushes.Yellow, 120, 150, 80, 80) : End Using
+                          Assert.True(modTools.FastBitmapCompare(still, moved) > cam.CompareLevel)
+                      End Using
                   End Using
               End Sub)
     End Sub

@@ -43,7 +43,7 @@ Namespace CSCore.CoreAudioAPI
     End Class
 
     Public Class MMDeviceCollection
-        Implements IEnumerable(Of MMDevice)
+        Implements IEnumerable(Of MMDevice), IDisposable
 
         Private ReadOnly m_devices As List(Of MMDevice)
 
@@ -58,6 +58,9 @@ Namespace CSCore.CoreAudioAPI
         Private Function GetEnumerator1() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
             Return m_devices.GetEnumerator()
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class MMDeviceEnumerator
