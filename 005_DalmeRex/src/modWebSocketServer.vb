@@ -72,7 +72,7 @@ Public Module modWebSocketServer
     End Sub
 
     ' Hauptanforderungsschleife
-    Private Async Sub mainRequestLoop()
+    Private Sub mainRequestLoop()
         Try
             Dim url As String = $"{WifiProtocol}://{Prefix}:{WifiPort}/"
             ' Erstellen eines HttpListener-Objekts
@@ -83,7 +83,7 @@ Public Module modWebSocketServer
             WebSocketListener.Start()
             Do While Not cts.Token.IsCancellationRequested
                 ' Auf eingehende Verbindungen warten
-                Dim context As HttpListenerContext = Await WebSocketListener.GetContextAsync
+                Dim context As HttpListenerContext = WebSocketListener.GetContext()
                 ' Verbindungsaufbau zum WebSocket-Server
                 If context.Request.IsWebSocketRequest Then
                     Dim worker As New WebSocketRequestWorker(context, cts.Token)
@@ -111,12 +111,14 @@ Public Module modWebSocketServer
 
         ' Methode zur Verarbeitung von WebSocket-Anfragen
         Public Async Sub handleWebSocketRequest()
-            Dim wsContext = Await context.AcceptWebSocketAsync(Nothing)
-            Dim webSocket = wsContext.WebSocket
+            Dim webSocket As System.Net.WebSockets.WebSocket = Nothing
 
             ' Verarbeitung von WebSocket-Nachrichten
             Try
+                Dim wsContext = Await context.AcceptWebSocketAsync(Nothing)
+                webSocket = wsContext.WebSocket
                 Dim buffer As Byte() = New Byte(10230) {}
+                Dim decoder As System.Text.Decoder = System.Text.Encoding.UTF8.GetDecoder()
 
                 ' Empfang von Daten
                 Dim sb As New Text.StringBuilder()
@@ -126,7 +128,9 @@ Public Module modWebSocketServer
                     If result.MessageType = WebSocketMessageType.Close Then
                         Await webSocket.CloseAsync(WebSocketCloseStatus.NormalClosure, String.Empty, cancellationToken)
                     Else
-                        Dim receivedData As String = System.Text.Encoding.UTF8.GetString(buffer, 0, result.Count)
+                        Dim chars(decoder.GetCharCount(buffer, 0, result.Count, result.EndOfMessage) - 1) As Char
+                        Dim charCount As Integer = decoder.GetChars(buffer, 0, result.Count, chars, 0, result.EndOfMessage)
+                        Dim receivedData As String = New String(chars, 0, charCount)
 
                         ' Anhängen an den Text
                         sb.Append(receivedData)
