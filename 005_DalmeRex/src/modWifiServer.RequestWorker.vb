@@ -190,9 +190,9 @@ Partial Public Module modWifiServer
             For Each paramPair As String In requestParamSplits
                 Dim paramPairSplit As String() = paramPair.Split("="c)
 
-                Dim paramName As String = Uri.EscapeDataString(paramPairSplit(0))
+                Dim paramName As String = Uri.UnescapeDataString(paramPairSplit(0))
 
-                Dim paramValue As String = If(paramPairSplit.Length > 1, Uri.EscapeDataString(paramPairSplit(1)), String.Empty)
+                Dim paramValue As String = If(paramPairSplit.Length > 1, Uri.UnescapeDataString(paramPairSplit(1)), String.Empty)
 
                 queryParameters(paramName) = paramValue
             Next

@@ -115,6 +115,12 @@ Public Class DeviceServerTests
             Assert.True(api.IsSuccessStatusCode)
             Assert.True(WaitFor(Function() aussen.Value = 7.5F), "api post not applied")
 
+            ' A board's radio favourite (uuid;url, the url percent-encoded) is kept with the url
+            ' decoded; the answer is the favourite list.
+            Dim favs = JArray.Parse(cli.GetStringAsync(url & "radio?toggleFavorit=devtest-1;http%3A%2F%2F127.0.0.1%2Fjazz%3Fq%3Da%2Bb%2550").Result)
+            RadioFavoritToggle("devtest-1", "")
+            Assert.Equal("http://127.0.0.1/jazz?q=a+b%50", CStr(favs.Single(Function(f) CStr(f("stationuuid")) = "devtest-1")("url")))
+
             WifiServerStop()
             Assert.ThrowsAny(Of Exception)(Sub() cli.GetStringAsync(url & "status").Wait())
         End Using
