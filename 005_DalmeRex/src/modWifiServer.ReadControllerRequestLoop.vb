@@ -117,11 +117,12 @@ Partial Public Module modWifiServer
             Exit Function
         End Try
         Try
+            Dim cancelWaitTask As Task = Task.Delay(-1, token)
             Do While Not token.IsCancellationRequested
                 Dim contextTask As Task(Of HttpListenerContext) = WifiListener.GetContextAsync()
                 ' Task.Delay(-1, token) never ends on its own and completes only when the token is
                 ' cancelled, so the loop can stop while no request is pending.
-                Dim completedTask As Task = Await Task.WhenAny(contextTask, Task.Delay(-1, token))
+                Dim completedTask As Task = Await Task.WhenAny(contextTask, cancelWaitTask)
                 If completedTask Is contextTask Then
                     Dim workerThread As WifiRequestWorker
                     Dim wifiReqCtx As HttpListenerContext = Nothing
