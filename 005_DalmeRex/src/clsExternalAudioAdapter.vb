@@ -72,6 +72,7 @@ Public Class ExternalAudioAdapter
             ' The whole path is escaped so it survives as a single query value. For example,
             ' "C:\a b.mp3" becomes "C%3A%5Ca%20b.mp3".
             Dim fileUrl As String = Uri.EscapeDataString(filePath)
+            modWifiServer.StreamFiles(IO.Path.GetFullPath(filePath)) = True
 
             ' Devices fetch the file from this machine's stream server, so the address must be
             ' reachable from the speaker network.

@@ -9,6 +9,10 @@ Partial Public Module modWifiServer
 
 #Region "rtsp_site"
 
+    ' The files that Play handed to a speaker or Chromecast (full paths). Besides files in the temp
+    ' folder, the stream endpoint sends only these.
+    Friend ReadOnly StreamFiles As New Concurrent.ConcurrentDictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
+
     Private Async Function handleStreamRequestAsync(request As HttpListenerRequest, response As HttpListenerResponse) As Task
         Try
             Dim rawUrl As String = request.RawUrl
@@ -27,7 +31,9 @@ Partial Public Module modWifiServer
                 End If
             End If
 
-            If String.IsNullOrWhiteSpace(filePath) OrElse Not File.Exists(filePath) Then
+            If String.IsNullOrWhiteSpace(filePath) OrElse Not File.Exists(filePath) OrElse
+                Not (Path.GetFullPath(filePath).StartsWith(Path.GetFullPath(Path.GetTempPath), StringComparison.OrdinalIgnoreCase) OrElse
+                     StreamFiles.ContainsKey(Path.GetFullPath(filePath))) Then
                 response.StatusCode = 400 ' Bad Request
             Else
                 Try
