@@ -184,9 +184,11 @@ Partial Public Module modWifiServer
 
             End Using
         Catch ex As Exception
-            ' Any failed request, non-success status, timeout or parse error ends up here. Alive
-            ' and WifiSignalChanged are then skipped, so the previous Alive value stays.
+            ' Any failed request, non-success status, timeout or parse error ends up here. The
+            ' device is then marked offline and the change is reported.
             storeException(ex, String.Format("{0} antwortet nicht!", localDevice.Name))
+            localDevice.Alive = False
+            WifiSignalChanged(localDevice)
         End Try
         Return printJSON
     End Function

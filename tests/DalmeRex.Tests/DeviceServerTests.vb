@@ -138,6 +138,11 @@ Public Class DeviceServerTests
         Assert.Equal(8, c.InPort.Count)
         Assert.Equal(8, c.OutPort.Count)
         Assert.Equal($"http://{LocalIPv4}:{CommonTools.modGlobal.WifiPort}/", CStr(Sim(b, "state")("ServerUrl")))
+        Assert.True(c.Alive)
+        ' A board that stops answering is offline after the next status read.
+        b.Stop()
+        Assert.False(Finish(Function() readSMControllerAsync(c, False)))
+        Assert.False(c.Alive, "the stopped board still counts as alive")
     End Sub
 
     ' Switching an output and a motor on a board, a Shelly switch and cover; Demo sends nothing.
