@@ -148,7 +148,7 @@ Partial Public Module modWifiServer
                         ' retVal stays False.
                         If isinLimit(port, 0, .Aktor.Count - 1) Then
                             Dim aktor = .Aktor(port)
-                            retVal = Await aktor?.setValue(True)
+                            retVal = Await aktor?.setValue(state)
                         End If
 
                     Case Else

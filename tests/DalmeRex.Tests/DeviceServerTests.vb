@@ -170,6 +170,15 @@ Public Class DeviceServerTests
         Assert.True(WaitFor(Function() CStr(Sim(sw, "state")("SwitchNames")("0")) = "Flur & Bad", 10000, 200), "shelly switch name")
         Finish(Function() setMotorPosAsync(Ctrl(cv), 0, 30, 0))
         Assert.Equal(70, CInt(Sim(cv, "state")("CoverPos")))
+
+        ' A port of this computer's "External" controller runs its actor and takes the state asked for.
+        Dim ext As New clSMController("Extern", "127.0.0.1", 0, True) With {.Device = "External"}
+        Dim skript As New clDalmeRex_Aktor With {.Name = "Skript", .Port = 0, .Funktion = eAktorFunktion.External, .ScriptPath = "/bin/true", .Controller = ext}
+        ext.Aktor.Add(skript)
+        Assert.True(Finish(Function() setOutPortStateAsync(ext, 0, True)), "external on")
+        Assert.True(skript.State)
+        Assert.True(Finish(Function() setOutPortStateAsync(ext, 0, False)), "external off")
+        Assert.False(skript.State, "the external port was switched on instead of off")
     End Sub
 
     ''' <summary>
