@@ -55,7 +55,11 @@ Public Module modX10
             Dim procs As Process() = Process.GetProcessesByName("X10Receifer")
             If procs IsNot Nothing Then
                 For Each proc In procs
-                    proc.Kill()
+                    Try
+                        proc.Kill()
+                    Catch exKill As Exception
+                        storeException(exKill)
+                    End Try
                 Next
             End If
 
