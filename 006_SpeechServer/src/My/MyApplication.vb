@@ -13,7 +13,7 @@ Partial Friend Class MyApplication
     End Sub
 
     Private Sub init(eCommandLine As String())
-        ' Any exception silently ends parsing and skips setVisibility.
+        ' Any exception ends parsing, is reported through storeException and skips setVisibility.
         Try
             For Each arg As String In eCommandLine
                 ' Split each argument into key and value
@@ -50,6 +50,7 @@ Partial Friend Class MyApplication
             Next
             Call modUDPInit.setVisibility()
         Catch ex As Exception
+            modUDPInit.storeException(ex)
         End Try
     End Sub
 
