@@ -214,7 +214,7 @@ Public Class frmSpeechMain
         Dim value As Long = 0
         For i = 0 To Data.Count - 1
             value += Data(i)
-            If i Mod PerAmples = 0 Then
+            If (i + 1) Mod PerAmples = 0 Then
                 AudioGraph.Add(value / PerAmples)
                 value = 0
             End If
@@ -234,14 +234,17 @@ Public Class frmSpeechMain
         Dim points As New List(Of PointF)
         Dim x As Double = 0
         ' This maps the 16-bit span 65535 onto the box height. With h 117 and y 16384 the point
-        ' sits at 117 - 29.25 = 87.75, so larger values draw higher and 0 lies on the bottom edge.
+        ' sits at 58.5 - 29.25 = 29.25, so larger values draw higher and 0 lies on the midline.
         Dim mult As Double = 1 * h / (65535)
 
         ' With no new values since the last paint, the box stays blank.
-        If ag = 0 Then Return
+        If ag = 0 Then
+            p.Dispose()
+            Return
+        End If
 
         For Each y As Integer In AudioGraph
-            Dim value As Double = (h - (y * mult))
+            Dim value As Double = (y0 - (y * mult))
             points.Add(New PointF(x, value))
             ' Points are spread evenly, w divided by the count per step.
             x += d
@@ -250,6 +253,8 @@ Public Class frmSpeechMain
         Dim path As New System.Drawing.Drawing2D.GraphicsPath
         path.AddLines(points.ToArray)
         e.Graphics.DrawPath(p, path)
+        path.Dispose()
+        p.Dispose()
         ' Each repaint shows only the values gathered since the previous one.
         AudioGraph.Clear()
     End Sub

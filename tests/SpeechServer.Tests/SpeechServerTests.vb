@@ -211,6 +211,27 @@ Public Class SpeechServerTests
         End Using
     End Sub
 
+    ' The microphone graph draws the average of each 32 samples around the box's midline: a
+    ' steady signal of -16384 (ordinary 16-bit audio) is a flat line a quarter box below the middle.
+    <Fact>
+    Public Sub AudioGraphDrawsAroundTheMidline()
+        Ui.Run(Sub()
+                   Dim frm = Global.SpeechServer.My.MyProject.Forms.frmSpeechMain
+                   Dim box = frm.Pic_AudioGraph
+                   frm.AudioGraph.Clear()
+                   frm.updateAudioGraph(Enumerable.Repeat(CShort(-16384), 1024).ToArray())
+                   Using bmp As New Drawing.Bitmap(box.Width, box.Height), g = Drawing.Graphics.FromImage(bmp)
+                       Dim paint = GetType(Global.SpeechServer.frmSpeechMain).GetMethod("Pic_AudioGraph_Paint", BindingFlags.NonPublic Or BindingFlags.Instance)
+                       paint.Invoke(frm, New Object() {box, New PaintEventArgs(g, box.ClientRectangle)})
+                       Dim white = Drawing.Color.White.ToArgb()
+                       Dim rows = Enumerable.Range(0, bmp.Height).Where(Function(y) Enumerable.Range(0, bmp.Width).Any(Function(x) bmp.GetPixel(x, y).ToArgb() = white)).ToList()
+                       Dim expected = CInt(box.Height / 2 + 16384 * box.Height / 65535)
+                       Assert.NotEmpty(rows)
+                       Assert.All(rows, Sub(y) Assert.InRange(y, expected - 1, expected + 1))
+                   End Using
+               End Sub)
+    End Sub
+
     ' AnalyseText posts to DalmeRex; the AI (base URL from the settings) answers, 503 = overloaded.
     <Fact>
     Public Sub AnalyseTextAndTheAIAnswer()
