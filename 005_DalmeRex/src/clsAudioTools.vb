@@ -452,7 +452,7 @@ Public Module clsAudioTools
                 writer.Write(mp3FileData, 0, fileLength)
                 writer.Flush()
                 writer.Close()
-                Return mp3FileData
+                Return ms.ToArray()
 
             End Using
         Catch ex As Exception
@@ -994,13 +994,19 @@ Public Module clsAudioTools
         Return ""
     End Function
 
+    Private m_TtsClient As TextToSpeechClient
+    Private m_TtsAuthFile As String = ""
     ''' <summary>
-    ''' Only RpcException is caught here. Any other exception reaches the handler in TTS_Speak. A
-    ''' new client is built for each call.
+    ''' Only RpcException is caught here. Any other exception reaches the handler in TTS_Speak. The
+    ''' client is built once per credential file and kept.
     ''' </summary>
     Private Async Function trySynthesizeSpeechAsync(AudioMsg As clAudioMessage, clientBuilder As TextToSpeechClientBuilder, input As SynthesisInput, voice As VoiceSelectionParams, conf As AudioConfig) As Task(Of SynthesizeSpeechResponse)
         Try
-            Dim myclient As TextToSpeechClient = clientBuilder.Build()
+            If m_TtsClient Is Nothing OrElse m_TtsAuthFile <> GoogleAuthFile Then
+                m_TtsClient = clientBuilder.Build()
+                m_TtsAuthFile = GoogleAuthFile
+            End If
+            Dim myclient As TextToSpeechClient = m_TtsClient
             Dim request = New SynthesizeSpeechRequest With {
                     .Input = input,
                     .Voice = voice,

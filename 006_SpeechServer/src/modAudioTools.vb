@@ -154,12 +154,12 @@ Module modAudioTools
     Public Function normalizeAudioData(data As Integer()) As Integer()
         Dim result(data.Count - 1) As Integer
         Try
-            ' Empty input, or all-zero input (division by zero overflows the Integer), ends in the
+            ' Empty input, or all-zero input (division by zero throws), ends in the
             ' catch and returns all zeros.
             Dim maxAmplitude As Integer = data.Max(Function(x) Math.Abs(x))
-            Dim targetAmplitude As Integer = 65535
-            ' The factor is rounded to an Integer. A peak of 1000 gives 65.535, which becomes 66.
-            Dim scalingFactor As Integer = targetAmplitude / maxAmplitude
+            Dim targetAmplitude As Integer = Short.MaxValue
+            ' The factor is truncated to an Integer and is at least 1. A peak of 1000 gives 32.767, which becomes 32.
+            Dim scalingFactor As Integer = Math.Max(1, targetAmplitude \ maxAmplitude)
             For i As Integer = 0 To data.Count - 1
                 result(i) = data(i) * scalingFactor
             Next
@@ -279,8 +279,7 @@ Module modAudioTools
         End Try
     End Sub
     ''' <summary>
-    ''' This returns the decoded PCM bytes without a WAV header. The header written into ms is not
-    ''' returned.
+    ''' This returns the decoded PCM bytes with the WAV header written into ms.
     ''' </summary>
     Friend Function ConvertMp3ToWav(mp3File As String) As Byte()
         Try
@@ -293,7 +292,7 @@ Module modAudioTools
                 waveFileWriter.Write(readerBytes, 0, ln)
                 waveFileWriter.Flush()
                 waveFileWriter.Close()
-                Return readerBytes
+                Return ms.ToArray()
             End Using
         Catch ex As Exception
             storeException(ex)
@@ -470,6 +469,8 @@ Module modAudioTools
             storeException(ex)
         End Try
     End Function
+    Private m_TtsClient As TextToSpeechClient
+    Private m_TtsAuthFile As String = ""
     Friend Async Function TTS_Speak(AudioMsg As clAudioMessage) As Task(Of String)
         Try
             Dim localDir = System.IO.Path.GetTempPath()
@@ -503,11 +504,15 @@ Module modAudioTools
                 storeException(ex)
                 Return ""
             End If
-            Dim credential = GoogleCredential.FromFile(GoogleAuthFile)
-            Dim clientBuilder As TextToSpeechClientBuilder = New TextToSpeechClientBuilder With
-                {
-                    .ChannelCredentials = GoogleGrpcCredentials.ToChannelCredentials(credential)
-                }
+            If m_TtsClient Is Nothing OrElse m_TtsAuthFile <> GoogleAuthFile Then
+                Dim credential = GoogleCredential.FromFile(GoogleAuthFile)
+                Dim clientBuilder As TextToSpeechClientBuilder = New TextToSpeechClientBuilder With
+                    {
+                        .ChannelCredentials = GoogleGrpcCredentials.ToChannelCredentials(credential)
+                    }
+                m_TtsClient = clientBuilder.Build()
+                m_TtsAuthFile = GoogleAuthFile
+            End If
             Dim input As SynthesisInput = New SynthesisInput With
                 {
                     .Text = AudioMsg.Message
@@ -524,7 +529,7 @@ Module modAudioTools
                     .Pitch = 0,
                     .SpeakingRate = 1.1
                 }
-            Dim client As TextToSpeechClient = clientBuilder.Build()
+            Dim client As TextToSpeechClient = m_TtsClient
             Dim response As SynthesizeSpeechResponse = Await client.SynthesizeSpeechAsync(New SynthesizeSpeechRequest With
                 {
                     .Input = input,
