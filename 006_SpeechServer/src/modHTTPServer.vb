@@ -140,13 +140,18 @@ Module modHTTPServer
             End Try
 
             ' HTML Seite zurückgeben, um Kompatibilität mit Websites herzustellen
-            response.ContentLength64 = Buffer.Length
-            ' ContentLength64 has to be set before the output stream is written.
-            Dim st As System.IO.Stream = response.OutputStream
-            Await st.WriteAsync(Buffer, 0, Buffer.Length)
-            st.Close()
+            Try
+                response.ContentLength64 = Buffer.Length
+                ' ContentLength64 has to be set before the output stream is written.
+                Dim st As System.IO.Stream = response.OutputStream
+                Await st.WriteAsync(Buffer, 0, Buffer.Length)
+                st.Close()
 
-            response.Close()
+                response.Close()
+            Catch ex As Exception
+                modUDPInit.storeException(ex)
+                response.Abort()
+            End Try
         Loop
     End Function
 End Module

@@ -283,7 +283,8 @@ Public Class SpeechServerTests
     End Sub
 
     ' The HTTP server serves GET /<name>.wav from the temp folder, answers "{}" for GET / after
-    ' it (no stale buffer), and nothing outside the temp folder.
+    ' it (no stale buffer), and nothing outside the temp folder; a speaker that drops the
+    ' connection while a long answer is sent doesn't end the server.
     <Fact>
     Public Sub HttpServerServesTempSoundFilesOnly()
         Dim name = "speechserver-test-" & Guid.NewGuid().ToString("N") & ".wav"
@@ -293,6 +294,8 @@ Public Class SpeechServerTests
         If IO.Path.GetFullPath(outsideDir).StartsWith(IO.Path.GetFullPath(IO.Path.GetTempPath())) Then outsideDir = "/var/tmp"
         Dim outside = IO.Path.Combine(outsideDir, name)
         IO.File.WriteAllBytes(outside, {9, 9, 9})
+        Dim longName = "speechserver-test-" & Guid.NewGuid().ToString("N") & ".mp3"
+        IO.File.WriteAllBytes(IO.Path.Combine(IO.Path.GetTempPath(), longName), New Byte(16 * 1024 * 1024 - 1) {})
         Try
             Ui.Run(Sub()
                        HTTPPort = Ui.FreePort()
@@ -313,6 +316,17 @@ Public Class SpeechServerTests
                                                              End Using
                                                          End Function))
                            Assert.EndsWith(vbCrLf & vbCrLf & "Ok", raw)
+                           ' the speaker stops after the first bytes of a long answer and resets the connection
+                           Ui.Await_(Task.Run(Function()
+                                                  Using tcp As New TcpClient("127.0.0.1", HTTPPort)
+                                                      Dim req = Text.Encoding.ASCII.GetBytes("GET /" & longName & " HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & vbCrLf)
+                                                      tcp.GetStream().Write(req, 0, req.Length)
+                                                      Dim got = tcp.GetStream().Read(New Byte(1023) {}, 0, 1024)
+                                                      tcp.LingerState = New LingerOption(True, 0)
+                                                      Return got
+                                                  End Using
+                                              End Function))
+                           Assert.Equal("{}", Text.Encoding.UTF8.GetString(Fetch(base)))
                        Finally
                            modHTTPServer.stopHTTPServer()
                        End Try
@@ -320,6 +334,7 @@ Public Class SpeechServerTests
         Finally
             IO.File.Delete(inTemp)
             IO.File.Delete(outside)
+            IO.File.Delete(IO.Path.Combine(IO.Path.GetTempPath(), longName))
         End Try
     End Sub
 End Class
