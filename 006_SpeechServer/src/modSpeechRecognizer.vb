@@ -39,6 +39,7 @@ Module modSpeechRecognizer
     Private Property ContinuesTranslate As Boolean = True
     Private Property ContinuesTranslateLength As Integer = 5
     Private Property VoskClient As Vosk.VoskRecognizer
+    Private ReadOnly VoskLock As New Object
     Private Property VoskEnabled As Boolean
     Private Property GoogleClient As SpeechClient
 
@@ -159,7 +160,7 @@ Module modSpeechRecognizer
                     Dim digits = modAudioTools.ConvertByteArrayToIntArray(data)
                     frmSpeechMain.Invoke(New ShowDevicesCallback(Sub() frmSpeechMain.updateAudioGraph(digits)))
                     m_AudioData.AddRange(data)
-                    If ContinuesTranslate Then
+                    If ContinuesTranslate AndAlso MicStatus <> eMicStatus.StartSTT Then
                         ' With the 16 kHz Linear16 mono format of m_SpeechConfig (32000 bytes per
                         ' second), the threshold is 16384 * 5 = 81920 bytes, about 2.6 s. After
                         ' each pass, 16384 * 4 = 65536 bytes are dropped, so the newest part stays
@@ -324,20 +325,26 @@ Module modSpeechRecognizer
             Dim temptext = ""
             Try
                 ' VoskClient is a single module-wide recognizer shared by all clsSpeechRecognizer
-                ' instances.
-                Dim rcg As Boolean = Await Task.Run(Function() VoskClient.AcceptWaveform(AudioData, AudioData.Length))
-                Dim jres As String
-                If rcg Then
-                    jres = VoskClient.Result()
-                Else
-                    jres = VoskClient.PartialResult()
-                End If
+                ' instances. Access to it is serialized through VoskLock.
+                Dim jres As String = ""
+                Dim jfinal As String = ""
+                Await Task.Run(Sub()
+                                   SyncLock VoskLock
+                                       If VoskClient.AcceptWaveform(AudioData, AudioData.Length) Then
+                                           jres = VoskClient.Result()
+                                       Else
+                                           jres = VoskClient.PartialResult()
+                                       End If
+                                       ' FinalResult flushes the recognizer so each call starts a
+                                       ' fresh utterance.
+                                       jfinal = VoskClient.FinalResult()
+                                   End SyncLock
+                               End Sub)
                 Dim result = JsonConvert.DeserializeObject(Of clsVoskResponse)(jres)
                 If result IsNot Nothing Then If result.mPartial <> "" Then temptext = result.mPartial
-                ' FinalResult flushes the recognizer so each call starts a fresh utterance. Its
-                ' text replaces the partial result when it is not empty.
-                jres = VoskClient.FinalResult()
-                result = JsonConvert.DeserializeObject(Of clsVoskResponse)(jres)
+                If result IsNot Nothing Then If result.Text <> "" Then temptext = result.Text
+                ' The FinalResult text replaces the earlier result when it is not empty.
+                result = JsonConvert.DeserializeObject(Of clsVoskResponse)(jfinal)
                 If result IsNot Nothing Then If result.Text <> "" Then temptext = result.Text
                 Return temptext
             Catch ex As Exception

@@ -158,22 +158,24 @@ Public Class SpeechServerTests
                            modHTTPServer.startHTTPServer()
                            Try
                                Using mic As New UdpClient()
-                                   ' one utterance: 10 packets of 32 ms (16 kHz, 16 bit, mono), then more than 200 ms silence
-                                   Dim speak = Sub()
-                                                   For i = 1 To 10
+                                   ' one utterance: packets of 32 ms (16 kHz, 16 bit, mono), then more than 200 ms silence
+                                   Dim speak = Sub(packets As Integer)
+                                                   For i = 1 To packets
                                                        mic.Send(New Byte(1023) {}, 1024, "127.0.0.1", UDPPort)
                                                        Ui.PumpUntil(Function() False, 20)
                                                    Next
                                                End Sub
-                                   speak()
+                                   speak(10)
                                    Assert.True(Ui.PumpUntil(Function() Messages(dalmeRex).Any(Function(m) m.evtText = "guten morgen")), Ui.EventLog())
                                    Dim rec = modSpeechRecognizer.SpeechRecognizer.Single()
                                    Assert.Equal("127.0.0.1:" & speaker.Port, rec.SpeakerHost)
                                    Assert.True(Ui.PumpUntil(Function() rec.MicStatus = eMicStatus.Idle))
-                                   speak()
+                                   speak(10)
                                    Assert.True(Ui.PumpUntil(Function() Messages(dalmeRex).Any(Function(m) m.evtName = eSpeechServerEvent.WakeWordDetect AndAlso m.evtState)), Ui.EventLog())
                                    Assert.Equal(eMicStatus.StartSTT, rec.MicStatus)
-                                   speak()
+                                   ' a question of 3.2 s goes to Google whole, when it ends, not cut while it is spoken
+                                   speak(100)
+                                   Assert.Equal(eMicStatus.StartSTT, rec.MicStatus)
                                    Assert.True(Ui.PumpUntil(Function() speaker.Requests.Any(Function(r) r.Contains("/audioMessage")) AndAlso rec.MicStatus = eMicStatus.StartSpeaker), Ui.EventLog())
                                    Dim ask = Messages(dalmeRex).Single(Function(m) m.evtName = eSpeechServerEvent.AnalyseText)
                                    Assert.Equal("mach das Licht an", ask.evtText)
@@ -183,7 +185,7 @@ Public Class SpeechServerTests
                                    Dim file = play.Substring(play.IndexOf(":" & HTTPPort & "/") + 1).Split("&"c)(0).Split("/"c)(1)
                                    Dim mp3 = Fetch("http://127.0.0.1:" & HTTPPort & "/" & file)
                                    Assert.True(mp3.Length > 1000 AndAlso (mp3(0) = &HFF OrElse Text.Encoding.ASCII.GetString(mp3, 0, 3) = "ID3"), "no MP3 served: " & file & " " & mp3.Length & " " & Ui.EventLog())
-                                   speak()
+                                   speak(10)
                                    Assert.True(Ui.PumpUntil(Function() speaker.Requests.Any(Function(r) r.StartsWith("GET /stopaudio"))), Ui.EventLog())
                                    Assert.Empty(IO.File.ReadAllLines(heardFile))
                                    Assert.Equal(eMicStatus.Idle, rec.MicStatus)
