@@ -53,9 +53,11 @@ Module modUDPServer
 
 
     Private Async Sub StartListeningAsync(_listener As UdpClient)
+        Dim _received As Boolean = False
         Try
             Do While True
                 Dim _receiveResult As UdpReceiveResult = Await _listener.ReceiveAsync()
+                _received = True
                 Dim _clientHost As String = GetClientHostname(_receiveResult.RemoteEndPoint.Address)
 
                 Dim _hostMatched As Boolean = False
@@ -84,6 +86,11 @@ Module modUDPServer
             Loop
         Catch _exception As Exception
             storeException(_exception)
+            ' Weiter empfangen, solange der Server nicht gestoppt wurde und seit dem (Neu-)Start ein
+            ' Paket ankam, damit ein dauerhafter Fehler keine Endlosschleife macht
+            If _received AndAlso Not TypeOf _exception Is ObjectDisposedException AndAlso _listener Is udpClient Then
+                StartListeningAsync(_listener)
+            End If
         End Try
     End Sub
 
