@@ -935,12 +935,15 @@ Public Module clsAudioTools
                     Return ""
                 End If
 
-                Dim credential = CredentialFactory.FromFile(GoogleAuthFile, "service_account")
-
-                ' Initialize a Google Text-to-Speech client.
-                Dim clientBuilder As New TextToSpeechClientBuilder() With {
-                        .ChannelCredentials = GoogleGrpcCredentials.ToChannelCredentials(DirectCast(credential, ITokenAccess))
-                        }
+                ' Initialize a Google Text-to-Speech client, built once per credential file and kept.
+                If m_TtsClient Is Nothing OrElse m_TtsAuthFile <> GoogleAuthFile Then
+                    Dim credential = CredentialFactory.FromFile(GoogleAuthFile, "service_account")
+                    Dim clientBuilder As New TextToSpeechClientBuilder() With {
+                            .ChannelCredentials = GoogleGrpcCredentials.ToChannelCredentials(DirectCast(credential, ITokenAccess))
+                            }
+                    m_TtsClient = clientBuilder.Build()
+                    m_TtsAuthFile = GoogleAuthFile
+                End If
 
                 ' Gendert den customisierten Text in einen Stream
                 Dim synthesisInput = New SynthesisInput()
@@ -965,7 +968,7 @@ Public Module clsAudioTools
                         }
 
                 ' Perform the Text-to-Speech request
-                Dim response = Await trySynthesizeSpeechAsync(AudioMsg, clientBuilder, synthesisInput, voiceSelection, audioConfig)
+                Dim response = Await trySynthesizeSpeechAsync(AudioMsg, m_TtsClient, synthesisInput, voiceSelection, audioConfig)
                 ' If the first request fails with an RpcException, it is retried once with neutral
                 ' pitch 0 and rate 1. A second failure throws, is logged below, and TTS_Speak
                 ' returns "".
@@ -975,7 +978,7 @@ Public Module clsAudioTools
                         .Pitch = 0,
                         .SpeakingRate = 1
                     }
-                    response = Await trySynthesizeSpeechAsync(AudioMsg, clientBuilder, synthesisInput, voiceSelection, audioConfig)
+                    response = Await trySynthesizeSpeechAsync(AudioMsg, m_TtsClient, synthesisInput, voiceSelection, audioConfig)
                     If response Is Nothing Then Throw New Exception("Fehler bei der Sprachausgabe. Bitte prüfen Sie die Google Authentifizierung.")
                 End If
 
@@ -997,16 +1000,10 @@ Public Module clsAudioTools
     Private m_TtsClient As TextToSpeechClient
     Private m_TtsAuthFile As String = ""
     ''' <summary>
-    ''' Only RpcException is caught here. Any other exception reaches the handler in TTS_Speak. The
-    ''' client is built once per credential file and kept.
+    ''' Only RpcException is caught here. Any other exception reaches the handler in TTS_Speak.
     ''' </summary>
-    Private Async Function trySynthesizeSpeechAsync(AudioMsg As clAudioMessage, clientBuilder As TextToSpeechClientBuilder, input As SynthesisInput, voice As VoiceSelectionParams, conf As AudioConfig) As Task(Of SynthesizeSpeechResponse)
+    Private Async Function trySynthesizeSpeechAsync(AudioMsg As clAudioMessage, myclient As TextToSpeechClient, input As SynthesisInput, voice As VoiceSelectionParams, conf As AudioConfig) As Task(Of SynthesizeSpeechResponse)
         Try
-            If m_TtsClient Is Nothing OrElse m_TtsAuthFile <> GoogleAuthFile Then
-                m_TtsClient = clientBuilder.Build()
-                m_TtsAuthFile = GoogleAuthFile
-            End If
-            Dim myclient As TextToSpeechClient = m_TtsClient
             Dim request = New SynthesizeSpeechRequest With {
                     .Input = input,
                     .Voice = voice,
