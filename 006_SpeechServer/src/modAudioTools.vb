@@ -529,8 +529,7 @@ Module modAudioTools
                     .Pitch = 0,
                     .SpeakingRate = 1.1
                 }
-            Dim client As TextToSpeechClient = m_TtsClient
-            Dim response As SynthesizeSpeechResponse = Await client.SynthesizeSpeechAsync(New SynthesizeSpeechRequest With
+            Dim response As SynthesizeSpeechResponse = Await m_TtsClient.SynthesizeSpeechAsync(New SynthesizeSpeechRequest With
                 {
                     .Input = input,
                     .Voice = voiceSelection,
