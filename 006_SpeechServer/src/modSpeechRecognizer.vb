@@ -253,8 +253,7 @@ Module modSpeechRecognizer
                                 ' m_ChatGPTResetTime, the reset tick returns to Idle and stops the
                                 ' speaker.
                                 m_TimerReset.ReStart(m_ChatGPTResetTime)
-                                Dim response = Await modChatGPT.getChatGPTResponseAsync(text)
-                                text2Speech = response
+                                text2Speech = Await modChatGPT.getChatGPTResponseAsync(text)
                                 PhasePrefix = "GPT: "
                             End If
                             If text2Speech <> "" Then
