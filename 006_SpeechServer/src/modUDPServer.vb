@@ -35,7 +35,7 @@ Module modUDPServer
 
         Try
             If HostNameCache.TryGetValue(ipAddress.ToString(), Nothing) Then
-                hostname = HostNameCache(ipAddress.ToString()).ToString()
+                hostname = HostNameCache(ipAddress.ToString())
             Else
                 Try
                     Dim hostEntry As IPHostEntry = Dns.GetHostEntry(ipAddress)
