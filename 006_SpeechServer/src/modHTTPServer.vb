@@ -14,9 +14,9 @@ Module modHTTPServer
 
         myHttpListener = New HttpListener
         Try
-            Dim HttpPort As String = modGlobal.HTTPProtocol & "://*:" & modGlobal.HTTPPort.ToString & "/"
+            Dim HttpUrl As String = modGlobal.HTTPProtocol & "://*:" & modGlobal.HTTPPort.ToString & "/"
 
-            myHttpListener.Prefixes.Add(HttpPort)
+            myHttpListener.Prefixes.Add(HttpUrl)
             myHttpListener.Start()
             listenerTask = HandleHTTPRequestsAsync(myHttpListener)
 
