@@ -7,7 +7,7 @@ Imports CommonTools
 Imports CommonTools.modGlobal
 Imports SpeechServer
 
-''' <summary>One test per job of the SpeechServer, run through its own modules.</summary>
+''' <summary>One test per task of the SpeechServer, run through its own modules.</summary>
 Public Class SpeechServerTests
 
     Private Shared Sub InitRecognizer()
