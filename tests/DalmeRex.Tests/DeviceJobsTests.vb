@@ -6,7 +6,7 @@ Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' Jobs that join the device server and the board stand-in (stubs/board) with the program's other
+''' Tasks that join the device server and the board stand-in (stubs/board) with the program's other
 ''' parts: the controller page's dialogs, playing on a network speaker and a voice board's
 ''' transcript answered on its room's speaker.
 ''' </summary>
