@@ -440,7 +440,7 @@ Module modSpeechRecognizer
                             .isLocal = False,
                             .Name = voice.Name,
                             .Description = voice.Name,
-                            .LanguageCode = voice.LanguageCodes(0).ToString(),
+                            .LanguageCode = voice.LanguageCodes(0),
                             .NaturalSampleRateHertz = voice.NaturalSampleRateHertz,
                             .SsmlGender = voice.SsmlGender})
                     End If
