@@ -8,7 +8,7 @@ Friend Class frmDiagramm
 
     Private Sub frmDiagramm_Load(sender As Object, e As EventArgs) Handles Me.Load
         public_frmDiagramm = Me
-        setFormGlobals(CType(Me, BaseForm))
+        setFormGlobals(Me)
     End Sub
 
     Private Sub frmDiagramm_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
