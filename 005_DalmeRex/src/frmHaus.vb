@@ -582,7 +582,6 @@ Friend Class frmHaus
     Private Async Sub csHausEditor_setPortMode(SMCtrl As clSMController, rw As Boolean, Port As Integer, Mode As eOutPortMode, Motor As Integer, UpDown As eMotorDir) Handles csHausEditor.setPortMode
         Try
             If SMCtrl Is Nothing Then Exit Sub
-            Dim error1 As Boolean
             Dim opm As clControllerOutPort = New clControllerOutPort()
             opm.Mode = Mode
             opm.MotorID = Motor
@@ -592,7 +591,7 @@ Friend Class frmHaus
             ' direction change. Port must be a valid index into SMCtrl.OutPort.
             opm.DelayOn = SMCtrl.OutPort(Port).DelayOn
             opm.DelayOff = SMCtrl.OutPort(Port).DelayOff
-            error1 = Await setOutPortPropertiesAsync(SMCtrl, Port, opm)
+            Await setOutPortPropertiesAsync(SMCtrl, Port, opm)
         Catch ex As Exception
             storeException(ex)
         End Try
@@ -604,7 +603,7 @@ Friend Class frmHaus
     ''' </summary>
     Private Async Sub csHausEditor_setMotorTime(ByVal SMCtrl As clSMController, ByVal Motor As Integer, ByVal DriveTime As Integer, ByVal AngleTime As Single) Handles csHausEditor.setMotorTime
         Try
-            Dim error2 As Boolean = Await setMotorTimeAsync(SMCtrl, Motor, DriveTime, AngleTime)
+            Await setMotorTimeAsync(SMCtrl, Motor, DriveTime, AngleTime)
         Catch ex As Exception
             storeException(ex)
         End Try
