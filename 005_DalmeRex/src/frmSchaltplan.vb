@@ -47,8 +47,8 @@ Partial Friend Class frmSchaltplan
 
     Private Sub csSchaltplanEditor_AktorStatusRequest(AktorName As String) Handles csSchaltplanEditor.AktorStatusRequest
         Try
-            For Each Open As clSMController In SMController
-                For Each Port As clDalmeRex_Aktor In Open.Aktor
+            For Each ctrl As clSMController In SMController
+                For Each Port As clDalmeRex_Aktor In ctrl.Aktor
                     If AktorName = Port.Name() Then
                         csSchaltplanEditor.AktorChanged(AktorName, Port.State)
                         ' This only leaves the inner loop, so every controller is still searched
@@ -64,8 +64,8 @@ Partial Friend Class frmSchaltplan
 
     Private Sub csSchaltplanEditor_SensorStatusRequest(SensorName As String) Handles csSchaltplanEditor.SensorStatusRequest
         Try
-            For Each Open As clSMController In SMController
-                For Each Sensor As clDalmeRex_Sensor In Open.Sensor
+            For Each ctrl As clSMController In SMController
+                For Each Sensor As clDalmeRex_Sensor In ctrl.Sensor
                     If SensorName = Sensor.Name() Then
                         Select Case Sensor.Funktion
                             Case eSensorFunktion.Analog, eSensorFunktion.Counter, eSensorFunktion.Power, eSensorFunktion.Power3P
