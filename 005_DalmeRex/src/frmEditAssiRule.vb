@@ -161,9 +161,9 @@ Public Class frmEditAssiRule
 
     Private Sub chkAktorState_CheckedChanged(sender As Object, e As EventArgs) Handles chkAktorState.CheckedChanged
         Try
-            Dim symset As CheckBox = sender
+            Dim chk As CheckBox = sender
             If m_Rule Is Nothing Then Exit Sub
-            m_Rule.AktorState = symset.Checked
+            m_Rule.AktorState = chk.Checked
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
