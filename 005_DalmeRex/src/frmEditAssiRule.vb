@@ -102,8 +102,7 @@ Public Class frmEditAssiRule
 
     Private Sub LVSpecialStrings_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LVSpecialStrings.SelectedIndexChanged
         Try
-            Dim vis As Boolean = LVSpecialStrings.SelectedItems.Count > 0
-            btnVoiceSpecialStringInsert.Enabled = vis
+            btnVoiceSpecialStringInsert.Enabled = LVSpecialStrings.SelectedItems.Count > 0
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try
