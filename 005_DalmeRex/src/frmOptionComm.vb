@@ -47,8 +47,7 @@ Public Class frmOptionComm
                     Dim sInput As String = InputBox("IP-Adresse konnte nicht ermittelt werden! Bitte manuell eingeben:", "Server-IP")
                     If sInput <> "" Then
                         Try
-                            Dim AA As Net.IPAddress = Net.IPAddress.Parse(sInput)
-                            txt_CtrlComServer.Text = AA.ToString
+                            txt_CtrlComServer.Text = Net.IPAddress.Parse(sInput).ToString
                         Catch ex As Exception
                             MessageBox.Show("Ungültiges Format!")
                             ' Checking the name button re-enters this handler, which fills in the
