@@ -87,8 +87,7 @@ Public Class frmEditCamProperties
             ' An empty or missing registry value keeps the designer position. The bounds are
             ' written back only when OK is clicked, so Cancel never changes the stored position.
             If Not String.IsNullOrEmpty(JSONString) Then
-                Dim R As Drawing.Rectangle = JsonConvert.DeserializeObject(Of Drawing.Rectangle)(JSONString)
-                Me.Bounds = R
+                Me.Bounds = JsonConvert.DeserializeObject(Of Drawing.Rectangle)(JSONString)
             End If
 
 
@@ -412,8 +411,7 @@ Public Class frmEditCamProperties
 
 
             ' Dialog Position in Registry speichern 
-            Dim S As String = JsonConvert.SerializeObject(Me.Bounds)
-            writeRegistryValue("System\WebCam", "WebCamDialog", S, False)
+            writeRegistryValue("System\WebCam", "WebCamDialog", JsonConvert.SerializeObject(Me.Bounds), False)
 
         Catch ex As Exception
             storeException(ex, Nothing)
