@@ -112,8 +112,7 @@ Public Class frmEditDiagrammProperties
             End If
             ' Bounds is read before Dispose. OK and Cancel both store it, so the position is
             ' remembered either way.
-            Dim json = JsonConvert.SerializeObject(Me.Bounds)
-            writeRegistryValue("Diagramm", "GraphDialog", json, False)
+            writeRegistryValue("Diagramm", "GraphDialog", JsonConvert.SerializeObject(Me.Bounds), False)
             Me.DialogResult = DialogResult.OK
             ' The properties are plain auto-properties, so the caller can still read them after
             ' Dispose.
@@ -124,8 +123,7 @@ Public Class frmEditDiagrammProperties
     End Sub
 
     Private Sub btn_Cancel_Click(sender As Object, e As EventArgs) Handles btn_Cancel.Click
-        Dim json = JsonConvert.SerializeObject(Me.Bounds)
-        writeRegistryValue("Diagramm", "GraphDialog", json, False)
+        writeRegistryValue("Diagramm", "GraphDialog", JsonConvert.SerializeObject(Me.Bounds), False)
         Me.DialogResult = DialogResult.Cancel
         Me.Dispose()
 
