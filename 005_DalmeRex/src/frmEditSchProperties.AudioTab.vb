@@ -49,10 +49,9 @@ Partial Public Class frmEditSchProperties
             Dim LangCode As String = "de"
             Dim StartTxt As String = ""
             Dim VoiceObj = clsAudioTools.getSpeakerObj4Name(Me.csVoiceSettings.Settings.Speaker)
-            Dim Langu = VoiceObj.LanguageCode
             ' Only "de-DE" gets the German introduction. Every other language code uses the
             ' English one.
-            Select Case Langu
+            Select Case VoiceObj.LanguageCode
                 Case "de-DE"
                     StartTxt = "Mein Name ist "
                 Case Else
