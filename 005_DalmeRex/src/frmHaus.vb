@@ -315,8 +315,7 @@ Friend Class frmHaus
                 csHausEditor.ResetView()
             End If
             ' The sun incidence angle is drawn on the sun page (index 2) and in edit mode.
-            Dim SunShow As Boolean = (index = 2) Or editMode
-            csHausEditor.ShowSonnenEinfallsWinkel = SunShow
+            csHausEditor.ShowSonnenEinfallsWinkel = (index = 2) Or editMode
             ' Exactly one panel is visible per index, 0 to 8. This must match the order of
             ' rb_HausSettings.
             csHausMaster.Visible = (index = 0)
@@ -384,8 +383,7 @@ Friend Class frmHaus
                         csHausZeit.setParameter(RaumPar(ParameterID), ParameterID)
                         csHausInfo.setParameter(RaumPar(ParameterID), ParameterID)
                         ' The room's error text is looked up by name, not by index.
-                        Dim errText As String = csHausEditor.checkRaumError(RaumPar(ParameterID).Name)
-                        csHausInfo.setRaumError(errText)
+                        csHausInfo.setRaumError(csHausEditor.checkRaumError(RaumPar(ParameterID).Name))
                     End If
                 Case eHausObjType.Fenster
                     If isinLimit(ParameterID, 0, FensterPar.Count - 1) Then
