@@ -517,8 +517,7 @@ Partial Friend Class frmInfo
             Next
             'gegebenenfalls werte generieren für Nordsensor
             If Not SunSensorNordIsPresent Then
-                Dim l As Integer = calc_GeoSunLux(Now, Standort.GeoLon, Standort.GeoLat, Standort.DämmerungsWinkel)
-                SunSensorNordGeo.setFeedBack(l)
+                SunSensorNordGeo.setFeedBack(calc_GeoSunLux(Now, Standort.GeoLon, Standort.GeoLat, Standort.DämmerungsWinkel))
                 SunSensorNordGeo.changed = True
                 SensorChanged(SunSensorNordGeo)
             End If
