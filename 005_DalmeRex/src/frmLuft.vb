@@ -123,7 +123,7 @@ Friend Class frmLuft
     End Sub
 
     ''' <summary>
-    ''' The label and the icon both open the supply air temperature sensor.
+    ''' The label and the icon both open the exhaust air temperature sensor.
     ''' </summary>
     Private Sub TempLuftOut_Click(sender As Object, e As EventArgs) Handles Lab_TempLuftOut.Click, Img_TempLuftOut.Click
         updSensor(eSensorFunktion.TempLuftOut)
