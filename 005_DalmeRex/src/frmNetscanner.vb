@@ -141,9 +141,7 @@ Friend Class frmNetScanner
                 Device = "GoogleChromeCast"
                 SMType = eESPType.GoogleChromeCast
 
-                Dim crr As Sharpcaster.Models.ChromecastReceiver = DirectCast(itm.Tag, Sharpcaster.Models.ChromecastReceiver)
-
-                ChromecastReceiver = crr
+                ChromecastReceiver = DirectCast(itm.Tag, Sharpcaster.Models.ChromecastReceiver)
             End If
 
             If m_OnlyController Then
