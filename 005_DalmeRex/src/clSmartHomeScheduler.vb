@@ -199,7 +199,7 @@ Public Class clSmartHomeScheduler
             If task.ExecutionDelay > 0 Then
                 ' Task.Delay accepts at most Integer.MaxValue ms, about 24.8 days. Longer waits
                 ' are split into parts.
-                Dim maxDelayMs As Double = 2147483647 ' entspricht Integer.MaxValue in ms
+                Dim maxDelayMs As Double = Integer.MaxValue ' in ms
                 Dim delayMs As Double = task.ExecutionDelay * 1000.0
 
                 If delayMs > maxDelayMs Then
