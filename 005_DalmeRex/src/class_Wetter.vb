@@ -107,9 +107,9 @@ Public Class class_Wetter
                         ' entirely.
                         value = CInt(SunSensorNordGeo.Value)
                     End If
-                    For Osten As eHimmelsrichtung = eHimmelsrichtung.Nord To eHimmelsrichtung.West
-                        m_SunLightness(Osten) = value
-                        RaiseEvent SunChanged(Osten, value)
+                    For Richtung As eHimmelsrichtung = eHimmelsrichtung.Nord To eHimmelsrichtung.West
+                        m_SunLightness(Richtung) = value
+                        RaiseEvent SunChanged(Richtung, value)
                     Next
                 Else
                     ' At 500 or more, the reference value becomes the lower bound for this
