@@ -43,8 +43,8 @@ Public Class clsPhotoPlayer
     ''' <summary>
     ''' notifies owner on photo change
     ''' </summary>
-    ''' <param name="SongInfo">photoinfo</param>
-    Public Event PhotoChanged(SongInfo As clPhotoInfo)
+    ''' <param name="photo">photoinfo</param>
+    Public Event PhotoChanged(photo As clPhotoInfo)
 
     ''' <summary>
     ''' notifies owner about playback stops and end of playlist reached
