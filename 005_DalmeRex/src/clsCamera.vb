@@ -834,8 +834,8 @@ Public Class clsCamera
                 response = Await _http.GetStringAsync(String.Format("http://{0}/status", host))
                 ' The full parse into clCamProperties happens only when the quick parse finds a
                 ' Device value.
-                Dim jeder = JsonConvert.DeserializeAnonymousType(response, New With {.Device = ""})
-                If jeder IsNot Nothing AndAlso jeder.Device IsNot Nothing Then
+                Dim jDevice = JsonConvert.DeserializeAnonymousType(response, New With {.Device = ""})
+                If jDevice IsNot Nothing AndAlso jDevice.Device IsNot Nothing Then
                     jCamProps = JsonConvert.DeserializeObject(Of clCamProperties)(response)
                     If jCamProps IsNot Nothing Then
                         m_CamProperty = jCamProps
