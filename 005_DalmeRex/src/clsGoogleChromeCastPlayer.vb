@@ -275,8 +275,7 @@ Public Class clsGoogleChromeCastPlayer
         Try
             Dim locator As ChromecastLocator = New ChromecastLocator(Nothing)
             ' Alle Geräte im Netzwerk suchen
-            Dim devices As IEnumerable(Of Models.ChromecastReceiver) = Await locator.FindReceiversAsync(TimeSpan.FromSeconds(2), TimeSpan.FromSeconds(5), TimeSpan.FromSeconds(10))
-            Return devices
+            Return Await locator.FindReceiversAsync(TimeSpan.FromSeconds(2), TimeSpan.FromSeconds(5), TimeSpan.FromSeconds(10))
         Catch ex As Exception
 
         End Try
