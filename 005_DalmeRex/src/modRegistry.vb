@@ -1371,14 +1371,14 @@ Public Module modRegistry
     ''' <summary>
     ''' Guards writeReg against re-entry while a save is running.
     ''' </summary>
-    Private aec As Boolean = False
+    Private m_WriteRegBusy As Boolean = False
     Friend Sub writeReg(Optional ByVal ShowIt As Boolean = False, Optional ByVal forceWrite As Boolean = False)
         Try
             ' Demo licences never save. forceWrite overrides only the SaveSettings switch.
             If License.Mode = eLicenseMode.Demo Then Exit Sub
             If Not (public_frmOption.csOnOff_SaveSettings.Value Or forceWrite) Then Exit Sub
-            If aec Then Exit Sub
-            aec = True
+            If m_WriteRegBusy Then Exit Sub
+            m_WriteRegBusy = True
             writeRegMainParameter(ShowIt)
             writeRegSystem(ShowIt)
 
@@ -1402,7 +1402,7 @@ Public Module modRegistry
             storeException(ex)
         End Try
         ' Reset outside the Try, so the flag is cleared even when a step throws.
-        aec = False
+        m_WriteRegBusy = False
     End Sub
 
     Private Sub writeRegMainParameter(Optional ByVal ShowIt As Boolean = False)
