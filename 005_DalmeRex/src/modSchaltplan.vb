@@ -1455,17 +1455,17 @@ Public Module modSchaltplan
                         DrawingSize = New Size(PinOffset + BodyWidth, BodyHeight)       'Flächengröße
                         ' The body starts 20 px right of Location, leaving room for the input
                         ' pins. DrawingSize is 40 + 50 = 90 px wide.
-                        Dim rect As New RectangleF(m_Location.X + 20, m_Location.Y, BodyWidth, BodyHeight)
+                        Dim rect As New RectangleF(m_Location.X + PinLength, m_Location.Y, BodyWidth, BodyHeight)
                         BodyPath.AddRectangle(rect)                 'Fläche aufziehen
                         Dim XInPort As Single = m_Location.X    'vorbelegen Inport Links
-                        Dim XOutPort As Single = rect.Right + 20      'vorbelegen Outport Rechts
+                        Dim XOutPort As Single = rect.Right + PinLength      'vorbelegen Outport Rechts
                         ' Mirroring swaps the sides of input and output pins.
                         If m_Mirror Then swap(XInPort, XOutPort)
                         'in
                         For j = 0 To m_Inport.Count - 1
                             ' Inputs sit at the centre of their 40 px slots: y + 20, y + 60 and y
                             ' + 100 for three inputs. The output sits at mid height.
-                            m_Inport(j).Location = New PointF(XInPort, CInt(m_Location.Y + (j + 0.5) * 40))
+                            m_Inport(j).Location = New PointF(XInPort, CInt(m_Location.Y + (j + 0.5) * PinOffset))
                         Next
                         'Out Port
                         m_Outport.Location = New PointF(XOutPort, CInt(rect.Top + rect.Height / 2))
@@ -1473,13 +1473,13 @@ Public Module modSchaltplan
                     Case eCompType.AnaControl, eCompType.TFlip, eCompType.Nicht, eCompType.Neg, eCompType.Verz, eCompType.Impuls, eCompType.PWM,
                          eCompType.P_Regler, eCompType.I_Regler, eCompType.D_Regler, eCompType.SMT
                         DrawingSize = New Size(PinOffset + BodyWidth, BodyHeight)
-                        Dim rect As New RectangleF(m_Location.X + 20, m_Location.Y, BodyWidth, BodyHeight)
+                        Dim rect As New RectangleF(m_Location.X + PinLength, m_Location.Y, BodyWidth, BodyHeight)
                         BodyPath.AddRectangle(rect)                 'Fläche aufziehen
                         Dim XInPort As Single = m_Location.X    'vorbelegen Inport Links
-                        Dim XOutPort As Single = rect.Right + 20      'vorbelegen Outport Rechts
+                        Dim XOutPort As Single = rect.Right + PinLength      'vorbelegen Outport Rechts
                         If m_Mirror Then swap(XInPort, XOutPort)
                         'in
-                        m_Inport(0).Location = New PointF(XInPort, CInt(m_Location.Y + 40 / 2))
+                        m_Inport(0).Location = New PointF(XInPort, CInt(m_Location.Y + PinOffset / 2))
                         m_Outport.Location = New PointF(XOutPort, CInt(rect.Top + rect.Height / 2))
                         ' The inverter output is derived from its input here, so a fresh inverter
                         ' shows 1 before its first evaluation.
@@ -1491,13 +1491,13 @@ Public Module modSchaltplan
                         Dim rect As RectangleF
                         If m_Mirror Then
                             ' A source body is 70 by 30 px and sits 5 px below Location.
-                            rect = New RectangleF(m_Location.X + 20, m_Location.Y + 5, BodyWidth + PinLength, 30)
+                            rect = New RectangleF(m_Location.X + PinLength, m_Location.Y + 5, BodyWidth + PinLength, 30)
                             XInPort = rect.Right
                             XOutPort = m_Location.X
                         Else
                             rect = New RectangleF(m_Location.X, m_Location.Y + 5, BodyWidth + PinLength, 30)
                             XInPort = m_Location.X      'vorbelegen Inport Links
-                            XOutPort = rect.Right + 20   'vorbelegen Outport Rechts
+                            XOutPort = rect.Right + PinLength   'vorbelegen Outport Rechts
                         End If
                         BodyPath.AddRectangle(rect)                 'Fläche aufziehen
                         'IO
@@ -1511,17 +1511,17 @@ Public Module modSchaltplan
                         Dim rect As RectangleF
                         If m_Mirror Then
                             rect = New RectangleF(m_Location.X, m_Location.Y + v, BodyWidth + PinLength, h)
-                            XInPort = rect.Right + 20
+                            XInPort = rect.Right + PinLength
                             XOutPort = m_Location.X
                         Else
-                            rect = New RectangleF(m_Location.X + 20, m_Location.Y + v, BodyWidth + PinLength, h)
+                            rect = New RectangleF(m_Location.X + PinLength, m_Location.Y + v, BodyWidth + PinLength, h)
                             XInPort = m_Location.X                 'vorbelegen Inport Links
                             XOutPort = rect.Right                   'vorbelegen Outport Rechts
                         End If
                         BodyPath.AddRectangle(rect)                 'Fläche aufziehen
                         'IO
                         For j = 0 To m_Inport.Count - 1
-                            m_Inport(j).Location = New PointF(XInPort, CInt(m_Location.Y + (j + 0.5) * 40))
+                            m_Inport(j).Location = New PointF(XInPort, CInt(m_Location.Y + (j + 0.5) * PinOffset))
                         Next
                         m_Outport.Location = New PointF(XOutPort, CInt(rect.Top + rect.Height / 2))
                 End Select
