@@ -81,7 +81,6 @@ Partial Public Module modWifiServer
             ' BeginInvoke queues the add on the form's UI thread without waiting; with no form
             ' open nothing is logged.
             public_frmOption?.BeginInvoke(Sub()
-                                              Dim What = rxEvent
                                               frmOption.EventOrder.Add(rxEvent)
                                           End Sub)
 
@@ -98,7 +97,6 @@ Partial Public Module modWifiServer
             Dim rxEvent = String.Format("{0} {1}: RadioUrl: {2}", Format(Now, "ddd HH:mm:ss"), smCtrl.Name, Data.Url)
 
             public_frmOption?.BeginInvoke(Sub()
-                                              Dim What = rxEvent
                                               frmOption.EventOrder.Add(rxEvent)
                                           End Sub)
         Catch ex As Exception
@@ -114,7 +112,6 @@ Partial Public Module modWifiServer
             Dim rxEvent = String.Format("{0} {1}: VoiceState: {2}", Format(Now, "ddd HH:mm:ss"), smCtrl.Name, Data.State.ToString)
 
             public_frmOption?.BeginInvoke(Sub()
-                                              Dim What = rxEvent
                                               frmOption.EventOrder.Add(rxEvent)
                                           End Sub)
         Catch ex As Exception
@@ -130,7 +127,6 @@ Partial Public Module modWifiServer
             Dim rxEvent = String.Format("{0} {1}: GetAudio: {2}", Format(Now, "ddd HH:mm:ss"), smCtrl?.Name, Data)
 
             public_frmOption?.BeginInvoke(Sub()
-                                              Dim What = rxEvent
                                               frmOption.EventOrder.Add(rxEvent)
                                           End Sub)
         Catch ex As Exception
