@@ -35,7 +35,7 @@ Partial Public Module modPublic
         ''' Orientation of the window in the house drawing.
         ''' </summary>
         Public Property WindowSunAngle As Single
-        Public Property EventLog As New csList(Of clFensterEventLog)(30)
+        Public Property EventLog As New csList(Of clFensterEventLog)(EventLogMax)
 
         Public Property Sun As New clSunPar
         Public Property Dusk As New clDuskPar
@@ -357,7 +357,7 @@ Partial Public Module modPublic
         Public Property Trigger As eTriggerLicht = eTriggerLicht.Button
         Public Property Power As New clPower
         Public Property fx As New clFxPar
-        Public Property EventLog As New csList(Of clLichtEventLog)(30)
+        Public Property EventLog As New csList(Of clLichtEventLog)(EventLogMax)
 
         Private m_TimerUnit As Integer = 1
         Private m_TimerTickInProgress As Boolean

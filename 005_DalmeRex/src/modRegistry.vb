@@ -402,7 +402,7 @@ Public Module modRegistry
     ''' too, and a missing value reads as "" and is skipped.
     ''' </summary>
     Private Function ReadRegRaumEventLog(RegSection As String) As csList(Of clRaumEventLog)
-        Dim res As New csList(Of clRaumEventLog)(30)
+        Dim res As New csList(Of clRaumEventLog)(EventLogMax)
         Try
             Dim Line As String, A As String(), L As Integer = readRegistryValue(Of Integer)(RegSection, "Count", 0)
             For idx As Integer = 0 To L
@@ -424,7 +424,7 @@ Public Module modRegistry
     End Function
 
     Private Function ReadRegFensterEventLog(RegSection As String) As csList(Of clFensterEventLog)
-        Dim res As New csList(Of clFensterEventLog)(30)
+        Dim res As New csList(Of clFensterEventLog)(EventLogMax)
         Try
             Dim Line As String, A As String(), L As Integer = readRegistryValue(Of Integer)(RegSection, "Count", 0)
             Dim val As Integer, trg As eTriggerFenster
@@ -451,7 +451,7 @@ Public Module modRegistry
     End Function
 
     Private Function ReadRegLichtEventLog(RegSection As String) As csList(Of clLichtEventLog)
-        Dim res As New csList(Of clLichtEventLog)(30)
+        Dim res As New csList(Of clLichtEventLog)(EventLogMax)
         Try
             Dim Line As String, A As String(), L As Integer = readRegistryValue(Of Integer)(RegSection, "Count", 0)
             Dim val As Integer, trg As eTriggerLicht
