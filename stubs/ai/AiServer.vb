@@ -282,8 +282,7 @@ Public Class AiServer
             text = $"Ich bin nur ein Platzhalter und kann auf ""{query}"" keine Antwort geben."
         End If
         If Not wantsJson Then Return text
-        Dim general = commandShape("general", "general", "none", "none", "none", "none", text)
-        Return general.ToString(Formatting.None)
+        Return commandShape("general", "general", "none", "none", "none", "none", text).ToString(Formatting.None)
     End Function
 
     Private Shared Function commandShape(intent As String, category As String, floor As String, room As String, action As String, target As String, response As String) As JObject
