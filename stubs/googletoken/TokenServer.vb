@@ -130,7 +130,6 @@ Public Class TokenServer
                     End While
 
                     Dim request = lines(0).Split(" "c)
-                    Dim result As JObject
                     If request(0) <> "POST" OrElse request(1).Split("?"c)(0) <> "/token" Then
                         send(ssl, "404 Not Found", New JObject From {{"error", "not_found"}})
                     Else
