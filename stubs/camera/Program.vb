@@ -1,6 +1,6 @@
 ' Stand-in for a network camera (an ESP32-cam or any MJPEG camera) that DalmeRex's Web screen
 ' (clsCamera) shows, saves to its history folder and watches for motion. On one loopback port:
-'   /videostream…  multipart/x-mixed-replace MJPEG stream of frames drawn here (a moving block and the time)
+'   /videostream…  multipart/x-mixed-replace MJPEG stream of frames drawn here (a moving block)
 '   /snapshot…     one JPEG of the current frame (clsCamera derives it from the stream URL)
 '   /status        the ESP-cam status JSON
 ' Camera address in DalmeRex: http://127.0.0.1:<port>/videostream (Web screen, camera properties).
