@@ -29,7 +29,7 @@ Partial Public Module modPublic
         Public Property isPublic As Boolean
         Public Property Power As New clPower
         Public Property RaumTemp As Single
-        Public Property EventLog As New csList(Of clRaumEventLog)(30)
+        Public Property EventLog As New csList(Of clRaumEventLog)(EventLogMax)
 
         Public Sub New(name As String)
             Me.Name = name

@@ -510,7 +510,7 @@ Public Class csHausSimulator
     End Sub
 
     Private Function getYesterdayLogs(eventlogs As csList(Of clLichtEventLog)) As csList(Of clLichtEventLog)
-        Dim tmp As New csList(Of clLichtEventLog)(30)
+        Dim tmp As New csList(Of clLichtEventLog)(EventLogMax)
 
         Try
             ' The window covers the whole day before yesterday, with the start included and the
