@@ -6,12 +6,12 @@ Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' Tasks that join the device server and the board stand-in (stubs/board) with the program's other
+''' Tests that join the device server and the board stand-in (stubs/board) with the program's other
 ''' parts: the controller page's dialogs, playing on a network speaker and a voice board's
 ''' transcript answered on its room's speaker.
 ''' </summary>
 <Collection("HouseGlobals")>
-Public Class DeviceJobsTests
+Public Class DeviceBoardTests
     Implements IDisposable
 
     Private ReadOnly m_Boards As New List(Of BoardStub.Board)
@@ -226,7 +226,7 @@ Public Class DeviceJobsTests
 
     ''' <summary>A one-second WAV file.</summary>
     Private Shared Function MakeSong() As String
-        Dim file = Path.Combine(Path.GetTempPath, $"devjobs-{Guid.NewGuid:N}.wav")
+        Dim file = Path.Combine(Path.GetTempPath, $"devboard-{Guid.NewGuid:N}.wav")
         Using w As New NAudio.Wave.WaveFileWriter(file, New NAudio.Wave.WaveFormat(8000, 16, 1))
             w.Write(New Byte(15999) {}, 0, 16000)
         End Using
