@@ -91,8 +91,7 @@ Partial Public Class csSchaltplanEditor
                     writeRegistryValue(regCompKey & "\Pins", "Count", Comp.PinCount.ToString, False)
 
                     If Comp.CompType = eCompType.Zeit Then
-                        Dim tmp As String = TimeProgsListToString(Comp.TimeProgs)
-                        writeRegistryValue(regCompKey, "TimeProg", tmp, False)
+                        writeRegistryValue(regCompKey, "TimeProg", TimeProgsListToString(Comp.TimeProgs), False)
                     End If
                 Next
 
