@@ -135,8 +135,7 @@ Partial Public Class csSchaltplanEditor
                 ' corner of the body.
                 If c.ID > 0 AndAlso Zoom > 1.25 Then
                     Dim bez As SizeF = g.MeasureString("ID:", Font4)
-                    Dim ptID As PointF = rec.Location
-                    g.DrawString($"ID:{c.ID}", Font4, brush2, ptID)
+                    g.DrawString($"ID:{c.ID}", Font4, brush2, rec.Location)
                 End If
             End If
 
