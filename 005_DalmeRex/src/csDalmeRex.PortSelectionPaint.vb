@@ -305,8 +305,7 @@ Partial Public Class csDalmeRex
                 For i As Integer = 0 To SMController.OutPort.Count - 1
                     ' Every out-port driven by the given motor is selected. This assumes
                     ' m_GraphikOutPort has an entry for each controller out-port.
-                    Dim ia As Boolean = (SMController.OutPort(i).MotorID = Motor And SMController.OutPort(i).Mode = eOutPortMode.Motor)
-                    m_GraphikOutPort(i).Selected = ia
+                    m_GraphikOutPort(i).Selected = (SMController.OutPort(i).MotorID = Motor And SMController.OutPort(i).Mode = eOutPortMode.Motor)
                 Next
 
                 PicBox.Invalidate()
