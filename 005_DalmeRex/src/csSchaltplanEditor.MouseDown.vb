@@ -363,8 +363,7 @@ Partial Public Class csSchaltplanEditor
                         ' connection.
                         If Me.m_SnapPointActiv Then
                             addWire(True)
-                            Dim tComp As Integer = getComp4ID(Me.newWireObject.StartNode.ComponentID)
-                            moveComponentWires(tComp, 0, 0, True)
+                            moveComponentWires(getComp4ID(Me.newWireObject.StartNode.ComponentID), 0, 0, True)
                         Else
                             Me.newWireObject.Points.Add(Me.m_MouseDownPos)
                             Me.newWireObject.Smooth()
