@@ -737,12 +737,10 @@ Partial Public Class csSchaltplanEditor
                 Sheets(curSheet).Wire.Add(dumWire)
             Next
             For Index1 As Integer = 0 To ClipBoardTextBoxObjects.Count - 1 Step 1
-                Dim dumTextbox As clTextBoxObject = ClipBoardTextBoxObjects(Index1).Clone(True)
-                Sheets(curSheet).TextBox.Add(dumTextbox)
+                Sheets(curSheet).TextBox.Add(ClipBoardTextBoxObjects(Index1).Clone(True))
             Next
             For Index1 As Integer = 0 To ClipBoardStringObjects.Count - 1 Step 1
-                Dim dumString As clStringObject = ClipBoardStringObjects(Index1).Clone(True)
-                Sheets(curSheet).TextString.Add(dumString)
+                Sheets(curSheet).TextString.Add(ClipBoardStringObjects(Index1).Clone(True))
             Next
 
             ' Checks run once after everything is pasted, followed by a single undo step for the
