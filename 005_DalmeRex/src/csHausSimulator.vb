@@ -118,9 +118,7 @@ Public Class csHausSimulator
 
             ' With Select Case True, the first selected radio button picks the text. If none is
             ' selected, the text stays unchanged.
-            Dim tmp As Boolean = True
-
-            Select Case tmp
+            Select Case True
                 Case csRB_Devices.Value
                     txt_Info.Text = "Aktivieren Sie die Aktoren, die mit der Anwesenheits-Simulation gesteuert werden sollen."
                 Case csRB_Sensors.Value
