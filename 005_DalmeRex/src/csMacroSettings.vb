@@ -469,11 +469,10 @@ Public Class csMacroSettings
             ' setActivMacro clears both ActivMacroSensor and ActivMacroAktor, and only one of them
             ' is set again per selected node. So at most one of the two blocks below runs.
             If Not (IsNothing(ActivMacro)) And Not (IsNothing(ActivMacroSensor)) Then
-                Dim wSens As Boolean = True
                 ' Select Case True picks the first radio button whose Value is True. If none is
                 ' set, _img keeps the enum's zero value and _sender stays empty, and both are
                 ' still written to the sensor entry.
-                Select Case wSens
+                Select Case True
                     Case csRB_MacEventRemote.Value
                         _img = mmIcon.Remote
                         _sender = cbo_MacEventRemote.Text
@@ -501,12 +500,11 @@ Public Class csMacroSettings
             End If
             ' Macro Aktor Parameter setzen
             If Not (IsNothing(ActivMacro)) And Not (IsNothing(ActivMacroAktor)) Then
-                Dim wAktor As Boolean = True
                 Dim wLichtPar As clLichtParameter
                 ' Same Select Case True pattern. For any action other than radio, _Radio,
                 ' _RadioDev and _RadioVol keep their initial values. So a light entry is stored
                 ' with an empty RadioUrl and RadioDevice and a RadioVolume of 20.
-                Select Case wAktor
+                Select Case True
                     Case csRB_MacActionLicht.Value
                         _img = mmIcon.Licht
                         _Text = cbo_MacActionLicht.Text
