@@ -387,7 +387,7 @@ Public Class csMacroSettings
             storeException(ex, Nothing)
         End Try
     End Sub
-    Private Sub csOnOff_MacSun_Click(ByVal ByValsender As Object, e As EventArgs) Handles csOnOff_MacSun.Click
+    Private Sub csOnOff_MacSun_Click(ByVal sender As Object, e As EventArgs) Handles csOnOff_MacSun.Click
         applyMacChanges()
     End Sub
     Private Sub csMacSunLessThen_Change(sender As Object, e As EventArgs) Handles csMacSunLessThen.Change
