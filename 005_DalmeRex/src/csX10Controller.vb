@@ -547,12 +547,12 @@ Public Class csX10Controller
       ' Orient 0..3 centres the segment at 0°, -90°, -180° and -270°, i.e. right, top, left and
       ' bottom, since GDI+ angles run clockwise. Each segment spans 80°, leaving 10° gaps between
       ' neighbours.
-      Dim i3 As Integer = Orient * 90
+      Dim angle As Integer = Orient * 90
       rKey.BodyPath = New Drawing2D.GraphicsPath
       ' The outer arc runs clockwise and the inner arc runs back against it. CloseFigure then
       ' joins the ends into a closed ring sector used for hit testing.
-      rKey.BodyPath.AddArc(rect, -40 - i3, 80)
-      rKey.BodyPath.AddArc(rect2, 40 - i3, -80)
+      rKey.BodyPath.AddArc(rect, -40 - angle, 80)
+      rKey.BodyPath.AddArc(rect2, 40 - angle, -80)
       rKey.BodyPath.CloseFigure()
 
       Dim p As PointF = New Point(x, y)
@@ -566,14 +566,14 @@ Public Class csX10Controller
       End If
       Dim mx As New Drawing2D.Matrix
       ' Translate is prepended, so it acts before the rotation. The label is first moved w/2-13
-      ' above the centre (47 px for w=120), then turned by 90-i3 about the centre. Orient 0 ends
+      ' above the centre (47 px for w=120), then turned by 90-angle about the centre. Orient 0 ends
       ' right of centre turned 90°, so "↑" reads as a right arrow. Orient 2 turns -90° to the
       ' left, and Orient 1 stays on top unturned. Orient 3 is only moved down, which is why the
       ' Down key passes "↓" itself.
       If Orient = 3 Then
         mx.Translate(0, w / 2 - 13)
       Else
-        mx.RotateAt(90 - i3, p)
+        mx.RotateAt(90 - angle, p)
         mx.Translate(0, -w / 2 + 13)
       End If
       rKey.TextPath.Transform(mx)
