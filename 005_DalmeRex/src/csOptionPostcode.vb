@@ -224,14 +224,14 @@ Public Class csOptionPostcode
             ' what they showed before.
             If lst_Postleitzahl.SelectedItems.Count = 0 Then Exit Sub
             If lst_subPostleitZahl.SelectedItems.Count = 0 Then Exit Sub
-            searchPostleitzahl = CType(lst_Postleitzahl.SelectedItem, String)
-            searchOrt = CType(lst_subPostleitZahl.SelectedItem, String)
+            searchOrt = CType(lst_Postleitzahl.SelectedItem, String)
+            searchPostleitzahl = CType(lst_subPostleitZahl.SelectedItem, String)
             Lab_NewPostCode.Text = ""
             Lab_NewCity.Text = ""
             Lab_NewPostCode.Text = ""
             Lab_NewProvince.Text = ""
             For Each i In PostCodes
-                If i.CityName = searchPostleitzahl Then
+                If i.CityName = searchOrt Then
                     Lab_NewCity.Text = CType(lst_Postleitzahl.SelectedItem, String)
                     Lab_NewPostCode.Text = CType(lst_subPostleitZahl.SelectedItem, String)
                     ' The province comes from the file entry, not from the list, and is shown
