@@ -117,7 +117,7 @@ Public Class csOptionPostcode
 
     Private Sub lst_Postleitzahl_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lst_Postleitzahl.SelectedIndexChanged
         Dim searchItem As String
-        Dim cityIndex As Integer
+        Dim postCodeIndex As Integer
         Try
             searchItem = CType(lst_Postleitzahl.SelectedItem, String)
             lst_subPostleitZahl.Items.Clear()
@@ -137,9 +137,9 @@ Public Class csOptionPostcode
                 ' exactly. Otherwise nothing is selected, and the new-location fields keep their
                 ' values.
                 If IsNumeric(searchItem) Then
-                    For cityIndex = 0 To lst_subPostleitZahl.Items.Count - 1
-                        If searchItem = CType(lst_subPostleitZahl.Items(cityIndex), String) Then
-                            lst_subPostleitZahl.SelectedIndex = cityIndex
+                    For postCodeIndex = 0 To lst_subPostleitZahl.Items.Count - 1
+                        If searchItem = CType(lst_subPostleitZahl.Items(postCodeIndex), String) Then
+                            lst_subPostleitZahl.SelectedIndex = postCodeIndex
                             Exit For
                         End If
                     Next
