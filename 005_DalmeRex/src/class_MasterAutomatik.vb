@@ -190,7 +190,9 @@ Public Class class_MasterAutomatik
                 m_Fenster = value
                 With public_frmHaus
                     .csHausMaster.csOnOff_MasterFenster.Value = value
-                    .csHausLicht.csOnOff_LichtAutoMaster.Enabled = value
+                    .csHausFenster.csOnOff_FensterAufRollHoch.Enabled = value
+                    .csHausFenster.csOnOff_RegenRollTief.Enabled = value
+                    .csHausFenster.csOnOff_SichtSchutzRoll.Enabled = value
                 End With
             Catch ex As Exception
                 storeException(ex, Nothing)

@@ -406,4 +406,29 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
+    ' The window master switch of the Haus screen switches the window page's switches off and on
+    ' again and leaves the light page's switch alone.
+    <Fact>
+    Public Sub Window_master_switch_enables_the_window_page_alone()
+        RunUi(Sub()
+                  Dim oldHaus = public_frmHaus
+                  cMasterAutomatik = New class_MasterAutomatik
+                  Using f As New frmHaus With {.ShowInTaskbar = False}
+                      f.Show()
+                      Application.DoEvents()
+                      f.csHausFenster.setParameter(Window("Wohnen", "M0"), 0)
+                      Dim lp As New clLichtParameter With {.Name = "Decke"}
+                      lp.TimerEnabled = False
+                      LichtPar.Add(lp)
+                      f.csHausLicht.setParameter(lp, 0)
+                      f.csHausMaster.csOnOff_MasterFenster.Value = False
+                      Assert.False(f.csHausFenster.csOnOff_RegenRollTief.Enabled)
+                      Assert.True(f.csHausLicht.csOnOff_LichtAutoMaster.Enabled)
+                      f.csHausMaster.csOnOff_MasterFenster.Value = True
+                      Assert.True(f.csHausFenster.csOnOff_RegenRollTief.Enabled)
+                  End Using
+                  public_frmHaus = oldHaus
+              End Sub)
+    End Sub
+
 End Class
