@@ -656,7 +656,6 @@ Public Class clsCamera
             If m_Image Is Nothing Then Exit Sub
             If m_ImageOld Is Nothing Then Exit Sub
             If Me.CompareOnOff = True Then
-            Else
                 Dim dif As Single = FastBitmapCompare(CType(m_Image, Bitmap), CType(m_ImageOld, Bitmap))
                 If dif > CompareLevel Then
                     Dim s = Format(Now, "yyyy-MM-dd_HHmmss")

@@ -165,8 +165,9 @@ Public Class CameraTests
               End Sub)
     End Sub
 
-    ' Within its time program the camera saves changing pictures to its history folder
-    ' and motion switches the sensor of its name on, a still picture off; outside it saves none.
+    ' With motion compare on, within its time program the camera saves changing pictures to its
+    ' history folder and motion switches the sensor of its name on, a still picture off; outside
+    ' it saves none.
     <Fact>
     Public Sub History_WithinTimeProgram_MotionSetsSensor()
         RunUi(Sub()
@@ -176,6 +177,7 @@ Public Class CameraTests
                   Dim sensor = ctrl.Sensor(0)
                   Using web = OpenWeb()
                       Dim cam = LoadCamera(web, "0;1439;0;6|")
+                      cam.CompareOnOff = True
                       cam.HistoryOnOff = True
                       Assert.True(WaitFor(Function() Directory.GetFiles(m_Dir, "*Garten.jpeg").Length > 0 AndAlso sensor.Value = 1, 15000))
                       m_Server.Moving = False
@@ -238,6 +240,23 @@ Public Class CameraTests
                       End Using
                   End Sub)
         End Using
+    End Sub
+
+    ' Motion compare and history switched on in the camera's dialog keep the moving pictures
+    ' in the history folder.
+    <Fact>
+    Public Sub History_CompareSwitchedOnInTheDialog_SavesMotion()
+        RunUi(Sub()
+                  Using web = OpenWeb()
+                      Dim cam = LoadCamera(web, "0;1439;0;6|")
+                      Invoke(web, "btn_WebCamEdit_Click", Nothing, EventArgs.Empty)
+                      web.CamProperties.chk_WebCamHistoryOnOff.Checked = True
+                      web.CamProperties.chk_WebCamCompare.Checked = True
+                      Invoke(web.CamProperties, "btn_Ok_Click", Nothing, EventArgs.Empty)
+                      Assert.True(WaitFor(Function() Directory.GetFiles(m_Dir, "*Garten.jpeg").Length > 0, 15000))
+                      cam.HistoryOnOff = False
+                  End Using
+              End Sub)
     End Sub
 
 End Class
