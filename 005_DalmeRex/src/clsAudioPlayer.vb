@@ -467,6 +467,7 @@ Public Class clsAudioPlayer
                 ' Random mode only chooses among indices not in m_playedIndices. Once none are
                 ' left, the history is cleared and every index is eligible again.
                 m_currentIndex = availableIndices(m_rnd.Next(availableIndices.Count))
+                m_playedIndices.Add(m_currentIndex)
             Else
                 ' Normale sequenzielle Weitergabe
                 m_currentIndex += 1

@@ -874,6 +874,39 @@ Public Class MultimediaTests
               End Sub)
     End Sub
 
+    ''' <summary>
+    ''' In random mode Next plays each song of the folder once before any song comes again.
+    ''' </summary>
+    <Fact>
+    Public Sub Player_RandomNextPlaysEachSongOnce()
+        For i = 1 To 8
+            Dim file As String = Path.Combine(m_Root, "Musik", "Album", $"{i:00}.wav")
+            Directory.CreateDirectory(Path.GetDirectoryName(file))
+            Using w As New NAudio.Wave.WaveFileWriter(file, New NAudio.Wave.WaveFormat(8000, 16, 1))
+                Dim buf(8000 * 2 * 60 - 1) As Byte
+                w.Write(buf, 0, buf.Length)
+            End Using
+        Next
+        RunUi(Sub()
+                  Dim f = OpenMusicScreen(m_Root)
+                  Try
+                      readMusicLibrary(True)
+                      Assert.True(WaitFor(Function() SongNodes(f.TVMusic.Nodes).Count = 8))
+                      f.PlayerCtrlMusic.chk_RndPlay.Checked = True
+                      f.playMusic(f.TVMusic.Nodes(0))
+                      Dim played As New List(Of String)
+                      For i = 1 To 8
+                          CallPrivate(f.PlayerCtrlMusic, "csCmd_Next_Click", f.PlayerCtrlMusic.csCmd_Next, EventArgs.Empty)
+                          played.Add(audio_player.CurrentFile)
+                      Next
+                      Assert.Equal(8, played.Distinct.Count)
+                  Finally
+                      audio_player.StopPlayback(False)
+                      f.Dispose()
+                  End Try
+              End Sub)
+    End Sub
+
 End Class
 
 ''' <summary>
