@@ -376,13 +376,15 @@ Partial Module modJavaScripte
             script &= "  var sd=tcl.StartDay;" & vbNewLine
             script &= "  var ed=tcl.EndDay;" & vbNewLine
             script &= "  var tmp;" & vbNewLine
-            ' Times are clamped to 0..1440 minutes. StartDay is raised to at least 0 and EndDay
-            ' lowered to at most 6. A new TimeProg is returned and the argument is left unchanged.
+            ' Times are clamped to 0..1440 minutes and days to 0..6. A new TimeProg is returned and
+            ' the argument is left unchanged.
             script &= "  if(st < 0){st=0;}" & vbNewLine
             script &= "  if(st > 1440){st=1440;}" & vbNewLine
             script &= "  if(et < 0){et=0;}" & vbNewLine
             script &= "  if(et > 1440){et=1440;}" & vbNewLine
             script &= "  if(sd < 0){sd=0;}" & vbNewLine
+            script &= "  if(sd > 6){sd=6;}" & vbNewLine
+            script &= "  if(ed < 0){ed=0;}" & vbNewLine
             script &= "  if(ed > 6){ed=6;}" & vbNewLine
             script &= "  return new TimeProg(st,et,sd,ed);" & vbNewLine
             script &= "}" & vbNewLine
