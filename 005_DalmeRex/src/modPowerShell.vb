@@ -4,7 +4,7 @@ Module modPowerShell
     ''' <summary>
     ''' génère un script sample de tv-power_state PS1
     ''' </summary>
-    Public Sub getDefaultScript()
+    Public Function getDefaultScript() As String
         Try
             Dim sb As New System.Text.StringBuilder()
             ' The system section must come first: the loop calls sendDeviceState and reads
@@ -57,11 +57,13 @@ Module modPowerShell
             sb.AppendLine("    Start-Sleep -Seconds $Interval")
             sb.AppendLine("}")
             sb.AppendLine("# ----- </Benutzer-Funktionen> ----- ")
+            Return sb.ToString()
 
         Catch ex As Exception
             storeException(ex, Nothing)
+            Return ""
         End Try
-    End Sub
+    End Function
 
     Private Function getSystemScriptFunction() As String
         Try

@@ -353,4 +353,13 @@ Public Class WebServerTests
         End Using
     End Sub
 
+    ' The sample power-state script for an external sensor comes back whole: it polls the
+    ' device and posts each change to this program's /api.
+    <Fact>
+    Public Sub DefaultPowerStateScriptPostsToTheApi()
+        Dim script = modPowerShell.getDefaultScript()
+        Assert.Contains($"-Uri ""http://localhost:{CommonTools.modGlobal.WifiPort}/api""", script)
+        Assert.Contains("sendDeviceState $State", script)
+    End Sub
+
 End Class
