@@ -795,7 +795,7 @@ Public Class clCamera
             If IsNothing(m_ImageOld) Then Exit Sub
 
             ' ausrechnen, ob ein Unterschied besteht und ob wir den dann speichern sollen
-            If Not CompareOnOff Then
+            If CompareOnOff Then
                 ' getriggert vom Bewegungsmelder aus soll nur die Differenz ausgenutzt werden
                 Dim v = FastBitmapCompare(CType(m_Image, Bitmap), CType(m_ImageOld, Bitmap))
                 ' Only differences above CompareLevel (default 10) are saved as history

@@ -733,8 +733,8 @@ Public Class csWebCam
             If IsNothing(m_Image) Then Exit Sub
             If IsNothing(m_ImageOld) Then Exit Sub
 
-            ' Snapshots and motion events are produced only while CompareOnOff is False.
-            If CompareOnOff = False Then
+            ' Snapshots and motion events are produced only while CompareOnOff is True.
+            If CompareOnOff = True Then
                 Dim CompR As Single = FastBitmapCompare(m_Image, m_ImageOld)
                 If CompR > CompareLevel Then
                     Dim myDate As String = Format(Now, "yyyy-MM-dd_HHmmss")
