@@ -76,8 +76,8 @@ Public Class csOptionNetwork
                 ' An empty box makes CInt throw. The exception goes to storeException and
                 ' LocalBaseIP keeps its last accepted value.
                 Dim I As Integer = CInt(.Text)
-                ' Values outside 1 to 254 are ignored rather than stored.
-                If isinLimit(I, 1, 254) Then
+                ' Values outside 1 to 254 (0 to 254 after the first octet) are ignored rather than stored.
+                If isinLimit(I, If(nI = 0, 1, 0), 254) Then
                     LocalBaseIP(nI) = CByte(I)
                 End If
 

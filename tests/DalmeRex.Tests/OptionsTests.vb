@@ -325,4 +325,23 @@ Public Class OptionsTests
         End Try
     End Sub
 
+    ' A 0 typed into the third octet of the base address (as in 192.168.0.x) is taken.
+    <Fact>
+    Public Sub Other_page_takes_0_in_the_third_octet_of_the_base_address()
+        Dim old As Byte() = LocalBaseIP
+        RunUi(Sub()
+                  Dim page As New csOptionNetwork
+                  Using f As New Form With {.ShowInTaskbar = False}
+                      f.Controls.Add(page)
+                      f.Show()
+                      Application.DoEvents()
+                      LocalBaseIP = New Byte() {192, 168, 178, 1}
+                      page.txt_LocalIP2.Text = "0"
+                      GetType(TextBox).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(page.txt_LocalIP2, {New KeyEventArgs(Keys.D0)})
+                      Assert.Equal(0, LocalBaseIP(2))
+                  End Using
+              End Sub)
+        LocalBaseIP = old
+    End Sub
+
 End Class
