@@ -458,11 +458,10 @@ Public Module modRegistry
             For idx As Integer = 0 To L
                 Line = readRegistryValue(Of String)(RegSection, idx, "")
                 If Trim(Line) <> "" Then
-                    ' Two appended ";" keep A(4) in range for a line of three fields.
+                    ' Two appended ";" keep A(2) in range for a line with only a time.
                     A = Split(Line & ";;", ";")
-                    If Integer.TryParse(A(4), val) Then
-                        trg = CType(val, eTriggerLicht)
-                    Else
+                    ' The trigger is the third field, written as its name (or a number).
+                    If [Enum].TryParse(A(2), trg) = False Then
                         trg = eTriggerLicht.Button
                     End If
                     res.Add(New clLichtEventLog With {.Time = DateTime.Parse(A(0)), .State = (A(1).ToLower = "true"), .Trigger = trg})

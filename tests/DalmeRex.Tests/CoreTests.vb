@@ -150,4 +150,16 @@ Public Class CoreTests
         Return port
     End Function
 
+    ' A light's event log is stored and read back with the trigger of each entry.
+    <Fact>
+    Public Sub Light_event_log_is_read_back_with_its_trigger()
+        Dim t As New Date(2024, 5, 1, 20, 15, 0)
+        Dim lp As New clLichtParameter With {.Name = "LogLicht"}
+        lp.EventLog.Add(New clLichtEventLog With {.Time = t, .State = True, .Trigger = eTriggerLicht.AutomaticTime})
+        writeRegLichtPar(lp, True)
+        readRegLichterPar(False, False, True)
+        deleteRegistryKey("LichtParameter\LogLicht")
+        Assert.Equal(eTriggerLicht.AutomaticTime, LichtPar.SelectMany(Function(l) l.EventLog).Single(Function(e) e.Time = t).Trigger)
+    End Sub
+
 End Class
