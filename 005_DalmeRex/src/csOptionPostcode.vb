@@ -192,12 +192,12 @@ Public Class csOptionPostcode
             End Select
             RaiseEvent Changed(StandortX)
             '
-            writeRegistryValue("Optionen", "Postleitzahl", Standort.PostCode.ToString, False)
-            writeRegistryValue("Optionen", "Standort", Standort.CityName, False)
-            writeRegistryValue("Optionen", "Bundesland", Standort.Province, False)
-            writeRegistryValue("Optionen", "BreitenGrad", Standort.GeoLat.ToString, False)
-            writeRegistryValue("Optionen", "LängenGrad", Standort.GeoLon.ToString, False)
-            writeRegistryValue("Optionen", "DämmerungsVerhalten", Standort.DämmerungsWinkel.ToString, False)
+            writeRegistryValue("Optionen", "Postleitzahl", StandortX.PostCode.ToString, False)
+            writeRegistryValue("Optionen", "Standort", StandortX.CityName, False)
+            writeRegistryValue("Optionen", "Bundesland", StandortX.Province, False)
+            writeRegistryValue("Optionen", "BreitenGrad", StandortX.GeoLat.ToString, False)
+            writeRegistryValue("Optionen", "LängenGrad", StandortX.GeoLon.ToString, False)
+            writeRegistryValue("Optionen", "DämmerungsVerhalten", StandortX.DämmerungsWinkel.ToString, False)
         Catch ex As Exception
             storeException(ex, Nothing)
         End Try

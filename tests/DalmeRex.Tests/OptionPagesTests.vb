@@ -319,4 +319,23 @@ Public Class OptionPagesTests
         End Try
     End Sub
 
+    ' The postcode page's Apply stores the twilight angle picked there.
+    <Fact>
+    Public Sub Postcode_page_apply_stores_the_picked_twilight_angle()
+        RunUi(Sub()
+                  SystemBoot = False
+                  SaveSettingsEnabled = True
+                  writeRegistryValue("Optionen", "DämmerungsVerhalten", "6")
+                  Dim page As New csOptionPostcode
+                  Using f As New Form With {.ShowInTaskbar = False}
+                      f.Controls.Add(page)
+                      f.Show()
+                      Application.DoEvents()
+                      page.cbo_GeoDämmerungsVerhalten.SelectedIndex = 2
+                      page.btn_NewCityApply.PerformClick()
+                      Assert.Equal(18, readRegistryValue(Of Integer)("Optionen", "DämmerungsVerhalten", 0))
+                  End Using
+              End Sub)
+    End Sub
+
 End Class
