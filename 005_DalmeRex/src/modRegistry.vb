@@ -434,10 +434,8 @@ Public Module modRegistry
                     ' Four appended ";" keep A(1) to A(4) in range for a line with only a time.
                     ' "t;True" splits into t, True and four empty fields.
                     A = Split(Line & ";;;;", ";")
-                    ' A missing or non-numeric trigger field falls back to Hand.
-                    If Integer.TryParse(A(4), val) Then
-                        trg = CType(val, eTriggerFenster)
-                    Else
+                    ' The trigger is written by name; a missing or unknown one falls back to Hand.
+                    If [Enum].TryParse(A(4), trg) = False Then
                         trg = eTriggerFenster.Hand
                     End If
                     ' Prefixing "0" turns an empty field into 0 and reads "35" as 35 via "035".

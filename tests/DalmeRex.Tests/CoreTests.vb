@@ -162,4 +162,20 @@ Public Class CoreTests
         Assert.Equal(eTriggerLicht.AutomaticTime, LichtPar.SelectMany(Function(l) l.EventLog).Single(Function(e) e.Time = t).Trigger)
     End Sub
 
+    ' A window's event log is stored and read back with the trigger of each entry.
+    <Fact>
+    Public Sub Window_event_log_is_read_back_with_its_trigger()
+        Dim t As New Date(2024, 5, 1, 20, 15, 0)
+        Dim fp As New clFensterParameter With {.Name = "logfenster", .Raum = "Flur"}
+        fp.EventLog.Add(New clFensterEventLog With {.Time = t, .Trigger = eTriggerFenster.SunDown})
+        writeRegFensterPar(fp, True)
+        RunUi(Sub()
+                  StartTests.UseMainForms()
+                  FensterPar.Clear()
+                  readRegFensterPar(True, False, True)
+              End Sub)
+        deleteRegistryKey("FensterParameter\logfenster")
+        Assert.Equal(eTriggerFenster.SunDown, FensterPar.Single(Function(f) f.Name = "logfenster").EventLog.Single().Trigger)
+    End Sub
+
 End Class
