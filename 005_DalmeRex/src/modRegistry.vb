@@ -427,7 +427,7 @@ Public Module modRegistry
         Dim res As New csList(Of clFensterEventLog)(EventLogMax)
         Try
             Dim Line As String, A As String(), L As Integer = readRegistryValue(Of Integer)(RegSection, "Count", 0)
-            Dim val As Integer, trg As eTriggerFenster
+            Dim trg As eTriggerFenster
             For idx As Integer = 0 To L
                 Line = readRegistryValue(Of String)(RegSection, idx, "")
                 If Trim(Line) <> "" Then
@@ -452,7 +452,7 @@ Public Module modRegistry
         Dim res As New csList(Of clLichtEventLog)(EventLogMax)
         Try
             Dim Line As String, A As String(), L As Integer = readRegistryValue(Of Integer)(RegSection, "Count", 0)
-            Dim val As Integer, trg As eTriggerLicht
+            Dim trg As eTriggerLicht
             For idx As Integer = 0 To L
                 Line = readRegistryValue(Of String)(RegSection, idx, "")
                 If Trim(Line) <> "" Then
