@@ -587,8 +587,8 @@ Partial Public Class csDalmeRex
                     ' out-port.
                     If SMController.InPort(i).Mode = eInPortMode.Taster Or SMController.InPort(i).Mode = eInPortMode.Bewegungsmelder Then
                         Dim ioutp As Integer = SMController.InPort(i).IOMap
-                        ' A negative IOMap passes this check, but DrawWire's range test drops it.
-                        If ioutp < SMController.OutPort.Count And i < SMController.InPort.Count Then
+                        ' A negative IOMap means the in-port is not mapped and draws no wire.
+                        If ioutp >= 0 And ioutp < SMController.OutPort.Count And i < SMController.InPort.Count Then
                             If SMController.OutPort(ioutp).Used Then
                                 DrawWire(g, ioutp, i, iPen)
                             End If

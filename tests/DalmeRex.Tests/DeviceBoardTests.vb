@@ -321,4 +321,29 @@ Public Class DeviceBoardTests
         End Try
     End Sub
 
+    ' The port map of a board report in which push-button in-port 0 is not mapped (IOMap -1)
+    ' still draws the wire from output 1 to in-port 1, which maps to it.
+    <Fact>
+    Public Sub Port_map_draws_the_wires_after_an_unmapped_push_button()
+        TestUi.RunUi(Sub()
+                         Using f As New Form With {.ShowInTaskbar = False, .Width = 700, .Height = 500}
+                             Dim map As New csDalmeRex With {.SMController = New clSMController("Map1")}
+                             f.Controls.Add(map)
+                             f.Show()
+                             map.redrawController(New clSMControllerDevice With {
+                                 .ESP = New ESP_ With {.Name = "Map1"},
+                                 .InPort = New ESP_InPorts_ With {.Port = {New clControllerInPort With {.Used = True, .Mode = eInPortMode.Taster},
+                                                                           New clControllerInPort With {.Used = True, .Mode = eInPortMode.Taster, .IOMap = 1}}},
+                                 .OutPort = New ESP_OutPorts_ With {.Port = {New clControllerOutPort With {.Used = True}, New clControllerOutPort With {.Used = True}}}})
+                             Dim outPlug = CType(Member(CType(Member(map, "m_GraphikOutPort"), IList)(1), "MapPlug"), Drawing2D.GraphicsPath).GetBounds
+                             Dim inPort = CType(Member(map, "m_GraphikInPort"), IList)(1)
+                             Dim inPlug = CType(inPort.GetType.GetField("MapPlug").GetValue(inPort), Drawing2D.GraphicsPath).GetBounds
+                             Using bmp As New Bitmap(map.PicBox.Width, map.PicBox.Height)
+                                 map.PicBox.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
+                                 Assert.True({-1, 0, 1}.Any(Function(dx) bmp.GetPixel(CInt((outPlug.Left + outPlug.Right) / 2) + dx, CInt((outPlug.Bottom + inPlug.Top) / 2)).ToArgb = Color.Silver.ToArgb), "no wire from output 1 to in-port 1")
+                             End Using
+                         End Using
+                     End Sub)
+    End Sub
+
 End Class
