@@ -148,6 +148,8 @@ Module modGoogleHome
     Private Property GoogleAccessToken As String = "YOUR_GOOGLE_ACCESS_TOKEN"
     Private Property GoogleRefreshToken As String = "YOUR_GOOGLE_REFRESH_TOKEN"
     Private Property GoogleAgentUserID As String = "Stepperhome"
+    ' The code that the auth endpoint issued last; the token endpoint takes it once.
+    Private m_googleAuthCode As String
 
     Private Property m_googleReportQueue As ConcurrentDictionary(Of String, Object) = New ConcurrentDictionary(Of String, Object)
     Private Property m_lockObject As New Object()
@@ -170,13 +172,17 @@ Module modGoogleHome
             Dim redirectUri = request.QueryString("redirect_uri")
             Dim state = request.QueryString("state")
 
-            ' If google gave us a redirect_uri, then redirect user back
-            If Not String.IsNullOrEmpty(redirectUri) Then
+            ' Only Google's account-linking redirect gets the user back, with a newly issued code
+            Dim redirect As Uri = Nothing
+            If Uri.TryCreate(redirectUri, UriKind.Absolute, redirect) AndAlso redirect.Scheme = Uri.UriSchemeHttps AndAlso
+               (redirect.Host = "oauth-redirect.googleusercontent.com" OrElse redirect.Host = "oauth-redirect-sandbox.googleusercontent.com") Then
                 ' Erzeuge eine Redirect-URL, die den Auth-Code zurückgibt
-                ' In der Realität würde hier ein echter Code berechnet (OAuth2 Code Flow)
-                Dim redirectUrl As String = $"{redirectUri}?code={GoogleSecretKey}&state={state}"
+                m_googleAuthCode = GenerateSecureToken(32)
+                Dim redirectUrl As String = $"{redirectUri}?code={m_googleAuthCode}&state={Uri.EscapeDataString(If(state, ""))}"
 
                 response.Redirect(redirectUrl)
+            ElseIf Not String.IsNullOrEmpty(redirectUri) Then
+                response.StatusCode = 400
             End If
 
             Dim message As String = $"Google Auth Anfrage: redirect_uri={redirectUri}, state={state}"
@@ -193,28 +199,36 @@ Module modGoogleHome
     ''' </summary>
     Friend Sub handleGoogleToken(request As HttpListenerRequest, response As HttpListenerResponse)
         Try
-            ' For simplicity, return a fixed dummy token. In production,
-            ' you'd do real code exchange and store the tokens.
+            Dim body As String
+            Using reader As New StreamReader(request.InputStream, request.ContentEncoding)
+                body = reader.ReadToEnd()
+            End Using
+
+            ' Tokens only for the client secret with the code that the auth endpoint issued (once)
+            ' or with the refresh token.
+            Dim form = System.Web.HttpUtility.ParseQueryString(body)
+            Dim granted As Boolean = form("client_secret") = GoogleSecretKey AndAlso
+                If(form("grant_type") = "refresh_token", form("refresh_token") = GoogleRefreshToken,
+                   form("grant_type") = "authorization_code" AndAlso Not String.IsNullOrEmpty(form("code")) AndAlso
+                   Threading.Interlocked.Exchange(m_googleAuthCode, Nothing) = form("code"))
+
             response.ContentType = "application/json; charset=UTF-8"
-            Dim result As String = JsonConvert.SerializeObject(New With {
+            If Not granted Then response.StatusCode = 400
+            Dim result As String = If(granted, JsonConvert.SerializeObject(New With {
                 .token_type = "bearer",
                 .access_token = GoogleAccessToken,
                 .refresh_token = GoogleRefreshToken,
                 .expires_in = 3600
-            })
+            }), "{""error"":""invalid_grant""}")
             Dim responseBytes = Encoding.UTF8.GetBytes(result)
             response.ContentLength64 = responseBytes.Length
             response.OutputStream.Write(responseBytes, 0, responseBytes.Length)
 
-            Using reader As New StreamReader(request.InputStream, request.ContentEncoding)
-                Dim body = reader.ReadToEnd()
-
-                Dim message As String = $"Google Token Anfrage: body={body}"
-                public_frmSpeech.BeginInvoke(Sub()
-                                                 public_frmSpeech.lst_GoogleHomeIn.Add(message)
-                                                 public_frmSpeech.lst_GoogleHomeOut.Add(result)
-                                             End Sub)
-            End Using
+            Dim message As String = $"Google Token Anfrage: body={body}"
+            public_frmSpeech.BeginInvoke(Sub()
+                                             public_frmSpeech.lst_GoogleHomeIn.Add(message)
+                                             public_frmSpeech.lst_GoogleHomeOut.Add(result)
+                                         End Sub)
         Catch ex As Exception
             storeException(ex)
         End Try

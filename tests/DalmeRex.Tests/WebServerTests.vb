@@ -362,4 +362,24 @@ Public Class WebServerTests
         Assert.Contains("sendDeviceState $State", script)
     End Sub
 
+    ' Google's account linking: the sign-in sends the browser back to Google's redirect with a new
+    ' code (not the secret), which the token endpoint exchanges once, with the client secret.
+    <Fact>
+    Public Sub GoogleAccountLinkingExchangesTheIssuedCodeOnce()
+        Dim secret = CStr(GetType(modGoogleHome).GetProperty("GoogleSecretKey", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing))
+        Using client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False}) With {.BaseAddress = m_client.BaseAddress}
+            Dim auth = client.GetAsync("auth?client_id=google&redirect_uri=https%3A%2F%2Foauth-redirect.googleusercontent.com%2Fr%2Fdalmerex&state=s1&response_type=code").Result
+            Assert.Equal(HttpStatusCode.Redirect, auth.StatusCode)
+            Assert.Equal("oauth-redirect.googleusercontent.com", auth.Headers.Location.Host)
+            Dim code = Text.RegularExpressions.Regex.Match(auth.Headers.Location.Query, "code=([^&]+)").Groups(1).Value
+            Assert.NotEqual(secret, code)
+            Dim token = Function() client.PostAsync("token", New FormUrlEncodedContent(New Dictionary(Of String, String) From {
+                {"grant_type", "authorization_code"}, {"code", code}, {"client_id", "google"}, {"client_secret", secret}})).Result
+            Dim first = token()
+            Assert.Equal(HttpStatusCode.OK, first.StatusCode)
+            Assert.Contains("access_token", first.Content.ReadAsStringAsync().Result)
+            Assert.Equal(HttpStatusCode.BadRequest, token().StatusCode)
+        End Using
+    End Sub
+
 End Class
