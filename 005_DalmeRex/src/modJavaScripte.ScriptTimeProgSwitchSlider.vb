@@ -595,6 +595,8 @@ Partial Module modJavaScripte
             script &= "  SliderMoving = true;" & vbNewLine
             script &= "  var elem=document.getElementById(SliderObj.id);" & vbNewLine
             script &= "  isSliderBoolean=(elem.title=='Bool')" & vbNewLine
+            ' A release without a move reports the handle's own stored value.
+            script &= "  SliderValue=SliderAttrib[getSliderAttribId(SliderObj.id)].Val;" & vbNewLine
             ' The drag starts from the handle's current CSS left. An empty style gives NaN, which
             ' is reset to 0 below.
             script &= "  SliderDivLeft=parseInt(SliderObj.style.left);" & vbNewLine

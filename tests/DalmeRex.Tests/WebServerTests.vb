@@ -201,6 +201,33 @@ Public Class WebServerTests
         End Try
     End Sub
 
+    ' The pages' slider script, run by node on two handles: one dragged 56 px (10..30 in 0.5 steps
+    ' over 113 px gives 19.5), then a click on the other that lets go without moving reports and
+    ' keeps that handle's own value.
+    <Fact>
+    Public Sub SliderClickWithoutMoveKeepsItsValue()
+        Assert.Equal(HttpStatusCode.OK, Login("anna", "geheim").StatusCode)
+        Dim js As String = Path.Combine(Path.GetTempPath(), $"slider-{m_port}.js")
+        File.WriteAllText(js, GetText("ScriptSlider.js") & vbLf &
+            "var SliderAttrib=[{Name:'Temp',Ext:'°C',Min:10,Max:30,Dif:0.5,Val:21.5},{Name:'Licht',Ext:'%',Min:0,Max:100,Dif:1,Val:40}];" & vbLf &
+            "var out=[];function isMobil(){return false;} function SliderChangeEvent(n,v){out.push(n+' '+v);}" & vbLf &
+            "function handle(id){return {id:id,className:'Slider',title:'',style:{left:'0px'},clientWidth:50,parentNode:{className:'SliderDiv',clientWidth:175}};}" & vbLf &
+            "var handles={Temp:handle('Temp'),Licht:handle('Licht')};" & vbLf &
+            "var document={getElementById:function(id){return handles[id];}};" & vbLf &
+            "SliderMouseDown({target:handles.Temp,clientX:100});SliderMouseMove({clientX:156});SliderMouseUp();" & vbLf &
+            "SliderMouseDown({target:handles.Licht,clientX:100});SliderMouseUp();" & vbLf &
+            "console.log(out.join(',')+'|'+SliderAttrib[0].Val+','+SliderAttrib[1].Val);")
+        Try
+            Using p As Process = Process.Start(New ProcessStartInfo("node", $"""{js}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim output As Task(Of String) = p.StandardOutput.ReadToEndAsync()
+                Assert.True(p.WaitForExit(30000), "node did not end")
+                Assert.Equal("Temp 19.5,Licht 40|19.5,40", output.Result.Trim())
+            End Using
+        Finally
+            File.Delete(js)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub GoogleSyncListsThePublishedLights()
         LichtPar.Clear()
