@@ -257,8 +257,10 @@ Partial Friend Class frmHeiz
     End Sub
     Friend Sub setToolTips(ByVal state As Boolean)
         Try
-            ' A new ToolTip is created on every call, whatever the state. It waits 500 ms before
+            ' A new ToolTip is created on every call, whatever the state; the previous one is
+            ' cleared and released first, so its tips stop showing. It waits 500 ms before
             ' showing and stays visible for 10 s.
+            If ttp IsNot Nothing Then ttp.RemoveAll() : ttp.Dispose()
             ttp = New ToolTip With {
                     .AutomaticDelay = 500,
                     .AutoPopDelay = 10000,

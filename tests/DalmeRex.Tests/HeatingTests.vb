@@ -222,6 +222,22 @@ Public Class HeatingTests
               End Sub)
     End Sub
 
+    ' Help text switched off after it was on: the heating image's tip goes, and the ToolTip that
+    ' showed it is released.
+    <Fact>
+    Public Sub Help_text_off_removes_the_tips()
+        WithHeiz(Sub(board, f)
+                     f.setToolTips(True)
+                     Dim shown = CType(GetType(frmHeiz).GetField("ttp", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ToolTip)
+                     Dim released As Boolean = False
+                     AddHandler shown.Disposed, Sub() released = True
+                     Assert.Equal("Heizung", shown.GetToolTip(f.Img_Heizung))
+                     f.setToolTips(False)
+                     Assert.Equal("", shown.GetToolTip(f.Img_Heizung))
+                     Assert.True(released)
+                 End Sub)
+    End Sub
+
     ' A click on the pump image asks the board for its state; the heating pump shows on.
     <Fact>
     Public Sub Click_on_pump_image_refreshes_its_state()
