@@ -161,7 +161,9 @@ Friend Class frmHaus
             csHausEditor.setToolTips(state)
             ' rb_HausSettings_DisableClick shows its message through this ToolTip, so it has
             ' nothing to use until this method has run. A call on the Nothing instance ends in
-            ' storeException.
+            ' storeException. The previous ToolTip is cleared and released before it is replaced,
+            ' so its tips stop showing.
+            If ttp IsNot Nothing Then ttp.RemoveAll() : ttp.Dispose()
             ttp = New ToolTip
             ' Setting AutomaticDelay also sets the other delays; the lines after it then override
             ' them individually. AutoPopDelay 10000 keeps a tip visible for 10 s.

@@ -377,6 +377,27 @@ Public Class HouseTests
               End Sub)
     End Sub
 
+    ' Help text switched off after it was on: the page button's tip goes, and the ToolTip that
+    ' showed it is released.
+    <Fact>
+    Public Sub HausScreen_HelpTextOffRemovesTips()
+        RunUi(Sub()
+                  ResetGlobals()
+                  Using f As New frmHaus With {.ShowInTaskbar = False}
+                      f.Show()
+                      Application.DoEvents()
+                      f.setToolTips(True)
+                      Dim shown = CType(GetType(frmHaus).GetField("ttp", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ToolTip)
+                      Dim released As Boolean = False
+                      AddHandler shown.Disposed, Sub() released = True
+                      Assert.Equal("Manuelle Bedienung", shown.GetToolTip(f.rb_HausSettings(0).PicBox))
+                      f.setToolTips(False)
+                      Assert.Equal("", shown.GetToolTip(f.rb_HausSettings(0).PicBox))
+                      Assert.True(released)
+                  End Using
+              End Sub)
+    End Sub
+
     ' "simulate object event" of the Haus screen toggles a light as if its actor had
     ' reported it (the handler Ctrl+double-click in the plan raises).
     <Fact>
