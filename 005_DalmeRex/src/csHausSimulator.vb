@@ -141,12 +141,12 @@ Public Class csHausSimulator
     '------------------------------------------------------------------------------------------------------------------------------------------------------
     Private Sub csOnOff_Simulator_Change(sender As Object, e As EventArgs) Handles csOnOff_Simulator.Change
         Try
-            ' The switch value is passed as DayTime. Turning the simulator off runs the day-end
-            ' pass, which switches off simulated lights and stops the timer. Turning it on enables
-            ' the timer without checking the time program.
+            ' The switch value and the time program's current state are passed as DayTime.
+            ' Turning the simulator off runs the day-end pass, which switches off simulated lights
+            ' and stops the timer. Turning it on enables the timer only inside the time program.
             cMasterAutomatik.Simulator = csOnOff_Simulator.Value
 
-            TimeControlSimulator_DayTimeChanged(Nothing, csOnOff_Simulator.Value)
+            TimeControlSimulator_DayTimeChanged(Nothing, csOnOff_Simulator.Value AndAlso TimeControlSimulator.getDayTime())
 
             writeRegistryValue("System", "MasterSimulator", cMasterAutomatik.Simulator)
             setRBEnableState(csOnOff_Simulator.Value)

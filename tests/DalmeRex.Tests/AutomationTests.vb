@@ -406,6 +406,30 @@ Public Class AutomationTests
               End Sub)
     End Sub
 
+    ' The simulator switched on runs its timer only inside its time program: not with a program
+    ' on another weekday, then with one covering today.
+    <Fact>
+    Public Sub Simulator_switched_on_runs_only_inside_its_time_program()
+        RunUi(Sub()
+                  Using f As New Form With {.ShowInTaskbar = False}
+                      Dim sim As New csHausSimulator
+                      f.Controls.Add(sim)
+                      f.Show()
+                      Dim timer = CType(GetType(csHausSimulator).GetProperty("m_Timer", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(sim), Windows.Forms.Timer)
+                      Dim otherDay As Integer = (getWeekDay() + 3) Mod 7
+                      sim.TimeControlSimulator.TimeProgs = New List(Of clTimeProgItemTimes) From {New clTimeProgItemTimes(0, 1439, otherDay, otherDay)}
+                      sim.csOnOff_Simulator.Value = True
+                      Assert.False(timer.Enabled)
+                      sim.csOnOff_Simulator.Value = False
+                      sim.TimeControlSimulator.TimeProgs = New List(Of clTimeProgItemTimes) From {New clTimeProgItemTimes(0, 1439, 0, 6)}
+                      sim.csOnOff_Simulator.Value = True
+                      Assert.True(timer.Enabled)
+                      sim.csOnOff_Simulator.Value = False
+                      Assert.False(timer.Enabled)
+                  End Using
+              End Sub)
+    End Sub
+
     ' The window master switch of the Haus screen switches the window page's switches off and on
     ' again and leaves the light page's switch alone.
     <Fact>
