@@ -994,6 +994,7 @@ Public Module modRegistry
                 CtrSect = String.Format("System\Controller\{0}", controller.Name)
                 writeRegistryValue(CtrSect, "Activ", controller.Activ.ToString)
                 writeRegistryValue(CtrSect, "IP", controller.IP)
+                writeRegistryValue(CtrSect, "Port", controller.Port.ToString)
                 For Each sp In controller.Sensor
                     ' Sensor and actor keys are named by Name. A name containing "\" would become
                     ' nested keys.

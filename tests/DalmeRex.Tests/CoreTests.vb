@@ -39,7 +39,6 @@ Public Class CoreTests
     Friend Shared Sub storeController(ctrl As clSMController)
         SMController.Add(ctrl)
         writeRegControllers(False)
-        writeRegistryValue("System\Controller\" & ctrl.Name, "Port", ctrl.Port.ToString)
         writeRegistryValue("System", "SkipControllerInit", "True")
         SMController.Clear()
         ' it reports each controller on the start form, a form of the thread that reads
