@@ -256,8 +256,23 @@ Public Class clCamera
         ' update der pic box aus dem anderen Thread. Invoke notwendig
         Try
             ' The clone is needed because Accord disposes the frame once the event handlers
-            ' return.
+            ' return. The previous clone is disposed on the UI thread, which paints and compares
+            ' it, under the lock the web server saves it with.
+            Dim prev = m_Image
             m_Image = DirectCast(eventArgs.Frame.Clone(), Bitmap)
+            If prev IsNot Nothing Then
+                If m_PicBox.InvokeRequired Then
+                    m_PicBox.BeginInvoke(Sub()
+                                             SyncLock prev
+                                                 prev.Dispose()
+                                             End SyncLock
+                                         End Sub)
+                Else
+                    SyncLock prev
+                        prev.Dispose()
+                    End SyncLock
+                End If
+            End If
             ' With UpdatePicBox False, frames are still stored for getImage and the motion
             ' checks; they are just not painted.
             If m_UpdatePicBox Then

@@ -211,8 +211,23 @@ Public Class clsCamera
     Private Sub m_Device_NewFrame(sender As Object, eventArgs As NewFrameEventArgs)
         Try
             ' Accord owns the frame bitmap and disposes it after the handler returns, so a copy is
-            ' kept.
+            ' kept. The previous copy is disposed on the UI thread, which paints and compares it,
+            ' under the lock the web server saves it with.
+            Dim prev = m_Image
             m_Image = CType(eventArgs.Frame.Clone, Bitmap)
+            If prev IsNot Nothing Then
+                If m_PicBox.InvokeRequired Then
+                    m_PicBox.BeginInvoke(Sub()
+                                             SyncLock prev
+                                                 prev.Dispose()
+                                             End SyncLock
+                                         End Sub)
+                Else
+                    SyncLock prev
+                        prev.Dispose()
+                    End SyncLock
+                End If
+            End If
             If Me.m_UpdatePicBox Then
                 ' NewFrame runs on the stream's worker thread. BeginInvoke queues the repaint on
                 ' the UI thread without waiting for it.

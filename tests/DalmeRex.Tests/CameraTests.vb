@@ -153,6 +153,15 @@ Public Class CameraTests
                       Assert.True(WaitFor(Function() cam.getImage IsNot Nothing, 10000))
                       Assert.True(cam.isRunning)
                       Assert.Equal(New Size(320, 240), cam.getImage.Size)
+                      ' a later frame releases this one (a disposed image has no size to read)
+                      Dim first = cam.getImage
+                      Assert.True(WaitFor(Function()
+                                              Try
+                                                  Return first.Width < 0
+                                              Catch ex As ArgumentException
+                                                  Return True
+                                              End Try
+                                          End Function, 10000))
 
                       Invoke(web, "btn_WebCamStop_Click", Nothing, EventArgs.Empty)
                       Assert.True(WaitFor(Function() Not cam.isRunning, 5000))
