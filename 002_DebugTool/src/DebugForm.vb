@@ -265,8 +265,8 @@ ende:
             setLimit(Addr, 0, 511)
             setLimit(Data, 0, 255)
 
-            ' "00" only sets a minimum width, so Addr 300 and Data 7 give "30007".
-            WifiControl.sendSMCmd(Host, "M", IIf(rw, "1", "0"), Format(Addr, "00") & Format(Data, "00"))
+            ' Three digits each, so Addr 300 and Data 7 give "300007".
+            WifiControl.sendSMCmd(Host, "M", IIf(rw, "1", "0"), Format(Addr, "000") & Format(Data, "000"))
 
         Catch ex As Exception
             storeException(ex, "")

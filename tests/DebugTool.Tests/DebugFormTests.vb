@@ -150,7 +150,7 @@ Public Class DebugFormTests
 
                              Dim expected = {"C&CMD2=?&VALUE=048082082048", "A&CMD2=1&VALUE=048048048048", "F&CMD2=?&VALUE=048050048049",
                                              "J&CMD2=?&VALUE=050049048048", "J&CMD2=0&VALUE=050048048048", "T&CMD2=?&VALUE=048048048048",
-                                             "M&CMD2=0&VALUE=053049049048048", "M&CMD2=1&VALUE=051048048048055", "A&CMD2=9&VALUE=048048048048",
+                                             "M&CMD2=0&VALUE=053049049048048048", "M&CMD2=1&VALUE=051048048048048055", "A&CMD2=9&VALUE=048048048048",
                                              "R&CMD2=9&VALUE=049049048048"}.Select(Function(s) "/?ID=1&CMD1=" & s).Concat({"/?setUsedInPort=13"})
                              Dim log As List(Of String) = Nothing
                              TestUi.WaitFor(Function()
