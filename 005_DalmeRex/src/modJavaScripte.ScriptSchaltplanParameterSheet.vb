@@ -24,7 +24,7 @@ Partial Module modJavaScripte
       ' The JS Sheet index equals the editor's sheet index, and each sheet's parts are indexed
       ' from 0 within that sheet.
       For sheet As Integer = 0 To Schaltplan.Sheets.Count - 1
-        writeScriptSchaltplanParameter &= "Sheet[" & sheet & "]={name:'" & Schaltplan.Sheets(sheet).Name & "',x:" & Schaltplan.Sheets(sheet).Origin.X.ToString & ",y:" & Schaltplan.Sheets(sheet).Origin.Y.ToString & ",z:" & Single2String(Schaltplan.Sheets(sheet).Zoom) & ",Component:new Array(),Wire:new Array(),TextString:new Array(),TextBox:new Array()};" & vbCrLf
+        writeScriptSchaltplanParameter &= "Sheet[" & sheet & "]={name:'" & jsStringContent(Schaltplan.Sheets(sheet).Name) & "',x:" & Schaltplan.Sheets(sheet).Origin.X.ToString & ",y:" & Schaltplan.Sheets(sheet).Origin.Y.ToString & ",z:" & Single2String(Schaltplan.Sheets(sheet).Zoom) & ",Component:new Array(),Wire:new Array(),TextString:new Array(),TextBox:new Array()};" & vbCrLf
         Dim components As List(Of String) = Schaltplan.getCompHTMLstring(sheet)
         For i As Integer = 0 To components.Count - 1
           writeScriptSchaltplanParameter &= "Sheet[" & sheet & "].Component[" & i.ToString & "]=" & components(i) & vbCrLf
@@ -48,13 +48,13 @@ Partial Module modJavaScripte
       For Each stm As clSMController In SMController
         For Each akt As clDalmeRex_Aktor In stm.Aktor
           ' VB enum ToString gives the member name, so typ holds a name, not a number.
-          writeScriptSchaltplanParameter &= "Aktor[c++]={name:'" & akt.Name & "',typ:'" & akt.Funktion.ToString & "'};" & vbCrLf
+          writeScriptSchaltplanParameter &= "Aktor[c++]={name:'" & jsStringContent(akt.Name) & "',typ:'" & akt.Funktion.ToString & "'};" & vbCrLf
         Next
       Next
       writeScriptSchaltplanParameter &= vbCrLf & "c=0;" & vbCrLf
       For Each stm As clSMController In SMController
         For Each sensor As clDalmeRex_Sensor In stm.Sensor
-          writeScriptSchaltplanParameter &= "Sensor[c++]={name:'" & sensor.Name & "',typ:'" & sensor.Funktion.ToString & "'};" & vbCrLf
+          writeScriptSchaltplanParameter &= "Sensor[c++]={name:'" & jsStringContent(sensor.Name) & "',typ:'" & sensor.Funktion.ToString & "'};" & vbCrLf
         Next
       Next
       writeScriptSchaltplanParameter &= vbCrLf & "c=0;" & vbCrLf
@@ -62,7 +62,7 @@ Partial Module modJavaScripte
         Dim macro As String = mm_MacroList(i)
         ' Macros carry the fixed typ 'Macro' so they share the {name,typ} shape of Aktor and
         ' Sensor entries.
-        writeScriptSchaltplanParameter &= "Macro[c++]={name:'" & macro & "',typ:'Macro'};" & vbCrLf
+        writeScriptSchaltplanParameter &= "Macro[c++]={name:'" & jsStringContent(macro) & "',typ:'Macro'};" & vbCrLf
       Next
 
       writeScriptSchaltplanParameter &= vbCrLf
@@ -70,14 +70,14 @@ Partial Module modJavaScripte
         Dim p As clFensterParameter = FensterPar.Item(i)
         ' Booleans are lower-cased because VB writes "True"/"False" and JS needs true/false.
         ' isWinkel is true only when AngleTime is above zero.
-        writeScriptSchaltplanParameter &= "FensterPar[" & i.ToString & "] = {Name:'" & p.Name & "',Sensor:'" & p.Sensor & "',CurPo:" & p.CurPos & ",CurWi:" & p.CurAngle & ",isKontakt:" & p.isSensor.ToString.ToLower & ",isMotor:" & p.isMotor.ToString.ToLower & ",isWinkel:" & (p.Sys.AngleTime > 0.0F).ToString.ToLower & ",Closed:" & p.Closed.ToString.ToLower & "}" & vbCrLf
+        writeScriptSchaltplanParameter &= "FensterPar[" & i.ToString & "] = {Name:'" & jsStringContent(p.Name) & "',Sensor:'" & jsStringContent(p.Sensor) & "',CurPo:" & p.CurPos & ",CurWi:" & p.CurAngle & ",isKontakt:" & p.isSensor.ToString.ToLower & ",isMotor:" & p.isMotor.ToString.ToLower & ",isWinkel:" & (p.Sys.AngleTime > 0.0F).ToString.ToLower & ",Closed:" & p.Closed.ToString.ToLower & "}" & vbCrLf
       Next
       writeScriptSchaltplanParameter &= vbCrLf
       For i As Integer = 0 To LichtPar.Count - 1
         Dim p As clLichtParameter = LichtPar.Item(i)
         ' isL is false only when the power sensor is "---". Lw is a quoted string, e.g. 12.5 gives
         ' '12.5W', so a culture-dependent decimal separator does not affect JS parsing.
-        writeScriptSchaltplanParameter &= "LichtPar[" & i.ToString & "] = {Name:'" & p.Name & "',Aktor:'" & p.Aktor & "',LiOn:" & p.OnOff.ToString.ToLower & ",Typ:'" & p.LightTyp.ToString & "',isL:" & (p.Power.Sensor <> "---").ToString.ToLower & ",Lw:'" & Format(p.Power.Wert, "0.0W") & "'}" & vbCrLf
+        writeScriptSchaltplanParameter &= "LichtPar[" & i.ToString & "] = {Name:'" & jsStringContent(p.Name) & "',Aktor:'" & jsStringContent(p.Aktor) & "',LiOn:" & p.OnOff.ToString.ToLower & ",Typ:'" & p.LightTyp.ToString & "',isL:" & (p.Power.Sensor <> "---").ToString.ToLower & ",Lw:'" & Format(p.Power.Wert, "0.0W") & "'}" & vbCrLf
       Next
     Catch ex As Exception
       storeException(ex, "")

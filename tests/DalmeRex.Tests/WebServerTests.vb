@@ -228,6 +228,32 @@ Public Class WebServerTests
         End Try
     End Sub
 
+    ' The Schaltplan page's data script keeps a sheet, window, contact or light name with an
+    ' apostrophe inside its JS string.
+    <Fact>
+    Public Sub SchaltplanScriptQuotesNames()
+        Dim oldSchaltplan As frmSchaltplan = public_frmSchaltplan
+        Dim sheet As New modSchaltplan.clSheet("Hof's Seite")
+        RunUi(Sub()
+                  public_frmSchaltplan = mainForms.OfType(Of frmSchaltplan).Single
+                  public_frmSchaltplan.csSchaltplanEditor.Sheets.Add(sheet)
+              End Sub)
+        FensterPar.Add(New clFensterParameter With {.Name = "Kinder's Fenster", .Sensor = "Kinder's Kontakt"})
+        LichtPar.Add(New clLichtParameter With {.Name = "Oma's Lampe", .Aktor = "L1"})
+        Try
+            Assert.Equal(HttpStatusCode.OK, Login("anna", "geheim").StatusCode)
+            Dim script As String = GetText("ScriptSchaltplanParameter.js")
+            Assert.Contains("={name:'Hof\'s Seite',", script)
+            Assert.Contains("FensterPar[0] = {Name:'Kinder\'s Fenster',Sensor:'Kinder\'s Kontakt',", script)
+            Assert.Contains("LichtPar[0] = {Name:'Oma\'s Lampe',Aktor:'L1',", script)
+        Finally
+            RunUi(Sub()
+                      public_frmSchaltplan.csSchaltplanEditor.Sheets.Remove(sheet)
+                      public_frmSchaltplan = oldSchaltplan
+                  End Sub)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub GoogleSyncListsThePublishedLights()
         LichtPar.Clear()
