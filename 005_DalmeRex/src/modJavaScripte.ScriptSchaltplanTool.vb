@@ -704,7 +704,7 @@ Partial Module modJavaScripte
       str += "{ var data='';" & vbCrLf
       str += "  for(var sht=0;sht<Sheet.length;sht++)" & vbCrLf
       ' A sheet named 'Seite 1' at x 0, y 0, z 1 gives "Sheet={name:'Seite 1',x:0,y:0,z:1}&".
-      str += "     {data+='Sheet={name:\''+Sheet[sht].name+'\',x:'+Sheet[sht].x+',y:'+Sheet[sht].y+',z:'+Sheet[sht].z+'}&';" & vbCrLf
+      str += "     {data+='Sheet={name:\''+placeUml(Sheet[sht].name)+'\',x:'+Sheet[sht].x+',y:'+Sheet[sht].y+',z:'+Sheet[sht].z+'}&';" & vbCrLf
       str += "      for(var i=0;i<Sheet[sht].Component.length;i++)" & vbCrLf
       str += "         {data+=compToString(Sheet[sht].Component[i])+'&';}" & vbCrLf
       str += "      for(var i=0;i<Sheet[sht].Wire.length;i++)" & vbCrLf
@@ -750,7 +750,7 @@ Partial Module modJavaScripte
       str += "  tmp+=',edgeDown:'+comp.edgeDown;" & vbCrLf
       str += "  tmp+=',Tcl:\''+TimeArray2String(comp.Tcl)+'\'';" & vbCrLf
       str += "  tmp+=',pinNetList:\''+pinNetList+'\'';" & vbCrLf
-      str += "  tmp+=',message:\''+comp.message+'\'';" & vbCrLf
+      str += "  tmp+=',message:\''+placeUml(comp.message)+'\'';" & vbCrLf
       str += "  tmp+='}';" & vbCrLf
       str += "  return tmp;" & vbCrLf
       str += "}" & vbCrLf
@@ -779,7 +779,7 @@ Partial Module modJavaScripte
 
       str += "function textStrToString(ts)" & vbCrLf
       str += "{ var tmp='String=';" & vbCrLf
-      str += "  tmp+='{text:'+placeUml(ts.text);" & vbCrLf
+      str += "  tmp+='{text:\''+placeUml(ts.text)+'\'';" & vbCrLf
       str += "  tmp+=',x:'+ts.x;" & vbCrLf
       str += "  tmp+=',y:'+ts.y;" & vbCrLf
       str += "  tmp+=',font:\''+ts.font+'\'';" & vbCrLf
@@ -795,7 +795,7 @@ Partial Module modJavaScripte
 
       str += "function textBoxToString(tb)" & vbCrLf
       str += "{ var tmp='Box=';" & vbCrLf
-      str += "  tmp+='{title:'+placeUml(tb.title);" & vbCrLf
+      str += "  tmp+='{title:\''+placeUml(tb.title)+'\'';" & vbCrLf
       str += "  tmp+=',x:'+tb.x;" & vbCrLf
       str += "  tmp+=',y:'+tb.y;" & vbCrLf
       str += "  tmp+=',w:'+tb.w;" & vbCrLf

@@ -419,7 +419,8 @@ Partial Module modJavaScripte
       tmp &= "function placeUml(s)" & vbCrLf
       tmp &= "{" & vbCrLf
       ' Encodes to %name% tokens rather than the &name; entities that replaceUml decodes, so the
-      ' two are not inverses. Only the first occurrence of each character is replaced.
+      ' two are not inverses. Only the first occurrence of each umlaut is replaced; every apostrophe
+      ' and every '&' (the record separator of saveToServer) is.
       tmp &= " s=s.replace('ä','%auml%');" & vbCrLf
       tmp &= " s=s.replace('Ä','%Auml%');" & vbCrLf
       tmp &= " s=s.replace('ö','%ouml%');" & vbCrLf
@@ -427,7 +428,8 @@ Partial Module modJavaScripte
       tmp &= " s=s.replace('ü','%uuml%');" & vbCrLf
       tmp &= " s=s.replace('Ü','%Uuml%');" & vbCrLf
       tmp &= " s=s.replace('ß','%szlig%');" & vbCrLf
-      tmp &= " s=s.replace(""'"",'%apos%');" & vbCrLf
+      tmp &= " s=s.replace(/'/g,'%apos%');" & vbCrLf
+      tmp &= " s=s.replace(/&/g,'%amp%');" & vbCrLf
       tmp &= " return s;" & vbCrLf
       tmp &= "}" & vbCrLf
       tmp &= "function logout()" & vbCrLf

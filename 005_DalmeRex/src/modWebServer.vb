@@ -901,7 +901,7 @@ Public Module modWebServer
             End If
         Next
         parts.Add(cur.ToString)
-        Dim marks As String(,) = {{"%auml%", "ä"}, {"%Auml%", "Ä"}, {"%ouml%", "ö"}, {"%Ouml%", "Ö"}, {"%uuml%", "ü"}, {"%Uuml%", "Ü"}, {"%szlig%", "ß"}, {"%apos%", "'"}}
+        Dim marks As String(,) = {{"%auml%", "ä"}, {"%Auml%", "Ä"}, {"%ouml%", "ö"}, {"%Ouml%", "Ö"}, {"%uuml%", "ü"}, {"%Uuml%", "Ü"}, {"%szlig%", "ß"}, {"%apos%", "'"}, {"%amp%", "&"}}
         For Each part As String In parts
             Dim c As Integer = part.IndexOf(":"c)
             If c < 0 Then Continue For

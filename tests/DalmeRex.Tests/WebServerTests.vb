@@ -229,9 +229,10 @@ Public Class WebServerTests
     End Sub
 
     ' The Schaltplan page's data script keeps a sheet, window, contact or light name with an
-    ' apostrophe inside its JS string.
+    ' apostrophe inside its JS string; a record the page saves reads back a text with a comma and
+    ' an apostrophe and '&' (placeUml writes them %apos% and %amp%).
     <Fact>
-    Public Sub SchaltplanScriptQuotesNames()
+    Public Sub SchaltplanScriptQuotesNames_SavedRecordReadsBack()
         Dim oldSchaltplan As frmSchaltplan = public_frmSchaltplan
         Dim sheet As New modSchaltplan.clSheet("Hof's Seite")
         RunUi(Sub()
@@ -246,6 +247,10 @@ Public Class WebServerTests
             Assert.Contains("={name:'Hof\'s Seite',", script)
             Assert.Contains("FensterPar[0] = {Name:'Kinder\'s Fenster',Sensor:'Kinder\'s Kontakt',", script)
             Assert.Contains("LichtPar[0] = {Name:'Oma\'s Lampe',Aktor:'L1',", script)
+            Dim parse = GetType(modWebServer).GetMethod("parseWebObject", BindingFlags.NonPublic Or BindingFlags.Static)
+            Dim record = CType(parse.Invoke(Nothing, {"{text:'Flur, Bad %amp% Oma%apos%s',x:10}"}), Dictionary(Of String, String))
+            Assert.Equal("Flur, Bad & Oma's", record("text"))
+            Assert.Equal("10", record("x"))
         Finally
             RunUi(Sub()
                       public_frmSchaltplan.csSchaltplanEditor.Sheets.Remove(sheet)
