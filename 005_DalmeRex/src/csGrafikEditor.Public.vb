@@ -302,7 +302,7 @@ Partial Public Class csGrafikEditor
             If Not isinLimit(etage, 0, GrafikObjects.Count - 1) Then Return ret
             For Each go As tGrafikObject In GrafikObjects(etage)
                 Dim pl As String = String.Join(";", go.Path.PathPoints.Select(Function(p) CInt(p.X).ToString & "|" & CInt(p.Y).ToString))
-                Dim s As String = "Name:'" & go.Name & "',ObjType:" & CInt(go.HausObjectTyp).ToString &
+                Dim s As String = "Name:'" & jsStringContent(go.Name) & "',ObjType:" & CInt(go.HausObjectTyp).ToString &
                     ",isImage:" & go.isImage.ToString.ToLower & ",isText:" & go.isText.ToString.ToLower &
                     ",Closed:" & go.Closed.ToString.ToLower & ",Filled:" & go.Filled.ToString.ToLower &
                     ",PenWidth:" & CInt(go.PenWidth).ToString & ",ViewIndex:" & go.ViewIndex.ToString &
@@ -312,7 +312,7 @@ Partial Public Class csGrafikEditor
                     ",PointList:'" & pl & "'"
                 If go.isText Then
                     With go.GrafikText
-                        s &= ",Text:'" & .Text & "',Location:'" & CInt(.Location.X).ToString & ";" & CInt(.Location.Y).ToString &
+                        s &= ",Text:'" & jsStringContent(.Text) & "',Location:'" & CInt(.Location.X).ToString & ";" & CInt(.Location.Y).ToString &
                              "',Rotation:" & .Rotation.ToString & ",FontFamily:'" & .Font.FontFamily.Name &
                              "',FontSize:" & CInt(.Font.Size).ToString & ",FontBold:" & .Font.Bold.ToString.ToLower &
                              ",Font:'" & CInt(.Font.Size).ToString & "px " & .Font.FontFamily.Name & "'"

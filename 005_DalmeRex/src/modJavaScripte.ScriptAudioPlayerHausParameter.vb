@@ -284,7 +284,7 @@ Partial Module modJavaScripte
                     ' A power sensor of "---" means the room has none, which gives isL false. Each
                     ' counter is shown as energy and as cost at the tariff price: 2.5 kWh today at
                     ' a price of 0.30 gives '2.5kWh / 0.75'.
-                    htmlString &= "RaumPar[" & ne.ToString & "] = {Name:'" & .Name & "',Etage:'" & .Etage.ToString &
+                    htmlString &= "RaumPar[" & ne.ToString & "] = {Name:'" & jsStringContent(.Name) & "',Etage:'" & .Etage.ToString &
                                    "',hatHeizung:" & .hatHeizung.ToString.ToLower &
                                    ",HeizIsOn:" & .HeatingIsOn.ToString.ToLower &
                                    ",isL:" & (.Power.Sensor <> "---").ToString.ToLower &
@@ -320,7 +320,7 @@ Partial Module modJavaScripte
                     ' Keys such as SoTiLux, WindVal or CurPo have the same names as the
                     ' SliderAttrib entries above. Azi is the house sun angle minus the window's
                     ' own angle: 180 minus 135 gives '45.0°'.
-                    htmlString &= "FensterPar[" & ne.ToString & "] = {Name:'" & .Name & "',Raum:'" & .Room _
+                    htmlString &= "FensterPar[" & ne.ToString & "] = {Name:'" & jsStringContent(.Name) & "',Raum:'" & jsStringContent(.Room) _
                                                                & "',SoTiOn:" & .Sun.DownOnOff.ToString.ToLower _
                                                                & ",SoTiLux:" & .Sun.LightnessDown.ToString _
                                                                & ",SoTiZo:" & .Sun.DelayDown.ToString _
@@ -397,8 +397,8 @@ Partial Module modJavaScripte
                     Dim vv As String = (.Aktor <> "---").ToString
 
                     'Diese Version mit Leistungsdaten
-                    htmlString &= "LichtPar[" & ne.ToString & "] = {Name:'" & .Name _
-                                                              & "',Raum:'" & .Room _
+                    htmlString &= "LichtPar[" & ne.ToString & "] = {Name:'" & jsStringContent(.Name) _
+                                                              & "',Raum:'" & jsStringContent(.Room) _
                                                               & "',LiOn:" & .OnOff.ToString.ToLower _
                                                               & ",Typ:'" & .LightTyp.ToString _
                                                               & "',CopyOn:" & .fx.CopyOnOff.ToString.ToLower _

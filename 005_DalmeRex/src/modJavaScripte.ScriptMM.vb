@@ -863,7 +863,7 @@ Partial Module modJavaScripte
         Return strData
     End Function
 
-    Private Function jsStringContent(value As String) As String
+    Friend Function jsStringContent(value As String) As String
         ' Nothing becomes an empty literal.
         If value Is Nothing Then Return ""
         Dim sb As New System.Text.StringBuilder(value.Length)

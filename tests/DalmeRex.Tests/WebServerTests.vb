@@ -183,6 +183,39 @@ Public Class WebServerTests
         End Try
     End Sub
 
+    ' The house page's data script keeps a room, window, light or plan object name with an
+    ' apostrophe inside its JS string.
+    <Fact>
+    Public Sub HouseScriptQuotesNames()
+        Dim oldHaus As frmHaus = public_frmHaus, oldDiagramm As frmDiagramm = public_frmDiagramm
+        Dim go As New csGrafikEditor.tGrafikObject With {.Name = "Kinder's Fenster"}
+        go.Path.AddLines({New PointF(200, 300), New PointF(280, 300)})
+        RunUi(Sub()
+                  public_frmHaus = mainForms.OfType(Of frmHaus).Single
+                  public_frmDiagramm = mainForms.OfType(Of frmDiagramm).Single
+                  public_frmHaus.csHausEditor.GrafikObjects(0).Add(go)
+              End Sub)
+        RaumPar.Clear()
+        RaumPar.Add(New clRaumParameter("Kinder's Zimmer"))
+        FensterPar.Add(New clFensterParameter With {.Name = "Kinder's Fenster", .Raum = "Kinder's Zimmer"})
+        LichtPar.Add(New clLichtParameter With {.Name = "Kinder's Lampe", .Raum = "Kinder's Zimmer"})
+        Try
+            Assert.Equal(HttpStatusCode.OK, Login("anna", "geheim").StatusCode)
+            Dim script As String = GetText("ScriptHausParameter.js")
+            Assert.Contains("= {Name:'Kinder\'s Fenster',ObjType:", script)
+            Assert.Contains("RaumPar[0] = {Name:'Kinder\'s Zimmer',", script)
+            Assert.Contains("FensterPar[0] = {Name:'Kinder\'s Fenster',Raum:'Kinder\'s Zimmer',", script)
+            Assert.Contains("LichtPar[0] = {Name:'Kinder\'s Lampe',Raum:'Kinder\'s Zimmer',", script)
+        Finally
+            RaumPar.Clear()
+            RunUi(Sub()
+                      public_frmHaus.csHausEditor.GrafikObjects(0).Remove(go)
+                      public_frmHaus = oldHaus
+                      public_frmDiagramm = oldDiagramm
+                  End Sub)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SetValueSwitchesTheRoomTimeProgram()
         RaumPar.Clear()
