@@ -31,14 +31,13 @@ var LichtPar = new Array();
         If id >= 0 Then
           Etage = RaumPar(id).Etage
         End If
-        ' Names and rooms are written between single quotes as they are, so they must not contain
-        ' a quote or line break for the script to parse. Boolean ToString gives True or False,
-        ' which is lowercased here to JavaScript literals.
+        ' Names and rooms are written escaped between single quotes. Boolean ToString gives True
+        ' or False, which is lowercased here to JavaScript literals.
         Script &= "LichtPar[" & l1.ToString & "] = {" &
-                  "Name:'" & LichtPar(l1).Name & "'," &
+                  "Name:'" & jsStringContent(LichtPar(l1).Name) & "'," &
                   "OnOff:" & LichtPar(l1).OnOff.ToString.ToLower & "," &
                   "Etage:" & Etage.ToString & "," &
-                  "Raum:'" & LichtPar(l1).Room & "'}" & vbCrLf
+                  "Raum:'" & jsStringContent(LichtPar(l1).Room) & "'}" & vbCrLf
       Next
 
       Script &= "var FensterPar = new Array();" & vbCrLf
@@ -50,24 +49,24 @@ var LichtPar = new Array();
           Etage = RaumPar(id).Etage
         End If
         Script &= "FensterPar[" & f1.ToString & "] = {" &
-                  "Name:'" & FensterPar(f1).Name & "'," &
+                  "Name:'" & jsStringContent(FensterPar(f1).Name) & "'," &
                   "CurPo:" & FensterPar(f1).CurPos.ToString & "," &
                   "CurWi:" & FensterPar(f1).CurAngle.ToString & "," &
                   "Closed:" & FensterPar(f1).Closed.ToString.ToLower & "," &
                   "Etage:" & Etage.ToString & "," &
-                  "Raum:'" & FensterPar(f1).Room & "'}" & vbCrLf
+                  "Raum:'" & jsStringContent(FensterPar(f1).Room) & "'}" & vbCrLf
       Next
 
       Script &= "var WebCam = new Array();" & vbCrLf
       For I1 As Int32 = 0 To WebCam.Count - 1
-        Script &= "WebCam[" & I1.ToString & "]={Name:'" & WebCam(I1).Name & "'}" & vbCrLf &
+        Script &= "WebCam[" & I1.ToString & "]={Name:'" & jsStringContent(WebCam(I1).Name) & "'}" & vbCrLf &
                   "WebCam[" & I1.ToString & "].Fenster=new Array();" & vbCrLf &
                   "WebCam[" & I1.ToString & "].Licht=new Array();" & vbCrLf
         ' Each point is stored twice. x and y are rescaled by windowResize, while xorig and yorig
         ' keep the image coordinates. CInt rounds them to whole pixels.
         For F1 As Int32 = 0 To WebCam(I1).Fenster.Count - 1
           Dim WFN As String = "WebCam[" & I1.ToString & "].Fenster[" & F1.ToString & "]"
-          Script &= WFN & "={Name:'" & WebCam(I1).Fenster(F1).Name & "',Focused:false,Opacity:maxOpacity}" & vbCrLf &
+          Script &= WFN & "={Name:'" & jsStringContent(WebCam(I1).Fenster(F1).Name) & "',Focused:false,Opacity:maxOpacity}" & vbCrLf &
                     WFN & ".Pos=" & WebCam(I1).Fenster(F1).Pos & ";" & vbCrLf &
                     WFN & ".Point=new Array();" & vbCrLf
           With WebCam(I1).Fenster(F1)
@@ -80,7 +79,7 @@ var LichtPar = new Array();
         Next
         For l1 As Int32 = 0 To WebCam(I1).Licht.Count - 1
           Dim WFN As String = "WebCam[" & I1.ToString & "].Licht[" & l1.ToString & "]"
-          Script &= WFN & "={Name:'" & WebCam(I1).Licht(l1).Name & "',Focused:false,Opacity:maxOpacity}" & vbCrLf &
+          Script &= WFN & "={Name:'" & jsStringContent(WebCam(I1).Licht(l1).Name) & "',Focused:false,Opacity:maxOpacity}" & vbCrLf &
                     WFN & ".Point=new Array();" & vbCrLf
           With WebCam(I1).Licht(l1)
             For l2 As Int32 = 0 To .Path.PointCount - 1

@@ -183,8 +183,8 @@ Public Class WebServerTests
         End Try
     End Sub
 
-    ' The house page's data script keeps a room, window, light or plan object name with an
-    ' apostrophe inside its JS string.
+    ' The house page's data script, and the camera page's, keep a room, window, light or plan
+    ' object name with an apostrophe inside its JS string.
     <Fact>
     Public Sub HouseScriptQuotesNames()
         Dim oldHaus As frmHaus = public_frmHaus, oldDiagramm As frmDiagramm = public_frmDiagramm
@@ -206,6 +206,9 @@ Public Class WebServerTests
             Assert.Contains("RaumPar[0] = {Name:'Kinder\'s Zimmer',", script)
             Assert.Contains("FensterPar[0] = {Name:'Kinder\'s Fenster',Raum:'Kinder\'s Zimmer',", script)
             Assert.Contains("LichtPar[0] = {Name:'Kinder\'s Lampe',Raum:'Kinder\'s Zimmer',", script)
+            script = GetText("ScriptWebCam.js")
+            Assert.Contains("LichtPar[0] = {Name:'Kinder\'s Lampe',", script)
+            Assert.Contains("FensterPar[0] = {Name:'Kinder\'s Fenster',", script)
         Finally
             RaumPar.Clear()
             RunUi(Sub()
