@@ -93,8 +93,8 @@ Friend Class frmLuft
 
     Friend Sub setToolTips(state As Boolean)
         Try
-            ' The previous ToolTip is cleared before it is replaced, so its tips stop showing.
-            If ttp IsNot Nothing Then ttp.RemoveAll()
+            ' The previous ToolTip is cleared and released before it is replaced, so its tips stop showing.
+            If ttp IsNot Nothing Then ttp.RemoveAll() : ttp.Dispose()
             ttp = New ToolTip
             ttp.AutomaticDelay = 500
             ttp.AutoPopDelay = 10000
