@@ -395,13 +395,21 @@ Public Module clsAudioTools
                     reader2.Read(mp3Data2, 0, fileLength2)
                     reader2.Close()
 
-                    ' The encoder takes the second file's format for both streams. The ringtone
-                    ' must share the speech file's sample rate and channel count, or it plays at
-                    ' the wrong speed and pitch.
+                    ' The encoder takes the second file's format for both streams, so the ringtone
+                    ' is first brought to the speech file's channel count and sample rate.
                     Dim softFormat As WaveFormat = reader2.WaveFormat
+                    Dim ringTone As ISampleProvider = New RawSourceWaveStream(mp3Data1, 0, fileLength1, reader1.WaveFormat).ToSampleProvider()
+                    If ringTone.WaveFormat.Channels > softFormat.Channels Then ringTone = New SampleProviders.StereoToMonoSampleProvider(ringTone)
+                    If ringTone.WaveFormat.Channels < softFormat.Channels Then ringTone = New SampleProviders.MonoToStereoSampleProvider(ringTone)
+                    If ringTone.WaveFormat.SampleRate <> softFormat.SampleRate Then ringTone = New SampleProviders.WdlResamplingSampleProvider(ringTone, softFormat.SampleRate)
+                    Dim ringTone16 As New SampleProviders.SampleToWaveProvider16(ringTone)
 
                     Using mp3Combine As New LameMP3FileWriter(mp3OutFile, softFormat, LAMEPreset.V1)
-                        mp3Combine.Write(mp3Data1, 0, fileLength1)
+                        Dim buffer(softFormat.AverageBytesPerSecond) As Byte, count As Integer
+                        Do
+                            count = ringTone16.Read(buffer, 0, buffer.Length)
+                            mp3Combine.Write(buffer, 0, count)
+                        Loop While count > 0
                         mp3Combine.Write(mp3Data2, 0, fileLength2)
 
                         mp3Combine.Flush()

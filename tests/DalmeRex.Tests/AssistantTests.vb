@@ -119,6 +119,30 @@ Public Class AssistantTests
         Assert.InRange(clsAudioTools.getAudioDuration(file), 1.0, 2.0)
     End Sub
 
+    ' A ring tone of another sample rate and channel count (44.1 kHz stereo) than the spoken
+    ' message (22.05 kHz mono) keeps its length in the joined file.
+    <Fact>
+    Public Sub Ring_tone_of_another_format_is_joined_to_the_message_at_its_own_length()
+        Dim ring = Path.Combine(Path.GetTempPath(), "ring44k.mp3")
+        Using w As New NAudio.Lame.LameMP3FileWriter(ring, New NAudio.Wave.WaveFormat(44100, 16, 2), NAudio.Lame.LAMEPreset.V1)
+            Dim pcm(44100 * 4 - 1) As Byte
+            For i = 0 To 44099
+                Dim v = BitConverter.GetBytes(CShort(8000 * Math.Sin(2 * Math.PI * 440 * i / 44100)))
+                pcm(i * 4) = v(0) : pcm(i * 4 + 1) = v(1) : pcm(i * 4 + 2) = v(0) : pcm(i * 4 + 3) = v(1)
+            Next
+            w.Write(pcm, 0, pcm.Length)
+        End Using
+        Dim voices = Run(Function() clsAudioTools.initVoiceSpeaker())
+        Dim speech As String = Run(Function() clsAudioTools.TTS_Speak(New clAudioMessage With {.Message = "Hallo Welt", .Voice = voices.First(Function(v) v.isLocal),
+                                                                                              .Settings = New clsAudioTools.clVoiceSettings, .SourceID = 914}))
+        Dim joined = Path.Combine(Path.GetTempPath(), "joined914.mp3")
+        GetType(clsAudioTools).GetMethod("ConcatMp3", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {ring, speech, joined})
+
+        Dim seconds = Function(f As String) TagLib.File.Create(f).Properties.Duration.TotalSeconds
+        Dim both = seconds(ring) + seconds(speech)
+        Assert.InRange(seconds(joined), both - 0.2, both + 0.2)
+    End Sub
+
     ' A delayed action is persisted to SmartHomeScheduler.json, reloaded by a new scheduler,
     ' and one that is due is carried out on time.
     <Fact>
