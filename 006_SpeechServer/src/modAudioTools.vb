@@ -244,10 +244,19 @@ Module modAudioTools
                     reader2.Close()
 
                     ' Both inputs are decoded to PCM and re-encoded with the second file's format,
-                    ' so they must share sample rate and channel count.
+                    ' so the first is brought to its channel count and sample rate.
                     Dim waveFormat = reader2.WaveFormat
+                    Dim first As ISampleProvider = New RawSourceWaveStream(reader1Bytes, 0, ln, reader.WaveFormat).ToSampleProvider()
+                    If first.WaveFormat.Channels > waveFormat.Channels Then first = New SampleProviders.StereoToMonoSampleProvider(first)
+                    If first.WaveFormat.Channels < waveFormat.Channels Then first = New SampleProviders.MonoToStereoSampleProvider(first)
+                    If first.WaveFormat.SampleRate <> waveFormat.SampleRate Then first = New SampleProviders.WdlResamplingSampleProvider(first, waveFormat.SampleRate)
+                    Dim first16 As New SampleProviders.SampleToWaveProvider16(first)
                     Using combinedStream = New LameMP3FileWriter(mp3OutFile, waveFormat, LAMEPreset.V1)
-                        combinedStream.Write(reader1Bytes, 0, ln)
+                        Dim buffer(waveFormat.AverageBytesPerSecond) As Byte, count As Integer
+                        Do
+                            count = first16.Read(buffer, 0, buffer.Length)
+                            combinedStream.Write(buffer, 0, count)
+                        Loop While count > 0
                         combinedStream.Write(reader2Bytes, 0, ln1)
                         combinedStream.Flush()
                         combinedStream.Close()

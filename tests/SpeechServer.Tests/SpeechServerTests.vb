@@ -284,6 +284,28 @@ Public Class SpeechServerTests
         End Using
     End Sub
 
+    ' Joining a 44.1 kHz stereo MP3 before a 22.05 kHz mono one keeps the first one's length.
+    <Fact>
+    Public Sub JoinedMp3sOfTwoFormatsKeepTheirLengths()
+        Dim make = Function(name As String, rate As Integer, channels As Integer) As String
+                       Dim f = IO.Path.Combine(IO.Path.GetTempPath(), name)
+                       Using w As New NAudio.Lame.LameMP3FileWriter(f, New NAudio.Wave.WaveFormat(rate, 16, channels), NAudio.Lame.LAMEPreset.V1)
+                           Dim pcm(rate * 2 * channels - 1) As Byte
+                           For i = 0 To pcm.Length \ 2 - 1
+                               Dim v = BitConverter.GetBytes(CShort(8000 * Math.Sin(2 * Math.PI * 440 * (i \ channels) / rate)))
+                               pcm(i * 2) = v(0) : pcm(i * 2 + 1) = v(1)
+                           Next
+                           w.Write(pcm, 0, pcm.Length)
+                       End Using
+                       Return f
+                   End Function
+        Dim first = make("join-first.mp3", 44100, 2), second = make("join-second.mp3", 22050, 1)
+        Dim joined = IO.Path.Combine(IO.Path.GetTempPath(), "join-both.mp3")
+        ConcatMp3(first, second, joined)
+        Dim seconds = Function(f As String) TagLib.File.Create(f).Properties.Duration.TotalSeconds
+        Assert.InRange(seconds(joined), seconds(first) + seconds(second) - 0.2, seconds(first) + seconds(second) + 0.2)
+    End Sub
+
     ' The HTTP server serves GET /<name>.wav from the temp folder, answers "{}" for GET / after
     ' it (no stale buffer), and nothing outside the temp folder; a speaker that drops the
     ' connection while a long answer is sent doesn't end the server.
