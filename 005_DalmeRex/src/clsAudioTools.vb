@@ -835,7 +835,8 @@ Public Module clsAudioTools
                 ' Time equals today's value belong to today.
                 Dim timeNowValue As Double = Now.ToOADate
                 Dim todayValue As Integer = CInt(Math.Floor(timeNowValue))
-                ' If no forecast entry falls on today, this starting value is spoken as the high.
+                ' If no forecast entry falls on today (late in the day), this starting value stays
+                ' and no high is spoken.
                 Dim tempHighToday As Single = -100
                 Dim cloudList As New List(Of String), cloudText As StringBuilder
                 If wData.TimeZone.Count = 0 Then Return " Leider sind keine Wetterdaten verfügbar."
@@ -861,7 +862,7 @@ Public Module clsAudioTools
                 If longText Then cloudText.Append($" Das Wetter in {wData.City}: ")
                 ' The cloud sentence is left out when no cloud name was collected.
                 If cloudTxt IsNot Nothing AndAlso cloudTxt.Length > 1 Then cloudText.Append($"Heute ist es {cloudTxt}. ")
-                cloudText.Append($"Die Höchsttemperatur beträgt {formatSpeechTextValue(tempHighToday)} Grad. ")
+                If tempHighToday > -100 Then cloudText.Append($"Die Höchsttemperatur beträgt {formatSpeechTextValue(tempHighToday)} Grad. ")
                 If longText Then cloudText.Append($"Die Sonne geht um {wData.SunRiseString("HH:mm")} auf, und um {wData.SunSetString("HH:mm")} unter. ")
 
                 Return cloudText.ToString()

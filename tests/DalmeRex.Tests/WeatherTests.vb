@@ -267,6 +267,35 @@ Public Class WeatherTests
               End Sub)
     End Sub
 
+    ' Late in the day no forecast entry falls on today any more: the spoken forecast names no
+    ' high (the entries are moved on to start tomorrow).
+    <Fact>
+    Public Sub Forecast_text_without_an_entry_for_today_names_no_high()
+        RunUi(Sub()
+                  WetterApiKey = "testkey"
+                  Dim savedForm = public_frmWeather, savedAssistant = useAssistant4WeatherText
+                  Using f As New frmWetter
+                      Try
+                          public_frmWeather = f
+                          useAssistant4WeatherText = False
+                          f.csWetter.Geo_Lat = 49.845 : f.csWetter.Geo_Lon = 9.604
+                          f.csWetter.Update()
+                          Assert.True(WaitFor(Function() f.csWetter.getWeatherDataForeCast.TimeZone.Count > 0))
+                          Dim zones = f.csWetter.getWeatherDataForeCast.TimeZone
+                          Dim shift = Math.Floor(Now.ToOADate) + 1 - Math.Floor(zones(0).Time)
+                          For Each z In zones : z.Time += shift : Next
+
+                          Dim text = clsAudioTools.getForeCastWeatherText(True).Result
+                          Assert.Contains("Das Wetter in Marktheidenfeld", text)
+                          Assert.DoesNotContain("-100", text)
+                      Finally
+                          public_frmWeather = savedForm
+                          useAssistant4WeatherText = savedAssistant
+                      End Try
+                  End Using
+              End Sub)
+    End Sub
+
     ' The day tick asks the holiday service for public and school holidays of the stored
     ' province and sets Feiertag, Ferien and Urlaub, which the time programs read (getWeekDay).
     <Fact>
