@@ -349,18 +349,18 @@ Public Class SmartHomeIntentRecognizer
             Dim songs As List(Of clSongInfo) = modMultimedia.getMusicByID3Tags("", text, "", "", False)
             Dim foundSongs As IEnumerable(Of Boolean) = From song In modMultimedia.MusicLibrary.Items Select text.ToLower.Contains(song.Interpret.ToLower)
             For Each song As clSongInfo In modMultimedia.MusicLibrary.Items
-                If text.Contains(song.Interpret) Then
+                If song.Interpret IsNot Nothing AndAlso text.Contains(song.Interpret) Then
 
                 End If
             Next
 
-            Dim artistPattern = "(?:von|interpret|künstler|band)\s+([a-zäöüß\s]+?)(?:\s+(?:aus|album|genre|$))"
+            Dim artistPattern = "(?:von|interpret|künstler|band)\s+([a-zäöüß\s]+?)(?:\s+(?:aus|album|genre)|$)"
             Dim artistMatch = Regex.Match(text, artistPattern, RegexOptions.IgnoreCase)
 
             If artistMatch.Success Then
-                ' The artist must be followed by whitespace and "aus", "album" or "genre", and may
-                ' contain only letters and spaces. "musik von blaue welle aus dem album nacht"
-                ' gives "Blaue Welle".
+                ' The artist ends the text or is followed by whitespace and "aus", "album" or
+                ' "genre", and may contain only letters and spaces. "musik von blaue welle" and
+                ' "musik von blaue welle aus dem album nacht" give "Blaue Welle".
                 musicInfo.interpret = CapitalizeWords(artistMatch.Groups(1).Value.Trim())
             Else
             End If
@@ -561,11 +561,12 @@ Public Class SmartHomeIntentRecognizer
     Private Function RecognizeAction(text As String) As String
         Try
             For Each kvp In actionKeywords
-                ' Short keys such as "an", "ein", "aus" and "zu" also match inside longer words,
-                ' and the first key found in enumeration order decides. "mach das licht im haus
-                ' an" yields "on" only because "an" is tried before "aus", which also occurs
-                ' inside "haus".
-                If text.Contains(kvp.Key) Then
+                ' Keys match as whole words, also with an "n" ("setzen") or joined to "schalten",
+                ' "machen" or "fahren" ("anschalten", "zumachen"), so "ein" is not found in
+                ' "kleinen" or "einer" nor "aus" in "haus". A key followed by a number is the
+                ' value's preposition ("auf 21 grad"), not an action. The first key found in
+                ' enumeration order decides.
+                If Regex.IsMatch(text, $"\b{kvp.Key}(?:n|schalten|machen|fahren)?\b(?!\s*\d)") Then
                     Return kvp.Value
                 End If
             Next
@@ -705,8 +706,8 @@ Public Class SmartHomeIntentRecognizer
             Dim message As New List(Of Object)
             message.Add(New With {.role = "system", .content = "erkenne die Absicht"})
             message.Add(New With {.role = "user", .content = text})
-            ' If this call throws, everything below is skipped, and the result comes back with
-            ' only query, isLocal and success set.
+            ' If anything below throws, the rest is skipped, and the result comes back not local
+            ' and without success.
             Dim aiResult As modSpeechAnalyser.clSmartHomeCommand = Await getOllama_AssistantAsync(message)
             ' Normalisieren des Texts für bessere Erkennung
             text = text.ToLower().Trim()
@@ -739,6 +740,7 @@ Public Class SmartHomeIntentRecognizer
 
         Catch ex As Exception
             storeException(ex, Nothing)
+            result.success = False
         End Try
 
         Return result

@@ -64,6 +64,39 @@ Public Class AssistantTests
         Assert.Contains("schalte das licht in der küche an", File.ReadAllText(ChatHistoryStorage))
     End Sub
 
+    ' The local recogniser takes an action word as a word ("ein" is not the one in "kleinen"),
+    ' a number after "auf" as the value to set, and an artist that ends the sentence, also with
+    ' a song without artist in the library; a recognition that fails is no success.
+    <Fact>
+    Public Sub Local_recogniser_takes_words_values_and_artists()
+        Dim resp = Ask("schalte das licht in der kleinen küche aus")
+        Assert.Equal("Das Licht wird ausgeschaltet.", resp.Text)
+        Assert.False(m_Aktor.State)
+        Assert.Equal("Das Licht wird eingeschaltet.", Ask("licht in der küche anschalten").Text)
+
+        Dim recognizer As New SmartHomeIntentRecognizer(getSmartHomeState())
+        Dim recognize = Function(text As String) Run(Function() recognizer.RecognizeIntent(text))
+        Dim heating = recognize("stelle die heizung in der küche auf 21 grad")
+        Assert.Equal("set", heating.action)
+        Assert.Equal("21", heating.value)
+        Assert.Equal("set", recognize("dimme das licht in der küche auf 50 prozent").action)
+
+        Dim root = Path.Combine(Path.GetTempPath(), "assistant-music")
+        Directory.CreateDirectory(root)
+        File.WriteAllText(Path.Combine(root, "Ohne Tags.wav"), "kein Ton")
+        Dim library As New clMusicLibrary(root, {"*.wav"})
+        library.BuildLibraryAsync(Nothing).Wait()
+        Dim savedLibrary = modMultimedia.MusicLibrary
+        Try
+            modMultimedia.MusicLibrary = library
+            Assert.Equal("Blaue Welle", recognize("musik von blaue welle").music.interpret)
+        Finally
+            modMultimedia.MusicLibrary = savedLibrary
+        End Try
+
+        Assert.False(recognize(Nothing).success)
+    End Sub
+
     ' A matching phrase switches the rule's actor and answers with its message, the special
     ' strings filled in; the rules are stored in SpeechAssiRules.json and read back.
     <Fact>
