@@ -437,6 +437,9 @@ Public Class AutomationTests
         RunUi(Sub()
                   Dim oldHaus = public_frmHaus
                   cMasterAutomatik = New class_MasterAutomatik
+                  ' the screen loads its master switches on, as a first start has them (a test run
+                  ' before may have stored them off)
+                  For Each k In {"MasterAutomatik", "MasterFenster", "MasterLicht"} : writeRegistryValue("System", k, "True") : Next
                   Using f As New frmHaus With {.ShowInTaskbar = False}
                       f.Show()
                       Application.DoEvents()
