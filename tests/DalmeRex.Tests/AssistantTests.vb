@@ -393,6 +393,8 @@ Public Class AssistantTests
             modWifiServer.GoogleAccessToken = New modWifiServer.clsGoogleAccessToken
             CommonTools.modGlobal.WifiPort = CoreTests.freePort()
             Task.Run(AddressOf WifiServerStart).Wait()
+            ' the server's task opens the port a moment later
+            TestUi.WaitFor(Function() StartTests.PortAnswers($"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/status"), 10000, 500)
             Dim got = Newtonsoft.Json.Linq.JObject.Parse(New Net.WebClient().DownloadString($"http://127.0.0.1:{CommonTools.modGlobal.WifiPort}/getgoogleaccesstoken"))
             Assert.True(stub.Tokens.Count = 1, String.Join(" | ", ExceptionList))
             Assert.Equal(stub.Tokens.Single, CStr(got("access_token")))
