@@ -252,6 +252,17 @@ Public Class OptionPagesTests
     <Fact>
     Public Sub Local_patch_is_found_backed_up_and_put_into_the_restart_batch()
         Dim startup As String = Application.StartupPath
+        ' The test host runs from the SDK's folder, which every test run on this machine shares:
+        ' the runs take its Patches and Backup folders one at a time (a lock that a run's end frees).
+        Dim lock As New FileStream(Path.Combine(startup, "Patches.lock"), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
+        Assert.True(WaitFor(Function()
+                                Try
+                                    lock.Lock(0, 1)
+                                    Return True
+                                Catch ex As IOException
+                                    Return False
+                                End Try
+                            End Function, 180000, 500), "another test run kept the Patches folder")
         Dim oldPatch As String = ApplicationPatchPath
         ApplicationPatchPath = Path.Combine(startup, "Patches")
         Dim bat As String = Path.Combine(Path.GetTempPath(), "DalmeRexUpdateScript.bat")
@@ -282,6 +293,7 @@ Public Class OptionPagesTests
                 If Directory.Exists(Path.Combine(startup, d)) Then Directory.Delete(Path.Combine(startup, d), True)
             Next
             File.Delete(bat)
+            lock.Dispose()
         End Try
     End Sub
 
