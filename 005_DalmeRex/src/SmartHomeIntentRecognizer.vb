@@ -366,20 +366,23 @@ Public Class SmartHomeIntentRecognizer
             End If
 
             ' Nach Titel suchen
-            Dim titlePattern = "(?:spiele|titel|song|lied)\s+[""']?([^""']+?)[""']?(?:\s+(?:von|aus|$))"
+            Dim titlePattern = "(?>.*(?:spiele|titel|song|lied)\s+)(?!(?:musik|von)\b)[""']?(?<title>[^""']+?)[""']?\s+(?:von|aus)|(?>.*(?:titel|song|lied)\s+)(?!von\b)[""']?(?<title>[^""']+?)[""']?$"
             Dim titleMatch = Regex.Match(text, titlePattern, RegexOptions.IgnoreCase)
             If titleMatch.Success Then
-                ' The title must be followed by whitespace and "von" or "aus": "spiele blauer
-                ' himmel von der band" gives "Blauer Himmel".
-                musicInfo.title = CapitalizeWords(titleMatch.Groups(1).Value.Trim())
+                ' The title follows the last of these words and is followed by whitespace and
+                ' "von" or "aus", or, after titel, song or lied, ends the text: "spiele blauer
+                ' himmel von der band" and "spiele das lied blauer himmel" give "Blauer Himmel".
+                ' "musik" or "von" after that word names no title, as in "spiele musik von blaue
+                ' welle" or "spiele ein lied von blaue welle".
+                musicInfo.title = CapitalizeWords(titleMatch.Groups("title").Value.Trim())
             End If
 
             ' Nach Album suchen
-            Dim albumPattern = "(?:album|aus dem album)\s+[""']?([^""']+?)[""']?(?:\s|$)"
+            Dim albumPattern = "(?:album|aus dem album)\s+[""']?([^""']+?)[""']?(?:\s+von|$)"
             Dim albumMatch = Regex.Match(text, albumPattern, RegexOptions.IgnoreCase)
             If albumMatch.Success Then
-                ' The lazy group stops at the first whitespace, so "album blaue nacht" yields
-                ' "Blaue".
+                ' The album ends the text or is followed by whitespace and "von", so "album
+                ' blaue nacht" yields "Blaue Nacht".
                 musicInfo.album = CapitalizeWords(albumMatch.Groups(1).Value.Trim())
             End If
 

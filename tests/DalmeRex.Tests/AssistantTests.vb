@@ -65,8 +65,9 @@ Public Class AssistantTests
     End Sub
 
     ' The local recogniser takes an action word as a word ("ein" is not the one in "kleinen"),
-    ' a number after "auf" as the value to set, and an artist that ends the sentence, also with
-    ' a song without artist in the library; a recognition that fails is no success.
+    ' a number after "auf" as the value to set, and an artist, a title or an album of several
+    ' words that ends the sentence, also with a song without artist in the library; a
+    ' recognition that fails is no success.
     <Fact>
     Public Sub Local_recogniser_takes_words_values_and_artists()
         Dim resp = Ask("schalte das licht in der kleinen küche aus")
@@ -90,6 +91,13 @@ Public Class AssistantTests
         Try
             modMultimedia.MusicLibrary = library
             Assert.Equal("Blaue Welle", recognize("musik von blaue welle").music.interpret)
+            Dim byArtist = recognize("spiele musik von blaue welle").music
+            Assert.Equal("Blaue Welle", byArtist.interpret)
+            Assert.Equal("none", byArtist.title)
+            Assert.Equal("Blauer Himmel", recognize("spiele das lied blauer himmel").music.title)
+            Dim byAlbum = recognize("spiele lieder vom album blaue nacht").music
+            Assert.Equal("Blaue Nacht", byAlbum.album)
+            Assert.Equal("none", byAlbum.title)
         Finally
             modMultimedia.MusicLibrary = savedLibrary
         End Try
