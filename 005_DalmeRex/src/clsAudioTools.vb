@@ -667,9 +667,8 @@ Public Module clsAudioTools
             strOnLight = If(LightOnCount > 0, LightOnCount.ToString(), " keine ")
             strOpenWindow = If(OpenWindowCount > 0, OpenWindowCount.ToString(), " keine ")
 
-            ' Actor and sensor placeholders are resolved before the fixed ones. Within one
-            ' controller, only the first sensor and the first actor whose placeholder occurs are
-            ' replaced, because Exit For skips the rest.
+            ' The actor and sensor placeholders of every controller are resolved before the fixed
+            ' ones.
             For Each SmartIf As clSMController In SMController
                 For Each sensor As clDalmeRex_Sensor In SmartIf.Sensor
                     ' InStr with CompareMethod.Text finds the placeholder regardless of case.
@@ -693,7 +692,6 @@ Public Module clsAudioTools
                         End If
                         replaceKey(txt, $"%Sensor({sensor.Name})%", $" {state} ")
                         replaceKey(txt, "Fenster Fenster", "Fenster")
-                        Exit For
                     End If
                 Next
 
@@ -702,7 +700,6 @@ Public Module clsAudioTools
                         Dim state = If(laktor.State = True, "Ein", "Aus")
                         replaceKey(txt, $"%Aktor({laktor.Name})%", $" {state} ")
                         replaceKey(txt, "Licht Licht", "Licht")
-                        Exit For
                     End If
                 Next
 

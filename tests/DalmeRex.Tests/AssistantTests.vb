@@ -106,13 +106,18 @@ Public Class AssistantTests
     End Sub
 
     ' A matching phrase switches the rule's actor and answers with its message, the special
-    ' strings filled in; the rules are stored in SpeechAssiRules.json and read back.
+    ' strings filled in, also for two actors and two sensors of one controller; the rules are
+    ' stored in SpeechAssiRules.json and read back.
     <Fact>
     Public Sub User_rule_switches_its_actor_and_speaks_its_message()
         SpeechUserRules = True
         SpeechAssiRules.Add(New clsSpeechAssiRule With {.Name = "Lampe", .UserQuery = {"Lampe an", "Licht bitte"}, .SourceName = "alle",
                                                         .isAktor = True, .AktorName = "LichtKueche", .AktorState = True,
-                                                        .isVoiceMessage = True, .VoiceMessage = "Es ist %Time% und die Lampe ist %Aktor(LichtKueche)%"})
+                                                        .isVoiceMessage = True, .VoiceMessage = "Es ist %Time% und die Lampe ist %Aktor(LichtKueche)%, %Aktor(LichtFlur)%, %Sensor(TasterA)% und %Sensor(TasterB)%"})
+        Dim ctrl = modGlobals.SMController(0)
+        ctrl.Aktor.Add(New clDalmeRex_Aktor With {.Name = "LichtFlur", .Controller = ctrl})
+        ctrl.Sensor.Add(New clDalmeRex_Sensor With {.Name = "TasterA", .Controller = ctrl})
+        ctrl.Sensor.Add(New clDalmeRex_Sensor With {.Name = "TasterB", .Controller = ctrl})
 
         Dim resp = Ask("Lampe an!")
 
